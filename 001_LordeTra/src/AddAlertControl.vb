@@ -1,0 +1,314 @@
+Public NotInheritable Class AddAlertControl
+
+    Private mfrm_Parent As LordeTra.frmMain
+    Friend _pageText As String = String.Empty
+    Friend _restoreSelection As Boolean = False
+    Friend _isRefreshing As Boolean = False
+    Friend _appendMode As Boolean = False
+    Friend _alertPrefix As String = StringTable.bwt(-1894297332)
+    ''' <summary>
+    ''' Cap on alerts that do not have "When Idle" checked. With 120 such alerts stored, the 121st
+    ''' is refused. Idle alerts never count toward it.
+    ''' </summary>
+    Friend _minimumMatches As Integer = 120
+    Friend _minimumScanValue As Integer = 15
+
+    Public Sub New()
+        InitializeComponent()
+        Me.lblWarning.Text = StringTable.bwt(-1894297338) & Me._alertPrefix & StringTable.bwt(-1894297252)
+        ' The scan interval is held at 15 minutes: this replaces the designer's 3, and the box is
+        ' disabled so the user cannot change it.
+        Me.num_Scan.Value = Me._minimumScanValue
+        Me.num_Scan.Minimum = Me._minimumScanValue
+        Me.num_Scan.Enabled = False
+    End Sub
+
+    Public Sub SetMainForm(ByVal frm_Parent As LordeTra.frmMain)
+        mfrm_Parent = frm_Parent
+    End Sub
+    ''' <summary>
+    ''' Drawing errors are ignored, so a failed paint never raises an exception out of this handler.
+    ''' </summary>
+    Private Sub Pan_AddAlert_Paint(ByVal sender As Object, ByVal e As System.Windows.Forms.PaintEventArgs) Handles Pan_AddAlert.Paint
+        Try
+            ColorPanel.lf(e, Me._pageText, Me.Width, 12)
+        Catch ex As Exception
+        End Try
+    End Sub
+    ''' <summary>
+    ''' The Finally block re-enables both lists and restores the cursor even if hiding the panel
+    ''' fails.
+    ''' </summary>
+    Private Sub cmd_CancelIt_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cmd_CancelIt.Click
+        Try
+            Me.Visible = False
+        Catch ex As Exception
+        Finally
+            Me.mfrm_Parent.Browser.ya()
+            Application.DoEvents()
+            Me.mfrm_Parent.ResumeBox.__nfacaa212f6a4af3276f5f0f8.Enabled = True
+            Me.mfrm_Parent.RedirectBox.__nfacaa212f6a4af3276f5f0f8.Enabled = True
+            Me.mfrm_Parent.RedirectBox.__nfacaa212f6a4af3276f5f0f8.Invalidate()
+            Me.mfrm_Parent.Cursor = Cursors.Arrow
+        End Try
+    End Sub
+    Private Sub cmd_SaveIt_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cmd_SaveIt.Click
+        Dim nextPos As Integer
+        Dim wa As String
+        Dim actWindow As String
+        Dim Value As String
+        Dim AlertState As Boolean
+        Dim alertCount As Integer
+        Dim Newswire As Boolean
+        Dim newsName As String
+        Dim response As String
+        Dim startFromBeginning As String
+        Dim positionOfCategory As Integer
+        Dim ordernumber As Integer
+        Try
+            If Not Me.chk_Idle.Checked Then
+                alertCount = 0
+                AlertState = False
+                For nextPos = 0 To Me.mfrm_Parent.Session2.bbt.cet - 1
+                    Me.mfrm_Parent.Session2.bbt.cew(nextPos)
+                    If Not Me.mfrm_Parent.Session2.bbt.ceu(11) = String.Empty Then
+                        alertCount = alertCount + 1
+                    End If
+                Next
+                If alertCount >= Me._minimumMatches Then
+                    Newswire = HttpPostClient.SubmitPostRequest(AppSettings.ResourceText99 & AppSettings.ResourceObject04, StringTable.bwt(-1894315931), String.Empty)
+                    response = HttpPostClient.LastResponse
+                    If response = StringTable.bwt(-1894297178) Then
+                        newsName = AppSettings.ResourceText99 & AppSettings.ResourceObject13
+                        Me.mfrm_Parent.RetryHost.dfp(newsName)
+                        Me.mfrm_Parent.RetryHost.__n98b20ba67a7a6f5178bf47f3.Url = New Uri(newsName)
+                        Me.mfrm_Parent.__nefa94f63486d4ed30b03bb43.dfp(newsName)
+                        Me.mfrm_Parent.__nefa94f63486d4ed30b03bb43.__n98b20ba67a7a6f5178bf47f3.Url = New Uri(newsName)
+                        Application.DoEvents()
+                    End If
+                    Me.mfrm_Parent.Archive.ShowMessageCore(StringTable.bwt(-1894290264), StringTable.bwt(-1894290289) & Me._alertPrefix & StringTable.bwt(-1894290200), MessageButtons.OK, -1, -1, True)
+                    Exit Sub
+                End If
+            End If
+            ' Both buttons stay disabled through every Exit Sub below. The Finally block
+            ' re-enables them.
+            Me.cmd_SaveIt.Enabled = False
+            Me.cmd_CancelIt.Enabled = False
+            If Me.txt_Description.Text = String.Empty Then
+                Me.mfrm_Parent.Archive.ShowMessageCore(StringTable.bwt(-1894290215), "Please enter a 'Description' for this alert.", MessageButtons.OK, -1, -1, True)
+                Exit Sub
+            End If
+            If Me.txt_WebAddress.Text = String.Empty Then
+                Me.mfrm_Parent.Archive.ShowMessageCore(StringTable.bwt(-1894290419), "Please enter a valid 'Web Address'.", MessageButtons.OK, -1, -1, True)
+                Exit Sub
+            End If
+            Dim alrt_2 As Boolean = False
+            wa = Me.txt_WebAddress.Text
+            If wa.ToUpper.StartsWith(ChrW(72) & ChrW(84) & ChrW(84) & ChrW(80) & ChrW(58)) Or wa.ToUpper.StartsWith(ChrW(72) & ChrW(84) & ChrW(84) & ChrW(80) & ChrW(83) & ChrW(58)) Then
+                alrt_2 = True
+            End If
+            If wa.ToUpper.StartsWith("WWW.") Then
+                ' The prefixed form is what gets stored in field 1, not the text as typed.
+                wa = "http://" & wa
+                alrt_2 = True
+            End If
+            If Not alrt_2 Then
+                Me.mfrm_Parent.Archive.ShowMessageCore(StringTable.bwt(-1894290044), "Please enter a valid 'Web Address'.", MessageButtons.OK, -1, -1, True)
+                Exit Sub
+            End If
+            ' A False here stops the save before any record is created or changed.
+            If Not Me.mfrm_Parent.BookmarkStore.ayg(wa) Then
+                Me.mfrm_Parent.Archive.ShowMessageCore(StringTable.bwt(-1894306723), "Web Address Not Found", MessageButtons.OK, -1, -1, True)
+                Exit Sub
+            End If
+            Try
+                If Not Me._isRefreshing Then
+                    Me.mfrm_Parent.BookmarkStore.ayi()
+                    Me.mfrm_Parent.ActiveView.dfp(wa)
+                    Me.mfrm_Parent.ActiveView.__n98b20ba67a7a6f5178bf47f3.Url = New Uri(wa)
+                    Application.DoEvents()
+                    Application.DoEvents()
+                End If
+            Catch ex As Exception
+                Me.mfrm_Parent.Archive.ShowMessageCore(StringTable.bwt(-1894289960), "Web Page Request Timed Out", MessageButtons.OK, -1, -1, True)
+                Exit Sub
+            End Try
+            actWindow = String.Empty
+            If Me.mfrm_Parent.RedirectBox.__nfacaa212f6a4af3276f5f0f8.SelectedItems.Count > 0 Then
+                actWindow = Me.mfrm_Parent.RedirectBox.__nfacaa212f6a4af3276f5f0f8.SelectedItems(0).Text
+                Me.mfrm_Parent.Session2.bbu.cdw.eau(actWindow)
+                actWindow = Me.mfrm_Parent.Session2.bbu.ceu(2)
+            End If
+            If Not Me._appendMode Then
+                'Create new record
+                Me.mfrm_Parent.Session2.bbt.cdz.dut()
+                Me.mfrm_Parent.Session2.bbt.ceu(0, Me.mfrm_Parent.Session2.bdf(Me.mfrm_Parent.Session2.bbt))
+            Else
+                'Find the name of the web alert that is being processed
+                For nextPos = 0 To Me.mfrm_Parent.Session2.bbt.cet - 1
+                    Me.mfrm_Parent.Session2.bbt.cew(nextPos)
+                    If Me.mfrm_Parent.Session2.bbt.ceu(0) = Me.lbl_Key.Text Then Exit For
+                Next
+            End If
+            Dim selIndex As Integer = -1
+            If Me._restoreSelection Then
+                If Me.mfrm_Parent.ResumeBox.__n322363e4503025712db1c6d8.SelectedItems.Count > 0 Then
+                    selIndex = Me.mfrm_Parent.ResumeBox.__n322363e4503025712db1c6d8.SelectedItems(0).Index
+                End If
+            End If
+            Me.mfrm_Parent.Cursor = Cursors.WaitCursor
+            Me.mfrm_Parent.Session2.bbt.ceu(2, Me.txt_Description.Text)
+            Me.mfrm_Parent.Session2.bbt.ceu(1, wa)
+            Me.mfrm_Parent.Session2.bbt.ceu(3, AppSettings.CheckMode.Alert.ToString)
+            Me.mfrm_Parent.Session2.bbt.ceu(5, Me.num_Scan.Value.ToString)
+            ' ChrW(178) marks an option as on, and an empty string marks it off.
+            Me.mfrm_Parent.Session2.bbt.ceu(7, IIf(Me.chk_PopUp.Checked, ChrW(178), String.Empty))
+            Me.mfrm_Parent.Session2.bbt.ceu(10, IIf(Me.chk_Newswire.Checked, ChrW(178), String.Empty))
+            Me.mfrm_Parent.Session2.bbt.ceu(11, IIf(Me.chk_Idle.Checked, String.Empty, ChrW(178)))
+            ' When PopUp is unchecked, field 14 is left as it was.
+            If Me.chk_PopUp.Checked Then
+                Me.mfrm_Parent.Session2.bbt.ceu(14, IIf(Me.chk_AlwaysDisplay.Checked, ChrW(178), String.Empty))
+            End If
+            ' Reads the topic by the combo's index from RedirectBox's list, so cbx_Topic must list
+            ' its items in that same order.
+            Me.mfrm_Parent.Session2.bbt.ceu(9, Me.mfrm_Parent.RedirectBox.__n322363e4503025712db1c6d8.Items(Me.cbx_Topic.SelectedIndex).Text)
+            If Not Me._appendMode Then 'Create new website record
+                Me.mfrm_Parent.Session2.bbw.cdz.dut()
+                Me.mfrm_Parent.Session2.bbw.ceu(0, Me.mfrm_Parent.Session2.bbt.ceu(0))
+                Me.mfrm_Parent.RedirectBox.cxw.Add(AppSettings.ItemState.Initial)
+                Me.mfrm_Parent.RedirectBox.cze.Add(AppSettings.ItemState.Initial)
+                Me.mfrm_Parent.Session2.bbw.cdv.eaf()
+                Me.mfrm_Parent.Session2.bbw.cdv.eag()
+            End If
+            'Now Save the Website Record
+            Me.mfrm_Parent.Session2.bbw.cdu.ehd()
+            Me.mfrm_Parent.Session2.bbw.cdu.ehd(0, 20)
+            Me.mfrm_Parent.Session2.bbw.cdu.ehi()
+            Me.mfrm_Parent.Session2.bbw.cdu.ehg()
+            'Now Save the Site Record
+            Me.mfrm_Parent.Session2.bbt.cdu.ehd()
+            Me.mfrm_Parent.Session2.bbt.cdu.ehd(0, 20)
+            Me.mfrm_Parent.Session2.bbt.cdu.ehi()
+            Me.mfrm_Parent.Session2.bbt.cdu.ehg()
+            If Me.mfrm_Parent.ResultTabs.SelectedIndex = 0 Then
+                startFromBeginning = StringTable.bwt(-1894297362)
+                If Me.mfrm_Parent.ResumeBox.__n322363e4503025712db1c6d8.SelectedItems.Count > 0 Then
+                    startFromBeginning = Me.mfrm_Parent.ResumeBox.__n322363e4503025712db1c6d8.SelectedItems(0).Text
+                End If
+                Value = Me.mfrm_Parent.ResumeBox.__nfacaa212f6a4af3276f5f0f8.SelectedItems(0).Text
+                Me.mfrm_Parent.Session2.bbr.cdw.eau(Value)
+                positionOfCategory = Me.mfrm_Parent.Session2.bbr.cev()
+                Me.mfrm_Parent.Session2.bbr.cew(positionOfCategory)
+                Me.mfrm_Parent.Session2.bbr.ceu(8, "z")
+                Me.mfrm_Parent.Session2.bdf(startFromBeginning)
+            End If
+            Me.mfrm_Parent.Session2.bdz()
+            Me.mfrm_Parent.Session2.bdy()
+            ordernumber = 0
+            If Me.mfrm_Parent.RedirectBox.__n322363e4503025712db1c6d8.SelectedItems.Count > 0 Then
+                ' The selected text must parse as an integer. Otherwise CInt throws, and the save
+                ' ends with the lists rebuilt but nothing reselected.
+                ordernumber = CInt(Me.mfrm_Parent.RedirectBox.__n322363e4503025712db1c6d8.SelectedItems(0).Text)
+            End If
+
+            Me.mfrm_Parent.Session2.bdh(CStr(ordernumber))
+            If Me.mfrm_Parent.Session2.bbu.cev() > -1 Then
+                'Find the newly added component
+                For nextPos = 0 To Me.mfrm_Parent.RedirectBox.__nfacaa212f6a4af3276f5f0f8.Items.Count - 1
+                    Me.mfrm_Parent.Session2.bbu.cdw.eau(Me.mfrm_Parent.RedirectBox.__nfacaa212f6a4af3276f5f0f8.Items(nextPos).Text)
+                    If Me.mfrm_Parent.Session2.bbu.ceu(2) = actWindow Then
+                        Me.mfrm_Parent.RedirectBox.__nfacaa212f6a4af3276f5f0f8.Items(nextPos).Selected = True
+                        Me.mfrm_Parent.RedirectBox.__nfacaa212f6a4af3276f5f0f8.Items(nextPos).EnsureVisible()
+                        Exit For
+                    End If
+                Next
+            End If
+            If Me._restoreSelection Then
+                If selIndex > -1 Then
+                    Me.mfrm_Parent.ResumeBox.__n322363e4503025712db1c6d8.Items(selIndex).Selected = True
+                End If
+                If Me.mfrm_Parent.ResumeBox.__nfacaa212f6a4af3276f5f0f8.Items.Count > 0 Then
+                    Me.mfrm_Parent.ResumeBox.__nfacaa212f6a4af3276f5f0f8.Items(0).Selected = True
+                End If
+            End If
+            ' The panel hides only on success. Validation exits leave it open with the entered
+            ' values intact.
+            Me.Visible = False
+            Me.mfrm_Parent.Browser.ya()
+            If Me._isRefreshing Then
+                Me.mfrm_Parent.GetSessionState.deb()
+            End If
+            ' The Finally block still runs after this exit.
+            Exit Sub
+        Catch ex As Exception
+        Finally
+            Me.mfrm_Parent.Browser.ya()
+            Me.mfrm_Parent.ResumeBox.__nfacaa212f6a4af3276f5f0f8.Enabled = True
+            Me.mfrm_Parent.RedirectBox.__nfacaa212f6a4af3276f5f0f8.Enabled = True
+            Me.cmd_SaveIt.Enabled = True
+            Me.cmd_CancelIt.Enabled = True
+            Me.mfrm_Parent.Cursor = Cursors.Arrow
+            Application.DoEvents()
+        End Try
+    End Sub
+    Private Sub frmAddAlert_VisibleChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.VisibleChanged
+        Try
+            If Me.Visible Then
+                ' While the panel is shown, Enter and Esc on the main form go to these buttons'
+                ' inner controls.
+                Me.mfrm_Parent.CancelButton = Me.cmd_CancelIt.__ne1cb18f4b5f79fea40db51e8
+                Me.mfrm_Parent.AcceptButton = Me.cmd_SaveIt.__ne1cb18f4b5f79fea40db51e8
+                Me.txt_Description.Focus()
+                ' This literal must not be below _minimumScanValue. A Value under Minimum throws,
+                ' the Catch swallows it, and the resize lines below are skipped.
+                Me.num_Scan.Value = 15
+            End If
+            ' The size is recomputed on every visibility change, both on show and on hide.
+            Me.Width = Me.ctl_Sep_Top_Top.Width + 10
+            Me.Height = Me.cmd_SaveIt.Top + cmd_SaveIt.Height + 28
+        Catch ex As Exception
+        End Try
+    End Sub
+    ''' <summary>
+    ''' Opens the typed address in the active view without saving anything. It uses the same address
+    ''' rules as the save.
+    ''' </summary>
+    Private Sub cmd_TestURL_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cmd_TestURL.Click
+        Try
+            If Not Me.txt_WebAddress.Text = String.Empty Then
+                Dim wa As String
+                Dim alrt_1 As Boolean = False
+                wa = Me.txt_WebAddress.Text
+                If wa.ToUpper.StartsWith(ChrW(72) & ChrW(84) & ChrW(84) & ChrW(80) & ChrW(58)) Or wa.ToUpper.StartsWith(ChrW(72) & ChrW(84) & ChrW(84) & ChrW(80) & ChrW(83) & ChrW(58)) Then
+                    alrt_1 = True
+                End If
+                If wa.ToUpper.StartsWith("WWW.") Then
+                    wa = "http://" & wa
+                    alrt_1 = True
+                End If
+                If Not alrt_1 Then
+                    Me.mfrm_Parent.Archive.ShowMessageCore(StringTable.bwt(-1894290044), "Please enter a valid 'Web Address'.", MessageButtons.OK, -1, -1, True)
+                    Exit Sub
+                End If
+                Me.mfrm_Parent.ActiveView.dfp(wa)
+                Me.mfrm_Parent.ActiveView.__n98b20ba67a7a6f5178bf47f3.Url = New Uri(wa)
+            End If
+        Catch ex As Exception
+        End Try
+    End Sub
+    ''' <summary>
+    ''' Hiding chk_AlwaysDisplay does not clear its check mark. The save ignores it unless PopUp is
+    ''' checked.
+    ''' </summary>
+    Private Sub chk_PopUp_CheckedChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles chk_PopUp.CheckedChanged
+        Try
+            If Me.chk_PopUp.Checked Then
+                Me.chk_AlwaysDisplay.Visible = True
+                Me.chk_AlwaysDisplay.Enabled = True
+            Else
+                Me.chk_AlwaysDisplay.Visible = False
+            End If
+        Catch ex As Exception
+        End Try
+    End Sub
+End Class

@@ -1,0 +1,74 @@
+Imports System.Drawing.Drawing2D
+
+Public NotInheritable Class BrowserOptionsPanel
+
+    Friend _caption As String = "User Interface"
+
+#Region "Local variables"
+
+    Private frmMain As LordeTra.frmMain
+
+#End Region
+
+    Sub New()
+
+        ' This call is required by the designer.
+        InitializeComponent()
+
+        ' Add any initialization after the InitializeComponent() call.
+
+    End Sub
+
+    Private Sub Pan_Scoop_Options_Paint(ByVal sender As Object, ByVal e As System.Windows.Forms.PaintEventArgs) Handles Pan_Scoop_Options.Paint
+        Try
+            ColorPanel.lf(e, _caption, Me.Width, 12)
+        Catch : End Try
+    End Sub
+
+#Region "Loading"
+
+    ''' <summary>
+    ''' Must be called before any handler runs; until then frmMain is Nothing and each handler stops
+    ''' at its first use of it.
+    ''' </summary>
+    Public Sub SetMainForm(ByVal e As LordeTra.frmMain)
+        frmMain = e
+    End Sub
+
+    ''' <summary>
+    ''' Runs on every check change; the setting is written before the menu item copies it.
+    ''' </summary>
+    Private Sub LoadMyOptions(ByVal sender As Object, ByVal e As System.EventArgs) Handles chk_Horizontal.CheckedChanged
+        Try
+            'Boolean
+            AppSettings.UpdateAvailable = IIf(chk_Horizontal.Checked = True, True, False)
+            frmMain.GetCopyMenuItem().Checked = AppSettings.UpdateAvailable
+            frmMain.FindState.bet(False)
+        Catch : End Try
+    End Sub
+
+    Private Sub UseCurrentUrl(ByVal sender As Object, ByVal e As System.EventArgs)
+        Try
+            If frmMain.CurrentUrl <> String.Empty Then
+                txt_Homepage.Text = frmMain.CurrentUrl
+            End If
+        Catch : End Try
+    End Sub
+
+#End Region
+
+#Region "Enable / Disables"
+
+    ''' <summary>
+    ''' Fires on any text change, including ones made in code.
+    ''' </summary>
+    Private Sub EnableSaveButtons(ByVal sender As Object, ByVal e As System.EventArgs) Handles txt_Homepage.TextChanged
+        Try
+            frmMain.CookieStore().__nfc76081cc91920c0c334cfee().Enabled = True
+            frmMain.ProxyList().__nfc76081cc91920c0c334cfee().Enabled = True
+        Catch : End Try
+    End Sub
+
+#End Region
+
+End Class

@@ -1,0 +1,550 @@
+Option Explicit On
+
+''' <summary>
+''' Settings for one data source of a Table. Folder plus file name and SourceFile are kept mutually
+''' exclusive by AssignPath and SourceFile.
+''' </summary>
+Public NotInheritable Class DatabaseSource
+
+#Region "Variables"
+
+    Public Reader As FlagCursor
+    Public Tracker As ColumnState
+
+    Private _owner As Table
+
+    Protected _state As Table.SchemaKind = Table.SchemaKind.None
+    Protected _lastState As Table.SchemaKind = Table.SchemaKind.None
+    Protected _folder As String
+    Protected _tableName As String
+    Protected _fileName As String
+    Protected _userName As String
+    Protected _password As String
+    Protected _dataSource As String
+    Protected _sourceFile As String
+    Protected _isLoaded As Boolean = False
+    Protected _isDirty As Boolean = False
+
+    ''' <summary>
+    ''' Friend so that code in the same assembly can set the flag without going through Busy().
+    ''' </summary>
+    Friend _isBusy As Boolean = False
+    Friend _pendingMessage As String
+    Protected _isActive As Boolean = False
+
+#End Region
+
+#Region "Constructor"
+
+    ''' <summary>
+    ''' Reader and Tracker are built before _owner is stored. If either throws, the error is only
+    ''' logged and _owner stays Nothing.
+    ''' </summary>
+    Friend Sub New(ByVal owner As Table)
+        Try
+            _state = Table.SchemaKind.None
+            ' Folder starts as an empty string, while the other string fields start as Nothing and
+            ' their getters return Nothing.
+            _folder = New String(String.Empty)
+            Reader = New FlagCursor(owner)
+            Tracker = New ColumnState(owner)
+            _owner = owner
+        Catch ex As System.Exception
+            ErrorLogger.Log(ex, String.Empty)
+        Finally
+        End Try
+    End Sub
+
+#End Region
+
+#Region "Accessors"
+
+#Region "misc."
+
+    Public Function Active() As Boolean
+        Try
+            Return _isActive
+        Catch ex As System.Exception
+            ErrorLogger.Log(ex, String.Empty)
+        Finally
+        End Try
+    End Function
+
+    Public Sub Active(ByVal value As Boolean)
+        Try
+            _isActive = value
+        Catch ex As System.Exception
+            ErrorLogger.Log(ex, String.Empty)
+        Finally
+        End Try
+    End Sub
+
+#End Region
+
+#Region "Menu"
+
+    Public Function Busy() As Boolean
+        Try
+            Return _isBusy
+        Catch ex As System.Exception
+            ErrorLogger.Log(ex, String.Empty)
+        Finally
+        End Try
+    End Function
+
+    Public Sub Busy(ByVal value As Boolean)
+        Try
+            _isBusy = value
+        Catch ex As System.Exception
+            ErrorLogger.Log(ex, String.Empty)
+        Finally
+        End Try
+    End Sub
+
+    Public Function State() As Table.SchemaKind
+        Try
+            Return _state
+        Catch ex As System.Exception
+            ErrorLogger.Log(ex, String.Empty)
+        Finally
+        End Try
+    End Function
+
+    ''' <summary>
+    ''' Tracker stays locked for every state except Database and DatabaseFile.
+    ''' </summary>
+    Public Sub State(ByVal value As Table.SchemaKind)
+        Try
+            _state = value
+            Tracker._isLocked = True
+
+            Select Case value
+                Case Table.SchemaKind.Database
+
+                    Tracker._isLocked = False
+
+                Case Table.SchemaKind.DatabaseFile
+
+                    Tracker._isLocked = False
+
+            End Select
+
+        Catch ex As System.Exception
+            ErrorLogger.Log(ex, String.Empty)
+        Finally
+        End Try
+    End Sub
+
+#End Region
+
+#Region "Connection"
+
+    Public Function Connection() As OleDb.OleDbConnection
+        Dim result As OleDb.OleDbConnection = Nothing
+
+        Try
+            result = _owner.Storage.Connection
+
+        Catch ex As System.Exception
+            ErrorLogger.Log(ex, String.Empty)
+        Finally
+        End Try
+
+        Return result
+    End Function
+
+#End Region
+
+#Region "Path"
+
+    Public Function Folder() As String
+        ' String.Empty is returned only if the read throws; a Nothing field is passed through.
+        Dim result As String = String.Empty
+
+        Try
+            result = _folder
+        Catch ex As System.Exception
+            ErrorLogger.Log(ex, String.Empty)
+        Finally
+        End Try
+
+        Return result
+    End Function
+
+    Public Sub Folder(ByVal value As String)
+        Try
+            _folder = value
+        Catch ex As System.Exception
+            ErrorLogger.Log(ex, String.Empty)
+        Finally
+
+        End Try
+    End Sub
+
+    Public Function FileName() As String
+        Dim result As String = String.Empty
+
+        Try
+            result = _fileName
+        Catch ex As System.Exception
+            ErrorLogger.Log(ex, String.Empty)
+        Finally
+        End Try
+
+        Return result
+    End Function
+
+    ''' <summary>
+    ''' Splits a full path, for example "C:\data\list.mdb" into folder "C:\data" and file
+    ''' "list.mdb". Setting a file path clears SourceFile. An empty path clears only the file name
+    ''' and keeps the folder.
+    ''' </summary>
+    Public Sub AssignPath(ByVal fullPath As String)
+
+        Try
+
+            ' In VB, Nothing compares equal to String.Empty, so a Nothing path takes the Else
+            ' branch.
+            If fullPath <> String.Empty Then
+
+                _fileName = System.IO.Path.GetFileName(fullPath)
+                Dim directory As String = System.IO.Path.GetDirectoryName(fullPath)
+                ' GetDirectoryName gives Nothing or "" for a root or bare file name, so the
+                ' previous folder is kept.
+                If directory <> String.Empty Then
+                    _folder = directory
+                End If
+
+                _sourceFile = String.Empty
+
+            Else
+                _fileName = String.Empty
+            End If
+
+        Catch ex As System.Exception
+        Finally
+
+        End Try
+
+    End Sub
+
+#End Region
+
+#Region "Report"
+
+    Public Function UserName() As String
+        Dim result As String = String.Empty
+
+        Try
+            result = _userName
+        Catch ex As System.Exception
+            ErrorLogger.Log(ex, String.Empty)
+        Finally
+        End Try
+
+        Return result
+    End Function
+
+    Public Sub UserName(ByVal value As String)
+        Try
+            _userName = value
+        Catch ex As System.Exception
+            ErrorLogger.Log(ex, String.Empty)
+        Finally
+
+        End Try
+    End Sub
+
+    Public Function Password() As String
+        Dim result As String = String.Empty
+
+        Try
+            result = _password
+        Catch ex As System.Exception
+            ErrorLogger.Log(ex, String.Empty)
+        Finally
+        End Try
+
+        Return result
+    End Function
+
+    Public Sub Password(ByVal value As String)
+        Try
+            _password = value
+        Catch ex As System.Exception
+            ErrorLogger.Log(ex, String.Empty)
+        Finally
+
+        End Try
+    End Sub
+
+    Public Function DataSource() As String
+        Dim result As String = String.Empty
+
+        Try
+            result = _dataSource
+        Catch ex As System.Exception
+            ErrorLogger.Log(ex, String.Empty)
+        Finally
+        End Try
+
+        Return result
+    End Function
+
+    Public Sub DataSource(ByVal value As String)
+        Try
+            _dataSource = value
+        Catch ex As System.Exception
+            ErrorLogger.Log(ex, String.Empty)
+        Finally
+
+        End Try
+    End Sub
+
+#End Region
+
+#Region "Table"
+
+    Public Function TableName() As String
+        Dim result As String = String.Empty
+
+        Try
+            result = _tableName
+        Catch ex As System.Exception
+            ErrorLogger.Log(ex, String.Empty)
+        Finally
+        End Try
+
+        Return result
+    End Function
+
+    Public Sub TableName(ByVal value As String)
+        Try
+            _tableName = value
+        Catch ex As System.Exception
+            ErrorLogger.Log(ex, String.Empty)
+        Finally
+
+        End Try
+    End Sub
+
+#End Region
+
+#Region "File System"
+
+    Public Function SourceFile() As String
+        Dim result As String = String.Empty
+
+        Try
+            result = _sourceFile
+        Catch ex As System.Exception
+            ErrorLogger.Log(ex, String.Empty)
+        Finally
+        End Try
+
+        Return result
+    End Function
+
+    ''' <summary>
+    ''' A non-empty source file clears folder and file name. An empty or Nothing value leaves them
+    ''' as they are.
+    ''' </summary>
+    Public Sub SourceFile(ByVal value As String)
+
+        Try
+            _sourceFile = value
+
+            If value <> String.Empty Then
+                _folder = String.Empty
+                _fileName = String.Empty
+            End If
+
+        Catch ex As System.Exception
+            ErrorLogger.Log(ex, String.Empty)
+        Finally
+
+        End Try
+
+    End Sub
+
+#End Region
+
+#Region "Sampling"
+
+    Public Function Loaded() As Boolean
+        Try
+            Return _isLoaded
+        Catch ex As System.Exception
+            ErrorLogger.Log(ex, String.Empty)
+        Finally
+        End Try
+    End Function
+
+    Public Sub Loaded(ByVal value As Boolean)
+        Try
+            _isLoaded = value
+        Catch ex As System.Exception
+            ErrorLogger.Log(ex, String.Empty)
+        Finally
+        End Try
+    End Sub
+
+#End Region
+
+#Region "Presorting"
+
+    Public Function Dirty() As Boolean
+        Try
+            Return _isDirty
+        Catch ex As System.Exception
+            ErrorLogger.Log(ex, String.Empty)
+        Finally
+        End Try
+    End Function
+
+    Public Sub Dirty(ByVal value As Boolean)
+        Try
+            _isDirty = value
+        Catch ex As System.Exception
+            ErrorLogger.Log(ex, String.Empty)
+        Finally
+        End Try
+    End Sub
+
+#End Region
+
+#End Region
+
+#Region "Commands"
+
+
+    ''' <summary>
+    ''' False if the schema has no entry. For states other than Database and CsvFile, an existing
+    ''' file on disk is enough. For Database and DatabaseFile, the table name must appear in the OLE
+    ''' DB table list. CsvFile and other states with no file return False.
+    ''' </summary>
+    Public Function TableExists() As Boolean
+        Dim exists As Boolean
+
+
+        Try
+            If Not _owner.Schema.HasEntry(StringTable.GetText(-1894286173), False) Then
+                exists = False
+            Else
+
+                Dim filePath As String = _folder & StringTable.GetText(-1894306900) & _fileName
+
+                ' The owner's FileInfo state is tested here, not this instance's _state.
+                If (_owner.FileInfo._state <> Table.SchemaKind.Database) _
+                And (_owner.FileInfo._state <> Table.SchemaKind.CsvFile) Then
+                    'checking for the legality of the file existence
+
+                    If (MyAccessors.GetComputer().FileSystem.FileExists(filePath)) Then
+                        exists = True
+                        Exit Try
+                    End If
+
+                End If
+
+                'no file -> at least one table is needed
+                Dim schemaTable As DataTable = Nothing
+
+                ' When no file was found, only the two database states are checked against the
+                ' schema.
+                If (_owner.FileInfo._state = Table.SchemaKind.DatabaseFile) _
+                Or (_owner.FileInfo._state = Table.SchemaKind.Database) Then
+                    'on the basis of the database
+
+                    'does the database possess the requested table ?
+
+                    _owner.Schema.Owner.Storage.Configure(False)
+
+                    Dim dbConnection As OleDb.OleDbConnection = _owner.Schema.Owner.Storage.Connection
+                    dbConnection.Open()
+
+
+                    If _owner.Storage.IsJet Then
+                        'Jet/ACE
+
+                        Dim connectionString As String = _owner.Storage.Connection.ConnectionString
+
+                        Dim databaseName As String = String.Empty
+                        Dim startIndex As Integer = connectionString.ToUpper.IndexOf(StringTable.GetText(-1894286202))
+
+                        ' A match at index 0 is treated like no match and throws.
+                        If startIndex <= 0 Then
+                            Throw New InvalidOperationException(StringTable.GetText(-1894286089))
+                        End If
+
+                        Dim endIndex As Integer = connectionString.ToUpper.IndexOf(StringTable.GetText(-1894293744), startIndex)
+
+                        If endIndex <= 0 Then
+                            Throw New InvalidOperationException(StringTable.GetText(-1894286281))
+                        End If
+
+                        ' Skips 8 characters past the start marker. With startIndex 10 and
+                        ' endIndex 30, this takes Substring(18, 12), trimmed. The upper-cased
+                        ' result is passed as the second restriction of OleDbSchemaGuid.Tables,
+                        ' which is TABLE_SCHEMA.
+                        databaseName = connectionString.Substring(startIndex + 8, endIndex - startIndex - 8).Trim
+
+                        'register all tables of the PRIMARY DB and compare their names with the request
+
+                        schemaTable = dbConnection.GetOleDbSchemaTable(OleDb.OleDbSchemaGuid.Tables, _
+                            New Object() {Nothing, _
+                            databaseName.ToUpper, _
+                            Nothing, _
+                            Nothing})
+                    Else
+                        'SQL Server, etc.
+
+                        schemaTable = dbConnection.GetOleDbSchemaTable(OleDb.OleDbSchemaGuid.Tables, _
+                            New Object() {Nothing, _
+                            Nothing, _
+                            Nothing, _
+                            Nothing})
+
+                    End If
+
+                    Dim rowIndex As Integer
+
+                    ' Only rows whose type column equals the given text are compared. Names are
+                    ' matched case-insensitively via ToUpper, and the first match ends the loop.
+                    For rowIndex = 0 To schemaTable.Rows.Count - 1
+                        If ((schemaTable.Rows(rowIndex).Item(StringTable.GetText(-1894286241)).ToString = StringTable.GetText(-1894286258))) Then
+                            If (_owner.FileInfo._tableName.ToUpper = schemaTable.Rows(rowIndex).Item(StringTable.GetText(-1894286270)).ToString.ToUpper) Then
+                                exists = True
+                                Exit For
+                            End If
+                        End If
+                    Next
+
+                    dbConnection.Close()
+                    Exit Try
+
+                ElseIf _owner.FileInfo._state = Table.SchemaKind.CsvFile Then
+                    'on the basis of a CSV file
+
+                End If
+            End If
+
+            Exit Try
+
+        Catch ex As System.Exception
+            ' Unless LogOnly is set, the error is rethrown as a new InvalidOperationException that
+            ' carries only the message, not the original type or stack trace. With LogOnly, the
+            ' error is logged and the value reached so far is returned.
+            If Not _owner.ErrorHandler.LogOnly Then
+                Throw New InvalidOperationException(ex.Message)
+            Else
+                ErrorLogger.Log(ex, String.Empty)
+            End If
+        Finally
+        End Try
+
+        Return exists
+    End Function
+
+#End Region
+
+End Class

@@ -1,0 +1,36 @@
+Option Strict On
+
+
+Friend NotInheritable Class DirectoryColumnRegistry
+	Inherits Table
+
+
+#Region " Fields "
+	Friend Enum eField As Integer
+		Path_PV_Full = 0
+		Dir_Key = 1
+		Tag = 2
+		Tree_Index = 3
+	End Enum
+#End Region
+
+#Region " Constructor "
+	Public Sub New()
+		MyBase.New()
+
+		Try
+			For Each field As Integer In [Enum].GetValues(GetType(eField))
+				Me.Schema.egd(field, [Enum].GetName(GetType(eField), field))
+			Next
+
+			Me.FileInfo.dso(CType(6, Table.SchemaKind))
+			Me.Schema.ege()
+
+		Catch loEx As Exception
+
+
+		End Try
+	End Sub
+#End Region
+
+End Class

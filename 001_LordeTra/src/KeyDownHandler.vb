@@ -1,0 +1,102 @@
+#Region "Global object helper Classes"
+
+Friend NotInheritable Class KeyDownHandler
+    Private ReadOnly mainForm As LordeTra.frmMain
+    Sub New(owner As LordeTra.frmMain)
+        Try
+            mainForm = owner
+        Catch
+        End Try
+    End Sub
+    Friend Sub HandleKeyDown(toworkwith As Object, e As KeyEventArgs)
+        Try
+            If mainForm.IsConnected Then Return
+            If mainForm.LastKeyEvent IsNot Nothing AndAlso mainForm.LastKeyEvent.KeyCode = e.KeyCode Then Return
+            mainForm.LastKeyEvent = e
+            Dim sti As SelectionActions = New SelectionActions(mainForm)
+            Dim activeoption As ViewMode = ViewMode.newterms
+            If e.Control Or e.Shift Then activeoption = ViewMode.addtoexcluded
+            Dim keysubmit = False
+            mainForm.Cursor = Cursors.WaitCursor
+            If e.KeyCode = Keys.Delete And (e.Shift Or e.Control) Then
+                mainForm.Browser.BeginUpdate()
+                sti.RunAction(CStr(1), activeoption)
+                mainForm.Browser.EndUpdate()
+                keysubmit = True
+                mainForm.Cursor = Cursors.Arrow
+                Return
+            End If
+
+            If e.KeyCode = Keys.A And (e.Shift Or e.Control) Then
+                mainForm.Cursor = Cursors.WaitCursor
+                mainForm.Browser.BeginUpdate()
+                mainForm.ProxyStore.SelectAll()
+                mainForm.Browser.EndUpdate()
+                keysubmit = True
+                mainForm.Cursor = Cursors.Arrow
+                Return
+            End If
+
+            If e.KeyCode = Keys.D And (e.Shift Or e.Control) Then
+                mainForm.Cursor = Cursors.WaitCursor
+                mainForm.Browser.BeginUpdate()
+                sti.RunAction(CStr(0), activeoption)
+                mainForm.Browser.EndUpdate()
+                keysubmit = True
+                mainForm.Cursor = Cursors.Arrow
+                Return
+            End If
+
+            If e.KeyCode = Keys.S And (e.Shift Or e.Control) Then
+                mainForm.Cursor = Cursors.WaitCursor
+                mainForm.Browser.BeginUpdate()
+                mainForm.FilePanelState.SaveItems(Nothing, Nothing)
+                mainForm.Browser.EndUpdate()
+                keysubmit = True
+                mainForm.Cursor = Cursors.Arrow
+                Return
+            End If
+
+            If e.KeyCode = Keys.C And (e.Control) Then
+                mainForm.Cursor = Cursors.WaitCursor
+                mainForm.Browser.BeginUpdate()
+                mainForm.FilePanelState.CopyItems(Nothing, Nothing)
+                mainForm.Browser.EndUpdate()
+                keysubmit = True
+                mainForm.Cursor = Cursors.Arrow
+                Return
+            End If
+
+            If e.KeyCode = Keys.X And (e.Control) Then
+                mainForm.Cursor = Cursors.WaitCursor
+                mainForm.Browser.BeginUpdate()
+                mainForm.FilePanelState.CutItems(Nothing, Nothing)
+                mainForm.Browser.EndUpdate()
+                keysubmit = True
+                mainForm.Cursor = Cursors.Arrow
+                Return
+            End If
+
+            If e.KeyCode = Keys.V And (e.Control) Then
+                mainForm.Cursor = Cursors.WaitCursor
+                mainForm.Browser.BeginUpdate()
+                mainForm.FilePanelState.PasteItems(Nothing, Nothing)
+                mainForm.Browser.EndUpdate()
+                keysubmit = True
+                mainForm.Cursor = Cursors.Arrow
+                Return
+            End If
+
+            If keysubmit Then
+                mainForm.IsModified = False
+                mainForm.IsEnabled = False
+            End If
+
+            mainForm.Cursor = Cursors.Arrow
+        Catch er As Exception
+            mainForm.Cursor = Cursors.Arrow
+        End Try
+    End Sub
+
+End Class
+#End Region

@@ -1,0 +1,259 @@
+Public NotInheritable Class TopicEditorControl
+
+    Dim frmMain_Link As LordeTra.frmMain
+    ''' <summary>
+    ''' Drawn as the panel caption by the Paint handler. It is Friend so the caller can replace it
+    ''' before showing the panel.
+    ''' </summary>
+    Friend _topicKey As String = Chr(1) & "STWSuperSecretTopicMarker"
+
+    ''' <summary>
+    ''' When True, saving renames the record whose index is held in lbl_Key.Text. When False, saving
+    ''' creates a new record.
+    ''' </summary>
+    Friend _isEditMode As Boolean = False
+
+    Public Sub SetMainForm(ByVal CurrentForm As LordeTra.frmMain)
+        frmMain_Link = CurrentForm
+
+    End Sub
+
+    ''' <summary>
+    ''' Any error while painting the caption is swallowed, so a paint failure never escapes the
+    ''' handler.
+    ''' </summary>
+    Private Sub AddATopic_Paint(ByVal sender As Object, ByVal e As System.Windows.Forms.PaintEventArgs) Handles Pan_AddTopic.Paint
+        Try
+            ColorPanel.PaintCaption(e, _topicKey, Me.Width, 12)
+        Catch
+        End Try
+
+    End Sub
+
+    ''' <summary>
+    ''' The Finally block re-enables both tool strips and resets the cursor even if Restore throws.
+    ''' </summary>
+    Private Sub cmd_CancelIt_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles cmd_CancelIt.Click
+        Try
+            Me.Visible = False
+            frmMain_Link.Browser.Restore()
+        Catch
+
+        Finally
+            frmMain_Link.ResumeBox.ToolStripPanel1.Enabled = True
+            frmMain_Link.RedirectBox.ToolStripPanel1.Enabled = True
+            frmMain_Link.Cursor = Cursors.Arrow
+        End Try
+
+    End Sub
+
+    Private Sub cmd_SaveIt_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles cmd_SaveIt.Click
+
+        ' These defaults match tab 0, so any tab index other than 1 saves into the web lists.
+        Dim feedEntries As FeedEntry = frmMain_Link.Session2.Tvt_WebEntries
+        Dim tov As TopicSubscription = frmMain_Link.Session2.Tvt_WebTopics
+        Dim tcc As BookmarkBrowser = frmMain_Link.ResumeBox
+        Dim boolIsHTML As Boolean = False
+
+
+        Select Case frmMain_Link.ResultTabs.SelectedIndex
+            Case 0
+                feedEntries = frmMain_Link.Session2.Tvt_WebEntries
+                tov = frmMain_Link.Session2.Tvt_WebTopics
+                tcc = frmMain_Link.ResumeBox
+            Case 1
+                feedEntries = frmMain_Link.Session2.Tvt_HTMLEntries
+                tov = frmMain_Link.Session2.Tvt_HTMLTopics
+                tcc = frmMain_Link.RedirectBox
+                boolIsHTML = True
+        End Select
+
+
+        Try
+
+            ' Only an exactly empty string is rejected; a name made only of spaces passes.
+            If txt_Topic.Text = String.Empty Then
+                frmMain_Link.Archive.ShowMessageCore("No Topic Name ...", "You must enter a name to save the topic.", MessageBar.MessageButtons.None, -1, -1, True)
+                Exit Sub
+            End If
+
+            ' A name counts as a duplicate if it matches field 1 case-insensitively and the
+            ' record's field 2 is empty.
+            For int_ThisBookMark As Integer = 0 To tov.GetCursor() - 1
+                tov.SelectRecord(int_ThisBookMark)
+
+                If tov.GetValue(1).ToUpper = txt_Topic.Text.ToUpper And tov.GetValue(2) = String.Empty Then
+                    frmMain_Link.Archive.ShowMessageCore("Topic Already EXISTS ...", "This name is already in use for a Topic.  Please save the Topic with a unique name.", MessageBar.MessageButtons.None, -1, -1, True)
+                    Exit Sub
+                End If
+            Next int_ThisBookMark
+
+            ' The buttons are locked here, after validation, and the Finally block unlocks them on
+            ' every path.
+            cmd_SaveIt.Enabled = False
+            cmd_CancelIt.Enabled = False
+            frmMain_Link.Cursor = Cursors.WaitCursor
+
+            Dim str_TheOldListBaseItem As String = String.Empty
+
+            ' The new record's key in field 0 is kept so the HTML helper entries can point to it
+            ' through field 9.
+            If Not _isEditMode Then
+                tov.Counters.Clear()
+
+                If frmMain_Link.ResultTabs.SelectedIndex = 0 Then
+                    tov.SetValue(0, frmMain_Link.Session2.NewListBaseItem_GetNewItem(frmMain_Link.Session2.Tvt_WebTopics))
+                    str_TheOldListBaseItem = tov.GetValue(0)
+                ElseIf frmMain_Link.ResultTabs.SelectedIndex = 1 Then
+                    tov.SetValue(0, frmMain_Link.Session2.NewListBaseItem_GetNewItem(frmMain_Link.Session2.Tvt_HTMLTopics))
+                    str_TheOldListBaseItem = tov.GetValue(0)
+                End If
+            Else
+                ' lbl_Key.Text must hold an integer record index. Any other text makes CInt throw,
+                ' and the Catch ends the save silently. The index is stored as text after the CInt
+                ' round trip, so "07" becomes "7".
+                tov.SelectRecord(CInt(Me.lbl_Key.Text))
+                str_TheOldListBaseItem = CStr(CInt(Me.lbl_Key.Text))
+            End If
+
+            tov.SetValue(1, txt_Topic.Text)
+
+            ' The topic is saved and the index refreshed before the list is cleared and the helper
+            ' entries are scanned.
+            frmMain_Link.Session2.SaveTheTvt_UseSaveDialog()
+            frmMain_Link.Session2.RefreshTvtIDX()
+
+            tcc.GetTopicListView().Items.Clear()
+
+            Select Case frmMain_Link.ResultTabs.SelectedIndex
+                Case 1
+                    Dim dbl_FoundLBI As Boolean
+
+                    dbl_FoundLBI = False
+
+                    ' For HTML topics, this adds a helper entry with field 13 "atpNTR" when no
+                    ' entry for this topic has one. The next two passes do the same for entries
+                    ' with an empty field 13.
+                    For int_OtherLBI As Integer = 0 To feedEntries.GetCursor() - 1
+                        feedEntries.SelectRecord(int_OtherLBI)
+
+                        If feedEntries.GetValue(9) = tov.GetValue(0) AndAlso feedEntries.GetValue(13) = "atpNTR" Then
+                            dbl_FoundLBI = True
+                        End If
+
+                    Next int_OtherLBI
+
+                    If Not dbl_FoundLBI Then
+                        frmMain_Link.Session2.Tvt_HTMLEntries.Counters.Clear()
+                        frmMain_Link.Session2.Tvt_HTMLEntries.SetValue(2, "")
+                        frmMain_Link.Session2.Tvt_HTMLEntries.SetValue(0, frmMain_Link.Session2.NewListBaseItem_GetNewItem(frmMain_Link.Session2.Tvt_HTMLEntries))
+                        frmMain_Link.Session2.Tvt_HTMLEntries.SetValue(9, str_TheOldListBaseItem)
+                        frmMain_Link.Session2.Tvt_HTMLEntries.SetValue(11, "")
+                        frmMain_Link.Session2.Tvt_HTMLEntries.SetValue(13, "atpNTR")
+                    End If
+
+                    dbl_FoundLBI = False
+
+                    For int_SecondLBI As Integer = 0 To feedEntries.GetCursor() - 1
+                        feedEntries.SelectRecord(int_SecondLBI)
+
+                        If feedEntries.GetValue(9) = tov.GetValue(0) AndAlso feedEntries.GetValue(13) = "" Then
+                            dbl_FoundLBI = True
+                        End If
+
+                    Next int_SecondLBI
+
+                    If Not dbl_FoundLBI Then
+                        frmMain_Link.Session2.Tvt_HTMLEntries.Counters.Clear()
+                        frmMain_Link.Session2.Tvt_HTMLEntries.SetValue(2, "")
+                        frmMain_Link.Session2.Tvt_HTMLEntries.SetValue(0, frmMain_Link.Session2.NewListBaseItem_GetNewItem(frmMain_Link.Session2.Tvt_HTMLEntries))
+                        frmMain_Link.Session2.Tvt_HTMLEntries.SetValue(9, str_TheOldListBaseItem)
+                        frmMain_Link.Session2.Tvt_HTMLEntries.SetValue(11, "")
+                        frmMain_Link.Session2.Tvt_HTMLEntries.SetValue(13, "")
+                    End If
+
+                    dbl_FoundLBI = False
+
+                    For int_ThirdLBI As Integer = 0 To feedEntries.GetCursor() - 1
+                        feedEntries.SelectRecord(int_ThirdLBI)
+
+                        If feedEntries.GetValue(9) = tov.GetValue(0) AndAlso feedEntries.GetValue(13) = "" Then
+                            dbl_FoundLBI = True
+                        End If
+
+                    Next int_ThirdLBI
+
+                    If Not dbl_FoundLBI Then
+                        frmMain_Link.Session2.Tvt_HTMLEntries.Counters.Clear()
+                        frmMain_Link.Session2.Tvt_HTMLEntries.SetValue(2, "")
+                        frmMain_Link.Session2.Tvt_HTMLEntries.SetValue(0, frmMain_Link.Session2.NewListBaseItem_GetNewItem(frmMain_Link.Session2.Tvt_HTMLEntries))
+                        frmMain_Link.Session2.Tvt_HTMLEntries.SetValue(9, str_TheOldListBaseItem)
+                        frmMain_Link.Session2.Tvt_HTMLEntries.SetValue(11, "")
+                        frmMain_Link.Session2.Tvt_HTMLEntries.SetValue(13, "")
+                    End If
+
+            End Select
+
+            ' This second save writes out any helper entries added above.
+            frmMain_Link.Session2.SaveTheTvt()
+
+            If _isEditMode Then
+
+                tov.SelectRecord(CInt(Me.lbl_Key.Text))
+                Dim str_SelectedKey As String = tov.GetValue(0)
+
+                ' Every list item whose text equals the record key is selected, not just the
+                ' first.
+                For int_LookForLBI As Integer = 0 To frmMain_Link.BookmarkState.GetTopicListView().Items.Count - 1
+                    If frmMain_Link.BookmarkState.GetTopicListView().Items(int_LookForLBI).Text = str_SelectedKey Then
+                        frmMain_Link.BookmarkState.GetTopicListView().Items(int_LookForLBI).Selected = True
+                    End If
+                Next
+
+            End If
+
+            ' The panel hides only when the save succeeds. On an exception it stays open and no
+            ' message is shown.
+            Me.Visible = False
+            frmMain_Link.Browser.Restore()
+
+        Catch ex As Exception
+
+        Finally
+
+            ' Only the tool strip of the active tab is re-enabled here, while cancel re-enables
+            ' both.
+            tcc.ToolStripPanel1.Enabled = True
+            frmMain_Link.Cursor = Cursors.Arrow
+            cmd_SaveIt.Enabled = True
+            cmd_CancelIt.Enabled = True
+
+        End Try
+
+
+    End Sub
+
+    ''' <summary>
+    ''' While the panel is visible, Enter and Esc on the main form trigger save and cancel. Both
+    ''' bindings are cleared when it hides.
+    ''' </summary>
+    Private Sub AddATopic_VisibleChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.VisibleChanged
+
+        Try
+
+            If frmMain_Link IsNot Nothing Then
+                If Me.Visible Then
+                    frmMain_Link.AcceptButton = cmd_SaveIt.ListCell_Item
+                    frmMain_Link.CancelButton = cmd_CancelIt.ListCell_Item
+                Else
+                    frmMain_Link.AcceptButton = Nothing
+                    frmMain_Link.CancelButton = Nothing
+                End If
+            End If
+
+        Catch
+
+        End Try
+
+    End Sub
+End Class

@@ -27,6 +27,26 @@ Public Class CyviTia
         Decimal_ = 10
         Double_ = 11
         Binary = 12
+        ''' <summary>
+        ''' The names the comparers and the ListView formatting use for the types above. UseFieldMap
+        ''' is the -1 that FieldOverrideType holds until a type is set.
+        ''' </summary>
+        UseFieldMap = -1
+        [Double] = Double_
+        [Date] = DateOnly
+        Time = TimeOnly
+        BigInteger = Numeric
+        UsesDouble = Double_
+        UsesNumeric = Numeric
+        UsesDecimal = Decimal_
+        UsesBoolean = Boolean_
+        UsesByte = Tiny
+        UsesSingle = Single_
+        UsesShort = SmallInt
+        UsesLong = Numeric
+        UsesDate = DateOnly
+        UsesDateTime = DateTime
+        UsesDateOptional = TimeOnly
     End Enum
     Public Enum dbFormat
         Unknown = 0
@@ -38,6 +58,15 @@ Public Class CyviTia
         TAB = 6
         TEXT = 7
         XLS = 8
+        ''' <summary>
+        ''' Other names of the formats above: the three text formats that need no OLE DB
+        ''' connection, and Jet.
+        ''' </summary>
+        cyviTia_CharDelimited = TAB
+        cyviTia_FixedWidth = TEXT
+        cyviTia_XML = CSV
+        DELIMDQUOTE = TEXT
+        JET_OLEDB_4_0 = JET
     End Enum
     ''' <summary>
     ''' No explicit values, so members number from 0 in declaration order. Inserting or
@@ -68,6 +97,15 @@ Public Class CyviTia
         DateTime = 3
         SmallInt = 4
         TinyInt = 5
+        ''' <summary>
+        ''' The names the lookup uses: its 20-digit key is the sort's Numeric key.
+        ''' </summary>
+        Decimal_ = Numeric
+        [Double] = Numeric
+        [Single] = Numeric
+        Tiny = TinyInt
+        DateOnly = DateTime
+        TimeOnly = DateTime
     End Enum
     Public Enum Selection_Type
         Single_Selection = 0
@@ -250,6 +288,17 @@ Public Class CyviTia
             End Try
             value = ""
             Return
+        End Set
+    End Property
+    ''' <summary>
+    ''' Field under the name CopyFieldsSameName uses.
+    ''' </summary>
+    Public Property Item(ByVal FieldEnum As Integer) As String
+        Get
+            Return Field(FieldEnum)
+        End Get
+        Set(ByVal value As String)
+            Field(FieldEnum) = value
         End Set
     End Property
     ''' <summary>

@@ -33,6 +33,12 @@ Friend Class Tabxref
 
     End Sub
 
+    ''' <summary>
+    ''' Releases the table's open streams and connection once the PDF is read.
+    ''' </summary>
+    Public Sub Dispose()
+        IO.Dispose()
+    End Sub
 
 #End Region
 

@@ -38,10 +38,10 @@ Partial Friend Class a_cyviTia_IO
 
             ' The keys changed after the last sort, and a binary search over stale keys could
             ' return the wrong record.
-            If cyviTia.Lookup.IsDirty() Then
+            If cyviTia.Lookup.IsDirty Then
                 Throw New InvalidOperationException("cyviTia.Lookup.Lookup(MainTable) - Cannot perform a lookup due to changes in the key(s). You must re-sort the base table calling cyviTia.Lookup.")
             End If
-            If MainTable.Lookup.IsDirty() Then
+            If MainTable.Lookup.IsDirty Then
                 Throw New InvalidOperationException("cyviTia.Lookup.Lookup(MainTable) - Cannot perform a lookup due to changes in the key(s). You must re-sort the MainTable table specified in the LookupTable - cyviTia.Lookup.Lookup(LookupTab)")
             End If
             If cyviTia._Index < 0 Then
@@ -220,7 +220,7 @@ Partial Friend Class a_cyviTia_IO
             If cyviTia.Lookup.LookupSet Is Nothing Then
                 Throw New InvalidOperationException("cyviTia.Lookup.Lookup(SearchString) -  cyviTia.Sort.SetLookup must be called before the Lookup function can be used.")
             End If
-            If cyviTia.Lookup.IsDirty() Then Throw New InvalidOperationException("cyviTia.Lookup.Lookup(SearchString) - Cannot perform a lookup due to changes in the key(s). You must re-sort the cyviTiaSet.")
+            If cyviTia.Lookup.IsDirty Then Throw New InvalidOperationException("cyviTia.Lookup.Lookup(SearchString) - Cannot perform a lookup due to changes in the key(s). You must re-sort the cyviTiaSet.")
             ' Exactly one field is allowed, because a single search string is padded to field
             ' 0's width.
             If cyviTia.Lookup.LookupSet.Count <> 1 Then
@@ -360,7 +360,7 @@ Partial Friend Class a_cyviTia_IO
             If cyviTia.Lookup.LookupSet Is Nothing Then
                 Throw New InvalidOperationException("cyviTia.Lookup.AsyncLookup(SearchString) -  cyviTia.Sort.SetLookup must be called before the Lookup function can be used.")
             End If
-            If cyviTia.Lookup.IsDirty() Then Throw New InvalidOperationException("cyviTia.Lookup.AsyncLookup(SearchString) - Cannot perform a lookup due to changes in the key(s). You must re-sort the cyviTiaSet.")
+            If cyviTia.Lookup.IsDirty Then Throw New InvalidOperationException("cyviTia.Lookup.AsyncLookup(SearchString) - Cannot perform a lookup due to changes in the key(s). You must re-sort the cyviTiaSet.")
             If cyviTia.Lookup.LookupSet.Count <> 1 Then
                 Throw New InvalidOperationException("cyviTia.Lookup.AsyncLookup(SearchString) - Only one field can be used for the lookup. Make sure only one field is added to cyviTia.Sort.Add(Fields).")
             End If

@@ -200,6 +200,7 @@ Public Class CyviTia
             DataHolder = New a_cyviTiaSet
             DataUpdated = New a_cyviTiaSet
             Report = New a_cyviTiaReport(Me)
+            lvwColumnSorter = New _lvwColumnSorter(Me)
         Catch ex As Exception
             ' An exception here goes to cyviTiaException instead of the caller, so construction
             ' can finish with some of these members still Nothing.
@@ -724,6 +725,7 @@ Public Class CyviTia
                 Me.IO.sr = Nothing
                 Me.IO.gz = Nothing
                 Me.IO.mem = Nothing
+                Return True
             Else
                 Throw New InvalidOperationException("ReadMergeClose() - No Open Database was found.")
             End If
@@ -984,6 +986,7 @@ Public Class CyviTia
                 Me.IO.sw = Nothing
                 Me.IO.gz = Nothing
                 Me.IO.mem = Nothing
+                Return True
             Else
                 Throw New InvalidOperationException("WriteMergeClose() - No Open Database was found.")
             End If

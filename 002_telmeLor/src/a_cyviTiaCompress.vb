@@ -49,8 +49,9 @@ Public Class a_cyviTiaCompress
                             For cnt As Integer = 0 To memObj.DataHolder.Count - 1
                                 Dim dr As a_cyviTiaSet = memObj.DataHolder(cnt)
                                 For i As Integer = 0 To memObj.DFields.Count - 1
-                                    oLine.Write(dr(i) & a_cyviTiaUtil.eoLine)
+                                    oLine.Write(dr(i) & a_cyviTiaUtil.eoField)
                                 Next
+                                oLine.Write(a_cyviTiaUtil.eoLine)
                             Next
                             ' The gzip footer is written only when the stream closes, so the file
                             ' is incomplete until this runs. Closing the writer also closes the
@@ -89,6 +90,8 @@ Public Class a_cyviTiaCompress
                     Throw New InvalidOperationException("cyviTia.Data.Compress.ReadCompressed -- Database not found -> " & memObj.DB.PathName() & "\" & memObj.DB.FileName & " <- Cannot perform read.")
                 Else
                     If memObj.DB.TableExists Then
+                        ' WriteCompressed always writes gzip.
+                        memObj.DB.UseCompression = True
                         ReadCompressed = memObj.IO.TabRead()
                     Else
                         ReadCompressed = -1

@@ -83,7 +83,7 @@ Public Class a_cyviTiaListView
         End Set
     End Property
 
-    Public ReadOnly Property MyListview() As Windows.Forms.ListView
+    Public Property MyListview() As Windows.Forms.ListView
         Get
             Try
                 Return a_lvwView
@@ -92,6 +92,24 @@ Public Class a_cyviTiaListView
                 Return a_lvwView
             End Try
         End Get
+        Set(ByVal value As Windows.Forms.ListView)
+            ' Attaches the caller's list view: column clicks sort it and the index column keeps
+            ' its width. With NoHandlers set the caller handles these events itself.
+            Try
+                If a_lvwView IsNot Nothing Then
+                    RemoveHandler a_lvwView.ColumnClick, AddressOf cyviTia.lvwColumnSorter.lvwColumnClick
+                    RemoveHandler a_lvwView.ColumnWidthChanging, AddressOf lvwResize
+                End If
+                a_lvwView = value
+                cyviTia.lvwColumnSorter.m_Listview = value
+                If value IsNot Nothing And Not _SkipHandlers Then
+                    AddHandler value.ColumnClick, AddressOf cyviTia.lvwColumnSorter.lvwColumnClick
+                    AddHandler value.ColumnWidthChanging, AddressOf lvwResize
+                End If
+            Catch ex As Exception
+                Call modUtils.cyviTiaException(ex, "")
+            End Try
+        End Set
     End Property
 
     Public Sub SortExternalListview(ByVal lvw As ListView, ByVal e As System.Windows.Forms.ColumnClickEventArgs)
@@ -150,10 +168,7 @@ Public Class a_cyviTiaListView
         Set(ByVal value As ContextMenuStrip)
             Try
                 a_cyviTiaHandlingEvent = True
-                If _ContextMenu Is Nothing Then
-                Else
-                    _ContextMenu = value
-                End If
+                _ContextMenu = value
                 a_cyviTiaHandlingEvent = False
             Catch ex As Exception
                 Call modUtils.cyviTiaException(ex, "")
@@ -1360,7 +1375,7 @@ Public Class a_cyviTiaListView
                             Exit Function
                         End If
                     End If
-                    OriginalIndex.Item(i) = MyListview.Items.Count - 1
+                    OriginalIndex.Item(i) = MyListview.Items.Count + lvwItems.Count - 1
                 End If
 
                 If i = 40 Then lvw.Refresh()

@@ -311,6 +311,7 @@ Public Class a_cyviTiaSetup
                     ' Tell 'em to close the databaes and fix their code. Idiot-proof testing. Sigh
                     Throw New InvalidOperationException("Error in cyviTia.Setup.MergedDatabase - cyviTia.Setup.Close must be called before MergedDatabase.")
                 End If
+                _MergedDatabase = Value
             Catch ex As Exception
                 Call modUtils.cyviTiaException(ex, "")
             Finally

@@ -92,17 +92,22 @@ Partial Friend Class a_cyviTia_IO
 
             i = 0
 
-            If Not cyviTia.Progress.ProgressForm Is Nothing AndAlso Not cyviTia.Progress.ProgressBar Is Nothing Then
+            If Not cyviTia.Progress.ProgressForm Is Nothing AndAlso Not cyviTia.Progress.ProgressBar Is Nothing AndAlso Not MergedInitialized Then
 
+                ' i counts the records (eintLine marks); the file is then read again from
+                ' its start.
                 If cyviTia.DB.UseCompression Then
                     While sr.Peek() >= 0
-                        i += 1
+                        If sr.Read() = eintLine Then i += 1
                     End While
-                    sr.DiscardBufferedData()
+                    mem.Position = 0
+                    gz = New System.IO.Compression.GZipStream(mem, System.IO.Compression.CompressionMode.Decompress)
+                    sr = New StreamReader(gz)
                 Else
                     While _Reader.Peek() >= 0
-                        i += 1
+                        If _Reader.Read() = eintLine Then i += 1
                     End While
+                    _Reader.BaseStream.Position = 0
                     _Reader.DiscardBufferedData()
                 End If
 
@@ -486,7 +491,7 @@ Partial Friend Class a_cyviTia_IO
                                         End If
 
                                     End If
-                                    If Not cyviTia.Progress.ProgressForm Is Nothing AndAlso cyviTia.Progress.ProgressBar Is Nothing AndAlso ProgressInterval > 0 Then
+                                    If Not cyviTia.Progress.ProgressForm Is Nothing AndAlso Not cyviTia.Progress.ProgressBar Is Nothing AndAlso ProgressInterval > 0 Then
                                         If TabRead Mod ProgressInterval = 0 Then
                                             If cyviTia.Progress.ProgressBar.Value + ProgressInterval < cyviTia.Progress.ProgressBar.Maximum Then
                                                 cyviTia.Progress.ProgressBar.Value += ProgressInterval
@@ -807,7 +812,7 @@ PostParse:
                     End If
                 End If
 
-                If Not cyviTia.Progress.ProgressForm Is Nothing AndAlso cyviTia.Progress.ProgressBar Is Nothing AndAlso ProgressInterval > 0 Then
+                If Not cyviTia.Progress.ProgressForm Is Nothing AndAlso Not cyviTia.Progress.ProgressBar Is Nothing AndAlso ProgressInterval > 0 Then
                     If TabRead Mod ProgressInterval = 0 Then
                         If cyviTia.Progress.ProgressBar.Value + ProgressInterval < cyviTia.Progress.ProgressBar.Maximum Then
                             cyviTia.Progress.ProgressBar.Value += ProgressInterval

@@ -46,9 +46,14 @@ Partial Class a_cyviTia_IO
             If goahead Then
                 If My.Computer.FileSystem.FileExists(cyviTia.DB.PathName & "\" & cyviTia.DB.FileName) = True Then
                     Try
-                        ' The old file goes to the recycle bin, and only error dialogs are
-                        ' shown.
-                        My.Computer.FileSystem.DeleteFile(cyviTia.DB.PathName & "\" & cyviTia.DB.FileName, Microsoft.VisualBasic.FileIO.UIOption.OnlyErrorDialogs, Microsoft.VisualBasic.FileIO.RecycleOption.SendToRecycleBin)
+                        ' The old file goes to the recycle bin where there is one, and only
+                        ' error dialogs are shown.
+                        Try
+                            My.Computer.FileSystem.DeleteFile(cyviTia.DB.PathName & "\" & cyviTia.DB.FileName, Microsoft.VisualBasic.FileIO.UIOption.OnlyErrorDialogs, Microsoft.VisualBasic.FileIO.RecycleOption.SendToRecycleBin)
+                        Catch exBin As Exception
+                            ' No recycle bin (Mono): the old file is deleted outright.
+                            System.IO.File.Delete(cyviTia.DB.PathName & "\" & cyviTia.DB.FileName)
+                        End Try
                     Catch ex As Exception
                         If cyviTia.Debug.UseDebugMode = False Then
                             cyviTia.Debug.Exception = ex
@@ -179,9 +184,9 @@ Partial Class a_cyviTia_IO
                                 Next
                                 s += eoLine
                             ' In this format the first item of each row is written as the
-                            ' whole record, and no header is written.
+                            ' whole record, ended by eoLine, and no header is written.
                             Case CyviTia.dbFormat.DELIMDQUOTE
-                                s = CStr(row.Item(0))
+                                s = CStr(row.Item(0)) & eoLine
                         End Select
                         If appendRecord Then
                             If cyviTia.DB.UseCompression Then sw.Write(s) Else _Writer.Write(s)

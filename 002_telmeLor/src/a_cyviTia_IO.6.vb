@@ -75,9 +75,7 @@ Partial Friend Class a_cyviTia_IO
                             Else
                                 Comp2 = "0"
                             End If
-                        Case (CyviTia.DataType.Numeric),
-                            (CyviTia.DataType.SmallInt),
-                            (CyviTia.DataType.Tiny)
+                        Case (CyviTia.DataType.Numeric)
                             If Comp2 <> "" Then
                                 ' CInt throws on non-numeric text, and the outer Catch then
                                 ' makes the lookup return False. For example, 42 becomes
@@ -122,11 +120,11 @@ Partial Friend Class a_cyviTia_IO
                 End If
                 WriteLength = CInt(cyviTia.Sort.SortLength(CyviTiaLoop))
 
-                ' Fields up to 20 wide are padded with spaces or cut to exactly 20 characters.
-                ' The literal holds 23 spaces, so Substring(0, 20 - length) always fits. For
-                ' example, "ABC" becomes "ABC" plus 17 spaces.
+                ' A field 20 wide is padded with spaces or cut to exactly 20 characters, as the
+                ' sort does. For example, "ABC" becomes "ABC" plus 17 spaces. Other widths
+                ' are padded or cut to their own width.
                 Select Case WriteLength
-                    Case Is <= 20
+                    Case Is = 20
                         If Comp2.Length < 20 Then
                             Comp1 &= Comp2 & "                       ".Substring(0, 20 - Comp2.Length)
                         Else
@@ -136,7 +134,7 @@ Partial Friend Class a_cyviTia_IO
                         If Comp2.Length > WriteLength Then
                             Comp2 = Comp2.Substring(0, WriteLength)
                         End If
-                        Comp1 = Comp2
+                        Comp1 &= Comp2
                         For StartPos = 0 To WriteLength - Comp2.Length - 1
                             Comp1 &= " "
                         Next
@@ -239,8 +237,8 @@ Partial Friend Class a_cyviTia_IO
                 If cyviTia.Sort.KeyLookup.Count > 0 Then
                     Select Case cyviTia.Sort.SortedBy
                         Case CyviTia.Sorted_By.Currency
-                            ' For example, 12.5 becomes "00000000012.50".
-                            InData = Format(Val(InData), "00000000000.00")
+                            ' The sort's key: 12.5 becomes "000000000000012.500000000000".
+                            InData = Val(InData).ToString("000000000000000.000000000000")
                         Case CyviTia.Sorted_By.Decimal_, CyviTia.Sorted_By.Double, CyviTia.Sorted_By.Single
                             ' There are no decimal places here, so 12.6 is searched as
                             ' "00000000000000000013".
@@ -372,13 +370,13 @@ Partial Friend Class a_cyviTia_IO
                 If cyviTia.Sort.KeyLookup.Count > 0 Then
                     Select Case cyviTia.Sort.SortedBy
                         Case CyviTia.Sorted_By.Currency
-                            InData = Format(Val(InData), "00000000000.00")
+                            InData = Val(InData).ToString("000000000000000.000000000000")
                         Case CyviTia.Sorted_By.Decimal_, CyviTia.Sorted_By.Double, CyviTia.Sorted_By.Single
                             InData = Format(Val(InData), "00000000000000000000")
                         Case CyviTia.Sorted_By.SmallInt
                             InData = Format(Val(InData), "0000000000")
                         Case CyviTia.Sorted_By.Tiny
-                            InData = Format(Val(InData), "0000000")
+                            InData = Format(Val(InData), "000000")
                         Case CyviTia.Sorted_By.DateTime, CyviTia.Sorted_By.DateOnly, CyviTia.Sorted_By.TimeOnly
                             If InData <> "" Then
                                 InData = Format(CDate(InData), "yyyyMMddHHmmsstt")

@@ -43,6 +43,8 @@ Partial Friend Class a_cyviTia_IO
         Try
             cyviTia = Parent
             OleDBCmd = New OleDbCommand
+            ' Mono's OleDbCommand finalizer throws and ends the process; Dispose still releases it.
+            GC.SuppressFinalize(OleDBCmd)
 
         Catch ex As Exception
             ' Error pattern used throughout: outside debug mode the exception is stored in

@@ -13,6 +13,7 @@
     Public Enum BottomBevelOrientation As Integer
         Horizontal
         Vertical
+        Left_To_Right = Horizontal
     End Enum
     Private __Color_ColorLight As Color = SystemColors.ControlLightLight
     Private __Color_ColorDark As Color = SystemColors.ControlLight

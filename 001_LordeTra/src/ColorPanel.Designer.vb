@@ -20,4 +20,10 @@ Partial Friend NotInheritable Class ColorPanel
 
     Private components As System.ComponentModel.IContainer
 
+    <DebuggerStepThrough()> _
+    Private Sub InitializeComponent()
+        components = New System.ComponentModel.Container()
+        Me.Name = "ColorPanel"
+    End Sub
+
 End Class ' ColorPanel

@@ -15,4 +15,10 @@ Partial Friend NotInheritable Class DividerLine
 
     Private components As System.ComponentModel.IContainer
 
+    <DebuggerStepThrough()> _
+    Private Sub InitializeComponent()
+        components = New System.ComponentModel.Container()
+        Me.Name = "DividerLine"
+    End Sub
+
 End Class ' DividerLine

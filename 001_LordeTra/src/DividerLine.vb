@@ -25,6 +25,218 @@ Partial Friend NotInheritable Class DividerLine
         Me.Height = 2
     End Sub   ' New
 
+    ''' <summary>
+    ''' Horizontal lies along the width. The other horizontal names keep that layout; only Vertical
+    ''' stands on its end.
+    ''' </summary>
+    Public Enum SeparatorStyle
+        Horizontal = 0
+        Vertical = 1
+        HorizontalBottomOnly = Horizontal
+        NoTransparent = Horizontal
+    End Enum
+
+    ''' <summary>Colour of the first stroke (offset 0).</summary>
+    Public Property BackgroundColor() As Color
+        Get
+            Return m_BackgroundColor
+        End Get
+        Set(ByVal value As Color)
+            m_BackgroundColor = value
+            Me.Invalidate()
+        End Set
+    End Property
+
+    ''' <summary>Colour of the second stroke (offset 1).</summary>
+    Public Property LineColor() As Color
+        Get
+            Return m_LineColor
+        End Get
+        Set(ByVal value As Color)
+            m_LineColor = value
+            Me.Invalidate()
+        End Set
+    End Property
+
+    ''' <summary>
+    ''' The old length carries over: a 2x80 vertical line set to Horizontal becomes 80 wide, 2 high.
+    ''' </summary>
+    Public Property Orientation() As SeparatorStyle
+        Get
+            Return horizontal_increment
+        End Get
+        Set(ByVal value As SeparatorStyle)
+            Dim length As Integer = Math.Max(Me.Width, Me.Height)
+            horizontal_increment = value
+            If value = SeparatorStyle.Horizontal Then
+                Me.Width = length
+                Me.Height = 2
+            Else
+                Me.Height = length
+                Me.Width = 2
+            End If
+        End Set
+    End Property
+
+    ' Other names the designers and callers use for the same three properties.
+    Public Property StartColor() As Color
+        Get
+            Return BackgroundColor
+        End Get
+        Set(ByVal value As Color)
+            BackgroundColor = value
+        End Set
+    End Property
+    Public Property Color_End() As Color
+        Get
+            Return BackgroundColor
+        End Get
+        Set(ByVal value As Color)
+            BackgroundColor = value
+        End Set
+    End Property
+    Public Property BackColor1() As Color
+        Get
+            Return BackgroundColor
+        End Get
+        Set(ByVal value As Color)
+            BackgroundColor = value
+        End Set
+    End Property
+    Public Property BackColor2() As Color
+        Get
+            Return BackgroundColor
+        End Get
+        Set(ByVal value As Color)
+            BackgroundColor = value
+        End Set
+    End Property
+    Public Property VerticalGradientBottom() As Color
+        Get
+            Return BackgroundColor
+        End Get
+        Set(ByVal value As Color)
+            BackgroundColor = value
+        End Set
+    End Property
+    Public Property LineBackColor() As Color
+        Get
+            Return BackgroundColor
+        End Get
+        Set(ByVal value As Color)
+            BackgroundColor = value
+        End Set
+    End Property
+    Public Property Add_BottomLeft() As Color
+        Get
+            Return BackgroundColor
+        End Get
+        Set(ByVal value As Color)
+            BackgroundColor = value
+        End Set
+    End Property
+    Public Property EndColor() As Color
+        Get
+            Return LineColor
+        End Get
+        Set(ByVal value As Color)
+            LineColor = value
+        End Set
+    End Property
+    Public Property Color_Start() As Color
+        Get
+            Return LineColor
+        End Get
+        Set(ByVal value As Color)
+            LineColor = value
+        End Set
+    End Property
+    Public Property BackColor3() As Color
+        Get
+            Return LineColor
+        End Get
+        Set(ByVal value As Color)
+            LineColor = value
+        End Set
+    End Property
+    Public Property VerticalGradientTop() As Color
+        Get
+            Return LineColor
+        End Get
+        Set(ByVal value As Color)
+            LineColor = value
+        End Set
+    End Property
+    Public Property LineForeColor() As Color
+        Get
+            Return LineColor
+        End Get
+        Set(ByVal value As Color)
+            LineColor = value
+        End Set
+    End Property
+    Public Property Add_TopRight() As Color
+        Get
+            Return LineColor
+        End Get
+        Set(ByVal value As Color)
+            LineColor = value
+        End Set
+    End Property
+    Public Property LayoutIncrement() As SeparatorStyle
+        Get
+            Return Orientation
+        End Get
+        Set(ByVal value As SeparatorStyle)
+            Orientation = value
+        End Set
+    End Property
+    Public Property Style() As SeparatorStyle
+        Get
+            Return Orientation
+        End Get
+        Set(ByVal value As SeparatorStyle)
+            Orientation = value
+        End Set
+    End Property
+    Public Property LineStyle() As SeparatorStyle
+        Get
+            Return Orientation
+        End Get
+        Set(ByVal value As SeparatorStyle)
+            Orientation = value
+        End Set
+    End Property
+    Public Property Opacity() As SeparatorStyle
+        Get
+            Return Orientation
+        End Get
+        Set(ByVal value As SeparatorStyle)
+            Orientation = value
+        End Set
+    End Property
+    Public Sub lk(ByVal value As Color)
+        BackgroundColor = value
+    End Sub
+    Public Sub lk(ByVal value As SeparatorStyle)
+        Orientation = value
+    End Sub
+    Public Sub ll(ByVal value As Color)
+        LineColor = value
+    End Sub
+    Public Sub SetColorA(ByVal value As Color)
+        BackgroundColor = value
+    End Sub
+    Public Sub SetColorB(ByVal value As Color)
+        LineColor = value
+    End Sub
+    Public Sub SetSeparatorStyle(ByVal value As SeparatorStyle)
+        Orientation = value
+    End Sub
+    Public Function ln() As SeparatorStyle
+        Return Orientation
+    End Function
+
 #Region "OnResize"
 
     ''' <summary>

@@ -23,7 +23,7 @@ Partial Class frmSplashScreen
         'frmSplashScreen
         '
         Me.AutoScaleBaseSize = New System.Drawing.Size(5, 13)
-        Me.BackgroundImage = Global.ImageResources.GetBitmapResource10()
+        Me.BackgroundImage = Global.LordeTra.ImageResources.GetBitmapResource10()
         Me.ClientSize = New System.Drawing.Size(560, 454)
         Me.ControlBox = False
         Me.DoubleBuffered = True

@@ -23,7 +23,7 @@ Public Class frmSplashScreen
     Protected Overrides Sub OnPaintBackground(ByVal pevent As System.Windows.Forms.PaintEventArgs)
         Dim g As Graphics = pevent.Graphics
 
-        g.DrawImage(Global.ImageResources.GetBitmapResource10(), New Rectangle(0, 0, Me.Width, Me.Height))
+        g.DrawImage(Global.LordeTra.ImageResources.GetBitmapResource10(), New Rectangle(0, 0, Me.Width, Me.Height))
     End Sub
     ''' <summary>
     ''' Handles the form's own Click, so clicking anywhere on the splash closes it.

@@ -99,7 +99,7 @@ Public NotInheritable Class ClipScope
         myGraph.Clip = myRegion
     End Sub
 End Class
-Public NotInheritable Class CustomToolStripRenderer2
+Public NotInheritable Class CustomToolStripRenderer
     Inherits ToolStripProfessionalRenderer
     Public Sub New()
     End Sub

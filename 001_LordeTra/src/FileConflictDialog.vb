@@ -15,6 +15,7 @@ Friend Class FileConflictDialog
         None = 0
         Overwrite = 1
         Suffix = 2
+        Rename = Suffix
         Skip = 3
     End Enum
 

@@ -33,6 +33,99 @@ Friend NotInheritable Class HoverButtonControl
     End Sub
 
 
+    ' The names the callers use for the image (BackGroundControl), the inner button
+    ' (cmd_UserControl) and its tooltip (ToolTipcmd).
+    Public Property ButtonImage() As System.Drawing.Bitmap
+        Get
+            Return _BackGroundControl
+        End Get
+        Set(ByVal value As System.Drawing.Bitmap)
+            BackGroundControl(value)
+        End Set
+    End Property
+    Public Property Image() As System.Drawing.Bitmap
+        Get
+            Return _BackGroundControl
+        End Get
+        Set(ByVal value As System.Drawing.Bitmap)
+            BackGroundControl(value)
+        End Set
+    End Property
+    Public Property SourceImage() As System.Drawing.Bitmap
+        Get
+            Return _BackGroundControl
+        End Get
+        Set(ByVal value As System.Drawing.Bitmap)
+            BackGroundControl(value)
+        End Set
+    End Property
+    Public Property DisplayImage() As System.Drawing.Bitmap
+        Get
+            Return _BackGroundControl
+        End Get
+        Set(ByVal value As System.Drawing.Bitmap)
+            BackGroundControl(value)
+        End Set
+    End Property
+    Public Property Image_Set() As System.Drawing.Bitmap
+        Get
+            Return _BackGroundControl
+        End Get
+        Set(ByVal value As System.Drawing.Bitmap)
+            BackGroundControl(value)
+        End Set
+    End Property
+    Public Sub vd(ByVal controlImage As System.Drawing.Bitmap)
+        BackGroundControl(controlImage)
+    End Sub
+    Public Sub SetImage(ByVal controlImage As System.Drawing.Bitmap)
+        BackGroundControl(controlImage)
+    End Sub
+    Public Sub SetButtonImage(ByVal controlImage As System.Drawing.Bitmap)
+        BackGroundControl(controlImage)
+    End Sub
+    Public Function __ne1cb18f4b5f79fea40db51e8() As System.Windows.Forms.Button
+        Return cmd_UserControl
+    End Function
+    Public Function InnerButton() As System.Windows.Forms.Button
+        Return cmd_UserControl
+    End Function
+    Public Function Button() As System.Windows.Forms.Button
+        Return cmd_UserControl
+    End Function
+    Public Function btn_Button() As System.Windows.Forms.Button
+        Return cmd_UserControl
+    End Function
+    Public Function GetButton() As System.Windows.Forms.Button
+        Return cmd_UserControl
+    End Function
+    Public Function Get_Button() As System.Windows.Forms.Button
+        Return cmd_UserControl
+    End Function
+    Public Function ctl_ImageButton1() As System.Windows.Forms.Button
+        Return cmd_UserControl
+    End Function
+    Public Function ListCell_Item() As System.Windows.Forms.Button
+        Return cmd_UserControl
+    End Function
+    Public Function btn_Item() As System.Windows.Forms.Button
+        Return cmd_UserControl
+    End Function
+    Public Function btn_1() As System.Windows.Forms.Button
+        Return cmd_UserControl
+    End Function
+    Public Function ControlToInterface() As System.Windows.Forms.Button
+        Return cmd_UserControl
+    End Function
+    Public Property ToolTip() As System.Windows.Forms.ToolTip
+        Get
+            Return ToolTipcmd
+        End Get
+        Set(ByVal value As System.Windows.Forms.ToolTip)
+            ToolTipcmd = value
+        End Set
+    End Property
+
 #End Region
 
 

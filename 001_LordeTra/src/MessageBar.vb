@@ -45,6 +45,16 @@ Friend NotInheritable Class MessageBar
         Ok_only = 1
         Yes_No = 2
         Yes_no_cancel = 3
+        ' Other spellings the callers use, joined by what each case shows: Ok_Cancel shows the one
+        ' OK button, Ok_only shows OK and Cancel.
+        OK = Ok_Cancel
+        OkOnly = Ok_Cancel
+        None = Ok_Cancel
+        Normal = Ok_Cancel
+        OkCancel = Ok_only
+        Button_OK_Cancel = Ok_only
+        YesNo = Yes_No
+        YesNoCancel = Yes_no_cancel
     End Enum
 
 
@@ -289,6 +299,35 @@ Friend NotInheritable Class MessageBar
 
 #End Region
 #Region "Position"
+
+    ''' <summary>
+    ''' Records the box's size and the bounds of its parts, so RestoreLayout can put them back after
+    ''' a message has moved or resized them.
+    ''' </summary>
+    Private Sub ats()
+        Try
+            savedSize = New System.Drawing.Point(Me.Width, Me.Height)
+            labelSize = lbl_msg.Size
+            labelLocation = lbl_msg.Location
+            sepTopSize = ctl_Sep_Top_Top.Size
+            sepTopLocation = ctl_Sep_Top_Top.Location
+            sepMiddleSize = ctl__Sep_Middle.Size
+            sepMiddleLocation = ctl__Sep_Middle.Location
+            sepBottomSize = ctl_sep_Bottom.Size
+            sepBottomLocation = ctl_sep_Bottom.Location
+            sepLeftSize = Ctl__Sep_Left.Size
+            sepLeftLocation = Ctl__Sep_Left.Location
+            sepRightSize = ctl_Sep_right.Size
+            sepRightLocation = ctl_Sep_right.Location
+            cmd1Size = cmd1.Size
+            cmd1Location = cmd1.Location
+            cmd2Size = cmd2.Size
+            cmd2Location = cmd2.Location
+            cmd3Size = cmd3.Size
+            cmd3Location = cmd3.Location
+        Catch ex As Exception
+        End Try
+    End Sub
 
     Private Sub RestoreLayout()
         Try

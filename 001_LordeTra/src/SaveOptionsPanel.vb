@@ -89,6 +89,7 @@ Friend NotInheritable Class SaveOptionsPanel
     Friend Enum PanelResult
         Cancel = 2
         OK = 1
+        Save = OK
         [Nothing] = 0
     End Enum
 

@@ -24,6 +24,19 @@ Partial Public NotInheritable Class TextBoxControl
         End Try
     End Sub
 
+    <System.Diagnostics.DebuggerStepThrough()> _
+    Private Sub InitializeComponent()
+        Me.txtBox = New TextBox()
+        Me.SuspendLayout()
+        Me.txtBox.Dock = DockStyle.Fill
+        Me.txtBox.Name = "txtBox"
+        Me.Controls.Add(Me.txtBox)
+        Me.Name = "TextBoxControl"
+        Me.Size = New Size(150, 20)
+        Me.ResumeLayout(False)
+        Me.PerformLayout()
+    End Sub
+
     Friend WithEvents txtBox As TextBox
 
 End Class

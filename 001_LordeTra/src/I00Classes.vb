@@ -614,7 +614,7 @@ Public NotInheritable Class Pop3Client
 
             Dim value = 0
             Dim parts = response.Split(" "c)
-            If (parts.Length < 2) OrElse (Not Integer.TryParse(parts(2), value)) Then
+            If (parts.Length < 3) OrElse (Not Integer.TryParse(parts(2), value)) Then
                 Dim p As Pop3Client.ReportHandler = Me._reportHandler
                 If p IsNot Nothing Then
                     p.Invoke(StringTable.bwt(-1894358011), response, StringTable.bwt(-1894357898))
@@ -726,7 +726,7 @@ Public NotInheritable Class Pop3Client
 
         Dim value = 0
         Dim parts = response.Split(" "c)
-        If (parts.Length < 2) OrElse (Not Integer.TryParse(parts(2), value)) Then
+        If (parts.Length < 3) OrElse (Not Integer.TryParse(parts(2), value)) Then
             Dim p As Pop3Client.ReportHandler = Me._reportHandler
             If p IsNot Nothing Then
                 p.Invoke(StringTable.bwt(-1894358011), response, StringTable.bwt(-1894357898))

@@ -42,14 +42,20 @@ Public Class SharedPop3ClientTests
         Return peer
     End Function
 
-    <Fact>
-    Public Sub ConnectsAndReadsMailboxStatusAndMessageSize()
+    ''' <summary>Starts the peer with its script and connects a client to it.</summary>
+    Private Shared Function ConnectTo(ByVal replies As String(), ByRef peer As Thread) As Pop3Client
         Dim port As Integer
-        Dim peer = StartPeer({"+OK ready", "+OK user", "+OK logged in", "+OK 2 320", "+OK 1 120", "+OK bye"}, port)
+        peer = StartPeer(replies, port)
         Dim client As New Pop3Client("127.0.0.1", port, False, "user", "secret")
         client.Timeout = 5000
-
         client.Connect()
+        Return client
+    End Function
+
+    <Fact>
+    Public Sub ConnectsAndReadsMailboxStatusAndMessageSize()
+        Dim peer As Thread = Nothing
+        Dim client = ConnectTo({"+OK ready", "+OK user", "+OK logged in", "+OK 2 320", "+OK 1 120", "+OK bye"}, peer)
         Assert.Equal(ConnectionState2.Connected, client.State)
         Assert.False(client.HasError, client.LastError)
 
@@ -66,13 +72,10 @@ Public Class SharedPop3ClientTests
 
     <Fact>
     Public Sub RefusedCommandsAndShortRepliesAreReportedNotThrown()
-        Dim port As Integer
-        Dim peer = StartPeer({"+OK ready", "+OK user", "+OK logged in", "-ERR mailbox locked", "+OK 1", "-ERR no such message"}, port)
-        Dim client As New Pop3Client("127.0.0.1", port, False, "user", "secret")
-        client.Timeout = 5000
+        Dim peer As Thread = Nothing
+        Dim client = ConnectTo({"+OK ready", "+OK user", "+OK logged in", "-ERR mailbox locked", "+OK 1", "-ERR no such message"}, peer)
         Dim reports As New List(Of String)
         client.AddReportHandler(Sub(header, message, details) reports.Add(message))
-        client.Connect()
 
         Dim count, size As Integer
         Assert.False(client.GetMailboxStatus(count, size))

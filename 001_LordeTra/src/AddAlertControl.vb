@@ -86,7 +86,7 @@ Public NotInheritable Class AddAlertControl
                         Me.mfrm_Parent.__nefa94f63486d4ed30b03bb43.__n98b20ba67a7a6f5178bf47f3.Url = New Uri(newsName)
                         Application.DoEvents()
                     End If
-                    Me.mfrm_Parent.Archive.ShowMessageCore(StringTable.bwt(-1894290264), StringTable.bwt(-1894290289) & Me._alertPrefix & StringTable.bwt(-1894290200), MessageButtons.OK, -1, -1, True)
+                    Me.mfrm_Parent.Archive.ShowMessageCore(StringTable.bwt(-1894290264), StringTable.bwt(-1894290289) & Me._alertPrefix & StringTable.bwt(-1894290200), MessageBar.MessageButtons.OK, -1, -1, True)
                     Exit Sub
                 End If
             End If
@@ -95,11 +95,11 @@ Public NotInheritable Class AddAlertControl
             Me.cmd_SaveIt.Enabled = False
             Me.cmd_CancelIt.Enabled = False
             If Me.txt_Description.Text = String.Empty Then
-                Me.mfrm_Parent.Archive.ShowMessageCore(StringTable.bwt(-1894290215), "Please enter a 'Description' for this alert.", MessageButtons.OK, -1, -1, True)
+                Me.mfrm_Parent.Archive.ShowMessageCore(StringTable.bwt(-1894290215), "Please enter a 'Description' for this alert.", MessageBar.MessageButtons.OK, -1, -1, True)
                 Exit Sub
             End If
             If Me.txt_WebAddress.Text = String.Empty Then
-                Me.mfrm_Parent.Archive.ShowMessageCore(StringTable.bwt(-1894290419), "Please enter a valid 'Web Address'.", MessageButtons.OK, -1, -1, True)
+                Me.mfrm_Parent.Archive.ShowMessageCore(StringTable.bwt(-1894290419), "Please enter a valid 'Web Address'.", MessageBar.MessageButtons.OK, -1, -1, True)
                 Exit Sub
             End If
             Dim alrt_2 As Boolean = False
@@ -113,12 +113,12 @@ Public NotInheritable Class AddAlertControl
                 alrt_2 = True
             End If
             If Not alrt_2 Then
-                Me.mfrm_Parent.Archive.ShowMessageCore(StringTable.bwt(-1894290044), "Please enter a valid 'Web Address'.", MessageButtons.OK, -1, -1, True)
+                Me.mfrm_Parent.Archive.ShowMessageCore(StringTable.bwt(-1894290044), "Please enter a valid 'Web Address'.", MessageBar.MessageButtons.OK, -1, -1, True)
                 Exit Sub
             End If
             ' A False here stops the save before any record is created or changed.
             If Not Me.mfrm_Parent.BookmarkStore.ayg(wa) Then
-                Me.mfrm_Parent.Archive.ShowMessageCore(StringTable.bwt(-1894306723), "Web Address Not Found", MessageButtons.OK, -1, -1, True)
+                Me.mfrm_Parent.Archive.ShowMessageCore(StringTable.bwt(-1894306723), "Web Address Not Found", MessageBar.MessageButtons.OK, -1, -1, True)
                 Exit Sub
             End If
             Try
@@ -130,7 +130,7 @@ Public NotInheritable Class AddAlertControl
                     Application.DoEvents()
                 End If
             Catch ex As Exception
-                Me.mfrm_Parent.Archive.ShowMessageCore(StringTable.bwt(-1894289960), "Web Page Request Timed Out", MessageButtons.OK, -1, -1, True)
+                Me.mfrm_Parent.Archive.ShowMessageCore(StringTable.bwt(-1894289960), "Web Page Request Timed Out", MessageBar.MessageButtons.OK, -1, -1, True)
                 Exit Sub
             End Try
             actWindow = String.Empty
@@ -287,7 +287,7 @@ Public NotInheritable Class AddAlertControl
                     alrt_1 = True
                 End If
                 If Not alrt_1 Then
-                    Me.mfrm_Parent.Archive.ShowMessageCore(StringTable.bwt(-1894290044), "Please enter a valid 'Web Address'.", MessageButtons.OK, -1, -1, True)
+                    Me.mfrm_Parent.Archive.ShowMessageCore(StringTable.bwt(-1894290044), "Please enter a valid 'Web Address'.", MessageBar.MessageButtons.OK, -1, -1, True)
                     Exit Sub
                 End If
                 Me.mfrm_Parent.ActiveView.dfp(wa)

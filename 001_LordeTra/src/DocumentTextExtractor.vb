@@ -32,6 +32,11 @@ Public NotInheritable Class DocumentTextExtractor
 
     End Function
 
+    ''' <summary>The name ScrapeWorker reads a file's text by: ExtractText.</summary>
+    Public Function ReadDocumentText(ByVal filePath As String) As String
+        Return Me.ExtractText(filePath)
+    End Function
+
     Private Function GetMainDocumentPath() As String
 
         Using zip As New Ionic.Zip.ZipFile(Me._filePath)

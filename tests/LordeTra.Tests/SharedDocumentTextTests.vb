@@ -14,8 +14,8 @@ Public Class SharedDocumentTextTests
                 zip.Save(path)
             End Using
             Dim extractor As New DocumentTextExtractor()
-            Assert.Equal(String.Empty, extractor.ExtractText(path))
-            Assert.ThrowsAny(Of Exception)(Function() extractor.ExtractText(String.Empty))
+            Assert.Equal(String.Empty, extractor.ReadDocumentText(path))
+            Assert.ThrowsAny(Of Exception)(Function() extractor.ReadDocumentText(String.Empty))
         Finally
             IO.File.Delete(path)
         End Try

@@ -296,6 +296,140 @@ Public Class TableTests
         t.DB.DBFormat = CyviTia.dbFormat.CSV
         Assert.Equal(-1, t.Write())
         Assert.Contains("CSV", t.Debug.Exception.Message)
+        t.Setup.MergedDatabase = True
+        t.DB.DBFormat = CyviTia.dbFormat.XLS
+        Assert.Equal(-1, t.Write())
+        Assert.Contains("WriteMerge", t.Debug.Exception.Message)
+    End Sub
+
+    ' A list view whose column headers can be clicked from a test.
+    Private Class ClickableListView
+        Inherits ListView
+        Public Sub ClickColumn(ByVal Column As Integer)
+            OnColumnClick(New ColumnClickEventArgs(Column))
+        End Sub
+    End Class
+
+    <Fact>
+    Public Sub ListView_LoadFindSelectAndColumnSort()
+        Dim t As CyviTia = Staff()
+        t.Setup.SetFieldType(F.Salary) = CyviTia.DataType.Double_
+        Using frm As New Form(), lv As New ClickableListView(), menu As New ContextMenuStrip()
+            frm.Controls.Add(lv)
+            frm.Show()
+            t.ListView.MyListview = lv
+            t.ListView.ContextMenu = menu
+            t.ListView.Setup.ColAlias(F.Name) = "Who"
+            t.ListView.Setup.SetColumnWidth(F.Dept) = 33
+            t.ListView.Setup(F.Salary) = "0.00"
+            t.ListView.Load()
+            Assert.Equal(4, t.ListView.Count)
+            Assert.Equal("Who", lv.Columns(F.Name).Text)
+            Assert.Equal(33, lv.Columns(F.Dept).Width)
+            Assert.Equal("900.50", lv.Items(0).SubItems(F.Salary).Text)
+            Assert.True(menu.Enabled)
+
+            Assert.Equal(2, t.ListView.FindIndex(F.Name, "Bob", False))
+            Assert.Equal(1, t.ListView.FindListViewIndex(F.Name, "ANN", False))
+            Assert.Equal(2, t.ListView.SetSelectionAtListViewIndex(2))
+            Assert.Equal("Bob", t.ListView.GetSelectedField(F.Name))
+            Assert.Equal(2, t.ListView.GetSelectedIndexes(CyviTia.Selection_Type.Single_Selection))
+            t.Index = 3
+            Assert.Equal("Dan", t.ListView.SetSelectionAtIndex(CyviTia.Selection_Type.Single_Selection).SubItems(F.Name).Text)
+            Assert.Equal(3, t.ListView.GetSelectedPosition)
+
+            ' A click on the salary header sorts by number, highest first
+            lv.ClickColumn(F.Salary)
+            Assert.Equal("1200.00,1200.00,900.50,75.00", String.Join(",", lv.Items.Cast(Of ListViewItem).Select(Function(i) i.SubItems(F.Salary).Text)))
+
+            t.ListView.LoadUsingKey(F.Dept, "IT")
+            Assert.Equal("ann,Dan", String.Join(",", lv.Items.Cast(Of ListViewItem).Select(Function(i) i.SubItems(F.Name).Text)))
+            t.ListView.LoadUsingKey(F.Dept, "none")
+            Assert.Equal(0, lv.Items.Count)
+            Assert.False(menu.Enabled)
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub Progress_ShownWhileReadingAndLoading()
+        Dim t As CyviTia = NewTable("p.tab", CyviTia.dbFormat.TAB)
+        For i As Integer = 1 To 60
+            AddRow(t, i.ToString, "n" & i, "d", "1")
+        Next
+        Assert.Equal(0, t.Write())
+        Dim u As CyviTia = NewTable("p.tab", CyviTia.dbFormat.TAB)
+        Using frm As New Form(), bar As New ProgressBar(), lbl As New Label(), lv As New ListView()
+            frm.Controls.AddRange({bar, lbl, lv})
+            u.Progress.ProgressForm = frm
+            u.Progress.ProgressBar = bar
+            Assert.Equal(60, u.Read())
+            Assert.Equal(61, bar.Maximum)
+            Assert.InRange(bar.Value, 50, 60)
+
+            u.Progress.ProgressLabel = lbl
+            lbl.Text = "{0} of {1}"
+            u.ListView.MyListview = lv
+            u.ListView.Load()
+            Assert.Equal(bar.Maximum, bar.Value)
+            Assert.Equal("60 of 60", lbl.Text)
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub Pdf_TextOfAFlateCompressedPage()
+        Dim content As Byte() = Encoding.ASCII.GetBytes("BT /F1 12 Tf 72 712 Td (Hello PDF World) Tj ET")
+        Dim packed As Byte()
+        Using ms As New MemoryStream()
+            Using z As New Ionic.Zlib.ZlibStream(ms, Ionic.Zlib.CompressionMode.Compress)
+                z.Write(content, 0, content.Length)
+            End Using
+            packed = ms.ToArray()
+        End Using
+        Dim pdf As New MemoryStream()
+        Dim offsets As New List(Of Long)
+        Dim put As Action(Of String) = Sub(s As String)
+                                           Dim b As Byte() = Encoding.ASCII.GetBytes(s)
+                                           pdf.Write(b, 0, b.Length)
+                                       End Sub
+        put("%PDF-1.4" & vbLf)
+        For Each obj As String In {"<< /Type /Catalog /Pages 2 0 R >>", "<< /Type /Pages /Kids [3 0 R] /Count 1 >>",
+                                   "<< /Type /Page /Parent 2 0 R /MediaBox [0 0 612 792] /Contents 4 0 R >>"}
+            offsets.Add(pdf.Position)
+            put((offsets.Count) & " 0 obj" & vbLf & obj & vbLf & "endobj" & vbLf)
+        Next
+        offsets.Add(pdf.Position)
+        put("4 0 obj" & vbLf & "<< /Length " & packed.Length & " /Filter /FlateDecode >>" & vbLf & "stream" & vbLf)
+        pdf.Write(packed, 0, packed.Length)
+        put(vbLf & "endstream" & vbLf & "endobj" & vbLf)
+        Dim xref As Long = pdf.Position
+        put("xref" & vbLf & "0 5" & vbLf & "0000000000 65535 f " & vbLf)
+        For Each o As Long In offsets
+            put(o.ToString("0000000000") & " 00000 n " & vbLf)
+        Next
+        put("trailer" & vbLf & "<< /Size 5 /Root 1 0 R >>" & vbLf & "startxref" & vbLf & xref & vbLf & "%%EOF" & vbLf)
+        Dim p As String = Path.Combine(Dir, "t.pdf")
+        File.WriteAllBytes(p, pdf.ToArray())
+        Assert.Contains("Hello PDF World", New cls_idxPDF().GetPDF(p))
+    End Sub
+
+    <Fact>
+    Public Sub OleDbStatements_SelectInsertUpdateText()
+        Dim t As CyviTia = Staff()
+        ' What GetDatabaseSchema would have read: ID a long, Salary currency, Dept nullable
+        t.Setup.FieldMaps.DataType(F.ID) = CyviTia.DataType.Numeric
+        t.Setup.FieldMaps.DataType(F.Salary) = CyviTia.DataType.Currency
+        t.Setup.FieldMaps.FieldNoNulls(F.Dept) = CyviTia.Schema_Allow_Nulls.NullAllowed
+        t.DB.DBFormat = CyviTia.dbFormat.MDB
+        t.DB.TableName = "Staff"
+        t.DB.SQLJoinStmt = "Staff"
+        t.DB.SQLFollowing = "Where [Dept] = 'IT'"
+        Assert.Equal("Select [ID], [Name], [Dept], [Salary] From Staff Where [Dept] = 'IT'", t.IO.MakeSelect())
+        t.Index = 2
+        t(F.Name) = "O'Neil"
+        t(F.Dept) = ""
+        Assert.Equal("Insert into Staff ([ID], [Name], [Dept], [Salary]) Values (2.00, 'O''Neil', NULL, 75.00)", t.IO.MakeInsert())
+        Assert.True(t.Update.AddUpdateKey(F.ID))
+        Assert.Equal("Update Staff set [ID] = 2.00, [Name] = 'O''Neil', [Dept] = NULL, [Salary] = 75.00 Where [ID] = 2.00", t.IO.MakeUpdate())
     End Sub
 
 End Class

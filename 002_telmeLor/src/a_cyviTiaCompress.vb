@@ -93,6 +93,7 @@ Public Class a_cyviTiaCompress
                         ' WriteCompressed always writes gzip.
                         memObj.DB.UseCompression = True
                         ReadCompressed = memObj.IO.TabRead()
+                        memObj._Count = ReadCompressed
                     Else
                         ReadCompressed = -1
                     End If

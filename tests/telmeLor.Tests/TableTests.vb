@@ -157,7 +157,7 @@ Public Class TableTests
         t.Index = 3
         Assert.True(t.Data.CopyAndAdd())
         t(F.ID) = "5"
-        Assert.Equal("4,2,5", String.Join(",", {Rows(t, F.ID).Split(","c)(3), Rows(t, F.ID).Split(","c)(2), Rows(t, F.ID).Split(","c)(4)}))
+        Assert.Equal("1,1,2,4,5", Rows(t, F.ID))
 
         t.Index = 2
         Assert.True(t.Data.SaveIndexedData())
@@ -282,6 +282,7 @@ Public Class TableTests
         Assert.True(New a_cyviTiaCompress(t).WriteCompressed())
         Dim u As CyviTia = NewTable("c.tgz", CyviTia.dbFormat.TAB)
         Assert.Equal(4, New a_cyviTiaCompress(u).ReadCompressed())
+        Assert.Equal(4, u.Count)
         Assert.Equal("Cleo,ann,Bob,Dan", Rows(u, F.Name))
         Assert.Equal("Sales,IT,Sales,IT", Rows(u, F.Dept))
     End Sub

@@ -55,9 +55,7 @@ Partial Friend Class a_cyviTia_IO : Implements IDisposable
                         End If
                     Else
                         Select Case FieldType
-                            Case CyviTia.DataType.Currency
-                                If Fmt <> "" Then Value = reader.GetDecimal(col).ToString(Fmt) Else Value = reader.GetDecimal(col).ToString("0.00")
-                            Case CyviTia.DataType.Decimal_
+                            Case CyviTia.DataType.Currency, CyviTia.DataType.Decimal_
                                 Value = reader.GetDecimal(col).ToString(Fmt)
                             Case CyviTia.DataType.Numeric
                                 Try

@@ -46,6 +46,11 @@ Public NotInheritable Class ColumnState
 		End Try
 	End Sub
 
+	''' <summary>Marks the owner's source busy while a write runs (DatabaseSource.IsReadable).</summary>
+	Public Sub SetBusy(ByVal value As Boolean)
+		_owner.FileInfo._isBusy = value
+	End Sub
+
 	''' <summary>Gets whether this item is active.</summary>
 	Public Function GetIsActive() As Boolean
 		Try

@@ -151,6 +151,13 @@ Public NotInheritable Partial Class CompressedText
         mStreamHolder = value
     End Sub
 
+    ''' <summary>A stream kept for all instances; Compress closes it with its own.</summary>
+    Private Shared mSharedStream As Object
+
+    Private Shared Function GetSharedStream() As Object
+        Return mSharedStream
+    End Function
+
     Private Sub Compress()
         If mPlainText.Length = 0 Then
             mPackedText = String.Empty

@@ -82,6 +82,12 @@ Public NotInheritable Class RowEditor
         End Try
     End Function
 
+
+    ''' <summary>The callers' name for AppendRowFromCurrent: a record of defaults at the end, selected.</summary>
+    Public Function dut() As Boolean
+        Return AppendRowFromCurrent()
+    End Function
+
 #End Region 'These methods change data.
 
 #Region "Methods for inserting and deleting records."
@@ -692,6 +698,31 @@ Friend NotInheritable Class TableLayout
     Friend Headers As ObjectList
     Friend Aliases As ObjectList
     Friend Defaults As ObjectList
+
+    ' Other names of the field-name lists.
+    Friend ReadOnly Property Fields() As ObjectList
+        Get
+            Return Headers
+        End Get
+    End Property
+
+    Friend ReadOnly Property Names() As ObjectList
+        Get
+            Return Headers
+        End Get
+    End Property
+
+    Friend ReadOnly Property dvj() As ObjectList
+        Get
+            Return Headers
+        End Get
+    End Property
+
+    Friend ReadOnly Property dvk() As ObjectList
+        Get
+            Return Aliases
+        End Get
+    End Property
 End Class 'TableLayout
 
 #End Region

@@ -47,6 +47,8 @@ Friend NotInheritable Class DataTransfer
 		Try
 			Me.Job = job
 			Me.Command = New OleDbCommand
+			' Mono's OleDbCommand finalizer throws and ends the process; Dispose frees the command.
+			GC.SuppressFinalize(Me.Command)
 		Catch ex As Exception
 			If Not Me.Job.ErrorHandler.DebugMode Then
 				Me.Job.ErrorHandler.HandleException(ex)
@@ -57,6 +59,93 @@ Friend NotInheritable Class DataTransfer
 		End Try
 
 	End Sub
+
+#End Region
+
+#Region " Other names "
+
+	' Other classes reach this one under words of their own; each name hands on to the member
+	' that does the work.
+
+	''' <summary>Set by the OLE DB readers; the text kinds connect on their own.</summary>
+	Friend AutoConnect As Boolean = True
+	Private RowReader As OleDbDataReader = Nothing
+
+	''' <summary>Clearing it lifts the end-of-data guard after a record was added (see IsAtEnd).</summary>
+	Friend Property IsDirty() As Boolean
+		Get
+			Return Me.IsAtEnd
+		End Get
+		Set(ByVal value As Boolean)
+			Me.IsAtEnd = value
+		End Set
+	End Property
+
+	Friend Property dtj() As Boolean
+		Get
+			Return Me.IsAtEnd
+		End Get
+		Set(ByVal value As Boolean)
+			Me.IsAtEnd = value
+		End Set
+	End Property
+
+	Friend Function Prepare(ByVal Rethrow As Boolean) As Boolean
+		Return Me.TryOpenConnection(Rethrow)
+	End Function
+
+	Friend Function Configure(ByVal Rethrow As Boolean) As Boolean
+		Return Me.TryOpenConnection(Rethrow)
+	End Function
+
+	Friend Sub ColumnClick(ByVal lv As System.Windows.Forms.ListView, ByVal e As System.Windows.Forms.ColumnClickEventArgs)
+		Me.SortListView(lv, e)
+	End Sub
+
+	Friend Function GetProgressStep(ByVal Total As Integer) As Integer
+		Return Me.ComputeProgressStep(Total)
+	End Function
+
+	Friend Sub ShowProgress(ByVal Current As Integer, ByVal Total As Integer, ByVal Finished As Boolean)
+		Me.UpdateProgress(Current, Total, Finished)
+	End Sub
+
+	''' <summary>Reads the stored file again and gives its record count (see RowEditor.GetRowIndex).</summary>
+	Friend Function ReadRowIndex() As Integer
+		Return Me.ExecuteImport()
+	End Function
+
+	''' <summary>True when the connection goes through the Jet or ACE provider.</summary>
+	Friend ReadOnly Property IsJet() As Boolean
+		Get
+			If Me.Connection Is Nothing Then Return False
+			Return Me.Connection.Provider.StartsWith("Microsoft.Jet", StringComparison.OrdinalIgnoreCase) Or Me.Connection.Provider.StartsWith("Microsoft.ACE", StringComparison.OrdinalIgnoreCase)
+		End Get
+	End Property
+
+	''' <summary>
+	''' Steps the open source's reader to its next row; the first call opens the reader on the
+	''' table's select statement. False at the end of the rows, and the reader is closed.
+	''' </summary>
+	Friend Function MoveNext() As Boolean
+		If Me.RowReader Is Nothing Then
+			If Me.Connection.State = ConnectionState.Closed Then Me.Connection.Open()
+			Me.Command.Connection = Me.Connection
+			Me.Command.CommandText = Me.BuildSelectStatement()
+			Me.RowReader = Me.Command.ExecuteReader()
+		End If
+		If Me.RowReader.Read() Then Return True
+		Me.RowReader.Close()
+		Me.RowReader = Nothing
+		Me.IsAtEnd = True
+		Return False
+	End Function
+
+	''' <summary>Adds the reader's current row to the records; gives its record index, or -1.</summary>
+	Friend Function ReadRecord(ByVal FirstRow As Boolean) As Integer
+		If Me.ReadRecordFields(Me.RowReader, FirstRow) = -1 Then Return -1
+		Return Me.Job.Records.Count - 1
+	End Function
 
 #End Region
 

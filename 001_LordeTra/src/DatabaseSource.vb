@@ -415,6 +415,164 @@ Public NotInheritable Class DatabaseSource
 
 #End Region
 
+#Region "Other names"
+
+    ' The files name these accessors in their own words; each hands on to the accessor above that
+    ' does the work.
+
+    Public Function GetKind() As Table.SchemaKind
+        Return State()
+    End Function
+
+    Public Function GetSchemaKind() As Table.SchemaKind
+        Return State()
+    End Function
+
+    Public Sub SetKind(ByVal value As Table.SchemaKind)
+        State(value)
+    End Sub
+
+    Public Sub dso(ByVal value As Table.SchemaKind)
+        State(value)
+    End Sub
+
+    Public Sub WsDefGet(ByVal value As Table.SchemaKind)
+        State(value)
+    End Sub
+
+    Public Function GetFolder() As String
+        Return Folder()
+    End Function
+
+    Public Function GetDirectory() As String
+        Return Folder()
+    End Function
+
+    Public Function dss() As String
+        Return Folder()
+    End Function
+
+    Public Function GetFileName() As String
+        Return FileName()
+    End Function
+
+    Public Function dst() As String
+        Return FileName()
+    End Function
+
+    Public Sub dsp(ByVal fullPath As String)
+        AssignPath(fullPath)
+    End Sub
+
+    Public Function GetTableName() As String
+        Return TableName()
+    End Function
+
+    Public Sub SetTableName(ByVal value As String)
+        TableName(value)
+    End Sub
+
+    Public Function GetSource() As String
+        Return DataSource()
+    End Function
+
+    Public Function FileExists() As Boolean
+        Return TableExists()
+    End Function
+
+    Public Function dsz() As Boolean
+        Return TableExists()
+    End Function
+
+    ''' <summary>Read and write limits of this source (record limits, cancel flag, key column).</summary>
+    Public ReadOnly Property Options() As FlagCursor
+        Get
+            Return Reader
+        End Get
+    End Property
+
+    Public ReadOnly Property Control() As FlagCursor
+        Get
+            Return Reader
+        End Get
+    End Property
+
+#End Region
+
+#Region "Storage options"
+
+    Friend _isCompressed As Boolean = False
+    Friend _isEncoded As Boolean = False
+    Friend _firstRowValues As Boolean = False
+    Friend _connectionString As String = String.Empty
+    Friend _selectPrefix As String = String.Empty
+    Friend _filterClause As String = String.Empty
+    Friend _padFields As Boolean = False
+    Friend _isDistinct As Boolean = False
+    Friend DefaultDateText As String = String.Empty
+
+    ''' <summary>A compressed source is a gzip stream; several tables can share one such file.</summary>
+    Public Function IsCompressed() As Boolean
+        Return _isCompressed
+    End Function
+
+    Public Sub SetCompressed(ByVal value As Boolean)
+        _isCompressed = value
+    End Sub
+
+    ''' <summary>A sheet of a file that holds several tables is stored compressed.</summary>
+    Public Sub SetIsWorksheet(ByVal value As Boolean)
+        SetCompressed(value)
+    End Sub
+
+    Public Sub dsv(ByVal value As Boolean)
+        SetCompressed(value)
+    End Sub
+
+    ''' <summary>Each value is stored encrypted by TextCodec; only a compressed source can be.</summary>
+    Public Function IsEncoded() As Boolean
+        Return _isEncoded
+    End Function
+
+    ''' <summary>When set, the header row must name every field of the schema.</summary>
+    Public Sub SetFirstRowValues(ByVal value As Boolean)
+        _firstRowValues = value
+    End Sub
+
+    ''' <summary>Fields missing from the header row are left empty instead of failing the read.</summary>
+    Public ReadOnly Property IgnoreMissing() As Boolean
+        Get
+            Return Not _firstRowValues
+        End Get
+    End Property
+
+    Public Function PadFields() As Boolean
+        Return _padFields
+    End Function
+
+    Public Function IsDistinct() As Boolean
+        Return _isDistinct
+    End Function
+
+    Public Function GetConnectionString() As String
+        Return _connectionString
+    End Function
+
+    Public Function GetSelectPrefix() As String
+        Return _selectPrefix
+    End Function
+
+    Public Function GetFilterClause() As String
+        Return _filterClause
+    End Function
+
+    ''' <summary>A source is not read while a write keeps it busy (ColumnState.SetBusy).</summary>
+    Public Function IsReadable() As Boolean
+        Return Not _isBusy
+    End Function
+
+#End Region
+
 #Region "Commands"
 
 

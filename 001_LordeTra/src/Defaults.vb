@@ -5,7 +5,11 @@ Friend Module Defaults
     ''' <summary>
     ''' CDate parses the string using the current culture's date format.
     ''' </summary>
-    Friend DefaultDate As Date = CDate(StringTable.Lookup(-1894291953))
+    Friend ReadOnly Property DefaultDate As Date
+        Get
+            Return CDate(StringTable.Lookup(-1894291953))
+        End Get
+    End Property
     Friend DefaultText As String = StringTable.Lookup(-1894255806)
 
 End Module

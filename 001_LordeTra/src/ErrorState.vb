@@ -46,6 +46,66 @@ Public NotInheritable Class ErrorState
         End Try
     End Sub
 
+#Region " Other names "
+
+    ' The callers name the ReportErrors switch and the recording of an error in words of their
+    ' own. While the switch is on, an error is logged or shown where it happens; while it is off,
+    ' it is recorded here and passed on to the caller.
+
+    Friend ReadOnly Property DebugMode() As Boolean
+        Get
+            Return ReportErrors
+        End Get
+    End Property
+
+    Friend ReadOnly Property ContinueOnError() As Boolean
+        Get
+            Return ReportErrors
+        End Get
+    End Property
+
+    Friend ReadOnly Property LogOnly() As Boolean
+        Get
+            Return ReportErrors
+        End Get
+    End Property
+
+    Friend ReadOnly Property dvg() As Boolean
+        Get
+            Return ReportErrors
+        End Get
+    End Property
+
+    Public Sub SetEnabled(ByVal value As Boolean)
+        SetReportErrors(value)
+    End Sub
+
+    Public Sub dvh(ByVal value As Boolean)
+        SetReportErrors(value)
+    End Sub
+
+    Public Function HandleException() As Boolean
+        Return ReportErrors
+    End Function
+
+    Public Sub HandleException(ByVal ex As Exception)
+        SetLastException(ex)
+    End Sub
+
+    Public Sub Handle(ByVal ex As Exception)
+        SetLastException(ex)
+    End Sub
+
+    Public Sub AppException(ByVal ex As Exception)
+        SetLastException(ex)
+    End Sub
+
+    Public Sub dvh(ByVal ex As Exception)
+        SetLastException(ex)
+    End Sub
+
+#End Region
+
 #Region " String Functions "
 
     ''' <summary>

@@ -93,6 +93,76 @@ Public NotInheritable Class ListViewBinder
         End Try
     End Sub
 
+#Region "Other names"
+
+    ' Other classes reach this one under words of their own; each name hands on to the member
+    ' that does the work.
+
+    ''' <summary>Set by SortKeyBuilder when records were sorted while a list is bound.</summary>
+    Friend dzm As Boolean = False
+
+    ''' <summary>
+    ''' Binds the table to a list: the list shows the records, a click on a column header sorts
+    ''' it (OnColumnClick) and a resize keeps fixed column widths (OnColumnWidthChanging).
+    ''' </summary>
+    Public Sub dzu(ByVal targetList As ListView)
+        If Me.ListViewControl IsNot Nothing Then
+            RemoveHandler Me.ListViewControl.ColumnClick, AddressOf ListColumnClicked
+            RemoveHandler Me.ListViewControl.ColumnWidthChanging, AddressOf OnColumnWidthChanging
+        End If
+        Me.ListViewControl = targetList
+        If targetList IsNot Nothing Then
+            AddHandler targetList.ColumnClick, AddressOf ListColumnClicked
+            AddHandler targetList.ColumnWidthChanging, AddressOf OnColumnWidthChanging
+        End If
+    End Sub
+
+    Private Sub ListColumnClicked(ByVal sender As Object, ByVal e As ColumnClickEventArgs)
+        OnColumnClick(DirectCast(sender, ListView), e)
+    End Sub
+
+    Public Function eaa() As Integer
+        Return ReloadRows()
+    End Function
+
+    Public Function dzv() As ListView
+        Return GetListView()
+    End Function
+
+    Public Function GetActiveBuffer() As ListView
+        Return GetListView()
+    End Function
+
+    Public Sub ResetBuffer(ByVal clearColumns As Boolean)
+        ClearRows(clearColumns)
+    End Sub
+
+    Friend ReadOnly Property dzr() As ObjectList
+        Get
+            Return Me._rowIndexMap
+        End Get
+    End Property
+
+    Public ReadOnly Property dzq() As GridSettings
+        Get
+            Return Me.ViewOptions
+        End Get
+    End Property
+
+    Public ReadOnly Property Main() As GridSettings
+        Get
+            Return Me.ViewOptions
+        End Get
+    End Property
+
+    Public ReadOnly Property Formatter() As GridSettings
+        Get
+            Return Me.ViewOptions
+        End Get
+    End Property
+
+#End Region
+
     Public Function IsReadOnly() As Boolean
         Try
             IsReadOnly = Me._isReadOnly

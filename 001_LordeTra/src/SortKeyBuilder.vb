@@ -70,6 +70,46 @@ EndProcessingNow:
         Return Success
     End Function
 
+#Region "Other names"
+
+    ' DataTransfer's seek methods read the built keys under these names: Keys holds the group
+    ' keys (column part and repeat number) they search, Entries the sort keys whose suffix gives
+    ' the record position.
+
+    ''' <summary>The last position a key search found, or where it would insert.</summary>
+    Friend LastPosition As Integer = -1
+
+    Public ReadOnly Property Keys() As ObjectList
+        Get
+            Return GroupKeys
+        End Get
+    End Property
+
+    Public ReadOnly Property Entries() As ObjectList
+        Get
+            Return SortKeys
+        End Get
+    End Property
+
+    Friend ReadOnly Property Widths() As ObjectList
+        Get
+            Return ColumnWidths
+        End Get
+    End Property
+
+    Friend ReadOnly Property KeyKind() As Table.ColumnKind
+        Get
+            Return CurrentColumnKind
+        End Get
+    End Property
+
+    ''' <summary>Keys keep their case while the sorter is active.</summary>
+    Public Function IsCaseSensitive() As Boolean
+        Return GetIsActive()
+    End Function
+
+#End Region
+
 #Region "Properties"
 
     Public Function GetSortDirection() As Windows.Forms.SortOrder

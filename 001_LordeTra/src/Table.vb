@@ -70,6 +70,7 @@ Partial Public Class Table
             Records = New ObjectList()
             Modified2 = New ObjectList()
             Session = New FieldTemplate(Me)
+            Lock = New ListViewColumnSorter(Me)
         Catch ex As Exception
             ErrorLogger.LogError(ex, String.Empty)
         End Try

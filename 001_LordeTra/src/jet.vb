@@ -45,6 +45,133 @@ Public NotInheritable Class FieldSchemaEditor
         End Try
     End Sub
 
+#Region "Other names"
+
+    ' The files reach the schema under words of their own. Each name below hands on to the member
+    ' that does the work: AddColumn and SetColumnFlags define the columns, Open builds them,
+    ' ValidateFlag checks the schema is open, ColumnData holds the per-column lists and
+    ' CurrentTable the field names.
+
+    Friend IsEditing As Boolean = False
+    Friend IsEOF As Boolean = False
+    Friend IsBOF As Boolean = False
+
+    Public Sub egd(ByVal row As Integer, ByVal fieldvalue As String)
+        AddColumn(row, fieldvalue)
+    End Sub
+
+    Public Sub egd(ByVal row As Integer, ByVal fieldType As Table.FieldType)
+        SetColumnFlags(row, fieldType)
+    End Sub
+
+    Friend Function egd(ByVal caller As String, ByVal allowExclusive As Boolean) As Boolean
+        Return ValidateFlag(caller, allowExclusive)
+    End Function
+
+    Public Sub DefineField(ByVal row As Integer, ByVal fieldvalue As String)
+        AddColumn(row, fieldvalue)
+    End Sub
+
+    Public Sub DefineField(ByVal row As Integer, ByVal fieldType As Table.FieldType)
+        SetColumnFlags(row, fieldType)
+    End Sub
+
+    Public Sub SetupColumn(ByVal row As Integer, ByVal fieldvalue As String)
+        AddColumn(row, fieldvalue)
+    End Sub
+
+    Public Sub SetupColumn(ByVal row As Integer, ByVal fieldType As Table.FieldType)
+        SetColumnFlags(row, fieldType)
+    End Sub
+
+    Public Sub ege()
+        Open()
+    End Sub
+
+    Public Sub CreateFieldEntries()
+        Open()
+    End Sub
+
+    Public Sub SetDefaultArray()
+        Open()
+    End Sub
+
+    Friend Function IsDataAvailable(ByVal caller As String, ByVal allowExclusive As Boolean) As Boolean
+        Return ValidateFlag(caller, allowExclusive)
+    End Function
+
+    Friend Function HasEntry(ByVal caller As String, ByVal allowExclusive As Boolean) As Boolean
+        Return ValidateFlag(caller, allowExclusive)
+    End Function
+
+    Friend Function ValidateState(ByVal caller As String, ByVal allowExclusive As Boolean) As Boolean
+        Return ValidateFlag(caller, allowExclusive)
+    End Function
+
+    Friend ReadOnly Property IsReady() As Boolean
+        Get
+            Return _isOpen
+        End Get
+    End Property
+
+    Friend ReadOnly Property Owner() As Table
+        Get
+            Return Session
+        End Get
+    End Property
+
+    Friend ReadOnly Property Columns() As ToolbarControlSet
+        Get
+            Return ColumnData
+        End Get
+    End Property
+
+    Friend ReadOnly Property Layout() As ToolbarControlSet
+        Get
+            Return ColumnData
+        End Get
+    End Property
+
+    Friend ReadOnly Property DefaultRecord() As ToolbarControlSet
+        Get
+            Return ColumnData
+        End Get
+    End Property
+
+    Friend ReadOnly Property efu() As ToolbarControlSet
+        Get
+            Return ColumnData
+        End Get
+    End Property
+
+    Friend ReadOnly Property Fields() As TableLayout
+        Get
+            Return CurrentTable
+        End Get
+    End Property
+
+    Friend ReadOnly Property FieldSet() As TableLayout
+        Get
+            Return CurrentTable
+        End Get
+    End Property
+
+    Friend ReadOnly Property efv() As TableLayout
+        Get
+            Return CurrentTable
+        End Get
+    End Property
+
+    ''' <summary>True when a column was defined as Binary.</summary>
+    Public Function HasBinaryColumns() As Boolean
+        For Each fieldType As Object In ColumnData.AlertButtonControl
+            If CInt(fieldType) = Table.FieldType.Binary Then Return True
+        Next
+        Return False
+    End Function
+
+#End Region
+
     Public Function GetColumnName(ByVal row As Integer) As String
         GetColumnName = StringTable.GetString(-1894272065)
     End Function
@@ -583,6 +710,17 @@ Public NotInheritable Class RowCursor
             ErrorLogger.Log(ex, String.Empty)
             AddRow = False
         End Try
+    End Function
+
+    ''' <summary>The key fields (AddRow) under the name DataTransfer's database writes use.</summary>
+    Friend ReadOnly Property KeyFields() As ObjectList
+        Get
+            Return RowIds
+        End Get
+    End Property
+
+    Public Function SearchColumnSet(ByVal row As Integer) As Boolean
+        Return AddRow(row)
     End Function
 
     Public Function ResetRows() As Boolean

@@ -113,6 +113,24 @@ Friend NotInheritable Class ListViewColumnSorter
 
         Return result
     End Function ' Compare
+    Friend Function GetColumn() As Integer
+        Return columnIndex
+    End Function
+
+    Friend Sub SetColumn(ByVal value As Integer)
+        lastColumnIndex = columnIndex
+        columnIndex = value
+    End Sub
+
+    Friend Function GetOrder() As SortOrder
+        Return currentOrder
+    End Function
+
+    Friend Sub SetOrder(ByVal value As SortOrder)
+        lastOrder = currentOrder
+        currentOrder = value
+    End Sub
+
 
 End Class ' ListViewColumnSorter
 #End Region ' ListViewColumnSorter

@@ -88,6 +88,100 @@ Public NotInheritable Class RowEditor
         Return AppendRowFromCurrent()
     End Function
 
+    ''' <summary>Set off while a batch of rows is added; nothing is saved on its own meanwhile.</summary>
+    Friend AutoSave As Boolean = True
+
+    Public Sub SetAutoSave(ByVal value As Boolean)
+        AutoSave = value
+    End Sub
+
+    Public Sub SetActive(ByVal value As Boolean)
+        SetAutoSave(value)
+    End Sub
+
+    ' Other names of AppendRowFromCurrent (a new record of defaults at the end, selected) and of
+    ' CopyMatchingColumns (fill it from another table's current record).
+
+    Public Function dut(ByVal source As Table) As Boolean
+        Return CopyMatchingColumns(source)
+    End Function
+
+    Public Function AddRow() As Boolean
+        Return AppendRowFromCurrent()
+    End Function
+
+    Public Function AddRow(ByVal source As Table) As Boolean
+        Return CopyMatchingColumns(source)
+    End Function
+
+    Public Function AddNew() As Boolean
+        Return AppendRowFromCurrent()
+    End Function
+
+    Public Function AddNew(ByVal source As Table) As Boolean
+        Return CopyMatchingColumns(source)
+    End Function
+
+    Public Function AddRecord() As Boolean
+        Return AppendRowFromCurrent()
+    End Function
+
+    Public Function Add(ByVal source As Table) As Boolean
+        Return CopyMatchingColumns(source)
+    End Function
+
+    Public Function CopyRecord(ByVal source As Table) As Boolean
+        Return CopyMatchingColumns(source)
+    End Function
+
+    Public Function CopyFrom(ByVal source As Table) As Boolean
+        Return CopyMatchingColumns(source)
+    End Function
+
+    Public Function Clear() As Boolean
+        Return AppendRowFromCurrent()
+    End Function
+
+    Public Function dva() As Boolean
+        Return AppendRowFromCurrent()
+    End Function
+
+    ' Other names of ClearCurrentRow (mark the current record deleted) and RemoveDeletedRows
+    ' (drop the marked records and count the records again, also after Records was replaced or
+    ' records were changed).
+
+    Public Function DeleteCurrent() As Boolean
+        Return ClearCurrentRow()
+    End Function
+
+    Public Function duv() As Boolean
+        Return ClearCurrentRow()
+    End Function
+
+    Public Function Apply() As Boolean
+        Return RemoveDeletedRows()
+    End Function
+
+    Public Function Compact() As Boolean
+        Return RemoveDeletedRows()
+    End Function
+
+    Public Function dux() As Boolean
+        Return RemoveDeletedRows()
+    End Function
+
+    Public Function Flush() As Boolean
+        Return RemoveDeletedRows()
+    End Function
+
+    Public Function Save(Optional ByVal resetBuffers As Boolean = False) As Boolean
+        Return RemoveDeletedRows()
+    End Function
+
+    Public Function Commit(Optional ByVal resetBuffers As Boolean = False) As Boolean
+        Return RemoveDeletedRows()
+    End Function
+
 #End Region 'These methods change data.
 
 #Region "Methods for inserting and deleting records."
@@ -563,6 +657,33 @@ Public NotInheritable Class RowEditor
                 ErrorLogger.ShowErrorMessage(ex, String.Empty)
             End If
         End Try
+    End Sub
+
+
+    ' Other names of ResetRows (empty the records and the list) and ClearRows (empty the records).
+
+    Public Sub Clear(ByVal resetBuffers As Boolean)
+        ResetRows(resetBuffers)
+    End Sub
+
+    Public Sub ClearRecords(ByVal resetBuffers As Boolean)
+        ResetRows(resetBuffers)
+    End Sub
+
+    Public Sub Reset(ByVal resetBuffers As Boolean)
+        ResetRows(resetBuffers)
+    End Sub
+
+    Public Sub duu(ByVal resetBuffers As Boolean)
+        ResetRows(resetBuffers)
+    End Sub
+
+    Public Sub Reset()
+        ClearRows()
+    End Sub
+
+    Public Sub dvb()
+        ClearRows()
     End Sub
 
 #End Region 'These methods empty the records list.

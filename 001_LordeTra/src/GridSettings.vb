@@ -36,6 +36,19 @@ Public NotInheritable Class GridSettings
         SetResizing(column, width)
     End Sub
 
+    Public Sub SetWidth(ByVal column As Integer, ByVal width As Integer)
+        SetResizing(column, width)
+    End Sub
+
+    ''' <summary>Sets the header text a column shows in place of its field name.</summary>
+    Public Sub SetCaption(ByVal column As Integer, ByVal caption As String)
+        _owner.Schema.ColumnData.Captions(column) = caption
+    End Sub
+
+    Public Sub ebk(ByVal column As Integer, ByVal caption As String)
+        SetCaption(column, caption)
+    End Sub
+
     Public Function GetDirty() As Boolean
         Return _dirty
     End Function

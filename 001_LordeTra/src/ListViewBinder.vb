@@ -121,6 +121,35 @@ Public NotInheritable Class ListViewBinder
         OnColumnClick(DirectCast(sender, ListView), e)
     End Sub
 
+    Public Sub Bind(ByVal targetList As ListView)
+        dzu(targetList)
+    End Sub
+
+    Public Function Fill() As Integer
+        Return ReloadRows()
+    End Function
+
+    Public Function Reload() As Integer
+        Return ReloadRows()
+    End Function
+
+    Public Function eaf() As Boolean
+        Return QueueCurrentRow()
+    End Function
+
+    Public Function eag() As Boolean
+        Return FlushPendingItems()
+    End Function
+
+    Public Function ean() As Integer
+        Return GetItemCount()
+    End Function
+
+    ''' <summary>SetRedraw(False) marks the list as being updated, SetRedraw(True) ends that.</summary>
+    Public Sub SetRedraw(ByVal value As Boolean)
+        IsUpdating(Not value)
+    End Sub
+
     Public Function eaa() As Integer
         Return ReloadRows()
     End Function
@@ -144,6 +173,12 @@ Public NotInheritable Class ListViewBinder
     End Property
 
     Public ReadOnly Property dzq() As GridSettings
+        Get
+            Return Me.ViewOptions
+        End Get
+    End Property
+
+    Public ReadOnly Property Columns() As GridSettings
         Get
             Return Me.ViewOptions
         End Get

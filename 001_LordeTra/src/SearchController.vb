@@ -73,6 +73,10 @@ Public NotInheritable Class SearchController
         Return Find(key)
     End Function
 
+    Public Function eaw(ByVal key As String) As Boolean
+        Return FindNext(key)
+    End Function
+
     ''' <summary>Starts the next look-up at the first record of a key again.</summary>
     Public Sub Reset()
         _owner.Storage.MatchIndex = 0
@@ -80,6 +84,14 @@ Public NotInheritable Class SearchController
     End Sub
 
     Public Sub ResetSearch()
+        Reset()
+    End Sub
+
+    Public Sub MoveFirst()
+        Reset()
+    End Sub
+
+    Public Sub eav()
         Reset()
     End Sub
 

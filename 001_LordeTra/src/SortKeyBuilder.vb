@@ -76,6 +76,104 @@ EndProcessingNow:
     ' keys (column part and repeat number) they search, Entries the sort keys whose suffix gives
     ' the record position.
 
+    ' The callers' words for the four steps of a sort: Reset (start over), AddColumn (a key
+    ' column and its width), ExportColumns (keep the key columns for look-ups) and
+    ' BuildFromWidths (build the keys and put the records in their order).
+
+    Public Function ehd() As Boolean
+        Return Reset()
+    End Function
+
+    Public Function ehd(ByVal Position As Integer, ByVal Width As Integer) As Boolean
+        Return AddColumn(Position, Width)
+    End Function
+
+    Public Function Clear() As Boolean
+        Return Reset()
+    End Function
+
+    Public Function ClearKeys() As Boolean
+        Return Reset()
+    End Function
+
+    Public Function Define() As Boolean
+        Return Reset()
+    End Function
+
+    Public Function SortBy() As Boolean
+        Return Reset()
+    End Function
+
+    Public Function SetKey() As Boolean
+        Return Reset()
+    End Function
+
+    Public Function Add(ByVal Position As Integer, ByVal Width As Integer) As Boolean
+        Return AddColumn(Position, Width)
+    End Function
+
+    Public Function AddKey(ByVal Position As Integer, ByVal Width As Integer) As Boolean
+        Return AddColumn(Position, Width)
+    End Function
+
+    Public Function Define(ByVal Position As Integer, ByVal Width As Integer) As Boolean
+        Return AddColumn(Position, Width)
+    End Function
+
+    Public Function SortBy(ByVal Position As Integer, ByVal Width As Integer) As Boolean
+        Return AddColumn(Position, Width)
+    End Function
+
+    Public Function SetKey(ByVal Position As Integer, ByVal Width As Integer) As Boolean
+        Return AddColumn(Position, Width)
+    End Function
+
+    Public Function ehi() As Boolean
+        Return ExportColumns()
+    End Function
+
+    Public Function Build() As Boolean
+        Return ExportColumns()
+    End Function
+
+    Public Function Prepare() As Boolean
+        Return ExportColumns()
+    End Function
+
+    Public Function Invert() As Boolean
+        Return ExportColumns()
+    End Function
+
+    Public Function ehg() As Boolean
+        Return BuildFromWidths()
+    End Function
+
+    Public Function Apply() As Boolean
+        Return BuildFromWidths()
+    End Function
+
+    Public Function Sort() As Boolean
+        Return BuildFromWidths()
+    End Function
+
+    Public Function Refresh() As Boolean
+        Return BuildFromWidths()
+    End Function
+
+    Public Sub SetOrder(ByVal NewValue As Windows.Forms.SortOrder)
+        SetSortDirection(NewValue)
+    End Sub
+
+    ''' <summary>Non-zero: a single wide key column shrinks to its longest value (WideMode).</summary>
+    Public Property Direction() As Integer
+        Get
+            Return WideMode
+        End Get
+        Set(ByVal value As Integer)
+            WideMode = value
+        End Set
+    End Property
+
     ''' <summary>The last position a key search found, or where it would insert.</summary>
     Friend LastPosition As Integer = -1
 

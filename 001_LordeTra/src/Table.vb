@@ -614,6 +614,118 @@ Partial Public Class Table
 
 #End Region '/ Data File
 
+#Region "Other names"
+
+    ' The files reach a table's parts and members under words of their own. Each name hands on
+    ' to the member that does the work.
+
+    Public ReadOnly Property cdu() As SortKeyBuilder
+        Get
+            Return Sorter
+        End Get
+    End Property
+
+    Public ReadOnly Property cdv() As ListViewBinder
+        Get
+            Return Buffers
+        End Get
+    End Property
+
+    Public ReadOnly Property View() As ListViewBinder
+        Get
+            Return Buffers
+        End Get
+    End Property
+
+    Public ReadOnly Property cdw() As SearchController
+        Get
+            Return Cursors
+        End Get
+    End Property
+
+    Public ReadOnly Property Finder() As SearchController
+        Get
+            Return Cursors
+        End Get
+    End Property
+
+    Public ReadOnly Property cdz() As RowEditor
+        Get
+            Return Counters
+        End Get
+    End Property
+
+    Public ReadOnly Property Buffer() As RowEditor
+        Get
+            Return Counters
+        End Get
+    End Property
+
+    Public ReadOnly Property Count() As Integer
+        Get
+            Return GetCursor()
+        End Get
+    End Property
+
+    Public Function cet() As Integer
+        Return GetCursor()
+    End Function
+
+    Public Function cev() As Integer
+        Return GetRecordIndex()
+    End Function
+
+    Public Function GetPosition() As Integer
+        Return GetRecordIndex()
+    End Function
+
+    Public Sub cew(ByVal index As Integer)
+        SelectRecord(index)
+    End Sub
+
+    Public Sub MoveTo(ByVal index As Integer)
+        SelectRecord(index)
+    End Sub
+
+    Public Sub SetPosition(ByVal index As Integer)
+        SelectRecord(index)
+    End Sub
+
+    Public Function Field(ByVal index As Integer) As String
+        Return GetField(index)
+    End Function
+
+    Public Sub Field(ByVal index As Integer, ByVal value As String)
+        SetField(index, value)
+    End Sub
+
+    Public Function ceu(ByVal index As Integer) As String
+        Return GetValue(index)
+    End Function
+
+    Public Sub ceu(ByVal index As Integer, ByVal value As String)
+        SetValue(index, value)
+    End Sub
+
+    ''' <summary>Called before a table is dropped: closes the file a parent table was read from.</summary>
+    Public Sub ceu()
+        CloseFile()
+    End Sub
+
+    Public Sub Close()
+        CloseFile()
+    End Sub
+
+    Public Sub Release()
+        CloseFile()
+    End Sub
+
+    Public Sub Dispose()
+        CloseFile()
+    End Sub
+
+#End Region
+
 #Region "Enumerations"
 
     ''' <summary>

@@ -95,6 +95,10 @@ Public NotInheritable Class RowEditor
         AutoSave = value
     End Sub
 
+    Public Sub SetListInSync(ByVal value As Boolean)
+        SetAutoSave(value)
+    End Sub
+
     Public Sub SetActive(ByVal value As Boolean)
         SetAutoSave(value)
     End Sub
@@ -138,6 +142,18 @@ Public NotInheritable Class RowEditor
         Return CopyMatchingColumns(source)
     End Function
 
+    Public Function AddItem() As Boolean
+        Return AppendRowFromCurrent()
+    End Function
+
+    Public Function Accumulate() As Boolean
+        Return AppendRowFromCurrent()
+    End Function
+
+    Public Function Accumulate(ByVal source As Table) As Boolean
+        Return CopyMatchingColumns(source)
+    End Function
+
     Public Function Clear() As Boolean
         Return AppendRowFromCurrent()
     End Function
@@ -149,6 +165,14 @@ Public NotInheritable Class RowEditor
     ' Other names of ClearCurrentRow (mark the current record deleted) and RemoveDeletedRows
     ' (drop the marked records and count the records again, also after Records was replaced or
     ' records were changed).
+
+    Public Function RemoveSelected() As Boolean
+        Return ClearCurrentRow()
+    End Function
+
+    Public Function Refresh() As Boolean
+        Return RemoveDeletedRows()
+    End Function
 
     Public Function DeleteCurrent() As Boolean
         Return ClearCurrentRow()
@@ -663,6 +687,10 @@ Public NotInheritable Class RowEditor
     ' Other names of ResetRows (empty the records and the list) and ClearRows (empty the records).
 
     Public Sub Clear(ByVal resetBuffers As Boolean)
+        ResetRows(resetBuffers)
+    End Sub
+
+    Public Sub ClearAll(ByVal resetBuffers As Boolean)
         ResetRows(resetBuffers)
     End Sub
 

@@ -436,6 +436,11 @@ Public NotInheritable Class DatabaseSource
         State(value)
     End Sub
 
+    ''' <summary>Some callers give dso the folder of the file instead of the kind.</summary>
+    Public Sub dso(ByVal value As String)
+        Folder(value)
+    End Sub
+
     Public Sub WsDefGet(ByVal value As Table.SchemaKind)
         State(value)
     End Sub
@@ -533,6 +538,10 @@ Public NotInheritable Class DatabaseSource
     Public Function IsEncoded() As Boolean
         Return _isEncoded
     End Function
+
+    Public Sub dsx(ByVal value As Boolean)
+        _isEncoded = value
+    End Sub
 
     ''' <summary>When set, the header row must name every field of the schema.</summary>
     Public Sub SetFirstRowValues(ByVal value As Boolean)

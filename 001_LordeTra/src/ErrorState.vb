@@ -80,6 +80,10 @@ Public NotInheritable Class ErrorState
         SetReportErrors(value)
     End Sub
 
+    Public Sub Enable(ByVal value As Boolean)
+        SetReportErrors(value)
+    End Sub
+
     Public Sub dvh(ByVal value As Boolean)
         SetReportErrors(value)
     End Sub

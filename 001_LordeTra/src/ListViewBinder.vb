@@ -129,12 +129,20 @@ Public NotInheritable Class ListViewBinder
         Return ReloadRows()
     End Function
 
+    Public Function Refresh() As Integer
+        Return ReloadRows()
+    End Function
+
     Public Function Reload() As Integer
         Return ReloadRows()
     End Function
 
     Public Function eaf() As Boolean
         Return QueueCurrentRow()
+    End Function
+
+    Public Function Flush() As Boolean
+        Return FlushPendingItems()
     End Function
 
     Public Function eag() As Boolean

@@ -61,6 +61,43 @@ Public NotInheritable Class SearchController
         End Try
     End Function
 
+    Public Function FindFirst(ByVal key As String) As Boolean
+        Return Find(key)
+    End Function
+
+    Public Function Contains(ByVal key As String) As Boolean
+        Return Find(key)
+    End Function
+
+    Public Function SearchNext_StringMatch(ByVal key As String) As Boolean
+        Return FindNext(key)
+    End Function
+
+    ''' <summary>Like Find, but selects the match as the table's alternate record.</summary>
+    Public Function FindAlt(ByVal key As String) As Boolean
+        Return _owner.Storage.SeekFixedWidthRecordByIndex(key)
+    End Function
+
+    Public Function FindNextAlt(ByVal key As String) As Boolean
+        Dim keep As Boolean = _owner.Storage.KeepKeyMatchIndex
+        _owner.Storage.KeepKeyMatchIndex = True
+        Try
+            Return _owner.Storage.SeekFixedWidthRecordByIndex(key)
+        Finally
+            _owner.Storage.KeepKeyMatchIndex = keep
+        End Try
+    End Function
+
+    Public Sub ResetAlt()
+        _owner.Storage.KeyMatchIndex = 0
+    End Sub
+
+    Friend ReadOnly Property NeedsSort() As Boolean
+        Get
+            Return IndexDirty
+        End Get
+    End Property
+
     Public Function Seek(ByVal key As String) As Boolean
         Return Find(key)
     End Function
@@ -88,6 +125,10 @@ Public NotInheritable Class SearchController
     End Sub
 
     Public Sub MoveFirst()
+        Reset()
+    End Sub
+
+    Public Sub Current_Index_Reset()
         Reset()
     End Sub
 

@@ -152,7 +152,56 @@ EndProcessingNow:
         Return BuildFromWidths()
     End Function
 
+    ''' <summary>
+    ''' Before any key column is added Sort starts over (Reset); once the columns are added it
+    ''' builds the keys.
+    ''' </summary>
     Public Function Sort() As Boolean
+        If IsReset Then Return BuildFromWidths()
+        Return Reset()
+    End Function
+
+    Public Function Sort(ByVal Position As Integer, ByVal Width As Integer) As Boolean
+        Return AddColumn(Position, Width)
+    End Function
+
+    Public Function SetSort() As Boolean
+        Return Reset()
+    End Function
+
+    Public Function SetSort(ByVal Position As Integer, ByVal Width As Integer) As Boolean
+        Return AddColumn(Position, Width)
+    End Function
+
+    Public Sub SetSort(ByVal NewValue As Windows.Forms.SortOrder)
+        SetSortDirection(NewValue)
+    End Sub
+
+    Public Function Populate() As Boolean
+        Return Reset()
+    End Function
+
+    Public Function Populate(ByVal Position As Integer, ByVal Width As Integer) As Boolean
+        Return AddColumn(Position, Width)
+    End Function
+
+    Public Function Validate() As Boolean
+        Return ExportColumns()
+    End Function
+
+    Public Function Reverse() As Boolean
+        Return ExportColumns()
+    End Function
+
+    Public Function Complete() As Boolean
+        Return BuildFromWidths()
+    End Function
+
+    Public Function Commit() As Boolean
+        Return BuildFromWidths()
+    End Function
+
+    Public Function Export() As Boolean
         Return BuildFromWidths()
     End Function
 

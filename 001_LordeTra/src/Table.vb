@@ -667,6 +667,58 @@ Partial Public Class Table
         End Get
     End Property
 
+    Public Function RowCount() As Integer
+        Return GetCursor()
+    End Function
+
+    Public Function GetCount() As Integer
+        Return GetCursor()
+    End Function
+
+    Public Function RecordCount() As Integer
+        Return GetCursor()
+    End Function
+
+    Public Function GetTotal() As Integer
+        Return GetCursor()
+    End Function
+
+    Public Function GetColumn(ByVal index As Integer) As String
+        Return GetValue(index)
+    End Function
+
+    Public Sub SetColumn(ByVal index As Integer, ByVal value As String)
+        SetValue(index, value)
+    End Sub
+
+    Public Function CurrentValue(ByVal index As Integer) As String
+        Return GetValue(index)
+    End Function
+
+    Public Sub LoadRecord(ByVal index As Integer)
+        SelectRecord(index)
+    End Sub
+
+    Public Sub SelectRow(ByVal index As Integer)
+        SelectRecord(index)
+    End Sub
+
+    Public Sub AbsoluteRecord(ByVal index As Integer)
+        SelectRecord(index)
+    End Sub
+
+    Public ReadOnly Property Index() As SearchController
+        Get
+            Return Cursors
+        End Get
+    End Property
+
+    Public ReadOnly Property Rows() As RowEditor
+        Get
+            Return Counters
+        End Get
+    End Property
+
     Public Function cet() As Integer
         Return GetCursor()
     End Function

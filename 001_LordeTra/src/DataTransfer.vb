@@ -1895,7 +1895,12 @@ Friend NotInheritable Class DataTransfer
 
 			If mDeleteFile AndAlso MyAccessors.GetComputer().FileSystem.FileExists(Me.Job.FileInfo.GetFolder() & StringTable.GetString(-1894306900) & Me.Job.FileInfo.GetFileName()) Then
 				Try
-					MyAccessors.GetComputer().FileSystem.DeleteFile(Me.Job.FileInfo.GetFolder() & StringTable.GetString(-1894306900) & Me.Job.FileInfo.GetFileName(), FileIO.UIOption.OnlyErrorDialogs, FileIO.RecycleOption.DeletePermanently)
+					Try
+						MyAccessors.GetComputer().FileSystem.DeleteFile(Me.Job.FileInfo.GetFolder() & StringTable.GetString(-1894306900) & Me.Job.FileInfo.GetFileName(), FileIO.UIOption.OnlyErrorDialogs, FileIO.RecycleOption.DeletePermanently)
+					Catch exDelete As Exception
+						' Mono's DeleteFile with these options looks for a folder; the file is deleted outright.
+						System.IO.File.Delete(Me.Job.FileInfo.GetFolder() & StringTable.GetString(-1894306900) & Me.Job.FileInfo.GetFileName())
+					End Try
 				Catch ex As Exception
 					If Not Me.Job.ErrorHandler.DebugMode Then
 						Me.Job.ErrorHandler.HandleException(ex)

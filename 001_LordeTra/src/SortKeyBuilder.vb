@@ -611,6 +611,10 @@ EndProcessingNow:
                                 Me.SortKeys.Item(onPosition).ToString.Substring(0, Producer) &  _
                                 (iter.ToString(StringTable.bwt(-1894282067)))
                         End If
+                    Else
+                        ' A key whose suffix gives no record position fails the build before
+                        ' Records is replaced, so no record is lost.
+                        Throw New InvalidOperationException(StringTable.bwt(-1894282077))
                     End If
                 Next onPosition
 

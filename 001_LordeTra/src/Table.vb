@@ -372,13 +372,18 @@ Partial Public Class Table
             Dim filePath As String = FileInfo.Folder() & StringTable.GetString(-1894306900) & FileInfo.FileName()
             ' A leftover side file, the main name plus a suffix, replaces the main file. It is the
             ' copy Repair leaves behind if its rewrite fails. The main file is deleted first
-            ' because RenameFile fails when the target exists. RenameFile takes a bare name, not a
-            ' path.
+            ' because MoveFile fails when the target exists. Both names are full paths built the
+            ' same way, so the move works whatever the folder separator text is.
             If My.Computer.FileSystem.FileExists(filePath & StringTable.GetString(-1894374931)) Then
                 If My.Computer.FileSystem.FileExists(filePath) Then
-                    My.Computer.FileSystem.DeleteFile(filePath, FileIO.UIOption.OnlyErrorDialogs, FileIO.RecycleOption.DeletePermanently)
+                    Try
+                        My.Computer.FileSystem.DeleteFile(filePath, FileIO.UIOption.OnlyErrorDialogs, FileIO.RecycleOption.DeletePermanently)
+                    Catch exDelete As Exception
+                        ' Mono's DeleteFile with these options looks for a folder; the file is deleted outright.
+                        System.IO.File.Delete(filePath)
+                    End Try
                 End If
-                My.Computer.FileSystem.RenameFile(filePath & StringTable.GetString(-1894374931), FileInfo.FileName())
+                My.Computer.FileSystem.MoveFile(filePath & StringTable.GetString(-1894374931), filePath)
             End If
             Storage.IsAtEnd = False
             Storage.TryOpenConnection(False)
@@ -591,14 +596,24 @@ Partial Public Class Table
             ' rewrites the main file. The backup is deleted only after WriteData returns. If
             ' WriteData throws, the side file remains and CompactFile restores from it.
             If My.Computer.FileSystem.FileExists(filePath & StringTable.GetString(-1894374931)) Then
-                My.Computer.FileSystem.DeleteFile(filePath & StringTable.GetString(-1894374931), FileIO.UIOption.OnlyErrorDialogs, FileIO.RecycleOption.DeletePermanently)
+                Try
+                    My.Computer.FileSystem.DeleteFile(filePath & StringTable.GetString(-1894374931), FileIO.UIOption.OnlyErrorDialogs, FileIO.RecycleOption.DeletePermanently)
+                Catch exDelete As Exception
+                    ' Mono's DeleteFile with these options looks for a folder; the file is deleted outright.
+                    System.IO.File.Delete(filePath & StringTable.GetString(-1894374931))
+                End Try
             End If
             If My.Computer.FileSystem.FileExists(filePath) Then
-                My.Computer.FileSystem.RenameFile(filePath, FileInfo.FileName() & StringTable.GetString(-1894374931))
+                My.Computer.FileSystem.MoveFile(filePath, filePath & StringTable.GetString(-1894374931))
             End If
             result = Storage.WriteData(False)
             If My.Computer.FileSystem.FileExists(filePath & StringTable.GetString(-1894374931)) Then
-                My.Computer.FileSystem.DeleteFile(filePath & StringTable.GetString(-1894374931), FileIO.UIOption.OnlyErrorDialogs, FileIO.RecycleOption.DeletePermanently)
+                Try
+                    My.Computer.FileSystem.DeleteFile(filePath & StringTable.GetString(-1894374931), FileIO.UIOption.OnlyErrorDialogs, FileIO.RecycleOption.DeletePermanently)
+                Catch exDelete As Exception
+                    ' Mono's DeleteFile with these options looks for a folder; the file is deleted outright.
+                    System.IO.File.Delete(filePath & StringTable.GetString(-1894374931))
+                End Try
             End If
             RecordIndex = -1
         Catch ex As Exception

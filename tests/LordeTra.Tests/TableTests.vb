@@ -134,6 +134,34 @@ Public Class TableTests
         Assert.Equal({"World news", "Local", "Sport"}, Rows(saved, TopicSubscription.eField.Topic))
     End Sub
 
+    <Fact>
+    Public Sub Job3_RepairKeepsItsBackupWhenTheRewriteFails()
+        Dim topics = Open(Of TopicSubscription)("backup.dat")
+        AddRecord(topics, "1", "News")
+        Assert.Equal(0, topics.Repair())
+        Assert.Equal(0, topics.Repair())
+        topics.FileInfo.SetKind(Table.SchemaKind.Csv)
+        Assert.Equal(-1, topics.Repair())
+
+        Dim again = Open(Of TopicSubscription)("backup.dat")
+        Assert.Equal(1, again.CompactFile())
+        Assert.Equal({"News"}, Rows(again, TopicSubscription.eField.Topic))
+    End Sub
+
+    <Fact>
+    Public Sub Job4_SortKeysThatGiveNoRecordFailTheSortAndKeepTheRecords()
+        ' The key suffix is formatted with a hidden format text; the stand-in's text holds no
+        ' digit, so no key can give back its record and the build must fail without losing any.
+        Dim topics = Open(Of TopicSubscription)("sort.dat")
+        AddRecord(topics, "1", "Weather")
+        AddRecord(topics, "2", "News")
+        Assert.True(topics.Sorter.ehd())
+        Assert.True(topics.Sorter.ehd(TopicSubscription.eField.Topic, 20))
+        Assert.True(topics.Sorter.ehi())
+        Assert.Throws(Of InvalidOperationException)(Function() topics.Sorter.ehg())
+        Assert.Equal({"Weather", "News"}, Rows(topics, TopicSubscription.eField.Topic))
+    End Sub
+
     Private Class ClickableList
         Inherits ListView
         Public Sub ClickHeader(ByVal column As Integer)

@@ -481,6 +481,14 @@ Public NotInheritable Class DatabaseSource
         Return DataSource()
     End Function
 
+    Public Sub dsv(ByVal value As Boolean)
+        Active(value)
+    End Sub
+
+    Public Sub dsx(ByVal value As Boolean)
+        Dirty(value)
+    End Sub
+
     Public Function FileExists() As Boolean
         Return TableExists()
     End Function
@@ -530,18 +538,10 @@ Public NotInheritable Class DatabaseSource
         SetCompressed(value)
     End Sub
 
-    Public Sub dsv(ByVal value As Boolean)
-        SetCompressed(value)
-    End Sub
-
     ''' <summary>Each value is stored encrypted by TextCodec; only a compressed source can be.</summary>
     Public Function IsEncoded() As Boolean
         Return _isEncoded
     End Function
-
-    Public Sub dsx(ByVal value As Boolean)
-        _isEncoded = value
-    End Sub
 
     ''' <summary>When set, the header row must name every field of the schema.</summary>
     Public Sub SetFirstRowValues(ByVal value As Boolean)

@@ -68,6 +68,10 @@ Public NotInheritable Class FieldSchemaEditor
         Return ValidateFlag(caller, allowExclusive)
     End Function
 
+    Public Sub egd(ByVal value As Boolean)
+        SetEnabled(value)
+    End Sub
+
     Public Sub DefineField(ByVal row As Integer, ByVal fieldvalue As String)
         AddColumn(row, fieldvalue)
     End Sub

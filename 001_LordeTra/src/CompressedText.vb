@@ -151,7 +151,10 @@ Public NotInheritable Partial Class CompressedText
         mStreamHolder = value
     End Sub
 
-    ''' <summary>A stream kept for all instances; Compress closes it with its own.</summary>
+    ''' <summary>
+    ''' A stream shared by all instances, which Compress closes after its own. No code in the files
+    ''' sets it, so it stays Nothing.
+    ''' </summary>
     Private Shared mSharedStream As Object
 
     Private Shared Function GetSharedStream() As Object

@@ -710,6 +710,18 @@ Partial Public Class Table
         Return GetValue(index)
     End Function
 
+    Public Function ScrappedText(ByVal index As Integer) As String
+        Return GetValue(index)
+    End Function
+
+    Public Function SelectField(ByVal index As Integer) As String
+        Return GetValue(index)
+    End Function
+
+    Public Sub LoadById(ByVal index As Integer)
+        SelectRecord(index)
+    End Sub
+
     Public Sub LoadRecord(ByVal index As Integer)
         SelectRecord(index)
     End Sub

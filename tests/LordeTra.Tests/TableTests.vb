@@ -19,10 +19,14 @@ Public Class TableTests
         Directory.Delete(_folder, True)
     End Sub
 
+    Private Shared Function Quiet(Of T As Table)(ByVal table As T) As T
+        table.ErrorHandler.SetReportErrors(False)
+        Return table
+    End Function
+
     ''' <summary>A table of the given schema class pointed at a file of the temporary folder.</summary>
     Private Function Open(Of T As {Table, New})(ByVal name As String) As T
-        Dim table As New T()
-        table.ErrorHandler.SetReportErrors(False)
+        Dim table = Quiet(New T())
         table.FileInfo.dsp(Path.Combine(_folder, "data", name))
         Return table
     End Function
@@ -75,8 +79,8 @@ Public Class TableTests
 
     <Fact>
     Public Sub Job2_OneFileHoldsSeveralTables()
-        Dim groups As New GroupSchema()
-        Dim pages As New ArticleSchema()
+        Dim groups = Quiet(New GroupSchema())
+        Dim pages = Quiet(New ArticleSchema())
         AddRecord(groups, "7", "Science", "False")
         AddRecord(pages, "7", "1", "2026-01-01", "3", "Headline", "http://x")
         AddRecord(pages, "8", "1", "2026-01-02", "3", "Other", "http://y")
@@ -85,8 +89,8 @@ Public Class TableTests
         Assert.Equal(0, export.AttachAndRefresh(pages))
         Assert.True(export.DetachParent())
 
-        Dim groupsIn As New GroupSchema()
-        Dim pagesIn As New ArticleSchema()
+        Dim groupsIn = Quiet(New GroupSchema())
+        Dim pagesIn = Quiet(New ArticleSchema())
         Dim import = Open(Of GroupSchema)("project.dat")
         Assert.Equal(1, import.AttachParent(groupsIn))
         Assert.Equal(2, import.AttachParent(pagesIn))

@@ -151,6 +151,16 @@ Public NotInheritable Partial Class CompressedText
         mStreamHolder = value
     End Sub
 
+    ''' <summary>
+    ''' A stream shared by all instances, which Compress closes after its own. No code in the files
+    ''' sets it, so it stays Nothing.
+    ''' </summary>
+    Private Shared mSharedStream As Object
+
+    Private Shared Function GetSharedStream() As Object
+        Return mSharedStream
+    End Function
+
     Private Sub Compress()
         If mPlainText.Length = 0 Then
             mPackedText = String.Empty

@@ -70,6 +70,193 @@ EndProcessingNow:
         Return Success
     End Function
 
+#Region "Other names"
+
+    ' DataTransfer's seek methods read the built keys under these names: Keys holds the group
+    ' keys (column part and repeat number) they search, Entries the sort keys whose suffix gives
+    ' the record position.
+
+    ' The callers' words for the four steps of a sort: Reset (start over), AddColumn (a key
+    ' column and its width), ExportColumns (keep the key columns for look-ups) and
+    ' BuildFromWidths (build the keys and put the records in their order).
+
+    Public Function ehd() As Boolean
+        Return Reset()
+    End Function
+
+    Public Function ehd(ByVal Position As Integer, ByVal Width As Integer) As Boolean
+        Return AddColumn(Position, Width)
+    End Function
+
+    Public Function Clear() As Boolean
+        Return Reset()
+    End Function
+
+    Public Function ClearKeys() As Boolean
+        Return Reset()
+    End Function
+
+    Public Function Define() As Boolean
+        Return Reset()
+    End Function
+
+    Public Function SortBy() As Boolean
+        Return Reset()
+    End Function
+
+    Public Function SetKey() As Boolean
+        Return Reset()
+    End Function
+
+    Public Function Add(ByVal Position As Integer, ByVal Width As Integer) As Boolean
+        Return AddColumn(Position, Width)
+    End Function
+
+    Public Function AddKey(ByVal Position As Integer, ByVal Width As Integer) As Boolean
+        Return AddColumn(Position, Width)
+    End Function
+
+    Public Function Define(ByVal Position As Integer, ByVal Width As Integer) As Boolean
+        Return AddColumn(Position, Width)
+    End Function
+
+    Public Function SortBy(ByVal Position As Integer, ByVal Width As Integer) As Boolean
+        Return AddColumn(Position, Width)
+    End Function
+
+    Public Function SetKey(ByVal Position As Integer, ByVal Width As Integer) As Boolean
+        Return AddColumn(Position, Width)
+    End Function
+
+    Public Function ehi() As Boolean
+        Return ExportColumns()
+    End Function
+
+    Public Function Build() As Boolean
+        Return ExportColumns()
+    End Function
+
+    Public Function Prepare() As Boolean
+        Return ExportColumns()
+    End Function
+
+    Public Function Invert() As Boolean
+        Return ExportColumns()
+    End Function
+
+    Public Function ehg() As Boolean
+        Return BuildFromWidths()
+    End Function
+
+    Public Function Apply() As Boolean
+        Return BuildFromWidths()
+    End Function
+
+    ''' <summary>
+    ''' Before any key column is added Sort starts over (Reset); once the columns are added it
+    ''' builds the keys.
+    ''' </summary>
+    Public Function Sort() As Boolean
+        If IsReset Then Return BuildFromWidths()
+        Return Reset()
+    End Function
+
+    Public Function Sort(ByVal Position As Integer, ByVal Width As Integer) As Boolean
+        Return AddColumn(Position, Width)
+    End Function
+
+    Public Function SetSort() As Boolean
+        Return Reset()
+    End Function
+
+    Public Function SetSort(ByVal Position As Integer, ByVal Width As Integer) As Boolean
+        Return AddColumn(Position, Width)
+    End Function
+
+    Public Sub SetSort(ByVal NewValue As Windows.Forms.SortOrder)
+        SetSortDirection(NewValue)
+    End Sub
+
+    Public Function Populate() As Boolean
+        Return Reset()
+    End Function
+
+    Public Function Populate(ByVal Position As Integer, ByVal Width As Integer) As Boolean
+        Return AddColumn(Position, Width)
+    End Function
+
+    Public Function Validate() As Boolean
+        Return ExportColumns()
+    End Function
+
+    Public Function Reverse() As Boolean
+        Return ExportColumns()
+    End Function
+
+    Public Function Complete() As Boolean
+        Return BuildFromWidths()
+    End Function
+
+    Public Function Commit() As Boolean
+        Return BuildFromWidths()
+    End Function
+
+    Public Function Export() As Boolean
+        Return BuildFromWidths()
+    End Function
+
+    Public Function Refresh() As Boolean
+        Return BuildFromWidths()
+    End Function
+
+    Public Sub SetOrder(ByVal NewValue As Windows.Forms.SortOrder)
+        SetSortDirection(NewValue)
+    End Sub
+
+    ''' <summary>Non-zero: a single wide key column shrinks to its longest value (WideMode).</summary>
+    Public Property Direction() As Integer
+        Get
+            Return WideMode
+        End Get
+        Set(ByVal value As Integer)
+            WideMode = value
+        End Set
+    End Property
+
+    ''' <summary>The last position a key search found, or where it would insert.</summary>
+    Friend LastPosition As Integer = -1
+
+    Public ReadOnly Property Keys() As ObjectList
+        Get
+            Return GroupKeys
+        End Get
+    End Property
+
+    Public ReadOnly Property Entries() As ObjectList
+        Get
+            Return SortKeys
+        End Get
+    End Property
+
+    Friend ReadOnly Property Widths() As ObjectList
+        Get
+            Return ColumnWidths
+        End Get
+    End Property
+
+    Friend ReadOnly Property KeyKind() As Table.ColumnKind
+        Get
+            Return CurrentColumnKind
+        End Get
+    End Property
+
+    ''' <summary>Keys keep their case while the sorter is active.</summary>
+    Public Function IsCaseSensitive() As Boolean
+        Return GetIsActive()
+    End Function
+
+#End Region
+
 #Region "Properties"
 
     Public Function GetSortDirection() As Windows.Forms.SortOrder
@@ -424,6 +611,10 @@ EndProcessingNow:
                                 Me.SortKeys.Item(onPosition).ToString.Substring(0, Producer) &  _
                                 (iter.ToString(StringTable.bwt(-1894282067)))
                         End If
+                    Else
+                        ' A key whose suffix gives no record position fails the build before
+                        ' Records is replaced, so no record is lost.
+                        Throw New InvalidOperationException(StringTable.bwt(-1894282077))
                     End If
                 Next onPosition
 

@@ -70,6 +70,7 @@ Partial Public Class Table
             Records = New ObjectList()
             Modified2 = New ObjectList()
             Session = New FieldTemplate(Me)
+            Lock = New ListViewColumnSorter(Me)
         Catch ex As Exception
             ErrorLogger.LogError(ex, String.Empty)
         End Try
@@ -371,13 +372,18 @@ Partial Public Class Table
             Dim filePath As String = FileInfo.Folder() & StringTable.GetString(-1894306900) & FileInfo.FileName()
             ' A leftover side file, the main name plus a suffix, replaces the main file. It is the
             ' copy Repair leaves behind if its rewrite fails. The main file is deleted first
-            ' because RenameFile fails when the target exists. RenameFile takes a bare name, not a
-            ' path.
+            ' because MoveFile fails when the target exists. Both names are full paths built the
+            ' same way, so the move works whatever the folder separator text is.
             If My.Computer.FileSystem.FileExists(filePath & StringTable.GetString(-1894374931)) Then
                 If My.Computer.FileSystem.FileExists(filePath) Then
-                    My.Computer.FileSystem.DeleteFile(filePath, FileIO.UIOption.OnlyErrorDialogs, FileIO.RecycleOption.DeletePermanently)
+                    Try
+                        My.Computer.FileSystem.DeleteFile(filePath, FileIO.UIOption.OnlyErrorDialogs, FileIO.RecycleOption.DeletePermanently)
+                    Catch exDelete As Exception
+                        ' Mono's DeleteFile with these options looks for a folder; the file is deleted outright.
+                        System.IO.File.Delete(filePath)
+                    End Try
                 End If
-                My.Computer.FileSystem.RenameFile(filePath & StringTable.GetString(-1894374931), FileInfo.FileName())
+                My.Computer.FileSystem.MoveFile(filePath & StringTable.GetString(-1894374931), filePath)
             End If
             Storage.IsAtEnd = False
             Storage.TryOpenConnection(False)
@@ -590,14 +596,24 @@ Partial Public Class Table
             ' rewrites the main file. The backup is deleted only after WriteData returns. If
             ' WriteData throws, the side file remains and CompactFile restores from it.
             If My.Computer.FileSystem.FileExists(filePath & StringTable.GetString(-1894374931)) Then
-                My.Computer.FileSystem.DeleteFile(filePath & StringTable.GetString(-1894374931), FileIO.UIOption.OnlyErrorDialogs, FileIO.RecycleOption.DeletePermanently)
+                Try
+                    My.Computer.FileSystem.DeleteFile(filePath & StringTable.GetString(-1894374931), FileIO.UIOption.OnlyErrorDialogs, FileIO.RecycleOption.DeletePermanently)
+                Catch exDelete As Exception
+                    ' Mono's DeleteFile with these options looks for a folder; the file is deleted outright.
+                    System.IO.File.Delete(filePath & StringTable.GetString(-1894374931))
+                End Try
             End If
             If My.Computer.FileSystem.FileExists(filePath) Then
-                My.Computer.FileSystem.RenameFile(filePath, FileInfo.FileName() & StringTable.GetString(-1894374931))
+                My.Computer.FileSystem.MoveFile(filePath, filePath & StringTable.GetString(-1894374931))
             End If
             result = Storage.WriteData(False)
             If My.Computer.FileSystem.FileExists(filePath & StringTable.GetString(-1894374931)) Then
-                My.Computer.FileSystem.DeleteFile(filePath & StringTable.GetString(-1894374931), FileIO.UIOption.OnlyErrorDialogs, FileIO.RecycleOption.DeletePermanently)
+                Try
+                    My.Computer.FileSystem.DeleteFile(filePath & StringTable.GetString(-1894374931), FileIO.UIOption.OnlyErrorDialogs, FileIO.RecycleOption.DeletePermanently)
+                Catch exDelete As Exception
+                    ' Mono's DeleteFile with these options looks for a folder; the file is deleted outright.
+                    System.IO.File.Delete(filePath & StringTable.GetString(-1894374931))
+                End Try
             End If
             RecordIndex = -1
         Catch ex As Exception
@@ -612,6 +628,182 @@ Partial Public Class Table
     End Function
 
 #End Region '/ Data File
+
+#Region "Other names"
+
+    ' The files reach a table's parts and members under words of their own. Each name hands on
+    ' to the member that does the work.
+
+    Public ReadOnly Property cdu() As SortKeyBuilder
+        Get
+            Return Sorter
+        End Get
+    End Property
+
+    Public ReadOnly Property cdv() As ListViewBinder
+        Get
+            Return Buffers
+        End Get
+    End Property
+
+    Public ReadOnly Property View() As ListViewBinder
+        Get
+            Return Buffers
+        End Get
+    End Property
+
+    Public ReadOnly Property cdw() As SearchController
+        Get
+            Return Cursors
+        End Get
+    End Property
+
+    Public ReadOnly Property Finder() As SearchController
+        Get
+            Return Cursors
+        End Get
+    End Property
+
+    Public ReadOnly Property cdz() As RowEditor
+        Get
+            Return Counters
+        End Get
+    End Property
+
+    Public ReadOnly Property Buffer() As RowEditor
+        Get
+            Return Counters
+        End Get
+    End Property
+
+    Public ReadOnly Property Count() As Integer
+        Get
+            Return GetCursor()
+        End Get
+    End Property
+
+    Public Function RowCount() As Integer
+        Return GetCursor()
+    End Function
+
+    Public Function GetCount() As Integer
+        Return GetCursor()
+    End Function
+
+    Public Function RecordCount() As Integer
+        Return GetCursor()
+    End Function
+
+    Public Function GetTotal() As Integer
+        Return GetCursor()
+    End Function
+
+    Public Function GetColumn(ByVal index As Integer) As String
+        Return GetValue(index)
+    End Function
+
+    Public Sub SetColumn(ByVal index As Integer, ByVal value As String)
+        SetValue(index, value)
+    End Sub
+
+    Public Function CurrentValue(ByVal index As Integer) As String
+        Return GetValue(index)
+    End Function
+
+    Public Function ScrappedText(ByVal index As Integer) As String
+        Return GetValue(index)
+    End Function
+
+    Public Function SelectField(ByVal index As Integer) As String
+        Return GetValue(index)
+    End Function
+
+    Public Sub LoadById(ByVal index As Integer)
+        SelectRecord(index)
+    End Sub
+
+    Public Sub LoadRecord(ByVal index As Integer)
+        SelectRecord(index)
+    End Sub
+
+    Public Sub SelectRow(ByVal index As Integer)
+        SelectRecord(index)
+    End Sub
+
+    Public Sub AbsoluteRecord(ByVal index As Integer)
+        SelectRecord(index)
+    End Sub
+
+    Public ReadOnly Property Index() As SearchController
+        Get
+            Return Cursors
+        End Get
+    End Property
+
+    Public ReadOnly Property Rows() As RowEditor
+        Get
+            Return Counters
+        End Get
+    End Property
+
+    Public Function cet() As Integer
+        Return GetCursor()
+    End Function
+
+    Public Function cev() As Integer
+        Return GetRecordIndex()
+    End Function
+
+    Public Function GetPosition() As Integer
+        Return GetRecordIndex()
+    End Function
+
+    Public Sub cew(ByVal index As Integer)
+        SelectRecord(index)
+    End Sub
+
+    Public Sub MoveTo(ByVal index As Integer)
+        SelectRecord(index)
+    End Sub
+
+    Public Sub SetPosition(ByVal index As Integer)
+        SelectRecord(index)
+    End Sub
+
+    Public Function Field(ByVal index As Integer) As String
+        Return GetField(index)
+    End Function
+
+    Public Sub Field(ByVal index As Integer, ByVal value As String)
+        SetField(index, value)
+    End Sub
+
+    Public Function ceu(ByVal index As Integer) As String
+        Return GetValue(index)
+    End Function
+
+    Public Sub ceu(ByVal index As Integer, ByVal value As String)
+        SetValue(index, value)
+    End Sub
+
+    ''' <summary>Called before a table is dropped: closes the file a parent table was read from.</summary>
+    Public Sub ceu()
+        CloseFile()
+    End Sub
+
+    Public Sub Close()
+        CloseFile()
+    End Sub
+
+    Public Sub Release()
+        CloseFile()
+    End Sub
+
+    Public Sub Dispose()
+        CloseFile()
+    End Sub
+
+#End Region
 
 #Region "Enumerations"
 

@@ -2,7 +2,7 @@ Partial Class frmMain
     Inherits System.Windows.Forms.Form
 
     Friend WithEvents FileDialog As System.Windows.Forms.OpenFileDialog
-    Friend WithEvents FindPictureToolStrip As TreeController
+    Friend WithEvents FindPictureToolStrip As ContextMenuHost
     Friend WithEvents FindDirGroup As FindDirPanel
     Friend WithEvents WinControlsTab3 As System.Windows.Forms.TabPage
     Friend WithEvents HelpAboutGroupField As AboutBox
@@ -13,7 +13,7 @@ Partial Class frmMain
     Friend WithEvents ToolSeparator5 As System.Windows.Forms.ToolStripSeparator
     Friend WithEvents HelpHelpMenu As System.Windows.Forms.ToolStripMenuItem
     Friend WithEvents UpgradesMenu As System.Windows.Forms.ToolStripMenuItem
-    Friend WithEvents OrgPictureToolStrip As TreeController
+    Friend WithEvents OrgPictureToolStrip As ContextMenuHost
     Friend WithEvents OrgTextGroup As TextPreviewPanel
     Friend WithEvents FindTextGroup As TextPreviewPanel
     Friend WithEvents HdvTextGroup As TextPreviewPanel
@@ -54,14 +54,14 @@ Partial Class frmMain
     Friend WithEvents EmailGroupOptionsField As EmailAccountsControl
     Friend WithEvents MustConfigureGroup As LoadingOverlay
     Friend WithEvents ClearEmailMenu As System.Windows.Forms.ToolStripMenuItem
-    Friend WithEvents EmailWebBrowser As BrowserHost
+    Friend WithEvents EmailWebBrowser As TabbedBrowser
     Friend WithEvents WebTab As System.Windows.Forms.TabPage
     Friend WithEvents BookMainManualSplitter As System.Windows.Forms.SplitContainer
     Friend WithEvents BookManualSplitter As System.Windows.Forms.SplitContainer
     Friend WithEvents BookHorizManualSplitter As System.Windows.Forms.SplitContainer
     Friend WithEvents BookSplitterManual As System.Windows.Forms.SplitContainer
     Friend WithEvents WebManualSplitter As System.Windows.Forms.SplitContainer
-    Friend WithEvents ManualWebBrowser As BrowserHost
+    Friend WithEvents ManualWebBrowser As TabbedBrowser
     Friend WithEvents ManualBookmarksToolStrip As WebBookToolbar
     Friend WithEvents ManualBookmarks As BookmarkBrowser
     Friend WithEvents ManualLinkToolStrip As LinkStrip
@@ -81,7 +81,7 @@ Partial Class frmMain
     Friend WithEvents AlertLinks As WebLinksControl
     Friend WithEvents WebAlertSplitter As System.Windows.Forms.SplitContainer
     Friend WithEvents AlertBrowserToolStrip As BrowserHostPanel
-    Friend WithEvents AlertWebBrowser As BrowserHost
+    Friend WithEvents AlertWebBrowser As TabbedBrowser
     Friend WithEvents AddBookmarkField As BookmarkEditor
     Friend WithEvents CurrentTabLabel As System.Windows.Forms.Label
 End Class

@@ -89,7 +89,6 @@ Partial Public Class frmMain
     Friend StatusMessage As String = String.Empty
     Private DrawFlags As Byte = 0
 
-    Private Declare Ansi Function SendMessageA Lib "user32" (ByVal hWnd As Integer, ByVal wMsg As Integer, ByVal wParam As Integer, ByRef lParam As Object) As Integer
 
     Public Sub New()
         InitializeComponent()
@@ -212,7 +211,7 @@ Partial Public Class frmMain
             ' The helpers run in this order: list views are configured first, then saved
             ' window bounds, then layout (or defaults), then splitter positions.
             FindState = New FormStatePersistence(Me)
-            CalendarState = New TextExtractor()
+            CalendarState = New DocumentTextExtractor()
             EmailState = New DocumentTextExtractor()
             FindState.ConfigureListViews()
             FindState.LoadWindowBounds(Me)

@@ -21,10 +21,10 @@ Partial Public Class frmMain
     Friend WithEvents BottomSeparator15 As BottomBevel
     Friend WithEvents RightSeparator15 As RightBevel
     ''' <summary>
-    ''' DirListView and OrgDirectoryPanel share the ListState type, so one handler can serve both by
+    ''' DirListView and OrgDirectoryPanel share the DirectoryPanel type, so one handler can serve both by
     ''' listing both events in its Handles clause, provided the signatures match.
     ''' </summary>
-    Friend WithEvents DirListView As ListState
+    Friend WithEvents DirListView As DirectoryPanel
     Friend WithEvents RightSeparator16 As RightBevel
     Friend WithEvents BottomSeparator16 As BottomBevel
     Friend WithEvents LeftSeparator17 As LeftBevel
@@ -45,10 +45,10 @@ Partial Public Class frmMain
     Friend WithEvents RightSeparator17 As RightBevel
     Friend WithEvents TopSeparator18 As BevelLine
     ''' <summary>
-    ''' Friend lets any code in the same assembly replace this field. Assigning a new ResultList
+    ''' Friend lets any code in the same assembly replace this field. Assigning a new ControlHost
     ''' moves the Handles wiring to the new instance and leaves the old one unwired.
     ''' </summary>
-    Friend WithEvents FileListView As ResultList
+    Friend WithEvents FileListView As ControlHost
     Friend WithEvents LeftSeparator19 As LeftBevel
     Friend WithEvents RightSeparator18 As RightBevel
     Friend WithEvents BottomSeparator18 As BottomBevel
@@ -63,7 +63,7 @@ Partial Public Class frmMain
     Friend WithEvents RightSeparator20 As RightBevel
     Friend WithEvents BottomSeparator20 As BottomBevel
     Friend WithEvents MainSplitter6 As System.Windows.Forms.SplitContainer
-    Friend WithEvents OrgDirectoryPanel As ListState
+    Friend WithEvents OrgDirectoryPanel As DirectoryPanel
     Friend WithEvents FindFilesSplitter As System.Windows.Forms.SplitContainer
     Friend WithEvents FindGroupPanel As FindPanel3
     ''' <summary>
@@ -94,7 +94,7 @@ Partial Public Class frmMain
     Friend WithEvents MainSplitter10 As System.Windows.Forms.SplitContainer
     Friend WithEvents HdvFileToolStrip As ToolbarControl
     Friend WithEvents FindFileToolStrip As ToolbarControl
-    Friend WithEvents HdvPictureToolStrip As TreeController
+    Friend WithEvents HdvPictureToolStrip As ContextMenuHost
     Friend WithEvents MainToolStrip2 As StatusToolbar
     Friend WithEvents HoverSpeedOptionsField As MouseSpeedOptions
     Friend WithEvents StatsOptionsField As FileCountPanel

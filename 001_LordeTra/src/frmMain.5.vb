@@ -3,7 +3,6 @@ Imports System.Threading
 Partial Public Class frmMain
     Inherits System.Windows.Forms.Form
 
-    Private Declare Function SendMessageA Lib "user32" (ByVal hWnd As Integer, ByVal wMsg As Integer, ByVal wParam As Integer, ByRef lParam As Object) As Integer
 
     Private Sub HandleFormClosing(ByVal e As Object, ByVal m As System.Windows.Forms.FormClosingEventArgs) Handles Me.FormClosing
 

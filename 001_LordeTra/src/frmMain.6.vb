@@ -4,8 +4,6 @@ Partial Public Class frmMain
     Inherits Form
 
 #Region "Win32"
-    Private Declare Ansi Function SendMessageA Lib "user32" (ByVal _hwnd As Integer, ByVal wMsg _
-       As Integer, ByVal _wParam As Integer, ByRef lParam As Object) As Integer
 #End Region
 
 #Region "Manage Interface"

@@ -7,7 +7,6 @@ Partial Public Class frmMain
 
     '***********************************************************************************************
 
-    Private Declare Function SendMessageA Lib "user32" (ByVal hwnd As Integer, ByVal wMsg As Integer, ByVal wParam As Integer, ByRef lParam As Object) As Integer
 
 #Region "buttons click event"
 

@@ -37,9 +37,9 @@ Partial Class frmMain
 	Friend WithEvents ResultsTab As System.Windows.Forms.TabPage
 	Friend WithEvents PreviewSplitter As System.Windows.Forms.SplitContainer
 	Friend WithEvents DetailSplitter As System.Windows.Forms.SplitContainer
-	Friend WithEvents Queue As LordeTra.ListState
+	Friend WithEvents Queue As DirectoryPanel
 	Friend WithEvents OutputSplitter As System.Windows.Forms.SplitContainer
-	Friend WithEvents Grabber As LordeTra.ResultList
+	Friend WithEvents Grabber As ControlHost
 	Friend WithEvents TreeSplitter As System.Windows.Forms.SplitContainer
 	Friend WithEvents PagesTab As System.Windows.Forms.TabPage
 	Friend WithEvents ImagesTab As System.Windows.Forms.TabPage
@@ -55,7 +55,7 @@ Partial Class frmMain
 	Friend WithEvents LogSplitter2 As System.Windows.Forms.SplitContainer
 	Friend WithEvents QueueSplitter As System.Windows.Forms.SplitContainer
 	Friend WithEvents SideSplitter As System.Windows.Forms.SplitContainer
-	Friend WithEvents Navigator As LordeTra.ResultList
+	Friend WithEvents Navigator As ControlHost
 	Friend WithEvents FooterSplitter As System.Windows.Forms.SplitContainer
 	Friend WithEvents SettingsTab As System.Windows.Forms.TabPage
 	Friend WithEvents FolderLabel2 As System.Windows.Forms.Label
@@ -65,12 +65,12 @@ Partial Class frmMain
 	Friend WithEvents Scheduler As StatusOverlay
 	Friend WithEvents Logger As FileConflictDialog
 	Friend WithEvents HistoryMenuItem As System.Windows.Forms.ToolStripMenuItem
-	Friend WithEvents Archive As LordeTra.MessageHelper
+	Friend WithEvents Archive As MessageBar
 	Friend WithEvents ProgressSplitter As System.Windows.Forms.SplitContainer
 	Friend WithEvents ThumbSplitter As System.Windows.Forms.SplitContainer
 	Friend WithEvents StatusSplitter As System.Windows.Forms.SplitContainer
 	Friend WithEvents PanelSplitter As System.Windows.Forms.SplitContainer
-	Friend WithEvents Tracker As LordeTra.ResultList
+	Friend WithEvents Tracker As ControlHost
 	Friend WithEvents HeaderSplitter As System.Windows.Forms.SplitContainer
 	Friend WithEvents FilterSplitter2 As System.Windows.Forms.SplitContainer
 	Friend WithEvents SpareSplitter As System.Windows.Forms.SplitContainer

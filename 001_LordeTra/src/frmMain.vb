@@ -343,7 +343,7 @@ Partial Public Class frmMain
     Friend ScanState As ListItemController
     Friend FindState As FormStatePersistence
     Friend AccountState As ScrapeWorker
-    Friend CalendarState As TextExtractor
+    Friend CalendarState As DocumentTextExtractor
     Friend EmailState As DocumentTextExtractor
     Friend OptionsState As PageSaver
     Friend AlertState As DirectoryScanner
@@ -373,6 +373,15 @@ Partial Public Class frmMain
     Friend CurrentTitle As String
     Friend LastKeyEvent As System.Windows.Forms.KeyEventArgs
     Friend KeyboardMode As ScanModeInfo
+    ''' <summary>
+    ''' How the directory list reacts to the pointer: click only, or expand a hovered folder on
+    ''' hover (hoverclick) or hover plus click (hoverclickplus).
+    ''' </summary>
+    Friend Enum ScanModeInfo
+        click = 0
+        hoverclick
+        hoverclickplus
+    End Enum
     Friend DefaultTitle As String
     Friend DefaultUrl As String
     ''' <summary>

@@ -1,0 +1,4 @@
+Public Class ActionQueue
+    Inherits Table
+
+End Class

@@ -1,0 +1,4 @@
+Public Class ActivatePanel
+    Inherits UserControl
+
+End Class

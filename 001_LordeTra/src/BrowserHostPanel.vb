@@ -1,0 +1,4 @@
+Public Class BrowserHostPanel
+    Inherits UserControl
+
+End Class

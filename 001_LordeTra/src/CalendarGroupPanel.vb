@@ -1,0 +1,4 @@
+Public Class CalendarGroupPanel
+    Inherits UserControl
+
+End Class

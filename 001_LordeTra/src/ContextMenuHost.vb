@@ -1,0 +1,4 @@
+Public Class ContextMenuHost
+    Inherits UserControl
+
+End Class

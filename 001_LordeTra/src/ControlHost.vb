@@ -1,0 +1,4 @@
+Public Class ControlHost
+    Inherits UserControl
+
+End Class

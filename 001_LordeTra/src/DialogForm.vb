@@ -1,0 +1,4 @@
+Public Class DialogForm
+    Inherits Form
+
+End Class

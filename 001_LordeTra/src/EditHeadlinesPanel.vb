@@ -1,0 +1,4 @@
+Public Class EditHeadlinesPanel
+    Inherits UserControl
+
+End Class

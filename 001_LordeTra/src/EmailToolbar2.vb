@@ -1,0 +1,4 @@
+Public Class EmailToolbar2
+    Inherits UserControl
+
+End Class

@@ -1,0 +1,4 @@
+Public Class FindDirPanel
+    Inherits UserControl
+
+End Class

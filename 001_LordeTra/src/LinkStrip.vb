@@ -1,0 +1,4 @@
+Public Class LinkStrip
+    Inherits UserControl
+
+End Class

@@ -1,0 +1,4 @@
+Public Class OpenWithOptionsPanel
+    Inherits UserControl
+
+End Class

@@ -1,0 +1,4 @@
+Public Class ProjectFile
+    Inherits Table
+
+End Class

@@ -1,0 +1,4 @@
+Public Class ScanWorkerType
+    Public Sub New(ParamArray a() As Object)
+    End Sub
+End Class

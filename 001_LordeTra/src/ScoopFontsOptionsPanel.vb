@@ -1,0 +1,4 @@
+Public Class ScoopFontsOptionsPanel
+    Inherits UserControl
+
+End Class

@@ -1,0 +1,4 @@
+Public Class SelectionActions
+    Public Sub New(ParamArray a() As Object)
+    End Sub
+End Class

@@ -1,0 +1,4 @@
+Public Class StatusToolbar
+    Inherits UserControl
+
+End Class

@@ -1,0 +1,4 @@
+Public Class TabbedBrowser
+    Inherits UserControl
+
+End Class

@@ -1,0 +1,4 @@
+Public Class ToolbarControl
+    Inherits UserControl
+
+End Class

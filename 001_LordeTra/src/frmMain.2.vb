@@ -117,13 +117,13 @@ Partial Public Class frmMain
             PaintHelper.HostForm = Me
 
             Tracker.AttachMain(Me)
-            Queue.SetOwnerForm(Me)
+            Queue.SetMainForm(Me)
             Grabber.AttachMain(Me)
-            PreviewProgress.SetOwnerForm(Me)
+            PreviewProgress.SetMainForm(Me)
             Navigator.AttachMain(Me)
-            DepthLimit.InitLimit(Me)
-            ScanOptionsValue.InitOptions(Me)
-            FilterOptionsValue.InitOptions(Me)
+            DepthLimit.SetMainForm(Me)
+            ScanOptionsValue.SetMainForm(Me)
+            FilterOptionsValue.SetMainForm(Me)
             PageScannerValue.InitScanner(Me)
             ImageScannerValue.InitScanner(Me)
             LinkScannerValue.InitScanner(Me)
@@ -131,51 +131,51 @@ Partial Public Class frmMain
             ImageCollectionValue.InitCollection(Me)
             LinkCollectionValue.InitCollection(Me)
             ExportTab.InitCollection(Me)
-            QueueView.InitQueueView(Me)
-            DownloaderValue.InitDownloader(Me)
-            LogView.InitView(Me)
+            QueueView.SetMainForm(Me)
+            FileSaveGroup.AttachToForm(Me)
+            Logger.AttachToMain(Me)
             LogWriter.InitLog(Me)
-            Downloader.InitDownloads(Me)
-            Crawler.InitCrawler(Me)
+            Scheduler.AttachTo(Me)
+            Crawler.SetMainForm(Me)
             LogWriter.InitLog(Me)
-            PreviewForm.InitPreview(Me)
+            PreviewForm.Initialize(Me)
             TreeHost.InitTree(Me)
-            ImageFilter.InitFilter(Me)
-            ImageFilter.Visible = False
-            ImageLoader.InitLoader(Me)
-            StartupForm.InitStartup(Me)
-            MainForm.InitStartup(Me)
-            DetailForm.InitStartup(Me)
-            ImageLoader.Visible = False
-            UrlBox2.InitUrlBox(Me)
+            ActivateGroupField.SetMainForm(Me)
+            ActivateGroupField.Visible = False
+            FindDirGroup.SetMainForm(Me)
+            StartupForm.SetMainForm(Me)
+            MainForm.SetMainForm(Me)
+            DetailForm.SetMainForm(Me)
+            FindDirGroup.Visible = False
+            UrlBox2.SetMainForm(Me)
             UrlBox2.HintText = StringTable.GetText(-1894381239)
             UrlBox2.Visible = False
-            DomainFilter.InitDomainFilter(Me)
+            DomainFilter.SetMainForm(Me)
             DomainFilter.FilterHint = StringTable.GetText(-1894304661)
             GetExportService.InitExport(Me)
-            ToolPanel.InitPanel(Me)
-            AboutBox.InitAbout(Me)
-            GetPageHost.InitPageHost(Me)
+            EmailDetailToolStrip.SetMainForm(Me)
+            AboutBox.AttachToHost(Me)
+            GetPageHost.SetMainForm(Me)
             GetLoadHost.InitLoadHost(Me)
-            GetQueueModel.InitModel(Me)
-            GetSettingsModel.InitSettings(Me)
-            GetDownloadManager.InitManager(Me)
-            GetQueueModel.InitModel(Me)
+            GetQueueModel.SetMainForm(Me)
+            GetSettingsModel.AttachHostForm(Me)
+            GetDownloadManager.AttachMainForm(Me)
+            GetQueueModel.SetMainForm(Me)
             GetQueueModel.ListBrowser.AttachMainForm(Me)
             GetQueueModel.DetailBrowser.AttachMainForm(Me)
             GetQueueModel.AuthPanel.InitList(Me)
-            GetOptionsModel.InitOptionsModel(Me)
+            GetOptionsModel.SetMainForm(Me)
             ProxyAuth.InitList(Me)
-            HeaderList.InitHeaders(Me)
+            HeaderList.SetMainForm(Me)
             ' ActiveView is reassigned for each browser host during startup; the last
             ' assignment wins, so after startup it refers to PreviewHost.
             ActiveView = ProxyHost
-            ThreadCounter.InitCounter(Me)
+            ThreadCounter.BindMainForm(Me)
             ProxyHost.AttachMainForm(Me)
             ' Suppresses script error dialogs for pages loaded in this embedded browser.
             ProxyHost.MainWebBrowser.ScriptErrorsSuppressed = True
             ProxyList.InitList(Me)
-            RetryCount.InitCount(Me)
+            RetryCount.SetMainForm(Me)
             CookieJar.InitCookies(Me)
             ' These buttons are hidden before their panels' Init calls below, so anything
             ' those Init calls set on the buttons takes effect last.
@@ -184,9 +184,9 @@ Partial Public Class frmMain
             AgentBox.AddButton.Visible = False
             AgentBox.EditButton.Visible = False
             AgentBox.DeleteButton.Visible = False
-            ResumeBox.InitResume(Me)
-            AgentBox.InitAgent(Me)
-            GetHistoryStore.InitHistory(Me)
+            ResumeBox.SetMainForm(Me)
+            AgentBox.SetMainForm(Me)
+            GetHistoryStore.SetMainForm(Me)
             ActiveView = RetryHost
             RetryHost.AttachMainForm(Me)
             RetryHost.MainWebBrowser.ScriptErrorsSuppressed = True
@@ -197,16 +197,29 @@ Partial Public Class frmMain
             ResumeBox.CaptionLabel.Text = StringTable.GetText(-1894289571)
             RedirectBox.CaptionLabel.Text = StringTable.GetText(-1894380896)
             CookieStore.InitList(Me)
-            TimeoutValue.InitCount(Me)
+            TimeoutValue.SetMainForm(Me)
             SecureBox.InitCookies(Me)
-            RedirectBox.InitResume(Me)
-            CertificateList.InitAgent(Me)
-            GetSessionState.InitSession(Me)
+            RedirectBox.SetMainForm(Me)
+            CertificateList.SetMainForm(Me)
+            GetSessionState.SetMainForm(Me)
             GetSessionState.Visible = False
             ActiveView = PreviewHost
             PreviewHost.AttachMainForm(Me)
             PreviewHost.MainWebBrowser.ScriptErrorsSuppressed = True
-            ExtensionFilter.InitExtensions(Me)
+            ExtensionFilter.AttachMainForm(Me)
+            ' Panels that no line above hands the form to.
+            Archive.AttachToHost(Me)
+            Session.SetParentForm(Me)
+            CookieEditor.SetMainForm(Me)
+            ExportFilterValue.Initialize(Me)
+            ucFindType.AttachMainForm(Me)
+            FilterPanel.AttachMainForm(Me)
+            StartupFormValue.SetParentForm(Me)
+            ImageRecordStore.AttachToForm(Me)
+            ThreadPool.AttachToForm(Me)
+            GetProgressReporter.AttachToForm(Me)
+            EmailHeaderToolStrip.SetMainForm(Me)
+            BrowserToolbar.SetMainForm(Me)
 
             ' The helpers run in this order: list views are configured first, then saved
             ' window bounds, then layout (or defaults), then splitter positions.

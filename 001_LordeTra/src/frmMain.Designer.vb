@@ -1002,6 +1002,11 @@ Partial Class frmMain
             Return Me.Tab_Main_Alerts
         End Get
     End Property
+    Friend ReadOnly Property PageBrowser() As TabbedBrowser
+        Get
+            Return Me.web_WebBrowser_Alert
+        End Get
+    End Property
     ' Email (tab 2)
     Friend ReadOnly Property ProxyHost() As TabbedBrowser
         Get
@@ -1031,6 +1036,21 @@ Partial Class frmMain
     Friend ReadOnly Property LogTab() As System.Windows.Forms.TabPage
         Get
             Return Me.Tab_Main_Email
+        End Get
+    End Property
+    Friend ReadOnly Property UrlBox2() As EmailOptionsControl
+        Get
+            Return Me.grp_Options_Email
+        End Get
+    End Property
+    Friend ReadOnly Property DomainFilter() As EmailAccountsControl
+        Get
+            Return Me.grp_Options_EmailGroup
+        End Get
+    End Property
+    Friend ReadOnly Property GetDownloadManager() As AddGroupPanel
+        Get
+            Return Me.grp_edit_AddGroup
         End Get
     End Property
     ' Aggregate (tab 3)
@@ -1143,12 +1163,12 @@ Partial Class frmMain
     End Property
     Friend ReadOnly Property DepthLimit() As DirectoryToolbar
         Get
-            Return Me.ts_Dir_ORG
+            Return Me.ts_Dir_HDV
         End Get
     End Property
     Friend ReadOnly Property ScanOptionsValue() As DirectoryToolbar
         Get
-            Return Me.ts_Dir_HDV
+            Return Me.ts_Dir_ORG
         End Get
     End Property
     Friend ReadOnly Property FilterOptionsValue() As DirectoryToolbar
@@ -1216,10 +1236,15 @@ Partial Class frmMain
             Return Me.Tab_Main_ORG
         End Get
     End Property
-    ' Other pages and the form
-    Friend ReadOnly Property AboutForm() As AboutBox
+    Friend ReadOnly Property ResultsPanel() As DirectoryToolbar
         Get
-            Return Me.grp_Help_About
+            Return Me.ts_Dir_HDV
+        End Get
+    End Property
+    ' Other pages and the form
+    Friend ReadOnly Property AboutForm() As HoverButtonControl
+        Get
+            Return Me.cmd_Sync
         End Get
     End Property
     Friend ReadOnly Property QueueView() As ScanWelcomeView
@@ -1293,6 +1318,11 @@ Partial Class frmMain
         End Get
     End Property
     Friend ReadOnly Property ScanResultValue() As StatusToolbar
+        Get
+            Return Me.ts_Main
+        End Get
+    End Property
+    Friend ReadOnly Property PageRecordStore() As StatusToolbar
         Get
             Return Me.ts_Main
         End Get

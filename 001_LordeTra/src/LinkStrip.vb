@@ -1,4 +1,122 @@
+''' <summary>
+''' The toolbar over a web-links list (frmMain ts_Web_Link_Manual/CookieJar and
+''' ts_Web_Link_Alert/SecureBox). Its age buttons set the hours box, which limits the links the
+''' bookmark store lists to those newer than that many hours (0 lists all), and rebuild the list;
+''' the multiline switch shows each link's text on several lines.
+''' </summary>
 Public Class LinkStrip
     Inherits UserControl
+
+    Private _mainForm As frmMain
+
+    Friend WithEvents Strip As ToolStrip
+    Friend HeaderLabel As ToolStripLabel
+    Friend WithEvents ImportButton, ExportButton As ToolStripButton
+    Friend WithEvents AllButton, Days3Button, Hours22Button, Hours8Button, Hours3Button, Hour1Button, Minutes15Button, ClearButton, MarkReadButton As ToolStripButton
+    ''' <summary>The multiline switch.</summary>
+    Friend WithEvents __nf4b5fa0cf321dfef30881c92 As ToolStripButton
+    ''' <summary>The hours box.</summary>
+    Friend __n144e27f6c2c20a2c8de39d63 As NumericUpDown
+    ''' <summary>Set to let the next bookmark selection skip its navigation once.</summary>
+    Friend SkipNavigate As Boolean
+
+    Public Sub New()
+        Strip = New ToolStrip()
+        Strip.Dock = DockStyle.Fill
+        Strip.GripStyle = ToolStripGripStyle.Hidden
+        HeaderLabel = New ToolStripLabel()
+        ImportButton = New ToolStripButton("Import") : ExportButton = New ToolStripButton("Export")
+        AllButton = New ToolStripButton("All") : Days3Button = New ToolStripButton("3d")
+        Hours22Button = New ToolStripButton("22h") : Hours8Button = New ToolStripButton("8h")
+        Hours3Button = New ToolStripButton("3h") : Hour1Button = New ToolStripButton("1h")
+        Minutes15Button = New ToolStripButton("15m") : ClearButton = New ToolStripButton("Clear")
+        MarkReadButton = New ToolStripButton("Read")
+        __nf4b5fa0cf321dfef30881c92 = New ToolStripButton("Multiline")
+        __nf4b5fa0cf321dfef30881c92.Name = "LinksMultiline"
+        __nf4b5fa0cf321dfef30881c92.CheckOnClick = True
+        __n144e27f6c2c20a2c8de39d63 = New NumericUpDown()
+        __n144e27f6c2c20a2c8de39d63.Name = "LinksHours"
+        __n144e27f6c2c20a2c8de39d63.DecimalPlaces = 2
+        __n144e27f6c2c20a2c8de39d63.Maximum = 8760
+        __n144e27f6c2c20a2c8de39d63.Width = 60
+        Strip.Items.AddRange(New ToolStripItem() {HeaderLabel, AllButton, Days3Button, Hours22Button, Hours8Button, Hours3Button, Hour1Button, Minutes15Button, New ToolStripControlHost(__n144e27f6c2c20a2c8de39d63), New ToolStripSeparator(), __nf4b5fa0cf321dfef30881c92, MarkReadButton, ClearButton, ImportButton, ExportButton})
+        Controls.Add(Strip)
+        Height = Strip.Height
+    End Sub
+
+    Friend Sub InitCookies(ByVal frm As frmMain)
+        _mainForm = frm
+    End Sub
+
+    Friend Function GetNumberBox() As NumericUpDown
+        Return __n144e27f6c2c20a2c8de39d63
+    End Function
+
+    ''' <summary>Sets the hours box and lists the current topic's links again.</summary>
+    Private Sub ShowNewerThan(ByVal hours As Decimal)
+        __n144e27f6c2c20a2c8de39d63.Value = hours
+        _mainForm.BookmarkStore.RebuildItemList(_mainForm.Session2.EntryList.GetValue(0), True)
+    End Sub
+
+    ''' <summary>All links, whatever their age.</summary>
+    Friend Sub ckf(ByVal sender As Object, ByVal e As EventArgs) Handles AllButton.Click
+        ShowNewerThan(0)
+    End Sub
+
+    ''' <summary>Applies the multiline switch to the links list.</summary>
+    Friend Sub ckf(ByVal multiline As Boolean)
+        __nf4b5fa0cf321dfef30881c92.Checked = multiline
+        If _mainForm.LinkState Is Nothing Then Return
+        For Each list As Control In _mainForm.LinkState.Controls
+            If TypeOf list Is ListView Then DirectCast(list, ListView).LabelWrap = multiline
+        Next
+        _mainForm.LinkState.Invalidate(True)
+    End Sub
+
+    Friend Sub ckn(ByVal sender As Object, ByVal e As EventArgs) Handles __nf4b5fa0cf321dfef30881c92.Click
+        ckf(__nf4b5fa0cf321dfef30881c92.Checked)
+    End Sub
+
+    Friend Sub ckk(ByVal sender As Object, ByVal e As EventArgs) Handles Days3Button.Click
+        ShowNewerThan(72)
+    End Sub
+
+    Friend Sub ckj(ByVal sender As Object, ByVal e As EventArgs) Handles Hours22Button.Click
+        ShowNewerThan(22)
+    End Sub
+
+    Friend Sub cki(ByVal sender As Object, ByVal e As EventArgs) Handles Hours8Button.Click
+        ShowNewerThan(8)
+    End Sub
+
+    Friend Sub ckh(ByVal sender As Object, ByVal e As EventArgs) Handles Hours3Button.Click
+        ShowNewerThan(3)
+    End Sub
+
+    Friend Sub ckg(ByVal sender As Object, ByVal e As EventArgs) Handles Hour1Button.Click
+        ShowNewerThan(1)
+    End Sub
+
+    Friend Sub ckm(ByVal sender As Object, ByVal e As EventArgs) Handles Minutes15Button.Click
+        ShowNewerThan(0.25D)
+    End Sub
+
+    ''' <summary>Empties the links list.</summary>
+    Friend Sub cko(ByVal sender As Object, ByVal e As EventArgs) Handles ClearButton.Click
+        For Each list As Control In _mainForm.LinkState.Controls
+            If TypeOf list Is ListView Then DirectCast(list, ListView).Items.Clear()
+        Next
+    End Sub
+
+    ''' <summary>Shows every link of the list as read (normal font).</summary>
+    Friend Sub ckp(ByVal sender As Object, ByVal e As EventArgs) Handles MarkReadButton.Click
+        For Each list As Control In _mainForm.LinkState.Controls
+            If TypeOf list Is ListView Then
+                For Each item As ListViewItem In DirectCast(list, ListView).Items
+                    item.Font = New Font(item.Font, FontStyle.Regular)
+                Next
+            End If
+        Next
+    End Sub
 
 End Class

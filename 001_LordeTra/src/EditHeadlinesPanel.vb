@@ -1,4 +1,181 @@
+''' <summary>
+''' The headline editor of the Aggregate tab (frmMain grp_Edit_Headlines, reached as GetLoadHost):
+''' the groups of saved pages (the session's BookmarkList) with a state per row, the pages of the
+''' selected group (SessionList ties a page id to its group, PageList holds the page), and the three
+''' search lists whose selected rows are kept with the form's settings.
+''' </summary>
 Public Class EditHeadlinesPanel
     Inherits UserControl
+
+    Private _mainForm As frmMain
+
+    Friend WithEvents GroupListView As ListView
+    Friend WithEvents QueueList As ListView
+    Friend FirstList, SecondList, ThirdList As ListView
+    ' Other names of the lists above.
+    Friend SourceList, __n69b8b7887a698443c6e29880, __n78fcb87ab9d7395acefb2042, __nae0e8a3b156a08f3f1f45e8e As ListView
+    ''' <summary>Per-row states of GroupListView (AppSettings.ItemState).</summary>
+    Friend ItemStates As New ArrayList
+    Friend ViewStates As New ArrayList
+    Friend aps, apr As ArrayList
+    Friend apq As Hashtable
+    ''' <summary>Selected rows of the three search lists, kept when the tab is left.</summary>
+    Friend FirstIndex, SecondIndex, ThirdIndex, SettingsIndex As Integer
+    ''' <summary>The stored activity number of the search console.</summary>
+    Friend apn As Integer
+    Friend IsPanned, HighlightActive As Boolean
+
+    Public Sub New()
+        Dim split As New SplitContainer()
+        split.Dock = DockStyle.Fill
+        GroupListView = NewList("Group")
+        QueueList = NewList("Page")
+        FirstList = NewList("Engine") : SecondList = NewList("Order") : ThirdList = NewList("Index")
+        Dim search As New TableLayoutPanel()
+        search.Dock = DockStyle.Bottom
+        search.ColumnCount = 3
+        search.Height = 90
+        search.Controls.Add(FirstList) : search.Controls.Add(SecondList) : search.Controls.Add(ThirdList)
+        split.Panel1.Controls.Add(GroupListView)
+        split.Panel2.Controls.Add(QueueList)
+        Controls.Add(split)
+        Controls.Add(search)
+        SourceList = GroupListView
+        __n69b8b7887a698443c6e29880 = FirstList
+        __n78fcb87ab9d7395acefb2042 = SecondList
+        __nae0e8a3b156a08f3f1f45e8e = ThirdList
+    End Sub
+
+    Private Shared Function NewList(ByVal caption As String) As ListView
+        Dim list As New ListView()
+        list.Dock = DockStyle.Fill
+        list.View = View.Details
+        list.FullRowSelect = True
+        list.HideSelection = False
+        list.MultiSelect = False
+        list.Columns.Add(caption, 200)
+        Return list
+    End Function
+
+    Friend Sub InitLoadHost(ByVal frm As frmMain)
+        _mainForm = frm
+    End Sub
+
+    Friend Function GetSourceList() As ListView
+        Return GroupListView
+    End Function
+
+    Friend Function GetEntryList() As ListView
+        Return QueueList
+    End Function
+
+    ' The settings file's names for the stored search-list rows.
+    Friend Property apl() As Integer
+        Get
+            Return FirstIndex
+        End Get
+        Set(ByVal value As Integer)
+            FirstIndex = value
+        End Set
+    End Property
+
+    Friend Property apk() As Integer
+        Get
+            Return SecondIndex
+        End Get
+        Set(ByVal value As Integer)
+            SecondIndex = value
+        End Set
+    End Property
+
+    Friend Property apj() As Integer
+        Get
+            Return ThirdIndex
+        End Get
+        Set(ByVal value As Integer)
+            ThirdIndex = value
+        End Set
+    End Property
+
+    Friend ReadOnly Property aqc() As ArrayList
+        Get
+            Return ItemStates
+        End Get
+    End Property
+
+    Friend ReadOnly Property aqb() As ArrayList
+        Get
+            Return ViewStates
+        End Get
+    End Property
+
+    ''' <summary>Lists the groups (column 0 of BookmarkList), each starting in the Initial state.</summary>
+    Friend Sub LoadData()
+        Dim groups = _mainForm.Session2.BookmarkList
+        GroupListView.BeginUpdate()
+        GroupListView.Items.Clear()
+        ItemStates = New ArrayList
+        ViewStates = New ArrayList
+        For i As Integer = 0 To groups.GetCursor() - 1
+            groups.SelectRecord(i)
+            GroupListView.Items.Add(CStr(groups.GetValue(0)))
+            ItemStates.Add(AppSettings.ItemState.Initial)
+            ViewStates.Add(AppSettings.ItemState.Initial)
+        Next
+        GroupListView.EndUpdate()
+        SelectRow(FirstList, FirstIndex) : SelectRow(SecondList, SecondIndex) : SelectRow(ThirdList, ThirdIndex)
+    End Sub
+
+    Private Shared Sub SelectRow(ByVal list As ListView, ByVal index As Integer)
+        If index > -1 And index < list.Items.Count Then list.Items(index).Selected = True
+    End Sub
+
+    Friend Sub aqm()
+        LoadData()
+    End Sub
+
+    Friend Sub BringUp()
+        LoadData()
+    End Sub
+
+    ''' <summary>Lists the pages of the selected group (SessionList column 1 = group, column 0 = page id).</summary>
+    Friend Sub OnRefresh(ByVal sender As Object, ByVal e As EventArgs)
+        QueueList.Items.Clear()
+        If GroupListView.Items.Count = 0 Then Return
+        If GroupListView.SelectedItems.Count = 0 Then GroupListView.Items(0).Selected = True
+        Dim group As String = GroupListView.SelectedItems(0).Text
+        Dim sessions = _mainForm.Session2.SessionList
+        Dim pages = _mainForm.Session2.PageList
+        For i As Integer = 0 To sessions.GetCursor() - 1
+            sessions.SelectRecord(i)
+            If CStr(sessions.GetValue(1)) <> group Then Continue For
+            Dim id As String = CStr(sessions.GetValue(0))
+            For j As Integer = 0 To pages.GetCursor() - 1
+                pages.SelectRecord(j)
+                If CStr(pages.GetValue(0)) = id Then
+                    Dim item As ListViewItem = QueueList.Items.Add(CStr(pages.GetValue(1)))
+                    item.Tag = id
+                    Exit For
+                End If
+            Next
+        Next
+    End Sub
+
+    Friend Sub aqd(ByVal sender As Object, ByVal e As EventArgs)
+        OnRefresh(sender, e)
+    End Sub
+
+    Friend Sub RefreshContent(ByVal sender As Object, ByVal e As EventArgs)
+        OnRefresh(sender, e)
+    End Sub
+
+    Private Sub GroupListView_SelectedIndexChanged(ByVal sender As Object, ByVal e As EventArgs) Handles GroupListView.SelectedIndexChanged
+        If GroupListView.SelectedItems.Count = 0 Then Return
+        Dim index As Integer = GroupListView.SelectedItems(0).Index
+        For i As Integer = 0 To ItemStates.Count - 1
+            ItemStates(i) = If(i = index, AppSettings.ItemState.Selected, AppSettings.ItemState.Initial)
+        Next
+        OnRefresh(sender, e)
+    End Sub
 
 End Class

@@ -8,7 +8,7 @@ Public Class ActivatePanel
 
     Private _mainForm As frmMain
 
-    Friend WithEvents ActivateButton As Button
+    Friend WithEvents ActivateButton, CloseButton As Button
     Friend StatusLabel As Label
 
     Public Sub New()
@@ -19,6 +19,10 @@ Public Class ActivatePanel
         StatusLabel.Dock = DockStyle.Top
         StatusLabel.AutoSize = False
         StatusLabel.Height = 40
+        CloseButton = New Button()
+        CloseButton.Text = "Close"
+        CloseButton.Dock = DockStyle.Bottom
+        Controls.Add(CloseButton)
         Controls.Add(StatusLabel)
         Controls.Add(ActivateButton)
     End Sub
@@ -32,6 +36,10 @@ Public Class ActivatePanel
         Dim activated As Boolean = _mainForm.Browser.CheckActivationStatus()
         Cursor = Cursors.Default
         StatusLabel.Text = If(activated, "Activated.", "The activation was not confirmed.")
+    End Sub
+
+    Private Sub CloseButton_Click(ByVal sender As Object, ByVal e As EventArgs) Handles CloseButton.Click
+        Visible = False
     End Sub
 
 End Class

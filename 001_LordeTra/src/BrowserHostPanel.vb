@@ -13,7 +13,7 @@ Public Class BrowserHostPanel
     Friend HeadingLabel As ToolStripLabel
     Friend WithEvents BackButton, ForwardButton, StopButton, ReloadButton, HomepageButton, RemoveButton, LoginButton As ToolStripButton
     ''' <summary>BrowserOptionsPanel's name for the home button.</summary>
-    Friend __nfc76081cc91920c0c334cfee As ToolStripButton
+    Friend WithEvents __nfc76081cc91920c0c334cfee As ToolStripButton
     Friend WithEvents ctl_Find1 As SearchBoxControl
 
     Public Sub New()

@@ -15,7 +15,7 @@ Public Class ContextMenuHost
     Friend WithEvents SearchBox As ToolStripTextBox
     Friend WithEvents SearchButton, FindNextButton, FindPreviousButton, MatchCaseButton, WholeWordButton, ClearSearchButton, UpButton, DownButton, btnExport, btnPrint, OpenItem, DeleteItem As ToolStripButton
     ' FindFilesPanel's names for the export and print buttons.
-    Friend __n2b5dfd921fbd01e41de102be, __n87dbe632586660dcf82e31bf As ToolStripButton
+    Friend WithEvents __n2b5dfd921fbd01e41de102be, __n87dbe632586660dcf82e31bf As ToolStripButton
     ''' <summary>Position in the preview text where the last match starts; 0 starts from the top.</summary>
     Friend ActiveIndex As Integer
 
@@ -104,15 +104,36 @@ Public Class ContextMenuHost
         _mainForm.FilePanelState.SaveFileDialog2()
     End Sub
 
-    ''' <summary>Prints the preview text on the printer the print dialog picks.</summary>
-    Private Sub btnPrint_Click(ByVal sender As Object, ByVal e As EventArgs) Handles btnPrint.Click
+    ''' <summary>Copies the selected preview text, or all of it, to the clipboard.</summary>
+    Friend Sub Clipboard_OnClick(ByVal sender As Object, ByVal e As EventArgs)
+        Dim box As RichTextBox = _mainForm.ParseRichTextBox
+        Dim text As String = If(box.SelectionLength > 0, box.SelectedText, box.Text)
+        If text <> String.Empty Then Clipboard.SetText(text)
+    End Sub
+
+    Private Function NewPrintDocument() As Drawing.Printing.PrintDocument
         Dim document As New Drawing.Printing.PrintDocument()
+        AddHandler document.BeginPrint, AddressOf BeginPrint
         AddHandler document.PrintPage, AddressOf PrintPage
+        Return document
+    End Function
+
+    ''' <summary>Prints the preview text on the printer the print dialog picks.</summary>
+    Friend Sub Print_OnClick(ByVal sender As Object, ByVal e As EventArgs) Handles btnPrint.Click
+        Dim document As Drawing.Printing.PrintDocument = NewPrintDocument()
         _mainForm.Print_Dialog.Document = document
-        If _mainForm.Print_Dialog.ShowDialog(Me) <> DialogResult.OK Then Return
+        If _mainForm.Print_Dialog.ShowDialog(Me) = DialogResult.OK Then document.Print()
+    End Sub
+
+    ''' <summary>Shows the preview text as it would print.</summary>
+    Friend Sub prewText_OnClick(ByVal sender As Object, ByVal e As EventArgs)
+        _mainForm.Print_Preview.Document = NewPrintDocument()
+        _mainForm.Print_Preview.ShowDialog(Me)
+    End Sub
+
+    Private Sub BeginPrint(ByVal sender As Object, ByVal e As Drawing.Printing.PrintEventArgs)
         _printLines = _mainForm.ParseRichTextBox.Lines
         _printLine = 0
-        document.Print()
     End Sub
 
     Private Sub PrintPage(ByVal sender As Object, ByVal e As Drawing.Printing.PrintPageEventArgs)

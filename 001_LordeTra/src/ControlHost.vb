@@ -15,11 +15,11 @@ Public Class ControlHost
     Friend WithEvents ActionMenuItem, OpenMenuItem, EditMenuItem, CopyMenuItem, CutItem, PasteItem, MoveMenuItem, MoveUpItem, MoveDownItem, RenameMenuItem, DeleteMenuItem, SelectAllItem, ExportMenuItem, ImportMenuItem, PrintItem, PropertiesMenuItem, RefreshItem, PreviousMenuItem, NextMenuItem As ToolStripMenuItem
     ' Check items of the same menu.
     Friend WithEvents mnuShowPreview, HoverOption, ToolStripTrackSwitch1, __n1e2934ce644b43804cc59fb3, mnu_ReadMarkEnable, NoHeadingMenuItem As ToolStripMenuItem
-    Friend OpenSeparator, CopySeparator, DeleteSeparator, PropertiesSeparator As ToolStripSeparator
+    Friend WithEvents OpenSeparator, CopySeparator, DeleteSeparator, PropertiesSeparator As ToolStripSeparator
 
     ' Other names the code uses for the list and the menu items above.
-    Friend LeftList, ItemList, FileListView, ResultsListView, lstResults, __nb4e367da33c3968be04c7043 As ListView
-    Friend OpenItem, EditItem, CopyItem, RenameItem, DeleteItem, ExportItem, ImportItem, PropertiesItem As ToolStripMenuItem
+    Friend WithEvents LeftList, ItemList, FileListView, ResultsListView, lstResults, __nb4e367da33c3968be04c7043 As ListView
+    Friend WithEvents OpenItem, EditItem, CopyItem, RenameItem, DeleteItem, ExportItem, ImportItem, PropertiesItem As ToolStripMenuItem
 
     ' Per-row state of the list (one AppSettings.ItemState per row) and the hover bookkeeping
     ' ResultsListController keeps here.
@@ -178,17 +178,6 @@ Public Class ControlHost
         RefreshList()
     End Sub
 
-    ''' <summary>
-    ''' The stored file of a result row: the mirror folder of its record and the file name in
-    ''' column 2 of the current table (as MainFormActions.CopyFilesToClipboard builds it). Column
-    ''' 6 of the row holds the record number.
-    ''' </summary>
-    Private Function RowFile(ByVal item As ListViewItem) As String
-        Dim record As String = item.SubItems(6).Text
-        _mainForm.Session2.CurrentTable.SelectRecord(CInt(record))
-        Return _mainForm.Session2.GetMirrorPath(record) & StringTable.GetString(-1894306900) & _mainForm.Session2.CurrentTable.GetValue(2)
-    End Function
-
     ''' <summary>The first program checked in the Open With options list, or Nothing.</summary>
     Private Function OpenWithProgram() As ListViewItem
         For Each program As ListViewItem In _mainForm.LogWriter.GetListView().Items
@@ -209,7 +198,7 @@ Public Class ControlHost
         Try
             Dim program As ListViewItem = OpenWithProgram()
             For Each item As ListViewItem In ResultListView.SelectedItems
-                Dim file As String = RowFile(item)
+                Dim file As String = New SelectionActions(_mainForm).StoredFile(item.SubItems(6).Text)
                 If program Is Nothing Then
                     Process.Start(file)
                 Else

@@ -1,8 +1,9 @@
 ''' <summary>
 ''' The headline editor of the Aggregate tab (frmMain grp_Edit_Headlines, reached as GetLoadHost):
-''' the groups of saved pages (the session's BookmarkList) with a state per row, the pages of the
-''' selected group (SessionList ties a page id to its group, PageList holds the page), and the three
-''' search lists whose selected rows are kept with the form's settings.
+''' the groups of saved pages (the session's BookmarkList, bound to GroupListView by
+''' ProjectController) with a state per row, the pages of the selected group (SessionList ties a
+''' page id to its group, PageList holds the page), and the favourite and recent lists
+''' (FavoriteView, RecentView). The selected rows of the three lists are kept with the settings.
 ''' </summary>
 Public Class EditHeadlinesPanel
     Inherits UserControl
@@ -11,9 +12,9 @@ Public Class EditHeadlinesPanel
 
     Friend WithEvents GroupListView As ListView
     Friend WithEvents QueueList As ListView
-    Friend FirstList, SecondList, ThirdList As ListView
+    Friend WithEvents FirstList, ThirdList As ListView
     ' Other names of the lists above.
-    Friend SourceList, __n69b8b7887a698443c6e29880, __n78fcb87ab9d7395acefb2042, __nae0e8a3b156a08f3f1f45e8e As ListView
+    Friend WithEvents SecondList, SourceList, __n69b8b7887a698443c6e29880, __n78fcb87ab9d7395acefb2042, __nae0e8a3b156a08f3f1f45e8e As ListView
     ''' <summary>Per-row states of GroupListView (AppSettings.ItemState).</summary>
     Friend ItemStates As New ArrayList
     Friend ViewStates As New ArrayList
@@ -30,19 +31,20 @@ Public Class EditHeadlinesPanel
         split.Dock = DockStyle.Fill
         GroupListView = NewList("Group")
         QueueList = NewList("Page")
-        FirstList = NewList("Engine") : SecondList = NewList("Order") : ThirdList = NewList("Index")
+        FirstList = NewList("Favourites") : ThirdList = NewList("Recent")
         Dim search As New TableLayoutPanel()
         search.Dock = DockStyle.Bottom
-        search.ColumnCount = 3
+        search.ColumnCount = 2
         search.Height = 90
-        search.Controls.Add(FirstList) : search.Controls.Add(SecondList) : search.Controls.Add(ThirdList)
+        search.Controls.Add(FirstList) : search.Controls.Add(ThirdList)
         split.Panel1.Controls.Add(GroupListView)
         split.Panel2.Controls.Add(QueueList)
         Controls.Add(split)
         Controls.Add(search)
         SourceList = GroupListView
+        SecondList = GroupListView
         __n69b8b7887a698443c6e29880 = FirstList
-        __n78fcb87ab9d7395acefb2042 = SecondList
+        __n78fcb87ab9d7395acefb2042 = GroupListView
         __nae0e8a3b156a08f3f1f45e8e = ThirdList
     End Sub
 
@@ -109,21 +111,19 @@ Public Class EditHeadlinesPanel
         End Get
     End Property
 
-    ''' <summary>Lists the groups (column 0 of BookmarkList), each starting in the Initial state.</summary>
+    ''' <summary>
+    ''' Fills the group list from BookmarkList, each row starting in the Initial state, and selects
+    ''' the rows kept from the last visit.
+    ''' </summary>
     Friend Sub LoadData()
-        Dim groups = _mainForm.Session2.BookmarkList
-        GroupListView.BeginUpdate()
-        GroupListView.Items.Clear()
+        _mainForm.Session2.BookmarkList.Buffers.eaa()
         ItemStates = New ArrayList
         ViewStates = New ArrayList
-        For i As Integer = 0 To groups.GetCursor() - 1
-            groups.SelectRecord(i)
-            GroupListView.Items.Add(CStr(groups.GetValue(0)))
+        For i As Integer = 0 To GroupListView.Items.Count - 1
             ItemStates.Add(AppSettings.ItemState.Initial)
             ViewStates.Add(AppSettings.ItemState.Initial)
         Next
-        GroupListView.EndUpdate()
-        SelectRow(FirstList, FirstIndex) : SelectRow(SecondList, SecondIndex) : SelectRow(ThirdList, ThirdIndex)
+        SelectRow(FirstList, FirstIndex) : SelectRow(GroupListView, SecondIndex) : SelectRow(ThirdList, ThirdIndex)
     End Sub
 
     Private Shared Sub SelectRow(ByVal list As ListView, ByVal index As Integer)

@@ -11,7 +11,7 @@ Public Class OpenWithOptionsPanel
 
     Friend WithEvents ProgramList As ListView
     ''' <summary>ProjectController's name for the program list.</summary>
-    Friend __nef77440b840383e8c2ce96d3 As ListView
+    Friend WithEvents __nef77440b840383e8c2ce96d3 As ListView
 
     Public Sub New()
         ProgramList = New ListView()

@@ -12,8 +12,11 @@ Public NotInheritable Class SelectionActions
         _main = main
     End Sub
 
-    ''' <summary>The stored file of a record, as MainFormActions.CopyFilesToClipboard finds it.</summary>
-    Private Function StoredFile(ByVal record As String) As String
+    ''' <summary>
+    ''' The stored file of a record (column 6 of a result row), as MainFormActions.CopyFilesToClipboard
+    ''' finds it: the record's mirror folder and the file name in column 2 of the current table.
+    ''' </summary>
+    Friend Function StoredFile(ByVal record As String) As String
         _main.Session2.CurrentTable.SelectRecord(CInt(record))
         Return _main.Session2.GetMirrorPath(record) & StringTable.GetString(-1894306900) & _main.Session2.CurrentTable.GetValue(2)
     End Function

@@ -11,9 +11,9 @@ Public Class ToolbarControl
     Friend WithEvents Strip As ToolStrip
     Friend WithEvents StartButton, ScanButton, LockButton, HoverButton, SortButton, FilterButton, CopyButton, ExportButton, ClearListButton, SettingsButton As ToolStripButton
     ' Other names the code uses for the hover (quick navigation) switch.
-    Friend __n4bc7cb280dfae4e6ebe0ef5d, mnu_eMail_QuickNavi_Enabled As ToolStripButton
+    Friend WithEvents __n4bc7cb280dfae4e6ebe0ef5d, mnu_eMail_QuickNavi_Enabled As ToolStripButton
     ''' <summary>Space at the strip's right end for the scan options; hidden in the Pages view.</summary>
-    Friend OptionsPanel As Panel
+    Friend WithEvents OptionsPanel As Panel
 
     Public Sub New()
         Strip = New ToolStrip()

@@ -266,13 +266,17 @@ Partial Public Class frmMain
             ProxyStore = New ResultsListController(Me)
             ScanState = New ListItemController(Me)
 
-            ' New Uri throws if the text is not an absolute URI, which would end startup here
-            ' and skip everything from this line to the timer.
-            RetryHost.MainWebBrowser.Url = New Uri(StringTable.GetText(-1894310332))
-            PreviewHost.MainWebBrowser.Url = New Uri(StringTable.GetText(-1894310332))
-            ProxyHost.MainWebBrowser.Url = New Uri(StringTable.GetText(-1894310332))
-            GetQueueModel.ListBrowser.MainWebBrowser.Url = New Uri(StringTable.GetText(-1894310332))
-            GetQueueModel.DetailBrowser.MainWebBrowser.Url = New Uri(StringTable.GetText(-1894310332))
+            ' New Uri throws if the text is not an absolute URI; only the browsers' start pages
+            ' depend on it, so the rest of startup goes on without them.
+            Try
+                RetryHost.MainWebBrowser.Url = New Uri(StringTable.GetText(-1894310332))
+                PreviewHost.MainWebBrowser.Url = New Uri(StringTable.GetText(-1894310332))
+                ProxyHost.MainWebBrowser.Url = New Uri(StringTable.GetText(-1894310332))
+                GetQueueModel.ListBrowser.MainWebBrowser.Url = New Uri(StringTable.GetText(-1894310332))
+                GetQueueModel.DetailBrowser.MainWebBrowser.Url = New Uri(StringTable.GetText(-1894310332))
+            Catch ex As UriFormatException
+                ErrorLogger.Log(ex, "frmMain.New: browser start page")
+            End Try
 
             ProxyAuth.LoginButton.Visible = False
             GetQueueModel.AuthPanel.LoginButton.Visible = False

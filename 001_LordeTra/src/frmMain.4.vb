@@ -243,6 +243,25 @@ Partial Public Class frmMain
     End Sub
 
     ''' <summary>
+    ''' Shows the activation page over the window (the trial panel's Activate button).
+    ''' </summary>
+    Friend Sub ShowRegistrationDialog(ByVal sender As Object, ByVal e As EventArgs)
+        grp_Activate.Parent = Me
+        grp_Activate.Dock = DockStyle.None
+        grp_Activate.SetBounds((ClientSize.Width - 360) \ 2, (ClientSize.Height - 120) \ 2, 360, 120)
+        grp_Activate.Visible = True
+        grp_Activate.BringToFront()
+    End Sub
+
+    ''' <summary>
+    ''' The welcome page's start button: scans the folders again and compares the result with
+    ''' the stored one.
+    ''' </summary>
+    Friend Sub RefreshScanResults(ByVal sender As Object, ByVal e As EventArgs)
+        AlertState.ResumeScan()
+    End Sub
+
+    ''' <summary>
     ''' 0x14 is WM_ERASEBKGND. The base handler receives it as message 0. This override runs only
     ''' when the EnableNotifyMessage control style is set.
     ''' </summary>

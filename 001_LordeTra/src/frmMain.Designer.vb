@@ -1007,6 +1007,11 @@ Partial Class frmMain
             Return Me.web_WebBrowser_Alert
         End Get
     End Property
+    Friend ReadOnly Property HistoryHost() As TabbedBrowser
+        Get
+            Return Me.web_WebBrowser_Alert
+        End Get
+    End Property
     ' Email (tab 2)
     Friend ReadOnly Property ProxyHost() As TabbedBrowser
         Get
@@ -1239,6 +1244,17 @@ Partial Class frmMain
     Friend ReadOnly Property ResultsPanel() As DirectoryToolbar
         Get
             Return Me.ts_Dir_HDV
+        End Get
+    End Property
+    Friend ReadOnly Property FindPanel() As FindPanel2
+        Get
+            Return Me.grp_txtBox_Find
+        End Get
+    End Property
+    ''' <summary>The find toolbar of the preview shown (set by the Initialize*Session methods).</summary>
+    Friend ReadOnly Property ToolButtons() As ContextMenuHost
+        Get
+            Return Me.ContextButtons
         End Get
     End Property
     ' Other pages and the form

@@ -575,13 +575,13 @@ Partial Class frmMain
         Me.grp_File_Rename.Visible = False
         Me.Tab_Main_WinControls.Controls.Add(Me.grp_File_Rename)
         Me.txt_File_Rename.Visible = False
-        Me.Tab_Main_WinControls.Controls.Add(Me.txt_File_Rename)
+        Me.Controls.Add(Me.txt_File_Rename)
         Me.txt_Dir_Rename.Visible = False
-        Me.Tab_Main_WinControls.Controls.Add(Me.txt_Dir_Rename)
+        Me.Controls.Add(Me.txt_Dir_Rename)
         Me.lbl_Extra.Visible = False
-        Me.Tab_Main_WinControls.Controls.Add(Me.lbl_Extra)
+        Me.Controls.Add(Me.lbl_Extra)
         Me.grp_File_Save.Visible = False
-        Me.Tab_Main_WinControls1.Controls.Add(Me.grp_File_Save)
+        Me.Controls.Add(Me.grp_File_Save)
         Me.grp_Activate.Dock = System.Windows.Forms.DockStyle.Fill
         Me.tab_Main_WinControls3.Controls.Add(Me.grp_Activate)
         Me.grp_Welcome.Dock = System.Windows.Forms.DockStyle.Fill
@@ -646,6 +646,27 @@ Partial Class frmMain
         Me.CommercialTimer = Me.tmr_Commercial
         Me.ToolTipHelper = Me.TT
         Me.CalendarMenu = Me.mnu_Cal
+        ' Handlers of this form that no Handles clause attaches.
+        Me.KeyPreview = True
+        AddHandler Me.KeyDown, AddressOf Me.HandleKeyDown
+        AddHandler Me.KeyUp, AddressOf Me.OnKeyReleased
+        AddHandler Me.tab_Main.Selecting, AddressOf Me.OnTabSelecting
+        AddHandler Me.tab_Main.SelectedIndexChanged, AddressOf Me.HandleRefreshClick
+        AddHandler Me.mnu_File_Exit.Click, AddressOf Me.OnCloseRequested
+        AddHandler Me.mnu_act_reinstall.Click, AddressOf Me.ConfirmReset
+        AddHandler Me.mnu_act_RestoreScreen.Click, AddressOf Me.DeleteDataFile
+        Me.mnu_view_SideBySide.CheckOnClick = True
+        AddHandler Me.mnu_view_SideBySide.Click, AddressOf Me.ToggleOption
+        AddHandler Me.mnu_Help_Upgrades.Click, AddressOf Me.CheckForUpdates
+        AddHandler Me.mnu_help_help.Click, AddressOf Me.NavigateToDefaultSite
+        AddHandler Me.mnu_help_quickstart.Click, AddressOf Me.NavigateToLocalPage
+        AddHandler Me.PostOnFacebookToolStripMenuItem.Click, AddressOf Me.NavigateToCompanionSite
+        AddHandler Me.GoToTalbeVoToolStripMenuItem.Click, AddressOf Me.NavigateToMirrorSite
+        AddHandler Me.mnu_help_Subscribe.Click, AddressOf Me.NavigateToBackupSite
+        AddHandler Me.txt_Dir_Rename.KeyDown, AddressOf Me.ForwardKeyDown
+        AddHandler Me.txt_Dir_Rename.KeyDown, AddressOf Me.HandleEscapeKey
+        AddHandler Me.txt_Dir_Rename.KeyPress, AddressOf Me.ForwardKeyPress
+        AddHandler Me.txt_Dir_Rename.TextChanged, AddressOf Me.RefreshItemList
         Me.MainMenu = Me.ms_Main
         Me.OpeningMenuItem = Me.mnu_File
         Me.FileOpenWithMenu = Me.mnu_File_OpenWith

@@ -117,13 +117,13 @@ Public NotInheritable Class ScanWorkerType
     End Sub
 
     ''' <summary>
-    ''' Ends a running scan: the scan thread stops at its next file. Waits up to five seconds for
-    ''' it; a call from the scan thread itself only asks.
+    ''' Ends a running scan: the scan thread stops at its next file. With wait, waits up to five
+    ''' seconds for it; a call from the scan thread itself only asks.
     ''' </summary>
-    Friend Sub StopScan()
+    Friend Sub StopScan(Optional ByVal wait As Boolean = True)
         If Not IsRunning(WorkerThread) Then Return
         Thread.VolatileWrite(_main.ExportFilterValue._scanState, 1)
-        If Thread.CurrentThread Is WorkerThread Then Return
+        If Not wait OrElse Thread.CurrentThread Is WorkerThread Then Return
         WorkerThread.Join(5000)
         Thread.VolatileWrite(_main.ExportFilterValue._scanState, 0)
     End Sub
@@ -137,13 +137,9 @@ Public NotInheritable Class ScanWorkerType
         End If
     End Sub
 
-    ''' <summary>Stops the scan thread; without waiting it is aborted at once.</summary>
+    ''' <summary>ProjectController's and ViewRefresher's name for StopScan.</summary>
     Friend Sub abv(Optional ByVal wait As Boolean = True)
-        If wait Then
-            StopScan()
-        ElseIf IsRunning(WorkerThread) AndAlso Thread.CurrentThread IsNot WorkerThread Then
-            WorkerThread.Abort()
-        End If
+        StopScan(wait)
     End Sub
 
     ''' <summary>

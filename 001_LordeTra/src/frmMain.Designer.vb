@@ -1252,6 +1252,11 @@ Partial Class frmMain
             Return Me.grp_Options_Scan
         End Get
     End Property
+    Friend ReadOnly Property __nb704a3faaba79f6cf489912d() As DateSizeFilterPanel
+        Get
+            Return Me.grp_Options_Scan
+        End Get
+    End Property
     Friend ReadOnly Property ScanOptionsTab() As System.Windows.Forms.TabPage
         Get
             Return Me.Tab_Main_ORG

@@ -1079,6 +1079,11 @@ Partial Class frmMain
             Return Me.grp_edit_AddGroup
         End Get
     End Property
+    Friend ReadOnly Property InputPanel() As AddGroupPanel
+        Get
+            Return Me.grp_edit_AddGroup
+        End Get
+    End Property
     ' Aggregate (tab 3)
     Friend ReadOnly Property GetLoadHost() As EditHeadlinesPanel
         Get

@@ -262,15 +262,20 @@ Public Class ControlHost
     End Sub
 
     Friend Sub HandleKeyUp(ByVal sender As Object, ByVal e As KeyEventArgs) Handles ResultListView.KeyUp
-        _mainForm.LastKeyEvent = Nothing
+        If _mainForm IsNot Nothing Then _mainForm.LastKeyEvent = Nothing
     End Sub
 
+    ''' <summary>False until the form has made its list controller (frmMain.New, after AttachMain).</summary>
+    Private Function HasController() As Boolean
+        Return _mainForm IsNot Nothing AndAlso _mainForm.ProxyStore IsNot Nothing
+    End Function
+
     Private Sub ResultListView_MouseMove(ByVal sender As Object, ByVal e As MouseEventArgs) Handles ResultListView.MouseMove
-        _mainForm.ProxyStore.HandleMouseMove(e)
+        If HasController() Then _mainForm.ProxyStore.HandleMouseMove(e)
     End Sub
 
     Private Sub ResultListView_ItemSelectionChanged(ByVal sender As Object, ByVal e As ListViewItemSelectionChangedEventArgs) Handles ResultListView.ItemSelectionChanged
-        _mainForm.ProxyStore.HandleItemSelectionChanged(e)
+        If HasController() Then _mainForm.ProxyStore.HandleItemSelectionChanged(e)
     End Sub
 
     Private Sub ResultListView_DrawColumnHeader(ByVal sender As Object, ByVal e As DrawListViewColumnHeaderEventArgs) Handles ResultListView.DrawColumnHeader
@@ -278,7 +283,11 @@ Public Class ControlHost
     End Sub
 
     Private Sub ResultListView_DrawSubItem(ByVal sender As Object, ByVal e As DrawListViewSubItemEventArgs) Handles ResultListView.DrawSubItem
-        _mainForm.ProxyStore.HandleDrawSubItem(e)
+        If HasController() Then
+            _mainForm.ProxyStore.HandleDrawSubItem(e)
+        Else
+            e.DrawDefault = True
+        End If
     End Sub
 
     ''' <summary>A click on a column header sorts by that column, the second click reverses the order.</summary>

@@ -1277,7 +1277,7 @@ Partial Class frmMain
             Return Me.ts_Dir_HDV
         End Get
     End Property
-    Friend ReadOnly Property FindPanel() As FindPanel2
+    Friend ReadOnly Property ResultsGrid() As FindPanel2
         Get
             Return Me.grp_txtBox_Find
         End Get

@@ -213,6 +213,7 @@ Partial Public Class frmMain
             CookieEditor.SetMainForm(Me)
             ExportFilterValue.Initialize(Me)
             ucFindType.AttachMainForm(Me)
+            grp_ListFind.SetMainForm(Me)
             FilterPanel.AttachMainForm(Me)
             StartupFormValue.SetParentForm(Me)
             ImageRecordStore.AttachToForm(Me)

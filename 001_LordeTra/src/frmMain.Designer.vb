@@ -289,6 +289,7 @@ Partial Class frmMain
         Me.Label5_m = New System.Windows.Forms.Label()
         Me.Label_m4 = New System.Windows.Forms.Label()
         Me.lbl_CurrTab = New System.Windows.Forms.Label()
+        Me.grp_ListFind = New ListFindPanel()
         Me.SuspendLayout()
         Me.mnu_File.Text = "File"
         Me.mnu_File_OpenWith.Text = "OpenWith"
@@ -622,6 +623,8 @@ Partial Class frmMain
         Me.Controls.Add(Me.Label_m4)
         Me.lbl_CurrTab.Visible = False
         Me.Controls.Add(Me.lbl_CurrTab)
+        Me.grp_ListFind.Visible = False
+        Me.Controls.Add(Me.grp_ListFind)
         Me.Controls.Add(Me.tab_Main)
         Me.Controls.Add(Me.ts_Main)
         Me.Controls.Add(Me.ms_Main)
@@ -859,6 +862,9 @@ Partial Class frmMain
         Me.HintLabel = Me.Label_m4
         Me.CurrentTabLabel = Me.lbl_CurrTab
     End Sub
+
+    ''' <summary>The directory list's find box; no field list of frmMain names it.</summary>
+    Friend WithEvents grp_ListFind As ListFindPanel
 
     ' Further names the code uses for the controls created above.
     ' Web set, Manual side (tab 0)
@@ -1286,6 +1292,21 @@ Partial Class frmMain
     Friend ReadOnly Property ToolButtons() As ContextMenuHost
         Get
             Return Me.ContextButtons
+        End Get
+    End Property
+    Friend ReadOnly Property _ufm_ReplaceMyText() As ListFindPanel
+        Get
+            Return Me.grp_ListFind
+        End Get
+    End Property
+    Friend ReadOnly Property FindPanel() As ListFindPanel
+        Get
+            Return Me.grp_ListFind
+        End Get
+    End Property
+    Friend ReadOnly Property ZoomPanel() As ListFindPanel
+        Get
+            Return Me.grp_ListFind
         End Get
     End Property
     ' Other pages and the form

@@ -1,6 +1,6 @@
 ''' <summary>
 ''' The find box over the directory list (frmMain grp_ListFind, reached as _ufm_ReplaceMyText,
-''' FindPanel and ZoomPanel). frmMain.CacheState (ListSearchBox) places and shows it and does the
+''' FindPanel, ZoomPanel and UcNav). frmMain.CacheState (ListSearchBox) places and shows it and does the
 ''' search: Next (or Enter) selects the next row of frmMain.RightListView whose text contains the
 ''' typed text, and the not-found line shows when no row does. Cancel (or Esc) hides the box.
 ''' </summary>
@@ -12,8 +12,8 @@ Public Class ListFindPanel
     Friend WithEvents _tbLastWord As TextBox
     Friend WithEvents _btnLastWordNext, _btnCancel As HoverButtonControl
     Friend WithEvents _pnlReplaceEventNotFound As Panel
-    ''' <summary>DirectoryPanel's name for the text box.</summary>
-    Friend WithEvents FindTextBox As TextBox
+    ''' <summary>DirectoryPanel's and DirectoryToolbar's names for the text box.</summary>
+    Friend WithEvents FindTextBox, PathTextB As TextBox
 
     Public Sub New()
         _tbLastWord = New TextBox()
@@ -31,6 +31,7 @@ Public Class ListFindPanel
         Controls.AddRange(New Control() {_tbLastWord, _btnLastWordNext, _btnCancel, _pnlReplaceEventNotFound})
         Size = New Size(284, 114)
         FindTextBox = _tbLastWord
+        PathTextB = _tbLastWord
         AddHandler _btnLastWordNext.InnerButton().Click, AddressOf NextClick
         AddHandler _btnCancel.InnerButton().Click, AddressOf CancelClick
     End Sub

@@ -1309,6 +1309,21 @@ Partial Class frmMain
             Return Me.grp_ListFind
         End Get
     End Property
+    Friend ReadOnly Property UcNav() As ListFindPanel
+        Get
+            Return Me.grp_ListFind
+        End Get
+    End Property
+    Friend ReadOnly Property SummaryPanel() As ContextMenuHost
+        Get
+            Return Me.ts_Pbox_FIND
+        End Get
+    End Property
+    Friend ReadOnly Property SearchPanel() As FindPanel3
+        Get
+            Return Me.grp_Findit
+        End Get
+    End Property
     ' Other pages and the form
     Friend ReadOnly Property AboutForm() As HoverButtonControl
         Get

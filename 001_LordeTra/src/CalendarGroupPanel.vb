@@ -1,7 +1,7 @@
 ''' <summary>
-''' The date filter of the Find tab (frmMain grp_Calendar, reached as TreeHost and
-''' ExportOptionsValue): a month calendar whose selected days limit the results to entries of those
-''' dates, a from/to date pair, a text filter and a maximum size in MB that MainFormController reads.
+''' The calendar of the Find tab (frmMain grp_Calendar, reached as ExportOptionsValue): the days
+''' selected in it limit the results to the entries of those dates (MainFormController), and the
+''' days that have entries are shown in bold.
 ''' </summary>
 Public Class CalendarGroupPanel
     Inherits UserControl
@@ -9,10 +9,6 @@ Public Class CalendarGroupPanel
     Private _mainForm As frmMain
 
     Friend WithEvents Calendar As MonthCalendar
-    Friend WithEvents DateFromPicker, DateToPicker As DateTimePicker
-    Friend WithEvents FilterTextBox As TextBox
-    Friend MaxSizeInput As NumericUpDown
-    Friend FromDatePicker, ToDatePicker As DateTimePicker
     ''' <summary>The days to list, as date text (yyyy-MM-dd or the first 10 characters of a stamp).</summary>
     Friend SelectedDates As New ArrayList
 
@@ -20,36 +16,15 @@ Public Class CalendarGroupPanel
         Calendar = New MonthCalendar()
         Calendar.Dock = DockStyle.Top
         Calendar.MaxSelectionCount = 366
-        Dim row As New FlowLayoutPanel()
-        row.Dock = DockStyle.Top
-        row.AutoSize = True
-        DateFromPicker = New DateTimePicker() : DateToPicker = New DateTimePicker()
-        DateFromPicker.Format = DateTimePickerFormat.Short : DateToPicker.Format = DateTimePickerFormat.Short
-        DateFromPicker.Width = 100 : DateToPicker.Width = 100
-        FilterTextBox = New TextBox()
-        MaxSizeInput = New NumericUpDown()
-        MaxSizeInput.Maximum = 100000
-        MaxSizeInput.Value = 100000
-        row.Controls.AddRange(New Control() {DateFromPicker, DateToPicker, FilterTextBox, MaxSizeInput})
-        Controls.Add(row)
         Controls.Add(Calendar)
-        FromDatePicker = DateFromPicker
-        ToDatePicker = DateToPicker
     End Sub
 
-    Friend Sub InitTree(ByVal frm As frmMain)
+    Public Sub SetMainForm(ByVal frm As LordeTra.frmMain)
         _mainForm = frm
         Calendar.ContextMenuStrip = frm.mnu_Cal
         AddHandler frm.mnu_Cal_Week.Click, AddressOf SelectWeek
         AddHandler frm.mnu_Cal_Month.Click, AddressOf SelectMonth
     End Sub
-
-    ''' <summary>The control that takes the focus for this panel.</summary>
-    Friend ReadOnly Property TreeViewControl() As Control
-        Get
-            Return Calendar
-        End Get
-    End Property
 
     ''' <summary>True while the calendar has the keyboard focus.</summary>
     Friend ReadOnly Property IsActive() As Boolean
@@ -127,13 +102,6 @@ Public Class CalendarGroupPanel
             If text.Length >= 10 AndAlso IsDate(text.Substring(0, 10)) Then days.Add(CDate(text.Substring(0, 10)))
         Next
         Calendar.BoldedDates = days.ToArray()
-    End Sub
-
-    Private Sub FilterTextBox_KeyDown(ByVal sender As Object, ByVal e As KeyEventArgs) Handles FilterTextBox.KeyDown
-        If e.KeyCode = Keys.Enter Then
-            Dim controller As New MainFormController(_mainForm)
-            controller.ApplyTextFilter()
-        End If
     End Sub
 
 End Class

@@ -139,7 +139,7 @@ Partial Public Class frmMain
             Crawler.SetMainForm(Me)
             LogWriter.InitLog(Me)
             PreviewForm.Initialize(Me)
-            TreeHost.InitTree(Me)
+            TreeHost.SetOwnerForm(Me)
             ActivateGroupField.SetMainForm(Me)
             ActivateGroupField.Visible = False
             FindDirGroup.SetMainForm(Me)
@@ -214,6 +214,7 @@ Partial Public Class frmMain
             ExportFilterValue.Initialize(Me)
             ucFindType.AttachMainForm(Me)
             grp_ListFind.SetMainForm(Me)
+            ExportOptionsValue.SetMainForm(Me)
             FilterPanel.AttachMainForm(Me)
             StartupFormValue.SetParentForm(Me)
             ImageRecordStore.AttachToForm(Me)

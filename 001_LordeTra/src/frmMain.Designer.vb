@@ -1233,9 +1233,9 @@ Partial Class frmMain
             Return Me.grp_find_lvw
         End Get
     End Property
-    Friend ReadOnly Property TreeHost() As CalendarGroupPanel
+    Friend ReadOnly Property TreeHost() As FindFilesPanel
         Get
-            Return Me.grp_Calendar
+            Return Me.grp_Findit_Limit
         End Get
     End Property
     Friend ReadOnly Property ExportOptionsValue() As CalendarGroupPanel

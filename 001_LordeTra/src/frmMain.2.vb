@@ -221,7 +221,7 @@ Partial Public Class frmMain
             ThreadPool.AttachToForm(Me)
             GetProgressReporter.AttachToForm(Me)
             EmailHeaderToolStrip.SetMainForm(Me)
-            BrowserToolbar.SetMainForm(Me)
+            PageRecordStore.SetMainForm(Me)
 
             ' The helpers run in this order: list views are configured first, then saved
             ' window bounds, then layout (or defaults), then splitter positions.

@@ -1395,14 +1395,14 @@ Partial Class frmMain
             Return Me.grp_Pbar_Generic
         End Get
     End Property
-    Friend ReadOnly Property BrowserToolbar() As StatusToolbar
+    Friend ReadOnly Property BrowserToolbar() As DirectoryToolbar
         Get
-            Return Me.ts_Main
+            Return Me.ts_Dir_HDV
         End Get
     End Property
-    Friend ReadOnly Property ScanResultValue() As StatusToolbar
+    Friend ReadOnly Property ScanResultValue() As DirectoryToolbar
         Get
-            Return Me.ts_Main
+            Return Me.ts_Dir_FIND
         End Get
     End Property
     Friend ReadOnly Property PageRecordStore() As StatusToolbar

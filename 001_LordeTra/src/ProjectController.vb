@@ -110,6 +110,757 @@ Friend NotInheritable Class ProjectController
 
 #End Region
 
+#Region " Other Names "
+
+    ' The files that use these tables and methods name them their own way. Each name below is the
+    ' table or method declared above.
+
+    Friend Property WordIndex() As WordLookupTable
+        Get
+            Return SearchIndex
+        End Get
+        Set(ByVal value As WordLookupTable)
+            SearchIndex = value
+        End Set
+    End Property
+    Friend Property IndexTables() As List(Of SearchIndexTable)
+        Get
+            Return Documents
+        End Get
+        Set(ByVal value As List(Of SearchIndexTable))
+            Documents = value
+        End Set
+    End Property
+    Friend Property DataTables() As List(Of SearchIndexTable)
+        Get
+            Return Thumbnails
+        End Get
+        Set(ByVal value As List(Of SearchIndexTable))
+            Thumbnails = value
+        End Set
+    End Property
+    Friend Property IndexFiles() As Integer()
+        Get
+            Return SlotCounts
+        End Get
+        Set(ByVal value As Integer())
+            SlotCounts = value
+        End Set
+    End Property
+    Friend Property Words() As WordSchema
+        Get
+            Return OptionStore
+        End Get
+        Set(ByVal value As WordSchema)
+            OptionStore = value
+        End Set
+    End Property
+    Friend Property SearchHits() As SearchResultTable
+        Get
+            Return DownloadQueue
+        End Get
+        Set(ByVal value As SearchResultTable)
+            DownloadQueue = value
+        End Set
+    End Property
+    Friend Property Results() As FileColumnRegistry
+        Get
+            Return Updater
+        End Get
+        Set(ByVal value As FileColumnRegistry)
+            Updater = value
+        End Set
+    End Property
+    Friend Property Columns() As FileColumnRegistry
+        Get
+            Return ExportWriter
+        End Get
+        Set(ByVal value As FileColumnRegistry)
+            ExportWriter = value
+        End Set
+    End Property
+    Friend Property Files() As FileUndoSchema
+        Get
+            Return FileList
+        End Get
+        Set(ByVal value As FileUndoSchema)
+            FileList = value
+        End Set
+    End Property
+    Friend Property FileTable() As FileUndoSchema
+        Get
+            Return FileList
+        End Get
+        Set(ByVal value As FileUndoSchema)
+            FileList = value
+        End Set
+    End Property
+    Friend Property History() As FileUndoSchema
+        Get
+            Return FileList
+        End Get
+        Set(ByVal value As FileUndoSchema)
+            FileList = value
+        End Set
+    End Property
+    Friend Property Source() As FileUndoSchema
+        Get
+            Return FileList
+        End Get
+        Set(ByVal value As FileUndoSchema)
+            FileList = value
+        End Set
+    End Property
+    Friend Property Entries() As FileUndoSchema
+        Get
+            Return FileList
+        End Get
+        Set(ByVal value As FileUndoSchema)
+            FileList = value
+        End Set
+    End Property
+    Friend Property Directories() As DirectoryUpdate
+        Get
+            Return FolderList
+        End Get
+        Set(ByVal value As DirectoryUpdate)
+            FolderList = value
+        End Set
+    End Property
+    Friend Property Folders() As DirectoryUpdate
+        Get
+            Return FolderList
+        End Get
+        Set(ByVal value As DirectoryUpdate)
+            FolderList = value
+        End Set
+    End Property
+    Friend Property FolderTable() As DirectoryUpdate
+        Get
+            Return FolderList
+        End Get
+        Set(ByVal value As DirectoryUpdate)
+            FolderList = value
+        End Set
+    End Property
+    Friend Property Lookups() As ExcludeSchema
+        Get
+            Return DriveList
+        End Get
+        Set(ByVal value As ExcludeSchema)
+            DriveList = value
+        End Set
+    End Property
+    Friend Property TreeTable() As ExcludeSchema
+        Get
+            Return DriveList
+        End Get
+        Set(ByVal value As ExcludeSchema)
+            DriveList = value
+        End Set
+    End Property
+    Friend Property FileTypes() As FileAssociation
+        Get
+            Return FilterList
+        End Get
+        Set(ByVal value As FileAssociation)
+            FilterList = value
+        End Set
+    End Property
+    Friend Property ExtensionTable() As FileAssociation
+        Get
+            Return FilterList
+        End Get
+        Set(ByVal value As FileAssociation)
+            FilterList = value
+        End Set
+    End Property
+    Friend Property Associations() As FileAssociation
+        Get
+            Return FilterList
+        End Get
+        Set(ByVal value As FileAssociation)
+            FilterList = value
+        End Set
+    End Property
+    Friend Property PendingChanges() As UndoActionSchema
+        Get
+            Return RecentList
+        End Get
+        Set(ByVal value As UndoActionSchema)
+            RecentList = value
+        End Set
+    End Property
+    Friend Property Links() As ScoopTable
+        Get
+            Return ReportList
+        End Get
+        Set(ByVal value As ScoopTable)
+            ReportList = value
+        End Set
+    End Property
+    Friend Property SelectedLinks() As ScoopTable
+        Get
+            Return ReportCache
+        End Get
+        Set(ByVal value As ScoopTable)
+            ReportCache = value
+        End Set
+    End Property
+    Friend Property LinkKeys() As KeyRecord
+        Get
+            Return SearchView
+        End Get
+        Set(ByVal value As KeyRecord)
+            SearchView = value
+        End Set
+    End Property
+    Friend Property SelectedKeys() As KeyRecord
+        Get
+            Return ResultView
+        End Get
+        Set(ByVal value As KeyRecord)
+            ResultView = value
+        End Set
+    End Property
+    Friend Property CurrentFeed() As FeedEntry
+        Get
+            Return ItemList
+        End Get
+        Set(ByVal value As FeedEntry)
+            ItemList = value
+        End Set
+    End Property
+    Friend Property FeedMirror() As FeedEntry
+        Get
+            Return ItemSnapshot
+        End Get
+        Set(ByVal value As FeedEntry)
+            ItemSnapshot = value
+        End Set
+    End Property
+    Friend Property Topics() As FeedEntry
+        Get
+            Return EntryList
+        End Get
+        Set(ByVal value As FeedEntry)
+            EntryList = value
+        End Set
+    End Property
+    Friend Property TopicMirror() As FeedEntry
+        Get
+            Return EntrySnapshot
+        End Get
+        Set(ByVal value As FeedEntry)
+            EntrySnapshot = value
+        End Set
+    End Property
+    Friend Property Groups() As TopicSubscription
+        Get
+            Return SubtopicList
+        End Get
+        Set(ByVal value As TopicSubscription)
+            SubtopicList = value
+        End Set
+    End Property
+    Friend Property Categories() As TopicSubscription
+        Get
+            Return TopicList
+        End Get
+        Set(ByVal value As TopicSubscription)
+            TopicList = value
+        End Set
+    End Property
+    Friend Property Clippings() As ArticleSchema
+        Get
+            Return PageList
+        End Get
+        Set(ByVal value As ArticleSchema)
+            PageList = value
+        End Set
+    End Property
+    Friend Property DataParser() As ArticleSchema
+        Get
+            Return PageList
+        End Get
+        Set(ByVal value As ArticleSchema)
+            PageList = value
+        End Set
+    End Property
+    Friend Property ViewParser() As ArticleSchema
+        Get
+            Return ArchivePages
+        End Get
+        Set(ByVal value As ArticleSchema)
+            ArchivePages = value
+        End Set
+    End Property
+    Friend Property PageArticles() As ArticleTable
+        Get
+            Return ActiveList
+        End Get
+        Set(ByVal value As ArticleTable)
+            ActiveList = value
+        End Set
+    End Property
+    Friend Property AllArticles() As ArticleTable
+        Get
+            Return BackupList
+        End Get
+        Set(ByVal value As ArticleTable)
+            BackupList = value
+        End Set
+    End Property
+    Friend Property Articles() As ArticleTable
+        Get
+            Return ArchiveList
+        End Get
+        Set(ByVal value As ArticleTable)
+            ArchiveList = value
+        End Set
+    End Property
+    Friend Property EmailAccounts() As MailAccountSettings
+        Get
+            Return ProjectList
+        End Get
+        Set(ByVal value As MailAccountSettings)
+            ProjectList = value
+        End Set
+    End Property
+    Friend Property BookmarkEntries() As FeedEntry
+        Get
+            Return ItemList
+        End Get
+        Set(ByVal value As FeedEntry)
+            ItemList = value
+        End Set
+    End Property
+    Friend Property BookmarkTopics() As TopicSubscription
+        Get
+            Return TopicList
+        End Get
+        Set(ByVal value As TopicSubscription)
+            TopicList = value
+        End Set
+    End Property
+    Friend Property BookmarkView() As FeedEntry
+        Get
+            Return ItemSnapshot
+        End Get
+        Set(ByVal value As FeedEntry)
+            ItemSnapshot = value
+        End Set
+    End Property
+    Friend Property HistoryEntries() As FeedEntry
+        Get
+            Return EntryList
+        End Get
+        Set(ByVal value As FeedEntry)
+            EntryList = value
+        End Set
+    End Property
+    Friend Property HistoryTopics() As TopicSubscription
+        Get
+            Return SubtopicList
+        End Get
+        Set(ByVal value As TopicSubscription)
+            SubtopicList = value
+        End Set
+    End Property
+    Friend Property HistoryView() As FeedEntry
+        Get
+            Return EntrySnapshot
+        End Get
+        Set(ByVal value As FeedEntry)
+            EntrySnapshot = value
+        End Set
+    End Property
+    Friend Property AnchorTable() As FeedEntry
+        Get
+            Return EntryList
+        End Get
+        Set(ByVal value As FeedEntry)
+            EntryList = value
+        End Set
+    End Property
+    Friend Property SiteTable() As TopicSubscription
+        Get
+            Return SubtopicList
+        End Get
+        Set(ByVal value As TopicSubscription)
+            SubtopicList = value
+        End Set
+    End Property
+    Friend Property bbr() As FeedEntry
+        Get
+            Return ItemList
+        End Get
+        Set(ByVal value As FeedEntry)
+            ItemList = value
+        End Set
+    End Property
+    Friend Property bbt() As FeedEntry
+        Get
+            Return EntryList
+        End Get
+        Set(ByVal value As FeedEntry)
+            EntryList = value
+        End Set
+    End Property
+    Friend Property bbu() As FeedEntry
+        Get
+            Return EntrySnapshot
+        End Get
+        Set(ByVal value As FeedEntry)
+            EntrySnapshot = value
+        End Set
+    End Property
+    Friend Property bbw() As KeyIndex
+        Get
+            Return EntryView
+        End Get
+        Set(ByVal value As KeyIndex)
+            EntryView = value
+        End Set
+    End Property
+    Friend Property bca() As ScoopTable
+        Get
+            Return ReportList
+        End Get
+        Set(ByVal value As ScoopTable)
+            ReportList = value
+        End Set
+    End Property
+    Friend Property bcb() As ScoopTable
+        Get
+            Return ReportCache
+        End Get
+        Set(ByVal value As ScoopTable)
+            ReportCache = value
+        End Set
+    End Property
+    Friend Property bcg() As ArticleTable
+        Get
+            Return BackupList
+        End Get
+        Set(ByVal value As ArticleTable)
+            BackupList = value
+        End Set
+    End Property
+    Friend Property bba() As MailAccountSettings
+        Get
+            Return ProjectList
+        End Get
+        Set(ByVal value As MailAccountSettings)
+            ProjectList = value
+        End Set
+    End Property
+    Friend Property bbx() As MailAccountSettings
+        Get
+            Return ExtensionList
+        End Get
+        Set(ByVal value As MailAccountSettings)
+            ExtensionList = value
+        End Set
+    End Property
+    Friend Property baz() As FileAssociation
+        Get
+            Return FilterList
+        End Get
+        Set(ByVal value As FileAssociation)
+            FilterList = value
+        End Set
+    End Property
+    Friend Property ItemDetails() As FileUndoSchema
+        Get
+            Return FileList
+        End Get
+        Set(ByVal value As FileUndoSchema)
+            FileList = value
+        End Set
+    End Property
+    Friend Property CurrentItems() As FileUndoSchema
+        Get
+            Return CategoryList
+        End Get
+        Set(ByVal value As FileUndoSchema)
+            CategoryList = value
+        End Set
+    End Property
+    Friend Property ErrorDetails() As FileUndoSchema
+        Get
+            Return LogEntries
+        End Get
+        Set(ByVal value As FileUndoSchema)
+            LogEntries = value
+        End Set
+    End Property
+    Friend Property CurrentTable() As FileUndoSchema
+        Get
+            Return FileList
+        End Get
+        Set(ByVal value As FileUndoSchema)
+            FileList = value
+        End Set
+    End Property
+    Friend Property ExportTable() As FileUndoSchema
+        Get
+            Return LogEntries
+        End Get
+        Set(ByVal value As FileUndoSchema)
+            LogEntries = value
+        End Set
+    End Property
+    Friend Property bau() As DirectoryMapping
+        Get
+            Return DateGroupList
+        End Get
+        Set(ByVal value As DirectoryMapping)
+            DateGroupList = value
+        End Set
+    End Property
+    Friend Property baw() As FileUndoSchema
+        Get
+            Return FileList
+        End Get
+        Set(ByVal value As FileUndoSchema)
+            FileList = value
+        End Set
+    End Property
+    Friend Property bax() As UndoActionSchema
+        Get
+            Return RecentList
+        End Get
+        Set(ByVal value As UndoActionSchema)
+            RecentList = value
+        End Set
+    End Property
+    Friend Property bat() As DirectoryUpdate
+        Get
+            Return FolderList
+        End Get
+        Set(ByVal value As DirectoryUpdate)
+            FolderList = value
+        End Set
+    End Property
+    Friend Property bco() As DirectoryColumnRegistry
+        Get
+            Return LinkHistory
+        End Get
+        Set(ByVal value As DirectoryColumnRegistry)
+            LinkHistory = value
+        End Set
+    End Property
+    Friend Property bcp() As PathColumnRegistry
+        Get
+            Return LinkIndex
+        End Get
+        Set(ByVal value As PathColumnRegistry)
+            LinkIndex = value
+        End Set
+    End Property
+    Friend Property bcq() As DirectoryColumnRegistry
+        Get
+            Return LinkHistoryAlt
+        End Get
+        Set(ByVal value As DirectoryColumnRegistry)
+            LinkHistoryAlt = value
+        End Set
+    End Property
+    Friend Property bcr() As PathColumnRegistry
+        Get
+            Return LinkIndexAlt
+        End Get
+        Set(ByVal value As PathColumnRegistry)
+            LinkIndexAlt = value
+        End Set
+    End Property
+    Friend Property LeftPaths() As PathColumnRegistry
+        Get
+            Return LinkIndex
+        End Get
+        Set(ByVal value As PathColumnRegistry)
+            LinkIndex = value
+        End Set
+    End Property
+    Friend Property RightPaths() As PathColumnRegistry
+        Get
+            Return LinkIndexAlt
+        End Get
+        Set(ByVal value As PathColumnRegistry)
+            LinkIndexAlt = value
+        End Set
+    End Property
+    Friend Property bdb() As String
+        Get
+            Return LastWriteDate
+        End Get
+        Set(ByVal value As String)
+            LastWriteDate = value
+        End Set
+    End Property
+    Friend Property bcz() As String
+        Get
+            Return CurrentFolder
+        End Get
+        Set(ByVal value As String)
+            CurrentFolder = value
+        End Set
+    End Property
+
+    ''' <summary>
+    ''' The one-argument form is InitSearchIndex, the bare form RebuildDocumentLists; with a file
+    ''' name the working state is saved, as SaveProjectFile does.
+    ''' </summary>
+    Friend Sub LoadIndex()
+        RebuildDocumentLists()
+    End Sub
+
+    Friend Sub LoadIndex(ByVal loadExisting As Boolean)
+        InitSearchIndex(loadExisting)
+    End Sub
+
+    Friend Sub LoadIndex(ByVal keepFindState As Boolean, ByVal fileName As String)
+        SaveProjectFile(keepFindState, fileName)
+    End Sub
+
+    Friend Sub SaveState()
+        SaveUpdaterConfig()
+    End Sub
+
+    Friend Sub SaveState(ByVal keepFindState As Boolean, ByVal fileName As String)
+        SaveProjectFile(keepFindState, fileName)
+    End Sub
+
+    Friend Sub SaveCatalogue(ByVal keepFindState As Boolean, ByVal fileName As String)
+        SaveProjectFile(keepFindState, fileName)
+    End Sub
+
+    Friend Sub SaveSettings(ByVal keepFindState As Boolean, ByVal fileName As String)
+        SaveProjectFile(keepFindState, fileName)
+    End Sub
+
+    Friend Sub ReloadTopics(ByVal keepFindState As Boolean, ByVal fileName As String)
+        SaveProjectFile(keepFindState, fileName)
+    End Sub
+
+    Friend Function bdf(ByVal table As FeedEntry) As String
+        Return NextItemId(table)
+    End Function
+
+    Friend Sub bdf(ByVal topicId As String)
+        FilterEntriesByTopic(topicId)
+    End Sub
+
+    Friend Sub bdf(ByVal keepFindState As Boolean, ByVal fileName As String)
+        SaveProjectFile(keepFindState, fileName)
+    End Sub
+
+    Friend Function NewEntryId(ByVal table As FeedEntry) As String
+        Return NextItemId(table)
+    End Function
+
+    Friend Sub ShowBookmarkTopic(ByVal topicId As String)
+        FilterEntriesByTopic(topicId)
+    End Sub
+
+    Friend Sub ShowHistoryTopic(ByVal subtopicId As String)
+        FilterEntriesByName(subtopicId)
+    End Sub
+
+    Friend Sub bdh(ByVal subtopicId As String)
+        FilterEntriesByName(subtopicId)
+    End Sub
+
+    Friend Sub RefreshTopics()
+        LoadAllViews()
+    End Sub
+
+    Friend Sub LoadBookmarks()
+        LoadAllViews()
+    End Sub
+
+    Friend Sub LoadViews()
+        LoadAllViews()
+    End Sub
+
+    Friend Sub ClearViews()
+        ResetDirtyFlags()
+    End Sub
+
+    Friend Sub Restore()
+        RunQuickSync()
+    End Sub
+
+    Friend Function ExportList() As Boolean
+        Return ExportSelectedProject()
+    End Function
+
+    Friend Sub ImportList()
+        MergeProjectFile()
+    End Sub
+
+    Friend Sub WriteData()
+        SaveLogLists()
+    End Sub
+
+    Friend Sub SaveClippings()
+        SaveLogLists()
+    End Sub
+
+    Friend Sub SaveTopics()
+        SaveItemAndTopicLists()
+    End Sub
+
+    Friend Sub bdz()
+        SaveItemAndTopicLists()
+    End Sub
+
+    Friend Sub bdy()
+        SaveEntryLists()
+    End Sub
+
+    Friend Function GetAddress(ByVal fileIndex As String) As String
+        Return LookupFolderName(fileIndex)
+    End Function
+
+    Friend Function GetMirrorPath(ByVal fileIndex As String) As String
+        Return LookupFolderName(fileIndex)
+    End Function
+
+    Friend Function GetEntryFolder(ByVal fileIndex As String) As String
+        Return LookupFolderName(fileIndex)
+    End Function
+
+    Friend Function DataPath(ByVal fileIndex As String) As String
+        Return LookupFolderName(fileIndex)
+    End Function
+
+    Friend Function GetHost(ByVal fileIndex As String) As String
+        Return LookupFileName(fileIndex)
+    End Function
+
+    Friend Function GetEntryFileName(ByVal fileIndex As String) As String
+        Return LookupFileName(fileIndex)
+    End Function
+
+    Friend Function DataFileName(ByVal fileIndex As String) As String
+        Return LookupFileName(fileIndex)
+    End Function
+
+    ''' <summary>
+    ''' Writes every list the web side keeps (items, entries, their topics, the article lists and
+    ''' the page lists). Each save has its own Try, so one failure does not stop the rest.
+    ''' </summary>
+    Friend Sub SaveAll()
+        SaveItemAndTopicLists()
+        SaveBackupList()
+        SaveActiveList()
+        SaveLogLists()
+    End Sub
+
+#End Region
+
 #Region " Native Methods "
 
     ''' <summary>

@@ -1303,11 +1303,11 @@ Public NotInheritable Class ScrapeWorker
                 End If
             Next
             objIE.FilePanelState.WordCount = foundWords.Count
-            If objIE.Session2.Results IsNot Nothing Then
-                objIE.Session2.Results.Close()
-                objIE.Session2.Results = Nothing
+            If objIE.Session2.SearchHits IsNot Nothing Then
+                objIE.Session2.SearchHits.Close()
+                objIE.Session2.SearchHits = Nothing
             End If
-            objIE.Session2.Results = New SearchResultTable
+            objIE.Session2.SearchHits = New SearchResultTable
             matches = New SearchIndexTable
             ' While a scan is parked or StartupMode is 1, rows are read straight from the index
             ' tables. Otherwise they come from the compressed blocks written by WriteIndexFiles.
@@ -1441,21 +1441,21 @@ Public NotInheritable Class ScrapeWorker
                         ' ColorMode branch above re-sorts it that way, and WriteIndexFiles and
                         ' ResetProgressUi leave it so.
                         If objIE.Session2.WordIndex.Cursors.Find(wordId) Then
-                            objIE.Session2.Results.Counters.AddRow()
-                            objIE.Session2.Results.SetValue(1, fileId)
+                            objIE.Session2.SearchHits.Counters.AddRow()
+                            objIE.Session2.SearchHits.SetValue(1, fileId)
                             ' The phrase text and flag go only on a file's first Results row, and
                             ' never while a scan is parked.
                             If Not phrase = String.Empty And Thread.VolatileRead(objIE.ColorMode) = 0 And Not phraseMarked Then
-                                objIE.Session2.Results.SetValue(5, phrase)
-                                objIE.Session2.Results.SetValue(4, StringTable.GetString(-1894315948))
+                                objIE.Session2.SearchHits.SetValue(5, phrase)
+                                objIE.Session2.SearchHits.SetValue(4, StringTable.GetString(-1894315948))
                                 phraseMarked = True
                             End If
                             ' hitCount is reset only when the file changes, so it counts all hits
                             ' in the file so far: word A three times, then word B twice, gives 3
                             ' for A and 5 for B.
-                            objIE.Session2.Results.SetValue(6, hitCount.ToString())
-                            objIE.Session2.Results.SetValue(0, objIE.Session2.WordIndex.GetValue(0))
-                            objIE.Session2.Results.SetValue(2, position)
+                            objIE.Session2.SearchHits.SetValue(6, hitCount.ToString())
+                            objIE.Session2.SearchHits.SetValue(0, objIE.Session2.WordIndex.GetValue(0))
+                            objIE.Session2.SearchHits.SetValue(2, position)
                         End If
                         If savedRow = -1 Then
                             Exit For
@@ -1473,22 +1473,22 @@ Public NotInheritable Class ScrapeWorker
                     hitCount += 1
                 Next
                 For w = 0 To foundWords.Count - 1
-                    For x = 0 To objIE.Session2.Results.GetCursor() - 1
+                    For x = 0 To objIE.Session2.SearchHits.GetCursor() - 1
                         Application.DoEvents()
-                        objIE.Session2.Results.SelectRecord(x)
-                        If objIE.Session2.Results.GetValue(0) = foundWords(w) Then
+                        objIE.Session2.SearchHits.SelectRecord(x)
+                        If objIE.Session2.SearchHits.GetValue(0) = foundWords(w) Then
                             ' Field 3 records which typed word, by its place in foundWords, the
                             ' row belongs to.
-                            objIE.Session2.Results.SetValue(3, w.ToString())
+                            objIE.Session2.SearchHits.SetValue(3, w.ToString())
                         End If
                     Next
                 Next
             End If
-            objIE.Session2.Results.Sorter.Define()
-            objIE.Session2.Results.Sorter.Define(1, 10)
-            objIE.Session2.Results.Sorter.Build()
-            objIE.Session2.Results.Sorter.Apply()
-            If objIE.Session2.Results.GetCursor() > 0 Then
+            objIE.Session2.SearchHits.Sorter.Define()
+            objIE.Session2.SearchHits.Sorter.Define(1, 10)
+            objIE.Session2.SearchHits.Sorter.Build()
+            objIE.Session2.SearchHits.Sorter.Apply()
+            If objIE.Session2.SearchHits.GetCursor() > 0 Then
                 objIE.ContextButtons.btnExport.Enabled = True
                 objIE.ContextButtons.btnPrint.Enabled = True
                 objIE.MainForm.btnExport.Enabled = True

@@ -36,6 +36,408 @@ Partial Friend NotInheritable Class DirectoryPanel
     Friend _itemBackups As ArrayList
     Friend _helper As ViewRefresher
     Friend _findHelper As ActivationDispatcher
+    ''' <summary>
+    ''' LinkIndex column 1 of each row, indexed like the list rows and filled with _itemStates.
+    ''' </summary>
+    Friend _itemIndents As ArrayList
+    ''' <summary>
+    ''' Row to select and top row to show after the list is rebuilt; -1 means none.
+    ''' </summary>
+    Friend _savedSelection As Integer = -1
+    Friend _savedTopIndex As Integer = -1
+    Friend OnScreenEffects As Boolean = False
+    Friend HighlightActive As Boolean = False
+    Friend IsEditing As Boolean = False
+
+#Region "Other Names"
+
+    ' The files that reach this panel through frmMain name its state and menu items their own way;
+    ' each name below is the field or control declared above or in the designer file.
+
+    Friend Property CurrentIndex() As Integer
+        Get
+            Return _selectedIndex
+        End Get
+        Set(ByVal value As Integer)
+            _selectedIndex = value
+        End Set
+    End Property
+    Friend Property SelectedIndex() As Integer
+        Get
+            Return _selectedIndex
+        End Get
+        Set(ByVal value As Integer)
+            _selectedIndex = value
+        End Set
+    End Property
+    Friend Property mainSelectedIndex() As Integer
+        Get
+            Return _selectedIndex
+        End Get
+        Set(ByVal value As Integer)
+            _selectedIndex = value
+        End Set
+    End Property
+    Friend Property SelectedRowIndex() As Integer
+        Get
+            Return _selectedIndex
+        End Get
+        Set(ByVal value As Integer)
+            _selectedIndex = value
+        End Set
+    End Property
+    Friend Property SelectedLinkIndex() As Integer
+        Get
+            Return _selectedIndex
+        End Get
+        Set(ByVal value As Integer)
+            _selectedIndex = value
+        End Set
+    End Property
+    Friend Property Selection() As Integer
+        Get
+            Return _selectedIndex
+        End Get
+        Set(ByVal value As Integer)
+            _selectedIndex = value
+        End Set
+    End Property
+    Friend Property FocusIndex() As Integer
+        Get
+            Return _selectedIndex
+        End Get
+        Set(ByVal value As Integer)
+            _selectedIndex = value
+        End Set
+    End Property
+    Friend Property aeo() As Integer
+        Get
+            Return _selectedIndex
+        End Get
+        Set(ByVal value As Integer)
+            _selectedIndex = value
+        End Set
+    End Property
+    Friend Property PreviousIndex() As Integer
+        Get
+            Return _lastSelectedIndex
+        End Get
+        Set(ByVal value As Integer)
+            _lastSelectedIndex = value
+        End Set
+    End Property
+    Friend Property aep() As Integer
+        Get
+            Return _lastSelectedIndex
+        End Get
+        Set(ByVal value As Integer)
+            _lastSelectedIndex = value
+        End Set
+    End Property
+    Friend Property HoverIndex() As Integer
+        Get
+            Return _dragIndex
+        End Get
+        Set(ByVal value As Integer)
+            _dragIndex = value
+        End Set
+    End Property
+    Friend Property LastHoverIndex() As Integer
+        Get
+            Return _dragIndex
+        End Get
+        Set(ByVal value As Integer)
+            _dragIndex = value
+        End Set
+    End Property
+    Friend Property itemHover() As Integer
+        Get
+            Return _dragIndex
+        End Get
+        Set(ByVal value As Integer)
+            _dragIndex = value
+        End Set
+    End Property
+    Friend Property CurrentLinkIndex() As Integer
+        Get
+            Return _dragIndex
+        End Get
+        Set(ByVal value As Integer)
+            _dragIndex = value
+        End Set
+    End Property
+    Friend Property SelectedCellIndex() As Integer
+        Get
+            Return _dragIndex
+        End Get
+        Set(ByVal value As Integer)
+            _dragIndex = value
+        End Set
+    End Property
+    Friend Property ItemStates() As ArrayList
+        Get
+            Return _itemStates
+        End Get
+        Set(ByVal value As ArrayList)
+            _itemStates = value
+        End Set
+    End Property
+    Friend Property RowStates() As ArrayList
+        Get
+            Return _itemStates
+        End Get
+        Set(ByVal value As ArrayList)
+            _itemStates = value
+        End Set
+    End Property
+    Friend Property aff() As ArrayList
+        Get
+            Return _itemStates
+        End Get
+        Set(ByVal value As ArrayList)
+            _itemStates = value
+        End Set
+    End Property
+    Friend Property ItemIndents() As ArrayList
+        Get
+            Return _itemIndents
+        End Get
+        Set(ByVal value As ArrayList)
+            _itemIndents = value
+        End Set
+    End Property
+    Friend Property afg() As ArrayList
+        Get
+            Return _itemIndents
+        End Get
+        Set(ByVal value As ArrayList)
+            _itemIndents = value
+        End Set
+    End Property
+    Friend Property SavedSelection() As Integer
+        Get
+            Return _savedSelection
+        End Get
+        Set(ByVal value As Integer)
+            _savedSelection = value
+        End Set
+    End Property
+    Friend Property aes() As Integer
+        Get
+            Return _savedSelection
+        End Get
+        Set(ByVal value As Integer)
+            _savedSelection = value
+        End Set
+    End Property
+    Friend Property SavedTopIndex() As Integer
+        Get
+            Return _savedTopIndex
+        End Get
+        Set(ByVal value As Integer)
+            _savedTopIndex = value
+        End Set
+    End Property
+    Friend Property aet() As Integer
+        Get
+            Return _savedTopIndex
+        End Get
+        Set(ByVal value As Integer)
+            _savedTopIndex = value
+        End Set
+    End Property
+    Friend Property PreviouslySelectedItems() As List(Of ListViewItem)
+        Get
+            Return _selectedItems
+        End Get
+        Set(ByVal value As List(Of ListViewItem))
+            _selectedItems = value
+        End Set
+    End Property
+    Friend Property CurrentItem() As ListViewItem
+        Get
+            Return _hoverListItem
+        End Get
+        Set(ByVal value As ListViewItem)
+            _hoverListItem = value
+        End Set
+    End Property
+    Friend Property aeq() As ListViewItem
+        Get
+            Return _hoverListItem
+        End Get
+        Set(ByVal value As ListViewItem)
+            _hoverListItem = value
+        End Set
+    End Property
+    Friend Property PreviousTickCount() As Long
+        Get
+            Return _pendingTicks
+        End Get
+        Set(ByVal value As Long)
+            _pendingTicks = value
+        End Set
+    End Property
+    Friend Property PreviousMouseMoveArgs() As MouseEventArgs
+        Get
+            Return _lastMouseArgs
+        End Get
+        Set(ByVal value As MouseEventArgs)
+            _lastMouseArgs = value
+        End Set
+    End Property
+    Friend Property IsBusy() As Boolean
+        Get
+            Return _selectingFlag
+        End Get
+        Set(ByVal value As Boolean)
+            _selectingFlag = value
+        End Set
+    End Property
+    Friend Property IsDragging() As Boolean
+        Get
+            Return _dragActive
+        End Get
+        Set(ByVal value As Boolean)
+            _dragActive = value
+        End Set
+    End Property
+    Friend Property IsDirty() As Boolean
+        Get
+            Return _checkDirty
+        End Get
+        Set(ByVal value As Boolean)
+            _checkDirty = value
+        End Set
+    End Property
+    Friend Property Refresher() As ViewRefresher
+        Get
+            Return _helper
+        End Get
+        Set(ByVal value As ViewRefresher)
+            _helper = value
+        End Set
+    End Property
+    Friend Property ListBuilder() As ViewRefresher
+        Get
+            Return _helper
+        End Get
+        Set(ByVal value As ViewRefresher)
+            _helper = value
+        End Set
+    End Property
+    Friend Property Dispatcher() As ActivationDispatcher
+        Get
+            Return _findHelper
+        End Get
+        Set(ByVal value As ActivationDispatcher)
+            _findHelper = value
+        End Set
+    End Property
+    Friend ReadOnly Property AutoSelectOption() As ToolStripMenuItem
+        Get
+            Return HoverItem
+        End Get
+    End Property
+
+    Friend ReadOnly Property DescriptionShow() As ToolStripMenuItem
+        Get
+            Return HoverItem
+        End Get
+    End Property
+
+    Friend ReadOnly Property ToolStripTrackSwitch() As ToolStripMenuItem
+        Get
+            Return HoverItem
+        End Get
+    End Property
+
+    Friend ReadOnly Property __n3b6e805cdd312a5e961aa3fe() As ToolStripMenuItem
+        Get
+            Return HoverItem
+        End Get
+    End Property
+
+    Friend ReadOnly Property MarkScript() As ToolStripMenuItem
+        Get
+            Return ExpandTreeItem
+        End Get
+    End Property
+
+    Friend ReadOnly Property ShowAllOption() As ToolStripMenuItem
+        Get
+            Return ExpandTreeItem
+        End Get
+    End Property
+
+    Friend ReadOnly Property OnlineCheckBox() As ToolStripMenuItem
+        Get
+            Return ExpandTreeItem
+        End Get
+    End Property
+
+    Friend ReadOnly Property __n2c9bb1a28dde778ab09582f0() As ToolStripMenuItem
+        Get
+            Return ExpandTreeItem
+        End Get
+    End Property
+
+    Friend ReadOnly Property ItemsListView() As ListView
+        Get
+            Return DirListView
+        End Get
+    End Property
+
+    Friend ReadOnly Property RightList() As ListView
+        Get
+            Return DirListView
+        End Get
+    End Property
+
+    Friend ReadOnly Property __n9d0e5532a2b8c6f3b833c6b2() As ListView
+        Get
+            Return DirListView
+        End Get
+    End Property
+
+    Friend ReadOnly Property __na40a65c325bebb92978e5f2b() As ContextMenuStrip
+        Get
+            Return DirContextMenu
+        End Get
+    End Property
+
+    Friend ReadOnly Property __n0f942213d4579758b9976f6f() As ImageList
+        Get
+            Return DirImageList
+        End Get
+    End Property
+
+    ''' <summary>
+    ''' True while the Alt key is held; hover then leaves the selection alone.
+    ''' </summary>
+    Friend ReadOnly Property AltKeyDown() As Boolean
+        Get
+            Return (Control.ModifierKeys And Keys.Alt) = Keys.Alt
+        End Get
+    End Property
+
+    Friend Sub SetOwnerForm(ByVal frmMain As LordeTra.frmMain)
+        SetMainForm(frmMain)
+    End Sub
+
+    Friend Sub showMarked(ByVal sender As Object, ByVal e As EventArgs)
+        OnSaveClick(sender, e)
+    End Sub
+
+    Friend Sub fsCollapseLinksTree(ByVal sender As Object, ByVal e As EventArgs)
+        OnSaveClick(sender, e)
+    End Sub
+
+    Friend Sub showDescription(ByVal sender As Object, ByVal e As EventArgs)
+        OnHoverClick(sender, e)
+    End Sub
+
+#End Region
 
     Public Sub New()
         Try

@@ -29,6 +29,10 @@ Friend NotInheritable Class ViewRefresher
         End Try
     End Sub
 
+    Friend Sub Reload(ByVal SaveMatches As Boolean)
+        RebuildForCurrentView(SaveMatches)
+    End Sub
+
 #Region "View"
 
 #Region "Fill LV's"

@@ -1598,4 +1598,116 @@ Friend NotInheritable Class MainWindowHelper
 
         End Try
     End Sub
+#Region " Other Names "
+
+    ' The panels call the helpers above under their own names; each one below hands on to the
+    ' helper that does the work.
+
+    Friend Sub TrackHover(ByVal e As MouseEventArgs, ByRef e0 As MouseEventArgs, ByVal lvw As ListView, ByVal invl As ArrayList, _
+    ByRef hoverItm As ListViewItem, ByVal selItemsList As ArrayList)
+        UpdateHoverHighlight(e, e0, lvw, invl, hoverItm, selItemsList)
+    End Sub
+
+    Friend Sub mMouseMove(ByVal e As MouseEventArgs, ByRef e0 As MouseEventArgs, ByVal lvw As ListView, ByVal invl As ArrayList, _
+    ByRef hoverItm As ListViewItem, ByVal selItemsList As ArrayList)
+        UpdateHoverHighlight(e, e0, lvw, invl, hoverItm, selItemsList)
+    End Sub
+
+    Friend Sub PaintRow(ByVal e As DrawListViewSubItemEventArgs, ByVal selItemsList As ArrayList)
+        DrawItemBackground(e, selItemsList)
+    End Sub
+
+    Friend Sub Attach(ByVal hndle As IntPtr)
+        InstallMessageFilter(hndle)
+    End Sub
+
+    Friend Sub AttachList(ByVal hndle As IntPtr)
+        InstallMessageFilter(hndle)
+    End Sub
+
+    Friend Sub mMouseEnter(ByVal hndle As IntPtr)
+        InstallMessageFilter(hndle)
+    End Sub
+
+    Friend Sub SetActiveHandle(ByVal hndle As IntPtr)
+        InstallMessageFilter(hndle)
+    End Sub
+
+    Friend Sub Release()
+        RemoveMessageFilter()
+    End Sub
+
+    Friend Sub ReleaseFocus()
+        RemoveMessageFilter()
+    End Sub
+
+    Friend Sub mReset()
+        RemoveMessageFilter()
+    End Sub
+
+    Friend Sub mStop()
+        RemoveMessageFilter()
+    End Sub
+
+    Friend Sub xn(ByVal e As KeyPressEventArgs, ByVal sender As TextBox)
+        ShowListKeyPressHint(e, sender)
+    End Sub
+
+    Friend Sub xm(ByVal sender As TextBox)
+        RestoreTypedText(sender)
+    End Sub
+
+    ''' <summary>
+    ''' The pause pairs: the main window's panels are disabled (IsPaused) until the matching
+    ''' resume enables them again.
+    ''' </summary>
+    Friend Sub PauseUpdates()
+        DisableMainUi()
+    End Sub
+
+    Friend Sub SuspendUpdates()
+        DisableMainUi()
+    End Sub
+
+    Friend Sub ResumeUpdates()
+        EnableMainUi()
+    End Sub
+
+    Friend Sub BeginUpdate()
+        DisableMainUi()
+    End Sub
+
+    Friend Sub EndUpdate()
+        EnableMainUi()
+    End Sub
+
+    Friend Sub SuspendView()
+        DisableMainUi()
+    End Sub
+
+    Friend Sub ResumeView()
+        EnableMainUi()
+    End Sub
+
+    Friend Sub SuspendDrawing()
+        DisableMainUi()
+    End Sub
+
+    Friend Sub ResumeDrawing()
+        EnableMainUi()
+    End Sub
+
+    Friend Sub SetAllControls(ByVal enabled As Boolean)
+        If enabled Then EnableMainUi() Else DisableMainUi()
+    End Sub
+
+    Friend Sub SetBusy(ByVal busy As Boolean)
+        If busy Then DisableMainUi() Else EnableMainUi()
+    End Sub
+
+    Friend Sub SetLoading(ByVal loading As Boolean)
+        If loading Then DisableMainUi() Else EnableMainUi()
+    End Sub
+
+#End Region
 End Class

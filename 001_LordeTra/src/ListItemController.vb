@@ -1840,4 +1840,78 @@ Friend NotInheritable Class ListItemController
 
 #End Region
 
+#Region "Other Names"
+
+    ' The panels call the entry actions above under their own names; each one below hands on to
+    ' the action that does the work.
+
+    Friend Sub DrawListItem(ByVal e As DrawListViewItemEventArgs)
+        DrawEntry(e)
+    End Sub
+
+    Friend Sub TrackMouse(ByVal e As MouseEventArgs)
+        HandleMouseMove(e)
+    End Sub
+
+    Friend Sub LoadItem(ByVal index As Integer)
+        SelectEntry(index)
+    End Sub
+
+    Friend Sub MarkActive(ByVal index As Integer)
+        SyncSelection(index)
+    End Sub
+
+    Friend Sub OpenItem(ByVal index As Integer)
+        UpdateHierarchyFlags(index)
+    End Sub
+
+    Friend Sub ClearHover()
+        ClearHoverState()
+    End Sub
+
+    Friend Sub ade()
+        ClearHoverState()
+    End Sub
+
+    Friend Sub FadeNow()
+        ClearHoverState()
+    End Sub
+
+    Friend Sub ResetStopWatchCounter()
+        ClearHoverState()
+    End Sub
+
+    Friend Sub RenameSelected()
+        BeginRename(False)
+    End Sub
+
+    Friend Sub ShowSearchBox(ByVal isNewEntry As Boolean)
+        BeginRename(isNewEntry)
+    End Sub
+
+    Friend Sub ApplyDirectText(ByVal isNewEntry As Boolean)
+        BeginRename(isNewEntry)
+    End Sub
+
+    Friend Function IsInCurrentCollection() As Boolean
+        Return CommitRename()
+    End Function
+
+    Friend Sub RestoreMetaTitle()
+        RemoveEntry()
+    End Sub
+
+    Friend Sub DeleteSelectedLink()
+        DispatchAction()
+    End Sub
+
+    Friend Sub ShowMultiSearch()
+        AddSiblingEntry()
+    End Sub
+
+    Friend Sub ShowFrequencyList()
+        InsertChildEntry()
+    End Sub
+
+#End Region
 End Class

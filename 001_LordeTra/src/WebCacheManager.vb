@@ -2390,4 +2390,56 @@ Public NotInheritable Class WebCacheManager
 
 #End Region
 
+#Region "Other Names"
+
+    ' The panels reach this class's members under their own names; each one below hands on to the
+    ' member that does the work.
+
+    Friend Function IsAllowed(ByVal URl As String) As Boolean
+        Return CheckPageForUpdate(URl)
+    End Function
+
+    Friend Function Manage_URL_E(ByVal URl As String) As Boolean
+        Return CheckPageForUpdate(URl)
+    End Function
+
+    Friend Function ayg(ByVal URl As String) As Boolean
+        Return CheckPageForUpdate(URl)
+    End Function
+
+    Friend Function ParseHtml(ByVal html As String, ByVal fromBrowser As Boolean) As Boolean
+        Return LoadPageList(html, fromBrowser)
+    End Function
+
+    Friend Function ShowSource(ByVal html As String, ByVal fromBrowser As Boolean) As Boolean
+        Return LoadPageList(html, fromBrowser)
+    End Function
+
+    Friend Sub ayi()
+        StopBrowserNavigation()
+    End Sub
+
+    Friend Sub Gwf_StartTimer()
+        StopBrowserNavigation()
+    End Sub
+
+    Friend Property CurrentId() As Integer
+        Get
+            Return PendingRowIndex
+        End Get
+        Set(ByVal value As Integer)
+            PendingRowIndex = value
+        End Set
+    End Property
+
+    Friend Property axk() As String
+        Get
+            Return LastRefreshText
+        End Get
+        Set(ByVal value As String)
+            LastRefreshText = value
+        End Set
+    End Property
+
+#End Region
 End Class

@@ -144,4 +144,41 @@ Friend Class FileConflictDialog
     Private Sub SkipButton_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles SkipButton.Load
 
     End Sub
+#Region "Other Names"
+
+    ' The download code reaches the dialog's controls through these accessors.
+
+    Friend Function GetAlwaysCheckBox() As CheckBox
+        Return AlwaysCheckBox
+    End Function
+
+    Friend Function GetBottomSeparator() As DividerLine
+        Return BottomSeparator
+    End Function
+
+    Friend Function GetFileNameTextBox() As Label
+        Return FilenameLabel
+    End Function
+
+    Friend Function GetOverwriteSelectLabel() As Label
+        Return OverwriteSelectLabel
+    End Function
+
+    Friend Function GetOverwriteButton() As HoverButtonControl
+        Return OverwriteButton
+    End Function
+
+    Friend Function GetSuffixButton() As HoverButtonControl
+        Return SuffixButton
+    End Function
+
+    Friend Function GetSkipButton() As HoverButtonControl
+        Return SkipButton
+    End Function
+
+    Friend Sub ui(ByVal frm As LordeTra.frmMain)
+        AttachToMain(frm)
+    End Sub
+
+#End Region
 End Class

@@ -2088,4 +2088,74 @@ Friend NotInheritable Class FormStatePersistence
         End Try
     End Sub
 
+#Region "Other Names"
+
+    ' Other files name this class's tables and steps their own way; each name below is the
+    ' member declared in this class.
+
+    Friend Property beq() As OptionEntry
+        Get
+            Return _pendingValues
+        End Get
+        Set(ByVal value As OptionEntry)
+            _pendingValues = value
+        End Set
+    End Property
+    Friend Property ResultTable() As OptionEntry
+        Get
+            Return _pendingValues
+        End Get
+        Set(ByVal value As OptionEntry)
+            _pendingValues = value
+        End Set
+    End Property
+    Friend Property ber() As OptionEntry
+        Get
+            Return BackupValues
+        End Get
+        Set(ByVal value As OptionEntry)
+            BackupValues = value
+        End Set
+    End Property
+    Friend Property bem() As LayoutSchema
+        Get
+            Return CurrentSettings
+        End Get
+        Set(ByVal value As LayoutSchema)
+            CurrentSettings = value
+        End Set
+    End Property
+    Friend Property beo() As Boolean
+        Get
+            Return IsLayoutLocked
+        End Get
+        Set(ByVal value As Boolean)
+            IsLayoutLocked = value
+        End Set
+    End Property
+    Friend Sub bev()
+        RestoreSavedState()
+    End Sub
+
+    Friend Sub bex()
+        CaptureControlValues()
+    End Sub
+
+    Friend Sub beu(ByVal form As Form)
+        SaveWindowLayout(form)
+    End Sub
+
+    Friend Sub SetVisible(ByVal keepLayout As Boolean)
+        SetPanelsCollapsed(keepLayout)
+    End Sub
+
+    Friend Sub UpdateLayout(ByVal keepLayout As Boolean)
+        SetPanelsCollapsed(keepLayout)
+    End Sub
+
+    Friend Sub bet(ByVal keepLayout As Boolean)
+        SetPanelsCollapsed(keepLayout)
+    End Sub
+
+#End Region
 End Class

@@ -162,4 +162,52 @@ Friend NotInheritable Class RenameFilePanel
     End Sub
 #End Region
 
+#Region "Other Names"
+
+    ' Other files name this panel's parts their own way. The panel has one text box, which the
+    ' title, address and note names all mean.
+
+    Friend Property Renamer() As ItemRenamer
+        Get
+            Return _resultsView
+        End Get
+        Set(ByVal value As ItemRenamer)
+            _resultsView = value
+        End Set
+    End Property
+    Friend ReadOnly Property _gtbReplaceThis() As TextBox
+        Get
+            Return RenameTextBox
+        End Get
+    End Property
+
+    Friend ReadOnly Property TitleTextBox() As TextBox
+        Get
+            Return RenameTextBox
+        End Get
+    End Property
+
+    Friend ReadOnly Property UrlTextBox() As TextBox
+        Get
+            Return RenameTextBox
+        End Get
+    End Property
+
+    Friend ReadOnly Property NoteTextBox() As TextBox
+        Get
+            Return RenameTextBox
+        End Get
+    End Property
+
+    Friend ReadOnly Property _btnCancel() As HoverButtonControl
+        Get
+            Return CancelButton
+        End Get
+    End Property
+
+    Friend Sub pp(ByVal Owner As LordeTra.frmMain)
+        SetParentForm(Owner)
+    End Sub
+
+#End Region
 End Class

@@ -565,4 +565,15 @@ Public NotInheritable Class AssociationRegistry
         End Try
     End Sub
 
+#Region "Other Names"
+
+    Friend Function FindPrograms(ByVal ext As String, ByVal e As FileAssociation) As FileAssociation
+        Return LoadProgramList(ext, e)
+    End Function
+
+    Friend Function bkv(ByVal appn As String, ByRef DefaultValueName As String) As String
+        Return ReadDefaultProgram(appn, DefaultValueName)
+    End Function
+
+#End Region
 End Class

@@ -1616,4 +1616,35 @@ Public NotInheritable Class BookmarkBrowser
         End Try
     End Sub
 
+#Region "Other Names"
+
+    ' Other files reach the two lists of this panel under their own names: the entry names
+    ' below mean lvw_bookmarks, whose rows carry the entry keys, and GetTopicListView means
+    ' lvwTopic.
+
+    Friend ReadOnly Property lvw() As HitTestFilteredListView
+        Get
+            Return lvw_bookmarks
+        End Get
+    End Property
+
+    Friend ReadOnly Property FileList() As HitTestFilteredListView
+        Get
+            Return lvw_bookmarks
+        End Get
+    End Property
+
+    Friend Function GetTopicList() As HitTestFilteredListView
+        Return lvw_bookmarks
+    End Function
+
+    Friend Function GetTopicListView() As HitTestFilteredListView
+        Return lvwTopic
+    End Function
+
+    Friend Sub Reset()
+        ClearSelectionStates()
+    End Sub
+
+#End Region
 End Class

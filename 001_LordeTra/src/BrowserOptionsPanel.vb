@@ -71,4 +71,11 @@ Public NotInheritable Class BrowserOptionsPanel
 
 #End Region
 
+#Region "Other Names"
+
+    Friend Function GetHomepageBox() As TextBox
+        Return txt_Homepage
+    End Function
+
+#End Region
 End Class

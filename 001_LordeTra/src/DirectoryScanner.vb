@@ -1622,4 +1622,23 @@ Friend NotInheritable Class DirectoryScanner
 
     End Function
 
+#Region "Other Names"
+
+    ''' <summary>
+    ''' The word indexer reads the changed and vanished file records under this name.
+    ''' </summary>
+    Friend Property ExcludedWords() As FileUndoSchema
+        Get
+            Return PendingList
+        End Get
+        Set(ByVal value As FileUndoSchema)
+            PendingList = value
+        End Set
+    End Property
+
+    Friend Function aau(ByVal extension As String) As Boolean
+        Return IsExtensionListed(extension)
+    End Function
+
+#End Region
 End Class

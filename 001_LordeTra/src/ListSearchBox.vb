@@ -130,4 +130,11 @@ Friend NotInheritable Class ListSearchBox
 
 #End Region
 
+#Region "Other Names"
+
+    Friend Sub ShowFindPanel()
+        ShowSearchBox()
+    End Sub
+
+#End Region
 End Class

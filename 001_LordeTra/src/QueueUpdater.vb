@@ -805,4 +805,17 @@ Friend NotInheritable Class QueueUpdater
 
 #End Region
 
+#Region "Other Names"
+
+    ' Both names log the pending rows: LogList rows are copied into RecentList.
+
+    Friend Sub acx()
+        CopyPendingRows()
+    End Sub
+
+    Friend Sub Flush()
+        CopyPendingRows()
+    End Sub
+
+#End Region
 End Class

@@ -809,4 +809,24 @@ Friend NotInheritable Class ResultsListController
 
     End Sub
 
+#Region "Other Names"
+
+    ''' <summary>
+    ''' Set by the result loader when a listed file has an extension from FavoriteList.
+    ''' </summary>
+    Friend HasPictures As Boolean = False
+
+    Friend Sub SelectAll()
+        SelectAllItems()
+    End Sub
+
+    Friend Sub CaptureSelection()
+        SelectAllItems()
+    End Sub
+
+    Friend Sub Suspend()
+        _suspended = True
+    End Sub
+
+#End Region
 End Class

@@ -1635,4 +1635,17 @@ Public NotInheritable Class ScrapeWorker
         End Try
     End Sub
 
+#Region "Other Names"
+
+    ' The find boxes start a word search under these names.
+
+    Friend Sub Find(ByVal searchText As String)
+        LoadSelectedItems(searchText)
+    End Sub
+
+    Friend Sub FindText(ByVal searchText As String)
+        LoadSelectedItems(searchText)
+    End Sub
+
+#End Region
 End Class

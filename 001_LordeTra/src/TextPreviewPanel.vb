@@ -198,4 +198,40 @@ Public NotInheritable Class TextPreviewPanel
 
 #End Region
 
+#Region "Other Names"
+
+    ' The result list clears the file details and the find panel writes the line number
+    ' through these names.
+
+    Friend ReadOnly Property cmb_Lines() As Label
+        Get
+            Return LineNumberLabel
+        End Get
+    End Property
+
+    Friend ReadOnly Property txtH1() As Label
+        Get
+            Return FileLabel
+        End Get
+    End Property
+
+    Friend ReadOnly Property txtH2() As Label
+        Get
+            Return PathLabel
+        End Get
+    End Property
+
+    Friend ReadOnly Property txtWordCount() As Label
+        Get
+            Return SizeLabel
+        End Get
+    End Property
+
+    Friend ReadOnly Property txtKeyword() As Label
+        Get
+            Return DateLabel
+        End Get
+    End Property
+
+#End Region
 End Class

@@ -1055,4 +1055,50 @@ Public NotInheritable Class WebLinksControl
         End Try
     End Sub
 
+#Region "Other Names"
+
+    ' Other files name this control's state and list their own way; each name below is the
+    ' field or control declared here.
+
+    Friend Property BusyText() As String
+        Get
+            Return PendingStatus
+        End Get
+        Set(ByVal value As String)
+            PendingStatus = value
+        End Set
+    End Property
+    Friend Property HasSelection() As Boolean
+        Get
+            Return UseFixedUrl
+        End Get
+        Set(ByVal value As Boolean)
+            UseFixedUrl = value
+        End Set
+    End Property
+    Friend Property IsUrlMode() As Boolean
+        Get
+            Return UseFixedUrl
+        End Get
+        Set(ByVal value As Boolean)
+            UseFixedUrl = value
+        End Set
+    End Property
+    Friend Property SelectedUrl() As String
+        Get
+            Return FixedUrl
+        End Get
+        Set(ByVal value As String)
+            FixedUrl = value
+        End Set
+    End Property
+    Friend Function GetLinkList() As HitTestFilteredListView
+        Return lvw
+    End Function
+
+    Friend Function __n2aa48998eb945ccff9e06b8e() As HitTestFilteredListView
+        Return lvw
+    End Function
+
+#End Region
 End Class

@@ -186,4 +186,88 @@ Friend NotInheritable Class StatusOverlay
         End Try
     End Sub
 
+#Region "Other Names"
+
+    ' The download and save code drive this overlay through these names; each is the field or
+    ' control declared here.
+
+    Friend Property ProgressStatus() As Integer
+        Get
+            Return _progressValue
+        End Get
+        Set(ByVal value As Integer)
+            _progressValue = value
+        End Set
+    End Property
+    Friend Property ProgressType() As String
+        Get
+            Return _headerText
+        End Get
+        Set(ByVal value As String)
+            _headerText = value
+        End Set
+    End Property
+    Friend Property ProgressItem() As String
+        Get
+            Return _detailText
+        End Get
+        Set(ByVal value As String)
+            _detailText = value
+        End Set
+    End Property
+    Friend Property StopProgress() As Boolean
+        Get
+            Return _isCancelled
+        End Get
+        Set(ByVal value As Boolean)
+            _isCancelled = value
+        End Set
+    End Property
+    Friend ReadOnly Property ProgressBar() As ProgressBar
+        Get
+            Return StatusBar
+        End Get
+    End Property
+
+    Friend ReadOnly Property lblDescription() As Label
+        Get
+            Return StatusLabel
+        End Get
+    End Property
+
+    Friend ReadOnly Property LblItem() As Label
+        Get
+            Return FileLabel
+        End Get
+    End Property
+
+    Friend ReadOnly Property ctl__TextBoxButton1() As HoverButtonControl
+        Get
+            Return CancelButton
+        End Get
+    End Property
+
+    Friend ReadOnly Property btn_Down() As HoverButtonControl
+        Get
+            Return CancelButton
+        End Get
+    End Property
+
+    Friend Function ProgressGroup() As ProgressBar
+        Return StatusBar
+    End Function
+
+    Friend Sub InitProgressbar()
+        ResetOverlay()
+    End Sub
+
+    Friend Sub DoProgressByItem()
+        RevealOverlay()
+    End Sub
+
+    Friend Sub [to](ByVal frmInstance As LordeTra.frmMain)
+        AttachTo(frmInstance)
+    End Sub
+
+#End Region
 End Class

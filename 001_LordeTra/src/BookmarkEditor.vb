@@ -112,72 +112,63 @@ Public NotInheritable Class BookmarkEditor
 
             If MyParent.ResumeBox.m_lv_SubBooked.SelectedItems.Count > 0 Then
                 strSubTopic = MyParent.ResumeBox.m_lv_SubBooked.SelectedItems(0).Text
-                MyParent.Session2.htx_dbBookMark.SqlFilter.SelectRecord(strSubTopic)
-                strSubTopic = MyParent.Session2.htx_dbBookMark.DBA_i10_GetNullData(2)
+                MyParent.Session2.ItemList.Cursors.eau(strSubTopic)
+                strSubTopic = MyParent.Session2.ItemList.GetValue(2)
             End If
 
 
             ' The flag picks between a new row and an edit. A new main-topic row gets column 0
-            ' from i00_GetHighestValue. An edit reuses the existing row matched below.
+            ' from NextItemId. An edit reuses the existing row matched below.
             If Not MyParent.ResumeBox.bln_WithOut_SubTopic Then
                 'FIRST COLUMN
-                MyParent.Session2.HTA_dbTbl_MainTopic.RowEditor.DBA_i10_GetInitialize()
+                MyParent.Session2.ItemList.Counters.dut()
                 Dim i00_ReplacerX As Integer = 0
-                For iX As Integer = 0 To MyParent.Session2.HTA_dbTbl_MainTopic.DBA_GetRowCount() - 1
-                    MyParent.Session2.HTA_dbTbl_MainTopic.DBA_SetCurrentRow(iX)
-                    If MyParent.Session2.HTA_dbTbl_MainTopic.DBA_i10_GetNullData(0) <> String.Empty Then
-                        If CInt(MyParent.Session2.HTA_dbTbl_MainTopic.DBA_i10_GetNullData(0)) > i00_ReplacerX Then
-                            i00_ReplacerX = CInt(MyParent.Session2.HTA_dbTbl_MainTopic.DBA_i10_GetNullData(0))
+                For iX As Integer = 0 To MyParent.Session2.ItemList.GetCursor() - 1
+                    MyParent.Session2.ItemList.SelectRecord(iX)
+                    If MyParent.Session2.ItemList.GetValue(0) <> String.Empty Then
+                        If CInt(MyParent.Session2.ItemList.GetValue(0)) > i00_ReplacerX Then
+                            i00_ReplacerX = CInt(MyParent.Session2.ItemList.GetValue(0))
 
                         End If
                     End If
                 Next iX
-                MyParent.Session2.HTA_dbTbl_MainTopic.DBA_i10_ColumNull(0, MyParent.Session2.i00_GetHighestValue(MyParent.Session2.HTA_dbTbl_MainTopic))
+                MyParent.Session2.ItemList.SetValue(0, MyParent.Session2.NextItemId(MyParent.Session2.ItemList))
             Else
-                For zx As Integer = 0 To MyParent.Session2.HTA_dbTbl_MainTopic.DBA_GetRowCount() - 1
-                    MyParent.Session2.HTA_dbTbl_MainTopic.DBA_SetCurrentRow(zx)
+                For zx As Integer = 0 To MyParent.Session2.ItemList.GetCursor() - 1
+                    MyParent.Session2.ItemList.SelectRecord(zx)
                     ' The row to edit is found by matching column 0 against the hidden lbl_Key
                     ' text.
-                    If MyParent.Session2.HTA_dbTbl_MainTopic.DBA_i10_GetNullData(0) = lbl_Key.Text Then
+                    If MyParent.Session2.ItemList.GetValue(0) = lbl_Key.Text Then
                         Exit For
                     End If
                 Next zx
             End If
 
             ' 0 keyPrimary
-            MyParent.Session2.HTA_dbTbl_MainTopic.DBA_i10_ColumNull(2, txt_Description.Text)
-            MyParent.Session2.HTA_dbTbl_MainTopic.DBA_i10_ColumNull(1, m_Address)
-            MyParent.Session2.HTA_dbTbl_MainTopic.DBA_i10_ColumNull(3, AppSettings.CheckMode.Manual.ToString)
+            MyParent.Session2.ItemList.SetValue(2, txt_Description.Text)
+            MyParent.Session2.ItemList.SetValue(1, m_Address)
+            MyParent.Session2.ItemList.SetValue(3, AppSettings.CheckMode.Manual.ToString)
             ' cbx_Topic's selected index is used to read ResumeBox.lv_MainTopic, so both must list
             ' topics in the same order. With nothing selected the index is -1, the lookup throws,
             ' and the outer Catch ends the save with no message.
-            MyParent.Session2.HTA_dbTbl_MainTopic.DBA_i10_ColumNull(9, MyParent.ResumeBox.lv_MainTopic.Items(cbx_Topic.SelectedIndex).Text)
+            MyParent.Session2.ItemList.SetValue(9, MyParent.ResumeBox.lv_MainTopic.Items(cbx_Topic.SelectedIndex).Text)
             If Not Str_I_Address_IsRd Then
-                MyParent.Session2.HTA_dbTbl_MainTopic.DBA_i10_ColumNull(15, "No")
+                MyParent.Session2.ItemList.SetValue(15, "No")
             Else
-                MyParent.Session2.HTA_dbTbl_MainTopic.DBA_i10_ColumNull(15, String.Empty)
+                MyParent.Session2.ItemList.SetValue(15, String.Empty)
             End If
 
             If Not MyParent.ResumeBox.bln_WithOut_SubTopic Then
-                MyParent.Session2.hTX_dbTbl_BackCollection.RowEditor.DBA_i10_GetInitialize()
-                ' Column 0 is read after it was set above, so the back-collection row shares the
-                ' main-topic key. Each appended row adds one Initial entry to both
+                MyParent.Session2.ItemView.Counters.dut()
+                ' Column 0 is read after it was set above, so the ItemView row shares the
+                ' item key. Each appended row adds one Initial entry to both
                 ' i00_CollectionKey and i00_HistoryKey.
-                MyParent.Session2.hTX_dbTbl_BackCollection.DBA_i10_ColumNull(0, MyParent.Session2.HTA_dbTbl_MainTopic.DBA_i10_GetNullData(0))
+                MyParent.Session2.ItemView.SetValue(0, MyParent.Session2.ItemList.GetValue(0))
                 MyParent.ResumeBox.i00_CollectionKey.Add(AppSettings.ItemState.Initial)
                 MyParent.ResumeBox.i00_HistoryKey.Add(AppSettings.ItemState.Initial)
-                MyParent.Session2.hTX_dbTbl_BackCollection.Adapter.DBA_i10_Append()
-                MyParent.Session2.hTX_dbTbl_BackCollection.Adapter.ht_Update()
             End If
-            MyParent.Session2.hTX_dbTbl_BackCollection.DataGridX.ht_TableStyle()
-            MyParent.Session2.hTX_dbTbl_BackCollection.DataGridX.ht_ColWidth(0, 20)
-            MyParent.Session2.hTX_dbTbl_BackCollection.DataGridX.ht_CursorSet()
-            MyParent.Session2.hTX_dbTbl_BackCollection.DataGridX.ht_ColumnForHide()
-
-            MyParent.Session2.HTA_dbTbl_MainTopic.DataGridX.ht_TableStyle()
-            MyParent.Session2.HTA_dbTbl_MainTopic.DataGridX.ht_ColWidth(0, 20)
-            MyParent.Session2.HTA_dbTbl_MainTopic.DataGridX.ht_CursorSet()
-            MyParent.Session2.HTA_dbTbl_MainTopic.DataGridX.ht_ColumnForHide()
+            ' The item list on ResumeBox is bound to ItemView and is redrawn from it.
+            MyParent.Session2.ItemView.Buffers.eaa()
             If MyParent.ResultTabs.SelectedIndex = 1 Then
                 ' Items(0) is the default topic, so RedirectBox.lv_MainTopic needs at least one
                 ' item. Otherwise the outer Catch ends the save.
@@ -187,29 +178,29 @@ Public NotInheritable Class BookmarkEditor
                 End If
                 If MyParent.RedirectBox.m_lv_SubBooked.SelectedItems.Count > 0 Then
                     Dim strSub As String = MyParent.RedirectBox.m_lv_SubBooked.SelectedItems.Item(0).Text
-                    MyParent.Session2.HTC_dbSubTopic.SqlFilter.SelectRecord(strSub)
-                    Dim iRowSub As Integer = MyParent.Session2.HTC_dbSubTopic.DBA_PositionRow()
-                    MyParent.Session2.HTC_dbSubTopic.DBA_SetCurrentRow(iRowSub)
-                    MyParent.Session2.HTC_dbSubTopic.DBA_i10_ColumNull(8, StringTable.GetString(-1894315948))
-                    MyParent.Session2.SQLValue_CreateSubTopic(strTopic)
+                    MyParent.Session2.EntryList.Cursors.eau(strSub)
+                    Dim iRowSub As Integer = MyParent.Session2.EntryList.GetRecordIndex()
+                    MyParent.Session2.EntryList.SelectRecord(iRowSub)
+                    MyParent.Session2.EntryList.SetValue(8, StringTable.GetString(-1894315948))
+                    MyParent.Session2.FilterEntriesByName(strTopic)
 
                 End If
             End If
-            MyParent.Session2.Sql_SubTopic_READ()
-            MyParent.Session2.SqlReadWeb_Topic()
+            MyParent.Session2.SaveItemAndTopicLists()
+            MyParent.Session2.SaveEntryLists()
             If MyParent.ResumeBox.lv_MainTopic.SelectedItems.Count > 0 Then
-                Call MyParent.Session2.SQLValue_SelectTopic(MyParent.ResumeBox.lv_MainTopic.SelectedItems(0).Text)
+                Call MyParent.Session2.FilterEntriesByTopic(MyParent.ResumeBox.lv_MainTopic.SelectedItems(0).Text)
             Else
                 ' With no topic selected, "0" is passed as the topic.
-                Call MyParent.Session2.SQLValue_SelectTopic(CStr(0))
+                Call MyParent.Session2.FilterEntriesByTopic(CStr(0))
             End If
 
             ' After the lists are re-read, the first entry whose description matches is selected.
             ' With duplicate descriptions only the first one is selected.
-            If MyParent.Session2.htx_dbBookMark.DBA_PositionRow() > -1 Then
+            If MyParent.Session2.ItemList.GetRecordIndex() > -1 Then
                 For k1 = 0 To MyParent.ResumeBox.m_lv_SubBooked.Items.Count - 1
-                    MyParent.Session2.htx_dbBookMark.SqlFilter.SelectRecord(MyParent.ResumeBox.m_lv_SubBooked.Items(k1).Text)
-                    If MyParent.Session2.htx_dbBookMark.DBA_i10_GetNullData(2) = txt_Description.Text Then
+                    MyParent.Session2.ItemList.Cursors.eau(MyParent.ResumeBox.m_lv_SubBooked.Items(k1).Text)
+                    If MyParent.Session2.ItemList.GetValue(2) = txt_Description.Text Then
                         If k1 < MyParent.ResumeBox.m_lv_SubBooked.Items.Count Then
                             MyParent.ResumeBox.m_lv_SubBooked.Items(k1).Selected = True
                             MyParent.ResumeBox.m_lv_SubBooked.Items(k1).EnsureVisible()

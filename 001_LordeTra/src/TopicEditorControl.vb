@@ -50,20 +50,20 @@ Public NotInheritable Class TopicEditorControl
     Private Sub cmd_SaveIt_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles cmd_SaveIt.Click
 
         ' These defaults match tab 0, so any tab index other than 1 saves into the web lists.
-        Dim feedEntries As FeedEntry = frmMain_Link.Session2.Tvt_WebEntries
-        Dim tov As TopicSubscription = frmMain_Link.Session2.Tvt_WebTopics
+        Dim feedEntries As FeedEntry = frmMain_Link.Session2.ItemList
+        Dim tov As TopicSubscription = frmMain_Link.Session2.TopicList
         Dim tcc As BookmarkBrowser = frmMain_Link.ResumeBox
         Dim boolIsHTML As Boolean = False
 
 
         Select Case frmMain_Link.ResultTabs.SelectedIndex
             Case 0
-                feedEntries = frmMain_Link.Session2.Tvt_WebEntries
-                tov = frmMain_Link.Session2.Tvt_WebTopics
+                feedEntries = frmMain_Link.Session2.ItemList
+                tov = frmMain_Link.Session2.TopicList
                 tcc = frmMain_Link.ResumeBox
             Case 1
-                feedEntries = frmMain_Link.Session2.Tvt_HTMLEntries
-                tov = frmMain_Link.Session2.Tvt_HTMLTopics
+                feedEntries = frmMain_Link.Session2.EntryList
+                tov = frmMain_Link.Session2.SubtopicList
                 tcc = frmMain_Link.RedirectBox
                 boolIsHTML = True
         End Select
@@ -102,10 +102,10 @@ Public NotInheritable Class TopicEditorControl
                 tov.Counters.Clear()
 
                 If frmMain_Link.ResultTabs.SelectedIndex = 0 Then
-                    tov.SetValue(0, frmMain_Link.Session2.NewListBaseItem_GetNewItem(frmMain_Link.Session2.Tvt_WebTopics))
+                    tov.SetValue(0, frmMain_Link.Session2.NextTopicId(frmMain_Link.Session2.TopicList))
                     str_TheOldListBaseItem = tov.GetValue(0)
                 ElseIf frmMain_Link.ResultTabs.SelectedIndex = 1 Then
-                    tov.SetValue(0, frmMain_Link.Session2.NewListBaseItem_GetNewItem(frmMain_Link.Session2.Tvt_HTMLTopics))
+                    tov.SetValue(0, frmMain_Link.Session2.NextTopicId(frmMain_Link.Session2.SubtopicList))
                     str_TheOldListBaseItem = tov.GetValue(0)
                 End If
             Else
@@ -120,8 +120,8 @@ Public NotInheritable Class TopicEditorControl
 
             ' The topic is saved and the index refreshed before the list is cleared and the helper
             ' entries are scanned.
-            frmMain_Link.Session2.SaveTheTvt_UseSaveDialog()
-            frmMain_Link.Session2.RefreshTvtIDX()
+            frmMain_Link.Session2.SaveAll()
+            frmMain_Link.Session2.LoadAllViews()
 
             tcc.GetTopicListView().Items.Clear()
 
@@ -144,12 +144,12 @@ Public NotInheritable Class TopicEditorControl
                     Next int_OtherLBI
 
                     If Not dbl_FoundLBI Then
-                        frmMain_Link.Session2.Tvt_HTMLEntries.Counters.Clear()
-                        frmMain_Link.Session2.Tvt_HTMLEntries.SetValue(2, "")
-                        frmMain_Link.Session2.Tvt_HTMLEntries.SetValue(0, frmMain_Link.Session2.NewListBaseItem_GetNewItem(frmMain_Link.Session2.Tvt_HTMLEntries))
-                        frmMain_Link.Session2.Tvt_HTMLEntries.SetValue(9, str_TheOldListBaseItem)
-                        frmMain_Link.Session2.Tvt_HTMLEntries.SetValue(11, "")
-                        frmMain_Link.Session2.Tvt_HTMLEntries.SetValue(13, "atpNTR")
+                        frmMain_Link.Session2.EntryList.Counters.Clear()
+                        frmMain_Link.Session2.EntryList.SetValue(2, "")
+                        frmMain_Link.Session2.EntryList.SetValue(0, frmMain_Link.Session2.NextItemId(frmMain_Link.Session2.EntryList))
+                        frmMain_Link.Session2.EntryList.SetValue(9, str_TheOldListBaseItem)
+                        frmMain_Link.Session2.EntryList.SetValue(11, "")
+                        frmMain_Link.Session2.EntryList.SetValue(13, "atpNTR")
                     End If
 
                     dbl_FoundLBI = False
@@ -164,12 +164,12 @@ Public NotInheritable Class TopicEditorControl
                     Next int_SecondLBI
 
                     If Not dbl_FoundLBI Then
-                        frmMain_Link.Session2.Tvt_HTMLEntries.Counters.Clear()
-                        frmMain_Link.Session2.Tvt_HTMLEntries.SetValue(2, "")
-                        frmMain_Link.Session2.Tvt_HTMLEntries.SetValue(0, frmMain_Link.Session2.NewListBaseItem_GetNewItem(frmMain_Link.Session2.Tvt_HTMLEntries))
-                        frmMain_Link.Session2.Tvt_HTMLEntries.SetValue(9, str_TheOldListBaseItem)
-                        frmMain_Link.Session2.Tvt_HTMLEntries.SetValue(11, "")
-                        frmMain_Link.Session2.Tvt_HTMLEntries.SetValue(13, "")
+                        frmMain_Link.Session2.EntryList.Counters.Clear()
+                        frmMain_Link.Session2.EntryList.SetValue(2, "")
+                        frmMain_Link.Session2.EntryList.SetValue(0, frmMain_Link.Session2.NextItemId(frmMain_Link.Session2.EntryList))
+                        frmMain_Link.Session2.EntryList.SetValue(9, str_TheOldListBaseItem)
+                        frmMain_Link.Session2.EntryList.SetValue(11, "")
+                        frmMain_Link.Session2.EntryList.SetValue(13, "")
                     End If
 
                     dbl_FoundLBI = False
@@ -184,18 +184,18 @@ Public NotInheritable Class TopicEditorControl
                     Next int_ThirdLBI
 
                     If Not dbl_FoundLBI Then
-                        frmMain_Link.Session2.Tvt_HTMLEntries.Counters.Clear()
-                        frmMain_Link.Session2.Tvt_HTMLEntries.SetValue(2, "")
-                        frmMain_Link.Session2.Tvt_HTMLEntries.SetValue(0, frmMain_Link.Session2.NewListBaseItem_GetNewItem(frmMain_Link.Session2.Tvt_HTMLEntries))
-                        frmMain_Link.Session2.Tvt_HTMLEntries.SetValue(9, str_TheOldListBaseItem)
-                        frmMain_Link.Session2.Tvt_HTMLEntries.SetValue(11, "")
-                        frmMain_Link.Session2.Tvt_HTMLEntries.SetValue(13, "")
+                        frmMain_Link.Session2.EntryList.Counters.Clear()
+                        frmMain_Link.Session2.EntryList.SetValue(2, "")
+                        frmMain_Link.Session2.EntryList.SetValue(0, frmMain_Link.Session2.NextItemId(frmMain_Link.Session2.EntryList))
+                        frmMain_Link.Session2.EntryList.SetValue(9, str_TheOldListBaseItem)
+                        frmMain_Link.Session2.EntryList.SetValue(11, "")
+                        frmMain_Link.Session2.EntryList.SetValue(13, "")
                     End If
 
             End Select
 
             ' This second save writes out any helper entries added above.
-            frmMain_Link.Session2.SaveTheTvt()
+            frmMain_Link.Session2.SaveAll()
 
             If _isEditMode Then
 

@@ -107,6 +107,11 @@ Friend NotInheritable Class ProjectController
     ''' </summary>
     Friend LastCleanupDate As DateTime = "1/1/1801"
     Friend LastRefreshDate As DateTime = "1/1/1801"
+    ''' <summary>
+    ''' First and last day of the internet restriction, kept with the window options.
+    ''' </summary>
+    Friend bdd As DateTime
+    Friend bde As DateTime
 
 #End Region
 
@@ -707,6 +712,98 @@ Friend NotInheritable Class ProjectController
             CurrentFolder = value
         End Set
     End Property
+
+    Friend Property EmailCore() As MailSchema
+        Get
+            Return ScheduleEntries
+        End Get
+        Set(ByVal value As MailSchema)
+            ScheduleEntries = value
+        End Set
+    End Property
+    Friend Property DetailTable() As MailSchema
+        Get
+            Return ScheduleEntries
+        End Get
+        Set(ByVal value As MailSchema)
+            ScheduleEntries = value
+        End Set
+    End Property
+    Friend Property ReadBaseTable() As FeedItemSchema
+        Get
+            Return ConfigStore
+        End Get
+        Set(ByVal value As FeedItemSchema)
+            ConfigStore = value
+        End Set
+    End Property
+    Friend Property ActivityTable() As FileUndoSchema
+        Get
+            Return FileList
+        End Get
+        Set(ByVal value As FileUndoSchema)
+            FileList = value
+        End Set
+    End Property
+    Friend Property bstList() As WordLookupTable
+        Get
+            Return SearchIndex
+        End Get
+        Set(ByVal value As WordLookupTable)
+            SearchIndex = value
+        End Set
+    End Property
+    Friend Property topicsTb() As TopicSubscription
+        Get
+            Return TopicList
+        End Get
+        Set(ByVal value As TopicSubscription)
+            TopicList = value
+        End Set
+    End Property
+    Friend Property alertsTb() As TopicSubscription
+        Get
+            Return SubtopicList
+        End Get
+        Set(ByVal value As TopicSubscription)
+            SubtopicList = value
+        End Set
+    End Property
+    Friend Property IndexEntry() As FeedEntry
+        Get
+            Return ItemList
+        End Get
+        Set(ByVal value As FeedEntry)
+            ItemList = value
+        End Set
+    End Property
+    Friend Property IndexTable() As ScoopTable
+        Get
+            Return ReportList
+        End Get
+        Set(ByVal value As ScoopTable)
+            ReportList = value
+        End Set
+    End Property
+    Friend Property SearchEntry() As FeedEntry
+        Get
+            Return EntryList
+        End Get
+        Set(ByVal value As FeedEntry)
+            EntryList = value
+        End Set
+    End Property
+    Friend Property SearchTable() As ScoopTable
+        Get
+            Return ReportCache
+        End Get
+        Set(ByVal value As ScoopTable)
+            ReportCache = value
+        End Set
+    End Property
+    Friend Sub RefreshImages(ByVal restoreSelection As Boolean)
+        RefreshItemView(restoreSelection)
+    End Sub
 
     ''' <summary>
     ''' The one-argument form is InitSearchIndex, the bare form RebuildDocumentLists; with a file

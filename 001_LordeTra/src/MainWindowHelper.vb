@@ -1709,5 +1709,53 @@ Friend NotInheritable Class MainWindowHelper
         If loading Then DisableMainUi() Else EnableMainUi()
     End Sub
 
+    ''' <summary>
+    ''' An editor panel shown over the lists keeps the main window disabled until it is hidden
+    ''' again; these are the names the panels use for the two steps.
+    ''' </summary>
+    Friend Sub HideView()
+        DisableMainUi()
+    End Sub
+
+    Friend Sub HideOverlays()
+        DisableMainUi()
+    End Sub
+
+    Friend Sub StartEditing()
+        DisableMainUi()
+    End Sub
+
+    Friend Sub ShowView()
+        EnableMainUi()
+    End Sub
+
+    Friend Sub Restore()
+        EnableMainUi()
+    End Sub
+
+    Friend Sub ya()
+        EnableMainUi()
+    End Sub
+
+    Friend Sub SetToolBarButtonImages()
+        EnableMainUi()
+    End Sub
+
+    Friend Sub xs()
+        RemoveMessageFilter()
+    End Sub
+
+    Friend Sub yf()
+        RemoveMessageFilter()
+    End Sub
+
+    Friend Sub ClearHighlight()
+        DisableHighlightMode()
+    End Sub
+
+    Friend Sub HideToolTip()
+        mf.ToolTipHelper.Active = False
+    End Sub
+
 #End Region
 End Class

@@ -801,6 +801,22 @@ Friend NotInheritable Class ProjectController
             ReportCache = value
         End Set
     End Property
+    Friend Property Actions() As UndoActionSchema
+        Get
+            Return RecentList
+        End Get
+        Set(ByVal value As UndoActionSchema)
+            RecentList = value
+        End Set
+    End Property
+    Friend Property SavedPages() As UndoActionSchema
+        Get
+            Return LogList
+        End Get
+        Set(ByVal value As UndoActionSchema)
+            LogList = value
+        End Set
+    End Property
     Friend Sub RefreshImages(ByVal restoreSelection As Boolean)
         RefreshItemView(restoreSelection)
     End Sub

@@ -1617,6 +1617,10 @@ Friend NotInheritable Class MainWindowHelper
         DrawItemBackground(e, selItemsList)
     End Sub
 
+    Friend Sub mMouseMove(ByVal e As DrawListViewSubItemEventArgs, ByVal selItemsList As ArrayList)
+        DrawItemBackground(e, selItemsList)
+    End Sub
+
     Friend Sub Attach(ByVal hndle As IntPtr)
         InstallMessageFilter(hndle)
     End Sub
@@ -1651,6 +1655,10 @@ Friend NotInheritable Class MainWindowHelper
 
     Friend Sub xn(ByVal e As KeyPressEventArgs, ByVal sender As TextBox)
         ShowListKeyPressHint(e, sender)
+    End Sub
+
+    Friend Sub xn()
+        OpenSupportPage()
     End Sub
 
     Friend Sub xm(ByVal sender As TextBox)

@@ -2415,11 +2415,23 @@ Public NotInheritable Class WebCacheManager
         Return LoadPageList(html, fromBrowser)
     End Function
 
+    Friend Sub LoadEntry(ByVal Name As String, ByVal forceRefresh As Boolean)
+        RebuildItemList(Name, forceRefresh)
+    End Sub
+
+    Friend Sub Navigate(ByVal Name As String, ByVal forceRefresh As Boolean)
+        RebuildItemList(Name, forceRefresh)
+    End Sub
+
     Friend Sub ayi()
         StopBrowserNavigation()
     End Sub
 
     Friend Sub Gwf_StartTimer()
+        StopBrowserNavigation()
+    End Sub
+
+    Friend Sub ResetStopWatchCounter()
         StopBrowserNavigation()
     End Sub
 

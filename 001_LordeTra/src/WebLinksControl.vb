@@ -1100,5 +1100,65 @@ Public NotInheritable Class WebLinksControl
         Return lvw
     End Function
 
+
+    ' The main form reaches this control as AgentBox and CertificateList; the loaders name its
+    ' row states, lookup and list their own way.
+
+    Friend Property RowStates() As ArrayList
+        Get
+            Return alLink
+        End Get
+        Set(ByVal value As ArrayList)
+            alLink = value
+        End Set
+    End Property
+    Friend Property SavedStates() As ArrayList
+        Get
+            Return PendingItems
+        End Get
+        Set(ByVal value As ArrayList)
+            PendingItems = value
+        End Set
+    End Property
+    Friend Property RowLookup() As Hashtable
+        Get
+            Return SelectedIndexMap
+        End Get
+        Set(ByVal value As Hashtable)
+            SelectedIndexMap = value
+        End Set
+    End Property
+    Friend Property IsRefreshPending() As Boolean
+        Get
+            Return IsRefreshing
+        End Get
+        Set(ByVal value As Boolean)
+            IsRefreshing = value
+        End Set
+    End Property
+    Friend Property SelectedRow() As Integer
+        Get
+            Return LastSelectedIndex
+        End Get
+        Set(ByVal value As Integer)
+            LastSelectedIndex = value
+        End Set
+    End Property
+    Friend ReadOnly Property ResultList() As HitTestFilteredListView
+        Get
+            Return lvw
+        End Get
+    End Property
+
+    Friend ReadOnly Property ItemsList() As HitTestFilteredListView
+        Get
+            Return lvw
+        End Get
+    End Property
+
+    Friend Sub dbx(ByVal sender As Object, ByVal e As System.EventArgs)
+        OnResized(sender, e)
+    End Sub
+
 #End Region
 End Class

@@ -1765,5 +1765,21 @@ Friend NotInheritable Class MainWindowHelper
         mf.ToolTipHelper.Active = False
     End Sub
 
+    Friend Sub SetResultsAvailable(ByVal one As Boolean)
+        SetSearchControlsEnabled(one)
+    End Sub
+
+    ''' <summary>
+    ''' The rename editor stores the full name here, so RestoreTypedText puts it back.
+    ''' </summary>
+    Friend Property EditText() As String
+        Get
+            Return LastTypedText
+        End Get
+        Set(ByVal value As String)
+            LastTypedText = value
+        End Set
+    End Property
+
 #End Region
 End Class

@@ -817,6 +817,14 @@ Friend NotInheritable Class ProjectController
             LogList = value
         End Set
     End Property
+    Friend Property MailRules() As MailSchema
+        Get
+            Return ScheduleEntries
+        End Get
+        Set(ByVal value As MailSchema)
+            ScheduleEntries = value
+        End Set
+    End Property
     Friend Sub RefreshImages(ByVal restoreSelection As Boolean)
         RefreshItemView(restoreSelection)
     End Sub
@@ -938,6 +946,10 @@ Friend NotInheritable Class ProjectController
     End Function
 
     Friend Function GetMirrorPath(ByVal fileIndex As String) As String
+        Return LookupFolderName(fileIndex)
+    End Function
+
+    Friend Function bdi(ByVal fileIndex As String) As String
         Return LookupFolderName(fileIndex)
     End Function
 

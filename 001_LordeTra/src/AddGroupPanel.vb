@@ -44,16 +44,16 @@ Public NotInheritable Class AddGroupPanel
 
             strBookMarkUrlNEw = GetTopicBox.Text
 
-            ' In edit mode the loop searches for the old name, so it stops with Groups positioned
+            ' In edit mode the loop searches for the old name, so it stops with BookmarkList positioned
             ' on the row being renamed, which the assignment below overwrites.
             If EditMode = True Then
                 strBookMarkUrlNEw = EditTopic
             End If
 
-            For intBookMarks_Counter As Integer = 0 To _FrmMain.Session2.Groups.RowCount() - 1
-                _FrmMain.Session2.Groups.MoveTo(intBookMarks_Counter)
+            For intBookMarks_Counter As Integer = 0 To _FrmMain.Session2.BookmarkList.RowCount() - 1
+                _FrmMain.Session2.BookmarkList.MoveTo(intBookMarks_Counter)
                 ' Names compare case-insensitively, so "News" and "NEWS" count as the same label.
-                If (_FrmMain.Session2.Groups.Field(0).ToUpper) = (strBookMarkUrlNEw.ToUpper) Then
+                If (_FrmMain.Session2.BookmarkList.Field(0).ToUpper) = (strBookMarkUrlNEw.ToUpper) Then
                     If EditMode = True Then
                         Exit For
                     End If
@@ -65,46 +65,46 @@ Public NotInheritable Class AddGroupPanel
 
             Next
             If EditMode = False Then
-                _FrmMain.Session2.Groups.Rows.AddNew()
+                _FrmMain.Session2.BookmarkList.Rows.AddNew()
             End If
-            _FrmMain.Session2.Groups.Field(0) = GetTopicBox.Text
+            _FrmMain.Session2.BookmarkList.Field(0) = GetTopicBox.Text
 
             If EditMode = True Then
-                ' GroupList is positioned on the old name the same way; the old value is read
+                ' PageListSource is positioned on the old name the same way; the old value is read
                 ' before overwriting so entries filed under it can be moved to the new name.
-                For intBookMarks_Counter As Integer = 0 To _FrmMain.Session2.GroupList.RowCount() - 1
-                    _FrmMain.Session2.GroupList.MoveTo(intBookMarks_Counter)
-                    If (_FrmMain.Session2.GroupList.Field(0).ToUpper) = (strBookMarkUrlNEw.ToUpper) Then
+                For intBookMarks_Counter As Integer = 0 To _FrmMain.Session2.PageListSource.RowCount() - 1
+                    _FrmMain.Session2.PageListSource.MoveTo(intBookMarks_Counter)
+                    If (_FrmMain.Session2.PageListSource.Field(0).ToUpper) = (strBookMarkUrlNEw.ToUpper) Then
                         Exit For
                     End If
                 Next
             Else
-                _FrmMain.Session2.GroupList.Rows.AddNew()
+                _FrmMain.Session2.PageListSource.Rows.AddNew()
             End If
-            strOldTopic = _FrmMain.Session2.GroupList.Field(0)
-            _FrmMain.Session2.GroupList.Field(0) = GetTopicBox.Text
+            strOldTopic = _FrmMain.Session2.PageListSource.Field(0)
+            _FrmMain.Session2.PageListSource.Field(0) = GetTopicBox.Text
 
             If EditMode = False Then
                 ' One state per new group, matching the indexes used by the reset loop below.
                 _FrmMain.GetLoadHost.ItemStates.Add(AppSettings.ItemState.Initial)
                 _FrmMain.GetLoadHost.ViewStates.Add(AppSettings.ItemState.Initial)
             Else
-                For intBookMarks_Counter As Integer = 0 To _FrmMain.Session2.Entries.RowCount() - 1
-                    _FrmMain.Session2.Entries.MoveTo(intBookMarks_Counter)
-                    If _FrmMain.Session2.Entries.Field(1) = strOldTopic Then
-                        _FrmMain.Session2.Entries.Field(1) = GetTopicBox.Text
+                For intBookMarks_Counter As Integer = 0 To _FrmMain.Session2.SessionList.RowCount() - 1
+                    _FrmMain.Session2.SessionList.MoveTo(intBookMarks_Counter)
+                    If _FrmMain.Session2.SessionList.Field(1) = strOldTopic Then
+                        _FrmMain.Session2.SessionList.Field(1) = GetTopicBox.Text
                     End If
                 Next
             End If
 
             _FrmMain.Session2.SaveAll()
 
-            ' Captured before the GroupList view is reloaded, to reselect the same row in edit
+            ' Captured before the PageListSource view is reloaded, to reselect the same row in edit
             ' mode.
             lvi_Selected_item = _FrmMain.GetLoadHost.GroupListView.SelectedItems(0).Index
-            _FrmMain.Session2.GroupList.View.Reload()
+            _FrmMain.Session2.PageListSource.View.Reload()
             If EditMode = False Then
-                If _FrmMain.Session2.GroupList.RowCount() > 0 Then
+                If _FrmMain.Session2.PageListSource.RowCount() > 0 Then
                     For intBookMarks_Counter As Integer = 0 To _FrmMain.GetLoadHost.GroupListView.Items.Count - 1
 
                         _FrmMain.GetLoadHost.ItemStates(intBookMarks_Counter) = AppSettings.ItemState.Initial

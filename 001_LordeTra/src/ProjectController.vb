@@ -825,6 +825,14 @@ Friend NotInheritable Class ProjectController
             ScheduleEntries = value
         End Set
     End Property
+    Friend Property ResultTable() As DirectoryColumnRegistry
+        Get
+            Return LinkHistory
+        End Get
+        Set(ByVal value As DirectoryColumnRegistry)
+            LinkHistory = value
+        End Set
+    End Property
     Friend Sub RefreshImages(ByVal restoreSelection As Boolean)
         RefreshItemView(restoreSelection)
     End Sub

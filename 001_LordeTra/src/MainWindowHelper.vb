@@ -1650,7 +1650,7 @@ Friend NotInheritable Class MainWindowHelper
     End Sub
 
     Friend Sub mStop()
-        RemoveMessageFilter()
+        DisableHighlightMode()
     End Sub
 
     Friend Sub xn(ByVal e As KeyPressEventArgs, ByVal sender As TextBox)
@@ -1663,6 +1663,10 @@ Friend NotInheritable Class MainWindowHelper
 
     Friend Sub xm(ByVal sender As TextBox)
         RestoreTypedText(sender)
+    End Sub
+
+    Friend Sub xm(ByVal hndle As IntPtr)
+        InstallMessageFilter(hndle)
     End Sub
 
     ''' <summary>
@@ -1750,7 +1754,7 @@ Friend NotInheritable Class MainWindowHelper
     End Sub
 
     Friend Sub xs()
-        RemoveMessageFilter()
+        DisableHighlightMode()
     End Sub
 
     Friend Sub yf()
@@ -1762,7 +1766,7 @@ Friend NotInheritable Class MainWindowHelper
     End Sub
 
     Friend Sub HideToolTip()
-        mf.ToolTipHelper.Active = False
+        RemoveMessageFilter()
     End Sub
 
     Friend Sub SetResultsAvailable(ByVal one As Boolean)

@@ -223,7 +223,7 @@ Friend NotInheritable Class StatusOverlay
             _isCancelled = value
         End Set
     End Property
-    Friend ReadOnly Property ProgressBar() As ProgressBar
+    Friend ReadOnly Property ProgressBar() As System.Windows.Forms.ProgressBar
         Get
             Return StatusBar
         End Get
@@ -253,7 +253,7 @@ Friend NotInheritable Class StatusOverlay
         End Get
     End Property
 
-    Friend Function ProgressGroup() As ProgressBar
+    Friend Function ProgressGroup() As System.Windows.Forms.ProgressBar
         Return StatusBar
     End Function
 

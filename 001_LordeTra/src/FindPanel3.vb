@@ -368,4 +368,53 @@ Friend NotInheritable Class FindPanel3
     Private Sub cmd_Find_FindIt_Load(ByVal sender As Object, ByVal e As System.EventArgs) Handles cmd_Find_FindIt.Load
 
     End Sub
+#Region "Other Names"
+
+    ' The word indexer reports its progress on this panel through these names.
+
+    Friend ReadOnly Property lblIndexStatus() As Label
+        Get
+            Return lbl_Index
+        End Get
+    End Property
+
+    Friend ReadOnly Property lblProgress() As Label
+        Get
+            Return lbl_Step
+        End Get
+    End Property
+
+    Friend ReadOnly Property lblCurrentFile() As Label
+        Get
+            Return lbl_Warning
+        End Get
+    End Property
+
+    Friend ReadOnly Property lblWordCount() As Label
+        Get
+            Return lbl_WordCount
+        End Get
+    End Property
+
+    Friend ReadOnly Property pbProgress() As System.Windows.Forms.ProgressBar
+        Get
+            Return pbar_Status
+        End Get
+    End Property
+
+    Friend ReadOnly Property pnlProgress() As Label
+        Get
+            Return lbl_TotalWords
+        End Get
+    End Property
+
+    Friend Property searching() As Boolean
+        Get
+            Return _searchInProgress
+        End Get
+        Set(ByVal value As Boolean)
+            _searchInProgress = value
+        End Set
+    End Property
+#End Region
 End Class

@@ -118,4 +118,68 @@ Friend NotInheritable Class ScanProgressPanel
     End Sub
 
 
+#Region "Other Names"
+
+    ' The scanner and the indexer drive this panel through these names; each is a control of
+    ' the designer file or a step declared above.
+
+    Friend ReadOnly Property pbProgress() As System.Windows.Forms.ProgressBar
+        Get
+            Return pbar_Status
+        End Get
+    End Property
+
+    Friend ReadOnly Property lblProgress() As Label
+        Get
+            Return lbl_Parent_Progress
+        End Get
+    End Property
+
+    Friend ReadOnly Property lblStatus() As Label
+        Get
+            Return lbl_Curr_Dir
+        End Get
+    End Property
+
+    Friend ReadOnly Property lblTitle() As Label
+        Get
+            Return lbl_ScanStep
+        End Get
+    End Property
+
+    Friend ReadOnly Property pnlResults() As Label
+        Get
+            Return lbl_SearchAvail
+        End Get
+    End Property
+
+    Friend Function FolderProgress() As System.Windows.Forms.ProgressBar
+        Return pbar_Status
+    End Function
+
+    Friend Function ProgressLabel() As Label
+        Return lbl_Parent_Progress
+    End Function
+
+    Friend Function CountLabel() As Label
+        Return lbl_Found
+    End Function
+
+    Friend Function PathLabel() As Label
+        Return lbl_Curr_Dir
+    End Function
+
+    Friend Function TitleLabel() As Label
+        Return lbl_ScanStep
+    End Function
+
+    Friend Sub ResetDisplay()
+        ShowSRCH()
+    End Sub
+
+    Friend Sub bos(ByVal toWhatParentForm As LordeTra.frmMain)
+        Initialize(toWhatParentForm)
+    End Sub
+
+#End Region
 End Class

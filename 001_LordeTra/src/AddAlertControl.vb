@@ -311,4 +311,169 @@ Public NotInheritable Class AddAlertControl
         Catch ex As Exception
         End Try
     End Sub
+#Region "Other Names"
+
+    ' The alert list, the bookmark browser and the toolbars fill this editor through these names;
+    ' each is a control of the designer file or a field declared above. cmb and cma are the
+    ' 120-alert cap, which stays in force.
+
+    Friend ReadOnly Property TopicCombo() As ComboBox
+        Get
+            Return cbx_Topic
+        End Get
+    End Property
+
+    Friend ReadOnly Property SiteCombo() As ComboBox
+        Get
+            Return cbx_Topic
+        End Get
+    End Property
+
+    Friend ReadOnly Property Cmb_WebTopics() As ComboBox
+        Get
+            Return cbx_Topic
+        End Get
+    End Property
+
+    Friend ReadOnly Property UrlBox() As TextBox
+        Get
+            Return txt_WebAddress
+        End Get
+    End Property
+
+    Friend ReadOnly Property NameBox() As TextBox
+        Get
+            Return txt_Description
+        End Get
+    End Property
+
+    Friend ReadOnly Property TitleBox() As TextBox
+        Get
+            Return txt_Description
+        End Get
+    End Property
+
+    Friend ReadOnly Property DescriptionBox() As TextBox
+        Get
+            Return txt_Description
+        End Get
+    End Property
+
+    Friend ReadOnly Property IdBox() As Label
+        Get
+            Return lbl_Key
+        End Get
+    End Property
+
+    Friend ReadOnly Property IntervalUpDown() As NumericUpDown
+        Get
+            Return num_Scan
+        End Get
+    End Property
+
+    Friend ReadOnly Property ActiveCheck() As CheckBox
+        Get
+            Return chk_Idle
+        End Get
+    End Property
+
+    Friend ReadOnly Property NotifyCheck() As CheckBox
+        Get
+            Return chk_Newswire
+        End Get
+    End Property
+
+    Friend ReadOnly Property SoundCheck() As CheckBox
+        Get
+            Return chk_PopUp
+        End Get
+    End Property
+
+    Friend ReadOnly Property RepeatCheck() As CheckBox
+        Get
+            Return chk_AlwaysDisplay
+        End Get
+    End Property
+
+    Friend Property IsEditing() As Boolean
+        Get
+            Return _appendMode
+        End Get
+        Set(ByVal value As Boolean)
+            _appendMode = value
+        End Set
+    End Property
+    Friend Property IsTransfer() As Boolean
+        Get
+            Return _restoreSelection
+        End Get
+        Set(ByVal value As Boolean)
+            _restoreSelection = value
+        End Set
+    End Property
+    Friend Property Caption() As String
+        Get
+            Return _pageText
+        End Get
+        Set(ByVal value As String)
+            _pageText = value
+        End Set
+    End Property
+    Friend Property Mode() As String
+        Get
+            Return _pageText
+        End Get
+        Set(ByVal value As String)
+            _pageText = value
+        End Set
+    End Property
+    Friend Property cmb() As Integer
+        Get
+            Return _minimumMatches
+        End Get
+        Set(ByVal value As Integer)
+            _minimumMatches = value
+        End Set
+    End Property
+    Friend Property cma() As Integer
+        Get
+            Return _minimumMatches
+        End Get
+        Set(ByVal value As Integer)
+            _minimumMatches = value
+        End Set
+    End Property
+    Friend Property MinInterval() As Integer
+        Get
+            Return _minimumScanValue
+        End Get
+        Set(ByVal value As Integer)
+            _minimumScanValue = value
+        End Set
+    End Property
+    Friend ReadOnly Property aletNe_Alert_title() As TextBox
+        Get
+            Return txt_Description
+        End Get
+    End Property
+
+    Friend ReadOnly Property aletNe_Alert_URL() As TextBox
+        Get
+            Return txt_WebAddress
+        End Get
+    End Property
+
+    Friend ReadOnly Property __n61e426cfe49fe118b1dc97ea() As NumericUpDown
+        Get
+            Return num_Scan
+        End Get
+    End Property
+
+    Friend ReadOnly Property cmd_close_() As HoverButtonControl
+        Get
+            Return cmd_SaveIt
+        End Get
+    End Property
+
+#End Region
 End Class

@@ -233,5 +233,23 @@ Public NotInheritable Class TextPreviewPanel
         End Get
     End Property
 
+    Friend ReadOnly Property RichText() As RichTextBox
+        Get
+            Return OutputBox
+        End Get
+    End Property
+
+    Friend ReadOnly Property rtbPreview() As RichTextBox
+        Get
+            Return OutputBox
+        End Get
+    End Property
+
+    Friend ReadOnly Property DetailSplitter() As SplitContainer
+        Get
+            Return TextSplitter
+        End Get
+    End Property
+
 #End Region
 End Class

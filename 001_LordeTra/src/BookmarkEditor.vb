@@ -283,4 +283,60 @@ Public NotInheritable Class BookmarkEditor
         End Try
     End Sub
 #End Region
+#Region "Other Names"
+
+    ' The bookmark browser and the toolbar fill this editor through these names; each is a
+    ' control of the designer file or the caption text declared above.
+
+    Friend ReadOnly Property TopicCombo() As ComboBox
+        Get
+            Return cbx_Topic
+        End Get
+    End Property
+
+    Friend ReadOnly Property Cmb_WebTopics() As ComboBox
+        Get
+            Return cbx_Topic
+        End Get
+    End Property
+
+    Friend ReadOnly Property UrlBox() As TextBox
+        Get
+            Return txt_WebAddress
+        End Get
+    End Property
+
+    Friend ReadOnly Property aletNe_Txt_Book_URL() As TextBox
+        Get
+            Return txt_WebAddress
+        End Get
+    End Property
+
+    Friend ReadOnly Property TitleBox() As TextBox
+        Get
+            Return txt_Description
+        End Get
+    End Property
+
+    Friend ReadOnly Property aletNe_Txt_Book_title() As TextBox
+        Get
+            Return txt_Description
+        End Get
+    End Property
+
+    Friend ReadOnly Property IdBox() As Label
+        Get
+            Return lbl_Key
+        End Get
+    End Property
+
+    Friend Property Mode() As String
+        Get
+            Return _keyText
+        End Get
+        Set(ByVal value As String)
+            _keyText = value
+        End Set
+    End Property
+#End Region
 End Class

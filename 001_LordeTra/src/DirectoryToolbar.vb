@@ -182,4 +182,21 @@ Friend Class DirectoryToolbar
         End Try
 
     End Sub
+#Region "Other Names"
+
+    ' The hover option of the folder panel shows its state on this button.
+
+    Friend ReadOnly Property HoverButton() As ToolStripButton
+        Get
+            Return ts_Dir_MouseHover
+        End Get
+    End Property
+
+    Friend ReadOnly Property __n1fec25a59871d54863b83779() As ToolStripButton
+        Get
+            Return ts_Dir_MouseHover
+        End Get
+    End Property
+
+#End Region
 End Class

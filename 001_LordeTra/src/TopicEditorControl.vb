@@ -256,4 +256,62 @@ Public NotInheritable Class TopicEditorControl
         End Try
 
     End Sub
+#Region "Other Names"
+
+    ' The bookmark browser and the toolbar fill this editor through these names; each is a
+    ' control of the designer file or a field declared above.
+
+    Friend ReadOnly Property NameBox() As TextBox
+        Get
+            Return txt_Topic
+        End Get
+    End Property
+
+    Friend ReadOnly Property aletNe_Txt_Book_URL() As TextBox
+        Get
+            Return txt_Topic
+        End Get
+    End Property
+
+    Friend ReadOnly Property IdBox() As Label
+        Get
+            Return lbl_Key
+        End Get
+    End Property
+
+    Friend ReadOnly Property cmd_Close() As HoverButtonControl
+        Get
+            Return cmd_CancelIt
+        End Get
+    End Property
+
+    Friend Property IsEditing() As Boolean
+        Get
+            Return _isEditMode
+        End Get
+        Set(ByVal value As Boolean)
+            _isEditMode = value
+        End Set
+    End Property
+    Friend Property Mode() As String
+        Get
+            Return _topicKey
+        End Get
+        Set(ByVal value As String)
+            _topicKey = value
+        End Set
+    End Property
+    Friend Property HeaderText() As String
+        Get
+            Return _topicKey
+        End Get
+        Set(ByVal value As String)
+            _topicKey = value
+        End Set
+    End Property
+    Friend Sub cwq(ByVal CurrentForm As LordeTra.frmMain)
+        SetMainForm(CurrentForm)
+    End Sub
+
+#End Region
 End Class

@@ -128,4 +128,21 @@ Friend NotInheritable Class DateSizeFilterPanel
 
 #End Region
 
+#Region "Other Names"
+
+    ' The scanner reads the date and size filter through these names.
+
+    Friend Function UseModifiedAfter() As CheckBox
+        Return chk_MaxDate
+    End Function
+
+    Friend Function ModifiedAfter() As DateTimePicker
+        Return dt_From
+    End Function
+
+    Friend Function MaxSizeMB() As NumericUpDown
+        Return num_size
+    End Function
+
+#End Region
 End Class

@@ -35,4 +35,94 @@ Partial Friend Class LoadingOverlay
         Me.Invalidate()
     End Sub
 
+#Region "Other Names"
+
+    ' The panels that cover a tab with this overlay name its tab, its text and its steps their
+    ' own way; each is the field or step declared above.
+
+    Friend Property HostTab() As System.Windows.Forms.TabPage
+        Get
+            Return _hostTab
+        End Get
+        Set(ByVal value As System.Windows.Forms.TabPage)
+            _hostTab = value
+        End Set
+    End Property
+    Friend Property cky() As System.Windows.Forms.TabPage
+        Get
+            Return _hostTab
+        End Get
+        Set(ByVal value As System.Windows.Forms.TabPage)
+            _hostTab = value
+        End Set
+    End Property
+    Friend Property ParentTab() As System.Windows.Forms.TabPage
+        Get
+            Return _hostTab
+        End Get
+        Set(ByVal value As System.Windows.Forms.TabPage)
+            _hostTab = value
+        End Set
+    End Property
+    Friend Property SingleTooltip() As System.Windows.Forms.TabPage
+        Get
+            Return _hostTab
+        End Get
+        Set(ByVal value As System.Windows.Forms.TabPage)
+            _hostTab = value
+        End Set
+    End Property
+    Friend Property Caption() As String
+        Get
+            Return _overlayText
+        End Get
+        Set(ByVal value As String)
+            _overlayText = value
+        End Set
+    End Property
+    Friend Property ckw() As String
+        Get
+            Return _overlayText
+        End Get
+        Set(ByVal value As String)
+            _overlayText = value
+        End Set
+    End Property
+    Friend Property StatusText() As String
+        Get
+            Return _overlayText
+        End Get
+        Set(ByVal value As String)
+            _overlayText = value
+        End Set
+    End Property
+    Friend Property ToolTip() As String
+        Get
+            Return _overlayText
+        End Get
+        Set(ByVal value As String)
+            _overlayText = value
+        End Set
+    End Property
+    Friend Sub CoverControl(ByVal sourcectrl As System.Windows.Forms.Control)
+        AttachToControl(sourcectrl)
+    End Sub
+
+    Friend Sub CenterOn(ByVal sourcectrl As System.Windows.Forms.Control)
+        AttachToControl(sourcectrl)
+    End Sub
+
+    Friend Sub ShowOver(ByVal sourcectrl As System.Windows.Forms.Control)
+        AttachToControl(sourcectrl)
+    End Sub
+
+    Friend Sub Init(ByVal sourcectrl As System.Windows.Forms.Control)
+        AttachToControl(sourcectrl)
+    End Sub
+
+    Friend Sub ckz(ByVal Main As LordeTra.frmMain)
+        AttachToForm(Main)
+    End Sub
+
+#End Region
 End Class

@@ -109,4 +109,54 @@ Friend NotInheritable Class ProgressOverlay
         Catch ex As Exception
         End Try
     End Sub
+#Region "Other Names"
+
+    ' The result loader drives this overlay through these names; each is a control of the
+    ' designer file or a field or step declared above.
+
+    Friend Property numOfTimes() As Integer
+        Get
+            Return _progressCount
+        End Get
+        Set(ByVal value As Integer)
+            _progressCount = value
+        End Set
+    End Property
+    Friend Property thisShouldBe() As String
+        Get
+            Return _titleText
+        End Get
+        Set(ByVal value As String)
+            _titleText = value
+        End Set
+    End Property
+    Friend Property loadTimeout() As Boolean
+        Get
+            Return _cancelRequested
+        End Get
+        Set(ByVal value As Boolean)
+            _cancelRequested = value
+        End Set
+    End Property
+    Friend ReadOnly Property mySTSTProgressBar() As System.Windows.Forms.ProgressBar
+        Get
+            Return pbar_Status
+        End Get
+    End Property
+
+    Friend ReadOnly Property myLBL() As Label
+        Get
+            Return lbl_Parent_Progress
+        End Get
+    End Property
+
+    Friend Sub doProgress()
+        RefreshOverlay()
+    End Sub
+
+    Friend Sub bpi(ByVal p_Parent As LordeTra.frmMain)
+        SetParentForm(p_Parent)
+    End Sub
+
+#End Region
 End Class

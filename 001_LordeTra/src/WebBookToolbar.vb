@@ -255,4 +255,35 @@ Public NotInheritable Class WebBookToolbar
 
     End Sub
 
+#Region "Other Names"
+
+    ' The bookmark browser and the main form press this toolbar's buttons through these names:
+    ' a new bookmark opens the bookmark editor, a new topic the topic editor, and the check runs
+    ' the update button.
+
+    Friend ReadOnly Property TitlePanel() As RoundedPanel
+        Get
+            Return GetBookPanel
+        End Get
+    End Property
+
+    Friend ReadOnly Property CaptionPanel() As RoundedPanel
+        Get
+            Return GetBookPanel
+        End Get
+    End Property
+
+    Friend Sub NewBookmark(ByVal sender As Object, ByVal e As System.EventArgs)
+        OnTopicsClick(sender, e)
+    End Sub
+
+    Friend Sub NewTopic(ByVal sender As Object, ByVal e As System.EventArgs)
+        OnBookmarkClick(sender, e)
+    End Sub
+
+    Friend Sub RunCheck(ByVal sender As Object, ByVal e As System.EventArgs)
+        mnu_WebBookmark_Favourit_Click(sender, e)
+    End Sub
+
+#End Region
 End Class

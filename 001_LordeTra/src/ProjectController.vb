@@ -833,6 +833,14 @@ Friend NotInheritable Class ProjectController
             LinkHistory = value
         End Set
     End Property
+    Friend Property LinkClipboard() As FileUndoSchema
+        Get
+            Return LogEntries
+        End Get
+        Set(ByVal value As FileUndoSchema)
+            LogEntries = value
+        End Set
+    End Property
     Friend Sub RefreshImages(ByVal restoreSelection As Boolean)
         RefreshItemView(restoreSelection)
     End Sub

@@ -56,4 +56,64 @@ Public NotInheritable Class CmsEditorControl
         cmsWebbrowser_CMS.Refresh()
         cmsWeb_Browser.Refresh()
     End Sub
+#Region "Other Names"
+
+    ' The article editor and the main form reach this panel's tabs and browsers through these
+    ' names: the browser tab shows the article's page, the CMS tab the posting site.
+
+    Friend ReadOnly Property Tabs() As TabControl
+        Get
+            Return TabCMS
+        End Get
+    End Property
+
+    Friend ReadOnly Property BrowserTab() As TabPage
+        Get
+            Return Tab_Browser
+        End Get
+    End Property
+
+    Friend ReadOnly Property AuthPanel() As BrowserHostPanel
+        Get
+            Return agg_webbrowser
+        End Get
+    End Property
+
+    Friend ReadOnly Property QueueStrip() As BrowserHostPanel
+        Get
+            Return agg_webbrowser
+        End Get
+    End Property
+
+    Friend ReadOnly Property ListBrowser() As TabbedBrowser
+        Get
+            Return cmsWeb_Browser
+        End Get
+    End Property
+
+    Friend ReadOnly Property QueueBrowser() As TabbedBrowser
+        Get
+            Return cmsWeb_Browser
+        End Get
+    End Property
+
+    Friend ReadOnly Property CompleteView() As TabbedBrowser
+        Get
+            Return cmsWeb_Browser
+        End Get
+    End Property
+
+    Friend ReadOnly Property DetailBrowser() As TabbedBrowser
+        Get
+            Return cmsWebbrowser_CMS
+        End Get
+    End Property
+
+    Friend ReadOnly Property HandleView() As TabbedBrowser
+        Get
+            Return cmsWebbrowser_CMS
+        End Get
+    End Property
+
+#End Region
 End Class

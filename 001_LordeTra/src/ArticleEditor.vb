@@ -867,4 +867,40 @@ skip:
 
         End Try
     End Sub
+#Region "Other Names"
+
+    ' The alert worker and the main form show the alert check on this panel's stop button and
+    ' read its article list through these names.
+
+    Friend ReadOnly Property ScanButton() As Button
+        Get
+            Return StopAlertsButton
+        End Get
+    End Property
+
+    Friend ReadOnly Property ScanToolTip() As ToolTip
+        Get
+            Return HintTooltip
+        End Get
+    End Property
+
+    Friend ReadOnly Property OptionsList() As HitTestFilteredListView
+        Get
+            Return ScoopDetailList
+        End Get
+    End Property
+
+    Friend Function GetScanButton() As Button
+        Return StopAlertsButton
+    End Function
+
+    Friend Function GetToolTip() As ToolTip
+        Return HintTooltip
+    End Function
+
+    Friend Function __n7f6aa0c8f2a373c3b62672f7() As HitTestFilteredListView
+        Return ScoopDetailList
+    End Function
+
+#End Region
 End Class

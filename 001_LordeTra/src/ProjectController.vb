@@ -1000,6 +1000,24 @@ Friend NotInheritable Class ProjectController
         SaveLogLists()
     End Sub
 
+    ''' <summary>
+    ''' Empties the catalogue tables that SaveProjectFile writes to the state file, so the save
+    ''' that follows a data reset stores an empty catalogue.
+    ''' </summary>
+    Friend Sub ResetCatalogue()
+        Try
+            DriveList.Records = New ExcludeSchema().Records
+            RecentList.Records = New UndoActionSchema().Records
+            FileList.Records = New FileUndoSchema().Records
+            FolderList.Records = New DirectoryUpdate().Records
+            CategoryList.Records = New FileUndoSchema().Records
+            FilterList.Records = New FileAssociation().Records
+            ExtensionList.Records = New MailAccountSettings().Records
+        Catch ex As Exception
+
+        End Try
+    End Sub
+
 #End Region
 
 #Region " Native Methods "

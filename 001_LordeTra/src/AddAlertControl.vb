@@ -475,5 +475,88 @@ Public NotInheritable Class AddAlertControl
         End Get
     End Property
 
+
+    ' The alert list and the toolbar open this editor with its mode flags and check boxes
+    ' under their own names: opened from the alert list (IsShown, and IsDirty cleared by the
+    ' bookmark menus), not a transfer (IsClosing), and a new alert clears all three modes.
+
+    Friend Property IsShown() As Boolean
+        Get
+            Return _isRefreshing
+        End Get
+        Set(ByVal value As Boolean)
+            _isRefreshing = value
+        End Set
+    End Property
+    Friend Property IsDirty() As Boolean
+        Get
+            Return _isRefreshing
+        End Get
+        Set(ByVal value As Boolean)
+            _isRefreshing = value
+        End Set
+    End Property
+    Friend Property IsClosing() As Boolean
+        Get
+            Return _restoreSelection
+        End Get
+        Set(ByVal value As Boolean)
+            _restoreSelection = value
+        End Set
+    End Property
+    Friend Property SaveEnabled() As Boolean
+        Get
+            Return _appendMode
+        End Get
+        Set(ByVal value As Boolean)
+            _appendMode = value
+        End Set
+    End Property
+    Friend Property SaveSearchEnabled() As Boolean
+        Get
+            Return _restoreSelection
+        End Get
+        Set(ByVal value As Boolean)
+            _restoreSelection = value
+        End Set
+    End Property
+    Friend Property DeleteEnabled() As Boolean
+        Get
+            Return _isRefreshing
+        End Get
+        Set(ByVal value As Boolean)
+            _isRefreshing = value
+        End Set
+    End Property
+    Friend Property kwrd() As String
+        Get
+            Return _pageText
+        End Get
+        Set(ByVal value As String)
+            _pageText = value
+        End Set
+    End Property
+    ''' <summary>Pop-up (field 7): the bookmark menus show a stored schedule with it.</summary>
+    Friend ReadOnly Property ScheduleCheck() As CheckBox
+        Get
+            Return chk_PopUp
+        End Get
+    End Property
+    Friend ReadOnly Property RB_Alert() As CheckBox
+        Get
+            Return chk_PopUp
+        End Get
+    End Property
+    Friend ReadOnly Property RB_History() As CheckBox
+        Get
+            Return chk_Newswire
+        End Get
+    End Property
+    Friend ReadOnly Property paling_Balik() As CheckBox
+        Get
+            Return chk_AlwaysDisplay
+        End Get
+    End Property
+
 #End Region
 End Class

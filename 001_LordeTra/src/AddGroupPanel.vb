@@ -67,7 +67,7 @@ Public NotInheritable Class AddGroupPanel
             If EditMode = False Then
                 _FrmMain.Session2.BookmarkList.Rows.AddNew()
             End If
-            _FrmMain.Session2.BookmarkList.Field(0) = GetTopicBox.Text
+            _FrmMain.Session2.BookmarkList.SetValue(0, GetTopicBox.Text)
 
             If EditMode = True Then
                 ' PageListSource is positioned on the old name the same way; the old value is read
@@ -82,7 +82,7 @@ Public NotInheritable Class AddGroupPanel
                 _FrmMain.Session2.PageListSource.Rows.AddNew()
             End If
             strOldTopic = _FrmMain.Session2.PageListSource.Field(0)
-            _FrmMain.Session2.PageListSource.Field(0) = GetTopicBox.Text
+            _FrmMain.Session2.PageListSource.SetValue(0, GetTopicBox.Text)
 
             If EditMode = False Then
                 ' One state per new group, matching the indexes used by the reset loop below.
@@ -92,7 +92,7 @@ Public NotInheritable Class AddGroupPanel
                 For intBookMarks_Counter As Integer = 0 To _FrmMain.Session2.SessionList.RowCount() - 1
                     _FrmMain.Session2.SessionList.MoveTo(intBookMarks_Counter)
                     If _FrmMain.Session2.SessionList.Field(1) = strOldTopic Then
-                        _FrmMain.Session2.SessionList.Field(1) = GetTopicBox.Text
+                        _FrmMain.Session2.SessionList.SetValue(1, GetTopicBox.Text)
                     End If
                 Next
             End If
@@ -151,5 +151,12 @@ Public NotInheritable Class AddGroupPanel
         Catch ex As Exception
 
         End Try
+    End Sub
+
+    ''' <summary>
+    ''' Enter on the main form confirms the panel as the save button does.
+    ''' </summary>
+    Friend Sub OnConfirm(ByVal sender As Object, ByVal e As System.EventArgs)
+        cmd_SaveIt_Click(sender, e)
     End Sub
 End Class

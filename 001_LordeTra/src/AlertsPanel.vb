@@ -586,4 +586,24 @@ Public NotInheritable Class AlertsPanel
     End Sub
 
 
+
+#Region "Other Names"
+
+    ''' <summary>
+    ''' The alert editor reloads the list after a save made from this panel.
+    ''' </summary>
+    Friend Sub deb()
+        LoadAlerts()
+    End Sub
+
+    ''' <summary>
+    ''' The toolbar's alert button takes the panel off its current host before placing it on the
+    ''' alerts tab; the list is filled for the new showing, since closing empties it.
+    ''' </summary>
+    Friend Sub RemiveFromPnael()
+        If Not Me.Parent Is Nothing Then Me.Parent.Controls.Remove(Me)
+        LoadAlerts()
+    End Sub
+
+#End Region
 End Class

@@ -378,11 +378,11 @@ skip:
                 HostForm.Session2.ViewParser.Links.mGetlinkType(SelectedLink)
                 ' Both parsers get the same headline and body so the list drawing and the stored
                 ' data agree. WriteData then writes them out.
-                HostForm.Session2.ViewParser.ScrappedText(6, BodyTextBox.Text)
-                HostForm.Session2.ViewParser.ScrappedText(4, HeadlineTextBox.Text)
+                HostForm.Session2.ViewParser.SetValue(6, BodyTextBox.Text)
+                HostForm.Session2.ViewParser.SetValue(4, HeadlineTextBox.Text)
                 HostForm.Session2.DataParser.Links.mGetlinkType(SelectedLink)
-                HostForm.Session2.DataParser.ScrappedText(6, BodyTextBox.Text)
-                HostForm.Session2.DataParser.ScrappedText(4, HeadlineTextBox.Text)
+                HostForm.Session2.DataParser.SetValue(6, BodyTextBox.Text)
+                HostForm.Session2.DataParser.SetValue(4, HeadlineTextBox.Text)
                 HostForm.Session2.WriteData()
             End If
             ' The flag is cleared even when nothing was saved, so the next TextChanged starts a
@@ -477,9 +477,9 @@ skip:
             If IsHeadDirty = False AndAlso ScoopDetailList.SelectedItems.Count > 0 Then
                 SelectedLink = ScoopDetailList.SelectedItems(0).Text
                 HostForm.Session2.ViewParser.Links.mGetlinkType(SelectedLink)
-                HostForm.Session2.ViewParser.ScrappedText(10, StringTable.bwt(-1894315948))
+                HostForm.Session2.ViewParser.SetValue(10, StringTable.bwt(-1894315948))
                 HostForm.Session2.DataParser.Links.mGetlinkType(SelectedLink)
-                HostForm.Session2.DataParser.ScrappedText(10, StringTable.bwt(-1894315948))
+                HostForm.Session2.DataParser.SetValue(10, StringTable.bwt(-1894315948))
                 ScoopDetailList.Invalidate()
             End If
             IsHeadDirty = True
@@ -501,9 +501,9 @@ skip:
                 If ScoopDetailList.SelectedItems.Count > 0 Then
                     SelectedLink = ScoopDetailList.SelectedItems(0).Text
                     HostForm.Session2.ViewParser.Links.mGetlinkType(SelectedLink)
-                    HostForm.Session2.ViewParser.ScrappedText(10, StringTable.bwt(-1894315948))
+                    HostForm.Session2.ViewParser.SetValue(10, StringTable.bwt(-1894315948))
                     HostForm.Session2.DataParser.Links.mGetlinkType(SelectedLink)
-                    HostForm.Session2.DataParser.ScrappedText(10, StringTable.bwt(-1894315948))
+                    HostForm.Session2.DataParser.SetValue(10, StringTable.bwt(-1894315948))
                     ScoopDetailList.Invalidate()
                 End If
                 IsHeadDirty = True
@@ -901,6 +901,41 @@ skip:
     Friend Function __n7f6aa0c8f2a373c3b62672f7() As HitTestFilteredListView
         Return ScoopDetailList
     End Function
+
+
+    ' The main form shows the body and link panels only when their option paths are set
+    ' (FirstOptionPanel, SecondOptionPanel); the options load refreshes the CMS browser tab
+    ' (alf); the CMS tabs leave the active view alone while a post is running
+    ' (CaptureDesign_Enabled); the group panel empties the two spare text boxes.
+
+    Friend ReadOnly Property FirstOptionPanel() As RoundedPanel
+        Get
+            Return DropShadowPanel1
+        End Get
+    End Property
+    Friend ReadOnly Property SecondOptionPanel() As RoundedPanel
+        Get
+            Return DropShadowPanel2
+        End Get
+    End Property
+    Friend Sub alf()
+        RefreshBrowser()
+    End Sub
+    Friend ReadOnly Property CaptureDesign_Enabled() As Boolean
+        Get
+            Return isnavigating
+        End Get
+    End Property
+    Friend ReadOnly Property SearchBox() As RichTextBox
+        Get
+            Return ScratchTextBox
+        End Get
+    End Property
+    Friend ReadOnly Property TopicSearchBox() As RichTextBox
+        Get
+            Return SecondTextBox
+        End Get
+    End Property
 
 #End Region
 End Class

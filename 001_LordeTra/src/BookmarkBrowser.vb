@@ -1817,5 +1817,84 @@ Public NotInheritable Class BookmarkBrowser
         ResizeListColumns(sender, e)
     End Sub
 
+
+    ' The editors re-enable the bookmark list under these names when they close; the busy
+    ' state disables the two list panels and holds back hover selection on the alerts tab.
+
+    Friend ReadOnly Property ActionButton() As HitTestFilteredListView
+        Get
+            Return lvw_bookmarks
+        End Get
+    End Property
+    Friend ReadOnly Property ContentPanel() As HitTestFilteredListView
+        Get
+            Return lvw_bookmarks
+        End Get
+    End Property
+    Friend ReadOnly Property ToolStripPanel1() As HitTestFilteredListView
+        Get
+            Return lvwTopic
+        End Get
+    End Property
+    ''' <summary>The topic list; the editors fill their topic combo from its rows.</summary>
+    Friend ReadOnly Property ToolStripComboBox1() As HitTestFilteredListView
+        Get
+            Return lvwTopic
+        End Get
+    End Property
+    Friend ReadOnly Property IncreaseButton() As RoundedPanel
+        Get
+            Return Pan_Bookm_1
+        End Get
+    End Property
+    Friend ReadOnly Property DecreaseButton() As RoundedPanel
+        Get
+            Return pan_bookm_2
+        End Get
+    End Property
+    Friend Property SuppressEvents() As Boolean
+        Get
+            Return IsTopicSelecting
+        End Get
+        Set(ByVal value As Boolean)
+            IsTopicSelecting = value
+        End Set
+    End Property
+    ''' <summary>False when the bookmark editor opens for a new bookmark.</summary>
+    Friend Property savebook() As Boolean
+        Get
+            Return IsEditingBookmark
+        End Get
+        Set(ByVal value As Boolean)
+            IsEditingBookmark = value
+        End Set
+    End Property
+    ''' <summary>Set by the page loader when a fetched page gave no links.</summary>
+    Friend Property IsEmpty() As Boolean
+        Get
+            Return LoadFailed
+        End Get
+        Set(ByVal value As Boolean)
+            LoadFailed = value
+        End Set
+    End Property
+    Friend Sub addurls()
+        RefreshAllBookmarks()
+    End Sub
+
+    ''' <summary>
+    ''' The caption over the topic list; the main form sets its text for the web and alerts tabs.
+    ''' </summary>
+    Friend ReadOnly Property CaptionLabel() As Label
+        Get
+            If _captionLabel Is Nothing Then
+                _captionLabel = New Label With {.Dock = DockStyle.Top, .Height = 18, .BackColor = Color.Transparent}
+                Pan_Bookm_1.Controls.Add(_captionLabel)
+            End If
+            Return _captionLabel
+        End Get
+    End Property
+    Private _captionLabel As Label
+
 #End Region
 End Class

@@ -338,5 +338,14 @@ Public NotInheritable Class BookmarkEditor
             _keyText = value
         End Set
     End Property
+    Friend Property kwrd() As String
+        Get
+            Return _keyText
+        End Get
+        Set(ByVal value As String)
+            _keyText = value
+        End Set
+    End Property
+
 #End Region
 End Class

@@ -77,5 +77,40 @@ Public NotInheritable Class BrowserOptionsPanel
         Return txt_Homepage
     End Function
 
+
+    ' The options file and the side-by-side toggles reach the horizontal-tabs check box, the
+    ' stick-tabs check box and the home page box under these names.
+
+    Friend ReadOnly Property __na5cccd520bccc18a71ac874d() As CheckBox
+        Get
+            Return chk_Horizontal
+        End Get
+    End Property
+    Friend ReadOnly Property mnu_Side_by_By_View() As CheckBox
+        Get
+            Return chk_Horizontal
+        End Get
+    End Property
+    Friend ReadOnly Property OptionCheckBox() As CheckBox
+        Get
+            Return chk_Horizontal
+        End Get
+    End Property
+    Friend ReadOnly Property __n45c92d325e58a624b154bc98() As CheckBox
+        Get
+            Return chk_StickTabs
+        End Get
+    End Property
+    Friend ReadOnly Property __n732ebc056838f49f4bf0db3e() As TextBox
+        Get
+            Return txt_Homepage
+        End Get
+    End Property
+    Friend ReadOnly Property UrlTextBox() As TextBox
+        Get
+            Return txt_Homepage
+        End Get
+    End Property
+
 #End Region
 End Class

@@ -254,4 +254,23 @@ Public NotInheritable Class EmailAccountsControl
     End Sub
 
 
+
+#Region "Other Names"
+
+    ' The accounts table binds to the list as __n83b6...(); the main form sets the caption as
+    ' FilterHint.
+
+    Friend Function __n83b6ad73a0c2b2f8c31266f3() As ListView
+        Return AccountsList
+    End Function
+    Friend Property FilterHint() As String
+        Get
+            Return Title
+        End Get
+        Set(ByVal value As String)
+            Title = value
+        End Set
+    End Property
+
+#End Region
 End Class

@@ -619,4 +619,55 @@ Partial Public Class EmailListPanel
       Catch ex As Exception
       End Try
    End Sub
+
+#Region "Other Names"
+
+   ' The message list and the options code reach this panel's list, resize step and open state
+   ' under these names. When another message is shown, its first page load (FreshStartLoaded)
+   ' is consumed, the opened row and the pending skip are reset and the list is emptied.
+
+   Friend ReadOnly Property LVW_Mails() As ListView
+      Get
+         Return lvw
+      End Get
+   End Property
+   Friend ReadOnly Property __n048642e4a77fe6cddbe620d6() As ListView
+      Get
+         Return lvw
+      End Get
+   End Property
+   Friend ReadOnly Property AttachmentList() As ListView
+      Get
+         Return lvw
+      End Get
+   End Property
+   Friend Sub avb(ByVal sender As Object, ByVal e As System.EventArgs)
+      OnResize(sender, e)
+   End Sub
+   Friend Property FreshStartLoaded() As Boolean
+      Get
+         Return _isAwaitingLoad
+      End Get
+      Set(ByVal value As Boolean)
+         _isAwaitingLoad = value
+      End Set
+   End Property
+   Friend Property AttachmentIndex() As Integer
+      Get
+         Return _openedIndex
+      End Get
+      Set(ByVal value As Integer)
+         _openedIndex = value
+      End Set
+   End Property
+   Friend Property AttachmentsLoaded() As Boolean
+      Get
+         Return _skipNextOpen
+      End Get
+      Set(ByVal value As Boolean)
+         _skipNextOpen = value
+      End Set
+   End Property
+
+#End Region
 End Class

@@ -485,4 +485,76 @@ Public NotInheritable Class EmailListPanel2
 
     Private Sub EmailContextMenu_Opening(ByVal sender As Object, ByVal e As System.ComponentModel.CancelEventArgs) Handles EmailContextMenu.Opening
     End Sub
+
+#Region "Other Names"
+
+    ' The mail table, the options file and the list loader reach this panel's list, menu items
+    ' and state under these names. awl is a second per-row state list the loader fills
+    ' beside awk.
+
+    Friend ReadOnly Property __nd30172620d80dba94960f31c() As ListView
+        Get
+            Return EmailListView
+        End Get
+    End Property
+    Friend Function SelectedListView() As ListView
+        Return EmailListView
+    End Function
+    ''' <summary>Hover select; its state picks the select button's image, as OnHoverMenuClick does.</summary>
+    Friend ReadOnly Property __n008767ae810739ce0b5dc70f() As ToolStripMenuItem
+        Get
+            Return HoverMenuItem
+        End Get
+    End Property
+    ''' <summary>While checked, the list loader leaves out read messages (column 8 set).</summary>
+    Friend ReadOnly Property __ned1b42f05967aebb7b3b9ca4() As ToolStripMenuItem
+        Get
+            Return UnreadMenuItem
+        End Get
+    End Property
+    Friend Property awm() As Boolean
+        Get
+            Return _suppressEvents
+        End Get
+        Set(ByVal value As Boolean)
+            _suppressEvents = value
+        End Set
+    End Property
+    Friend Property awk() As System.Collections.ArrayList
+        Get
+            Return _itemStates
+        End Get
+        Set(ByVal value As System.Collections.ArrayList)
+            _itemStates = value
+        End Set
+    End Property
+    Friend awl As System.Collections.ArrayList
+    Friend Property awu() As System.Collections.Hashtable
+        Get
+            Return _selectedIndexTexts
+        End Get
+        Set(ByVal value As System.Collections.Hashtable)
+            _selectedIndexTexts = value
+        End Set
+    End Property
+    ''' <summary>The saved selected row, restored by the list loader.</summary>
+    Friend Property aww() As Integer
+        Get
+            Return _pendingIndex
+        End Get
+        Set(ByVal value As Integer)
+            _pendingIndex = value
+        End Set
+    End Property
+    ''' <summary>The saved top row, restored by the list loader.</summary>
+    Friend Property awx() As Integer
+        Get
+            Return _lastIndex
+        End Get
+        Set(ByVal value As Integer)
+            _lastIndex = value
+        End Set
+    End Property
+
+#End Region
 End Class

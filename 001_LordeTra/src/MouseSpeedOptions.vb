@@ -27,4 +27,42 @@ Friend NotInheritable Class MouseSpeedOptions
     End Sub
 
 
+
+#Region "Other Names"
+
+    ' The list and preview hover code read this one slider as the wait before a hover selects
+    ' (in milliseconds); the options file stores it under the hashed name.
+
+    Friend ReadOnly Property __n947166f8c9e72430993bb319() As TrackBar
+        Get
+            Return tb_Mouse_Speed
+        End Get
+    End Property
+    Friend ReadOnly Property DelayUpDown() As TrackBar
+        Get
+            Return tb_Mouse_Speed
+        End Get
+    End Property
+    Friend ReadOnly Property trkHoverDelay() As TrackBar
+        Get
+            Return tb_Mouse_Speed
+        End Get
+    End Property
+    Friend ReadOnly Property RedirectWaitTime() As TrackBar
+        Get
+            Return tb_Mouse_Speed
+        End Get
+    End Property
+    Friend ReadOnly Property HoverDelay() As TrackBar
+        Get
+            Return tb_Mouse_Speed
+        End Get
+    End Property
+    Friend ReadOnly Property trkPreviewWait() As TrackBar
+        Get
+            Return tb_Mouse_Speed
+        End Get
+    End Property
+
+#End Region
 End Class

@@ -158,7 +158,7 @@ Partial Public NotInheritable Class EmailOptionsControl
           End If
         Next
         If Not b_FoundMatch Then
-          mf_MainForm.Session2.EmailAccounts.Table.AddNew()
+          mf_MainForm.Session2.EmailAccounts.Counters.AddNew()
           i_MaxID = 0
           Try
             ' The new ID is one above the largest field 5, e.g. IDs 3 and 7 give 8. Empty IDs are
@@ -200,4 +200,26 @@ Partial Public NotInheritable Class EmailOptionsControl
   Private Sub lbl_email6_Click(ByVal o_Sender As System.Object, ByVal e As System.EventArgs) Handles lbl_email6.Click
 
   End Sub
+
+#Region "Other Names"
+
+  ' The accounts panel opens this one through bgo (new account) and bgn (selected account);
+  ' the main form sets the heading as HintText.
+
+  Friend Sub bgo()
+    ClearFields()
+  End Sub
+  Friend Sub bgn()
+    LoadSettings()
+  End Sub
+  Friend Property HintText() As String
+    Get
+      Return _headerText
+    End Get
+    Set(ByVal value As String)
+      _headerText = value
+    End Set
+  End Property
+
+#End Region
 End Class

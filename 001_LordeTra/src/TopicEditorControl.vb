@@ -313,5 +313,15 @@ Public NotInheritable Class TopicEditorControl
         SetMainForm(CurrentForm)
     End Sub
 
+    ''' <summary>False when the topic editor opens for a new topic.</summary>
+    Friend Property savebook() As Boolean
+        Get
+            Return _isEditMode
+        End Get
+        Set(ByVal value As Boolean)
+            _isEditMode = value
+        End Set
+    End Property
+
 #End Region
 End Class

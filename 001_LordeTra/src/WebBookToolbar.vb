@@ -32,8 +32,8 @@ Public NotInheritable Class WebBookToolbar
     End Sub
     Private Sub GroupBox_Click(ByVal sender As Object, ByVal e As System.EventArgs)
         Try
-            _mainForm.ThreadCounter.mnu_View_StatusBar.Checked = Not _mainForm.ThreadCounter.mnu_View_StatusBar.Checked
-            _mainForm.ThreadCounter.MenuView_Click(Me, e)
+            _mainForm.ThreadCounter.HoverMenuItem.Checked = Not _mainForm.ThreadCounter.HoverMenuItem.Checked
+            _mainForm.ThreadCounter.OnHoverMenuClick(Me, e)
         Catch ex As Exception
 
         End Try
@@ -60,13 +60,13 @@ Public NotInheritable Class WebBookToolbar
                 _mainForm.AboutBox.aletNe_Txt_Book_title.Text = String.Empty
                 _mainForm.AboutBox.Cmb_WebTopics.Items.Clear()
 
-                ' The loop writes TopicName.Value for each topic, so the table position is saved
+                ' The loop moves the topic cursor for each topic, so the table position is saved
                 ' here and restored with AbsoluteRecord after the loop.
-                st = _mainForm.Session2.topicsTb.GetLastRowNumb()
+                st = _mainForm.Session2.topicsTb.GetRecordIndex()
                 For tt = 0 To _mainForm.ResumeBox.ToolStripComboBox1.Items.Count - 1
 
-                    _mainForm.Session2.topicsTb.TopicName.Value = _mainForm.ResumeBox.ToolStripComboBox1.Items(tt).Text
-                    _mainForm.AboutBox.Cmb_WebTopics.Items.Add(_mainForm.Session2.topicsTb.GetCurrentRowArray(1))
+                    _mainForm.Session2.topicsTb.Cursors.Find(_mainForm.ResumeBox.ToolStripComboBox1.Items(tt).Text)
+                    _mainForm.AboutBox.Cmb_WebTopics.Items.Add(_mainForm.Session2.topicsTb.GetValue(1))
                 Next
                 ' Preselects the topic selected in ResumeBox, or the first entry when none is
                 ' selected.
@@ -101,11 +101,11 @@ Public NotInheritable Class WebBookToolbar
                 _mainForm.GetPageHost.paling_Balik.Checked = False
                 _mainForm.GetPageHost.Cmb_WebTopics.Items.Clear()
 
-                st = _mainForm.Session2.alertsTb.GetLastRowNumb()
+                st = _mainForm.Session2.alertsTb.GetRecordIndex()
                 For tt = 0 To _mainForm.RedirectBox.ToolStripComboBox1.Items.Count - 1
 
-                    _mainForm.Session2.alertsTb.TopicName.Value = _mainForm.RedirectBox.ToolStripComboBox1.Items(tt).Text
-                    _mainForm.GetPageHost.Cmb_WebTopics.Items.Add(_mainForm.Session2.alertsTb.GetCurrentRowArray(1))
+                    _mainForm.Session2.alertsTb.Cursors.Find(_mainForm.RedirectBox.ToolStripComboBox1.Items(tt).Text)
+                    _mainForm.GetPageHost.Cmb_WebTopics.Items.Add(_mainForm.Session2.alertsTb.GetValue(1))
                 Next
                 ' Unlike the bookmark branch, nothing is preselected when no topic is selected.
                 If _mainForm.RedirectBox.ToolStripComboBox1.SelectedItems.Count > 0 Then

@@ -152,4 +152,25 @@ Public Class WebFilterPanel
             mapp.Cursor = System.Windows.Forms.Cursors.Arrow
         End Try
     End Sub
+
+#Region "Other Names"
+
+    ' The link loaders read the find text through GetFilterBox; the bookmark list and the tab
+    ' switch write the state of the selected site into the label as StateLabel/CaptionLabel.
+
+    Friend Function GetFilterBox() As TextBox
+        Return txt_Find_Text
+    End Function
+    Friend ReadOnly Property StateLabel() As Label
+        Get
+            Return lbl_filter
+        End Get
+    End Property
+    Friend ReadOnly Property CaptionLabel() As Label
+        Get
+            Return lbl_filter
+        End Get
+    End Property
+
+#End Region
 End Class

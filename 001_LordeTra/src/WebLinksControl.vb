@@ -1160,5 +1160,43 @@ Public NotInheritable Class WebLinksControl
         OnResized(sender, e)
     End Sub
 
+
+    ' The busy state disables the list as InnerTextBox; the alert loader writes the newest
+    ' link date into the tab-1 header text (LastDateText) and marks a text-filtered list
+    ' (IsFiltered), in which hovering does not count links as read.
+
+    Friend ReadOnly Property InnerTextBox() As HitTestFilteredListView
+        Get
+            Return lvw
+        End Get
+    End Property
+    Friend Property LastDateText() As String
+        Get
+            Return PendingStatus
+        End Get
+        Set(ByVal value As String)
+            PendingStatus = value
+        End Set
+    End Property
+    Friend Property IsFiltered() As Boolean
+        Get
+            Return IsCompact
+        End Get
+        Set(ByVal value As Boolean)
+            IsCompact = value
+        End Set
+    End Property
+    ''' <summary>The title over the link list; the main form sets its image and text.</summary>
+    Friend ReadOnly Property TitleLabel() As Label
+        Get
+            If _titleLabel Is Nothing Then
+                _titleLabel = New Label With {.Dock = DockStyle.Top, .Height = 18, .BackColor = Color.Transparent, .ImageAlign = ContentAlignment.MiddleLeft, .TextAlign = ContentAlignment.MiddleCenter}
+                Pan_Link.Controls.Add(_titleLabel)
+            End If
+            Return _titleLabel
+        End Get
+    End Property
+    Private _titleLabel As Label
+
 #End Region
 End Class

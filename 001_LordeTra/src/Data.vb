@@ -114,6 +114,14 @@ Public NotInheritable Class RowEditor
         Return AppendRowFromCurrent()
     End Function
 
+    Public Function InsertRow() As Boolean
+        Return AppendRowFromCurrent()
+    End Function
+
+    Public Function InsertRow(ByVal source As Table) As Boolean
+        Return CopyMatchingColumns(source)
+    End Function
+
     Public Function AddRow(ByVal source As Table) As Boolean
         Return CopyMatchingColumns(source)
     End Function
@@ -691,6 +699,10 @@ Public NotInheritable Class RowEditor
     End Sub
 
     Public Sub ClearAll(ByVal resetBuffers As Boolean)
+        ResetRows(resetBuffers)
+    End Sub
+
+    Public Sub Flush(ByVal resetBuffers As Boolean)
         ResetRows(resetBuffers)
     End Sub
 

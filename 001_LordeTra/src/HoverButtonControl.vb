@@ -117,6 +117,9 @@ Friend NotInheritable Class HoverButtonControl
     Public Function ControlToInterface() As System.Windows.Forms.Button
         Return cmd_UserControl
     End Function
+    Public Function __ndad97b27cbcd06d07afe02ad() As System.Windows.Forms.ToolTip
+        Return ToolTipcmd
+    End Function
     Public Property ToolTip() As System.Windows.Forms.ToolTip
         Get
             Return ToolTipcmd

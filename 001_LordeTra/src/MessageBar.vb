@@ -71,6 +71,15 @@ Friend NotInheritable Class MessageBar
         Me.Parent = host
     End Sub
 
+    Friend Sub atp(ByVal mainForm As LordeTra.frmMain)
+        AttachToHost(mainForm)
+    End Sub
+
+    ''' <summary>The first of the three buttons (cmd1).</summary>
+    Friend Function GetFirstButton() As HoverButtonControl
+        Return cmd1
+    End Function
+
     Private Sub Pan_Msg_Paint(ByVal sender As Object, ByVal e As System.Windows.Forms.PaintEventArgs) Handles Pan_Msg.Paint
         Try
             ' Message is painted here as the header text, while Caption goes into lbl_msg. Errors

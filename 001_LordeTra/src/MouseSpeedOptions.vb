@@ -5,6 +5,8 @@ Friend NotInheritable Class MouseSpeedOptions
     Public Sub New()
 
         InitializeComponent()
+        DelayUpDown = tb_Mouse_Speed : trkHoverDelay = tb_Mouse_Speed : RedirectWaitTime = tb_Mouse_Speed
+        HoverDelay = tb_Mouse_Speed : trkPreviewWait = tb_Mouse_Speed : __n947166f8c9e72430993bb319 = tb_Mouse_Speed
 
     End Sub
 
@@ -16,6 +18,9 @@ Friend NotInheritable Class MouseSpeedOptions
     End Sub
 
     Dim Ribbon1Title As String = ""
+
+    ' The hover-delay slider under the names the list controllers and the settings store use.
+    Friend DelayUpDown, trkHoverDelay, RedirectWaitTime, HoverDelay, trkPreviewWait, __n947166f8c9e72430993bb319 As System.Windows.Forms.TrackBar
 
     Private Sub tb_Mouse_Speed_Scroll(ByVal sender As Object, ByVal e As System.EventArgs) Handles tb_Mouse_Speed.Scroll
 

@@ -92,9 +92,19 @@ Public NotInheritable Class SearchController
         _owner.Storage.KeyMatchIndex = 0
     End Sub
 
-    Friend ReadOnly Property NeedsSort() As Boolean
+    Friend Property NeedsSort() As Boolean
         Get
             Return IndexDirty
+        End Get
+        Set(ByVal value As Boolean)
+            IndexDirty = value
+        End Set
+    End Property
+
+    ''' <summary>The key columns; Nothing until the sorter has built keys for this table.</summary>
+    Friend ReadOnly Property Current() As ObjectList
+        Get
+            Return ear
         End Get
     End Property
 
@@ -107,6 +117,10 @@ Public NotInheritable Class SearchController
     End Function
 
     Public Function eau(ByVal key As String) As Boolean
+        Return Find(key)
+    End Function
+
+    Public Function mGetlinkType(ByVal key As String) As Boolean
         Return Find(key)
     End Function
 

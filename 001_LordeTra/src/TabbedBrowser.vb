@@ -122,6 +122,17 @@ Public Class TabbedBrowser
         SetCurrentUrl(url)
     End Sub
 
+    Friend Sub SetAddress(ByVal url As String)
+        SetCurrentUrl(url)
+    End Sub
+
+    ''' <summary>The address line (the article editor writes the article's link into it).</summary>
+    Friend ReadOnly Property LinkCaption() As Label
+        Get
+            Return AddressLabel
+        End Get
+    End Property
+
     Friend Sub dfp(ByVal url As String)
         SetCurrentUrl(url)
     End Sub

@@ -714,6 +714,10 @@ Partial Public Class Table
         Return GetValue(index)
     End Function
 
+    Public Sub ScrappedText(ByVal index As Integer, ByVal value As String)
+        SetValue(index, value)
+    End Sub
+
     Public Function SelectField(ByVal index As Integer) As String
         Return GetValue(index)
     End Function

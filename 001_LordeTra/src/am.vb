@@ -232,6 +232,36 @@ Public NotInheritable Class TopicSubscription
 
     End Sub
 
+    Public Function GetLastRowNumb() As Integer
+        Return GetRecordIndex()
+    End Function
+
+    Public Function GetCurrentRowArray(ByVal index As Integer) As String
+        Return GetValue(index)
+    End Function
+
+    ''' <summary>Setting TopicName.Value selects the topic record with that key (as Cursors.Find).</summary>
+    Friend ReadOnly Property TopicName() As TopicKeySeek
+        Get
+            Return New TopicKeySeek(Me)
+        End Get
+    End Property
+
+    Friend NotInheritable Class TopicKeySeek
+        Private ReadOnly _table As Table
+        Friend Sub New(ByVal table As Table)
+            _table = table
+        End Sub
+        Friend Property Value() As String
+            Get
+                Return _table.GetValue(0)
+            End Get
+            Set(ByVal key As String)
+                _table.Cursors.Find(key)
+            End Set
+        End Property
+    End Class
+
 
     Friend Enum eField As Integer
         Key

@@ -78,6 +78,13 @@ Public NotInheritable Class ArticleSchema
 
    End Sub
 
+   ''' <summary>The key look-ups under the article editor's name (Links.mGetlinkType selects an article by its key).</summary>
+   Friend ReadOnly Property Links() As SearchController
+      Get
+         Return Cursors
+      End Get
+   End Property
+
 #Region "Enum"
 
    Friend Enum eField As Integer
@@ -276,6 +283,19 @@ Friend NotInheritable Class FileUndoSchema
       End Try
 
    End Sub
+
+   ' The row editor under the names the paste and the results list use to empty the table.
+   Friend ReadOnly Property Store() As RowEditor
+      Get
+         Return Counters
+      End Get
+   End Property
+
+   Friend ReadOnly Property Owner() As RowEditor
+      Get
+         Return Counters
+      End Get
+   End Property
 
 
 #Region "Enum"

@@ -148,10 +148,10 @@ Partial Public Class frmMain
             DetailForm.SetMainForm(Me)
             FindDirGroup.Visible = False
             UrlBox2.SetMainForm(Me)
-            UrlBox2.HintText = StringTable.GetText(-1894381239)
+            UrlBox2._headerText = StringTable.GetText(-1894381239)
             UrlBox2.Visible = False
             DomainFilter.SetMainForm(Me)
-            DomainFilter.FilterHint = StringTable.GetText(-1894304661)
+            DomainFilter.Title = StringTable.GetText(-1894304661)
             GetExportService.InitExport(Me)
             EmailDetailToolStrip.SetMainForm(Me)
             AboutBox.AttachToHost(Me)

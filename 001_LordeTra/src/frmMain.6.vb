@@ -200,7 +200,7 @@ Partial Public Class frmMain
             PathTextBox().Text = String.Empty
 
             ' On Yes, the wait cursor stays until CleanTempFilesAndExit returns.
-            Dim result As MsgBoxResult = Archive().ShowMessageCore(StringTable.GetString(-1894373284) + AppSettings.ConfigFileName, AboutMenuItem3().Text.Replace(StringTable.GetString(-1894271265), String.Empty) + StringTable.GetString(-1894373301), MessageButtons.YesNo, -1, -1, True)
+            Dim result As MsgBoxResult = Archive().ShowMessageCore(StringTable.GetString(-1894373284) + AppSettings.ConfigFileName, AboutMenuItem3().Text.Replace(StringTable.GetString(-1894271265), String.Empty) + StringTable.GetString(-1894373301), MessageBar.MessageButtons.YesNo, -1, -1, True)
             If result = MsgBoxResult.Yes Then
                 Me.Cursor = Cursors.WaitCursor
                 Browser.CleanTempFilesAndExit()
@@ -220,7 +220,7 @@ Partial Public Class frmMain
                 MyAccessors.GetComputer().FileSystem.DeleteFile(dataPath)
                 ' The layout lock and the message happen only when a file was actually deleted.
                 FindState.IsLayoutLocked = True
-                Archive().ShowMessageCore(StringTable.GetString(-1894377831), StringTable.GetString(-1894372902) + AppSettings.ConfigFileName + StringTable.GetString(-1894372917), MessageButtons.OKOnly, -1, -1, True)
+                Archive().ShowMessageCore(StringTable.GetString(-1894377831), StringTable.GetString(-1894372902) + AppSettings.ConfigFileName + StringTable.GetString(-1894372917), MessageBar.MessageButtons.OKOnly, -1, -1, True)
             End If
             ' The cursor is reset whether or not a file existed.
             Me.Cursor = Cursors.Arrow

@@ -1278,6 +1278,11 @@ Partial Class frmMain
             Return Me.Tab_Main_ORG
         End Get
     End Property
+    Friend ReadOnly Property __n7a264772dfee0543fbeaa07a() As DirectoryToolbar
+        Get
+            Return Me.ts_Dir_HDV
+        End Get
+    End Property
     Friend ReadOnly Property ResultsPanel() As DirectoryToolbar
         Get
             Return Me.ts_Dir_HDV

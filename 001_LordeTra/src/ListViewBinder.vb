@@ -125,6 +125,11 @@ Public NotInheritable Class ListViewBinder
         dzu(targetList)
     End Sub
 
+    ''' <summary>The bound lists' set-up marks them read-only under this name.</summary>
+    Public Sub dzu(ByVal value As Boolean)
+        IsReadOnly(value)
+    End Sub
+
     Public Function Fill() As Integer
         Return ReloadRows()
     End Function

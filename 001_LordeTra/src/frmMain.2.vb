@@ -236,10 +236,10 @@ Partial Public Class frmMain
 
             ' Both pickers start at the same moment, so the initial date range is a single
             ' instant rather than a span.
-            TreeHost.FromDatePicker.Value = Now
-            TreeHost.ToDatePicker.Value = Now
-            PreviewForm.BackPanel.SendToBack()
-            PreviewForm.ShadowPanel.SendToBack()
+            TreeHost.dt_From.Value = Now
+            TreeHost.dt_To.Value = Now
+            PreviewForm.pan_Find.SendToBack()
+            PreviewForm.ctl__DropShadow1.SendToBack()
             ' This pair leaves the control hidden; the order matters, since swapping the two
             ' lines would leave it visible.
             CookieEditor.Visible = True
@@ -296,12 +296,12 @@ Partial Public Class frmMain
             ' AndAlso skips the registry check when the text is empty; the info panel is
             ' hidden only when both conditions hold.
             If AppSettings.ResourceText121 <> String.Empty AndAlso Browser.IsRegistryKeyPresent() Then
-                QueueView.InfoPanel.Visible = False
+                QueueView.pan_Offline.Visible = False
             End If
 
             ' The dialog-closed handler is called directly with Nothing for both sender and
             ' event args, so it must not use either.
-            OnDialogClosed(Nothing, Nothing)
+            HandleRefreshClick(Nothing, Nothing)
             ' This is reached only if every step above succeeded; after a failure the timer
             ' keeps whatever state the designer gave it.
             GetRefreshTimer.Enabled = True

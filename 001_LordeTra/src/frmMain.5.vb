@@ -405,7 +405,7 @@ Partial Public Class frmMain
                     Me.BookmarkState = Me.ResumeBox
                     Me.LinkState = Me.AgentBox
                     Me.AboutForm.Visible = False
-                    Me.GetHistoryStore.CaptionLabel.Text = String.Empty
+                    Me.GetHistoryStore.lbl_filter.Text = String.Empty
                     Me.BookmarkStore.IsTreeMode = False
                     Me.GetHistoryStore.Visible = True
 
@@ -462,7 +462,7 @@ Partial Public Class frmMain
                     Me.RedirectBox.BookmarkList.Invalidate()
                     Me.CertificateList.OnResized(Nothing, Nothing)
                     Me.RedirectBox.ResizeListColumns(Nothing, Nothing)
-                    Me.GetHistoryStore.CaptionLabel.Text = String.Empty
+                    Me.GetHistoryStore.lbl_filter.Text = String.Empty
                     Me.BookmarkStore.IsTreeMode = False
                     Me.GetHistoryStore.Visible = True
                     Me.HeaderSplitterBottom.Show()
@@ -650,7 +650,7 @@ Partial Public Class frmMain
                     Me.ImageRecordStore._hostTab = Me.SettingsTab
                     Me.ImageRecordStore.AttachToControl(Me._listState.DirListView)
                     Me.RebuildSecondList()
-                    Me.AcceptButton = Me.PreviewForm.SearchBar.SearchButton
+                    Me.AcceptButton = Me.PreviewForm.cmd_Find_FindIt.InnerButton
 
                     Me.InitializeSecondSession()
 

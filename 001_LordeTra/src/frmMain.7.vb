@@ -232,7 +232,7 @@ Partial Public Class frmMain
             ' options checkbox.
             AppSettings.UpdateAvailable = IIf(GetCopyMenuItem.Checked, True, False)
 
-            GetOptionsModel.OptionCheckBox.Checked = AppSettings.UpdateAvailable
+            GetOptionsModel.chk_Horizontal.Checked = AppSettings.UpdateAvailable
 
             Call Me.FindState.SetPanelsCollapsed(False)
 
@@ -408,7 +408,7 @@ Partial Public Class frmMain
             ' leaves the text box unchanged.
             If Not Me.CurrentUrl = String.Empty Then
 
-                GetOptionsModel.UrlTextBox.Text = Me.CurrentUrl
+                GetOptionsModel.txt_Homepage.Text = Me.CurrentUrl
 
             End If
 

@@ -85,7 +85,7 @@ Partial Friend NotInheritable Class PageSaver
 
                 For x As Integer = 0 To Me.___Class.LeftListView.SelectedItems.Count - 1
                     Dim addit As Boolean = True
-                    If Me.___Class.DownloadOptions().GetNoDupsCheckBox().Checked Then
+                    If Me.___Class.DownloadOptions().SkipDuplicatesCheck.Checked Then
                         Dim TmpData As String = Me.___Class.LeftListView.SelectedItems(x).Text
                         If SameFilter.ContainsKey(TmpData) = True Then
                             addit = False

@@ -175,6 +175,7 @@ Partial Public Class frmMain
             ' Suppresses script error dialogs for pages loaded in this embedded browser.
             ProxyHost.MainWebBrowser.ScriptErrorsSuppressed = True
             ProxyList.InitList(Me)
+            ctl_CMSDropdownMenu_A.AttachTo(ProxyList.ctl_Find1)
             RetryCount.SetMainForm(Me)
             CookieJar.InitCookies(Me)
             ' These buttons are hidden before their panels' Init calls below, so anything

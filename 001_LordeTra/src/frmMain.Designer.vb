@@ -290,6 +290,7 @@ Partial Class frmMain
         Me.Label_m4 = New System.Windows.Forms.Label()
         Me.lbl_CurrTab = New System.Windows.Forms.Label()
         Me.grp_ListFind = New ListFindPanel()
+        Me.ctl_CMSDropdownMenu_A = New SearchDropdown()
         Me.SuspendLayout()
         Me.mnu_File.Text = "File"
         Me.mnu_File_OpenWith.Text = "OpenWith"
@@ -625,6 +626,7 @@ Partial Class frmMain
         Me.Controls.Add(Me.lbl_CurrTab)
         Me.grp_ListFind.Visible = False
         Me.Controls.Add(Me.grp_ListFind)
+        Me.Controls.Add(Me.ctl_CMSDropdownMenu_A)
         Me.Controls.Add(Me.tab_Main)
         Me.Controls.Add(Me.ts_Main)
         Me.Controls.Add(Me.ms_Main)
@@ -865,6 +867,14 @@ Partial Class frmMain
 
     ''' <summary>The directory list's find box; no field list of frmMain names it.</summary>
     Friend WithEvents grp_ListFind As ListFindPanel
+
+    ''' <summary>The browser find box's word list; no field list of frmMain names it.</summary>
+    Friend WithEvents ctl_CMSDropdownMenu_A As SearchDropdown
+    Friend ReadOnly Property SearchPopup() As SearchDropdown
+        Get
+            Return Me.ctl_CMSDropdownMenu_A
+        End Get
+    End Property
 
     ' Further names the code uses for the controls created above.
     ' Web set, Manual side (tab 0)

@@ -1390,6 +1390,12 @@ Partial Class frmMain
             Return Me.grp_File_Save
         End Get
     End Property
+    ''' <summary>The settings store's name: the same 226-high panel with its four option boxes.</summary>
+    Friend ReadOnly Property __n504ef29ec9b9a32dcdadd856() As SaveOptionsPanel
+        Get
+            Return Me.grp_File_Save
+        End Get
+    End Property
     Friend ReadOnly Property ImageRecordStore() As LoadingOverlay
         Get
             Return Me.grp_Wait

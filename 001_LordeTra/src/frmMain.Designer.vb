@@ -657,6 +657,11 @@ Partial Class frmMain
         AddHandler Me.KeyUp, AddressOf Me.OnKeyReleased
         AddHandler Me.tab_Main.Selecting, AddressOf Me.OnTabSelecting
         AddHandler Me.tab_Main.SelectedIndexChanged, AddressOf Me.HandleRefreshClick
+        ' The tabs are drawn by the form, with a hover highlight.
+        Me.tab_Main.DrawMode = System.Windows.Forms.TabDrawMode.OwnerDrawFixed
+        AddHandler Me.tab_Main.DrawItem, AddressOf Me.OnDrawTab
+        AddHandler Me.tab_Main.MouseMove, AddressOf Me.OnTabHover
+        AddHandler Me.tab_Main.MouseLeave, AddressOf Me.ResetHoveredTab
         AddHandler Me.mnu_File_Exit.Click, AddressOf Me.OnCloseRequested
         AddHandler Me.mnu_act_reinstall.Click, AddressOf Me.ConfirmReset
         AddHandler Me.mnu_act_RestoreScreen.Click, AddressOf Me.DeleteDataFile

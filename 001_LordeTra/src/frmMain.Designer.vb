@@ -1401,6 +1401,12 @@ Partial Class frmMain
             Return Me.grp_File_Save
         End Get
     End Property
+    ''' <summary>The save-status overlay (same ResourceText38 heading) prints the text of the chosen save options.</summary>
+    Friend ReadOnly Property SACL_PopulateTextBasedOnUSerOptions() As SaveOptionsPanel
+        Get
+            Return Me.grp_File_Save
+        End Get
+    End Property
     Friend ReadOnly Property ImageRecordStore() As LoadingOverlay
         Get
             Return Me.grp_Wait

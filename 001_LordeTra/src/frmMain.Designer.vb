@@ -290,6 +290,7 @@ Partial Class frmMain
         Me.Label_m4 = New System.Windows.Forms.Label()
         Me.lbl_CurrTab = New System.Windows.Forms.Label()
         Me.grp_ListFind = New ListFindPanel()
+        Me.ctl_CMSDropdownMenu_A = New SearchDropdown()
         Me.SuspendLayout()
         Me.mnu_File.Text = "File"
         Me.mnu_File_OpenWith.Text = "OpenWith"
@@ -625,6 +626,7 @@ Partial Class frmMain
         Me.Controls.Add(Me.lbl_CurrTab)
         Me.grp_ListFind.Visible = False
         Me.Controls.Add(Me.grp_ListFind)
+        Me.Controls.Add(Me.ctl_CMSDropdownMenu_A)
         Me.Controls.Add(Me.tab_Main)
         Me.Controls.Add(Me.ts_Main)
         Me.Controls.Add(Me.ms_Main)
@@ -655,6 +657,11 @@ Partial Class frmMain
         AddHandler Me.KeyUp, AddressOf Me.OnKeyReleased
         AddHandler Me.tab_Main.Selecting, AddressOf Me.OnTabSelecting
         AddHandler Me.tab_Main.SelectedIndexChanged, AddressOf Me.HandleRefreshClick
+        ' The tabs are drawn by the form, with a hover highlight.
+        Me.tab_Main.DrawMode = System.Windows.Forms.TabDrawMode.OwnerDrawFixed
+        AddHandler Me.tab_Main.DrawItem, AddressOf Me.OnDrawTab
+        AddHandler Me.tab_Main.MouseMove, AddressOf Me.OnTabHover
+        AddHandler Me.tab_Main.MouseLeave, AddressOf Me.ResetHoveredTab
         AddHandler Me.mnu_File_Exit.Click, AddressOf Me.OnCloseRequested
         AddHandler Me.mnu_act_reinstall.Click, AddressOf Me.ConfirmReset
         AddHandler Me.mnu_act_RestoreScreen.Click, AddressOf Me.DeleteDataFile
@@ -865,6 +872,14 @@ Partial Class frmMain
 
     ''' <summary>The directory list's find box; no field list of frmMain names it.</summary>
     Friend WithEvents grp_ListFind As ListFindPanel
+
+    ''' <summary>The browser find box's word list; no field list of frmMain names it.</summary>
+    Friend WithEvents ctl_CMSDropdownMenu_A As SearchDropdown
+    Friend ReadOnly Property SearchPopup() As SearchDropdown
+        Get
+            Return Me.ctl_CMSDropdownMenu_A
+        End Get
+    End Property
 
     ' Further names the code uses for the controls created above.
     ' Web set, Manual side (tab 0)
@@ -1278,6 +1293,11 @@ Partial Class frmMain
             Return Me.Tab_Main_ORG
         End Get
     End Property
+    Friend ReadOnly Property __n7a264772dfee0543fbeaa07a() As DirectoryToolbar
+        Get
+            Return Me.ts_Dir_HDV
+        End Get
+    End Property
     Friend ReadOnly Property ResultsPanel() As DirectoryToolbar
         Get
             Return Me.ts_Dir_HDV
@@ -1371,6 +1391,18 @@ Partial Class frmMain
         End Get
     End Property
     Friend ReadOnly Property DownloadOptions() As SaveOptionsPanel
+        Get
+            Return Me.grp_File_Save
+        End Get
+    End Property
+    ''' <summary>The settings store's name: the same 226-high panel with its four option boxes.</summary>
+    Friend ReadOnly Property __n504ef29ec9b9a32dcdadd856() As SaveOptionsPanel
+        Get
+            Return Me.grp_File_Save
+        End Get
+    End Property
+    ''' <summary>The save-status overlay (same ResourceText38 heading) prints the text of the chosen save options.</summary>
+    Friend ReadOnly Property SACL_PopulateTextBasedOnUSerOptions() As SaveOptionsPanel
         Get
             Return Me.grp_File_Save
         End Get

@@ -182,9 +182,6 @@ Partial Public Class frmMain
             ' those Init calls set on the buttons takes effect last.
             CookieJar.ImportButton.Visible = False
             CookieJar.ExportButton.Visible = False
-            AgentBox.AddButton.Visible = False
-            AgentBox.EditButton.Visible = False
-            AgentBox.DeleteButton.Visible = False
             ResumeBox.SetMainForm(Me)
             AgentBox.SetMainForm(Me)
             GetHistoryStore.SetMainForm(Me)

@@ -31,6 +31,7 @@ Partial Class DirectoryToolbar
         Me.ts_Dir_Save = New System.Windows.Forms.ToolStripButton
         Me.ts_Dir_Separator = New System.Windows.Forms.ToolStripSeparator
         Me.ts_Dir_Cut = New System.Windows.Forms.ToolStripButton
+        Me.ts_Dir_Project = New System.Windows.Forms.ToolStripComboBox
         Me.ts.SuspendLayout()
         Me.SuspendLayout()
         '
@@ -39,7 +40,7 @@ Partial Class DirectoryToolbar
         Me.ts.BackColor = System.Drawing.Color.FromArgb(CType(CType(70, Byte), Integer), CType(CType(81, Byte), Integer), CType(CType(100, Byte), Integer))
         Me.ts.Dock = System.Windows.Forms.DockStyle.Fill
         Me.ts.ImageScalingSize = New System.Drawing.Size(24, 24)
-        Me.ts.Items.AddRange(New System.Windows.Forms.ToolStripItem() {Me.ts_Dir_MouseHover, Me.ts_Dir_Separator1, Me.ts_Dir_Expand, Me.ts_Dir_Find, Me.ts_Dir_Save, Me.ts_Dir_Separator, Me.ts_Dir_Cut})
+        Me.ts.Items.AddRange(New System.Windows.Forms.ToolStripItem() {Me.ts_Dir_MouseHover, Me.ts_Dir_Separator1, Me.ts_Dir_Expand, Me.ts_Dir_Find, Me.ts_Dir_Save, Me.ts_Dir_Separator, Me.ts_Dir_Cut, Me.ts_Dir_Project})
         Me.ts.Location = New System.Drawing.Point(4, 4)
         Me.ts.Name = "ts"
         Me.ts.Size = New System.Drawing.Size(386, 40)
@@ -107,6 +108,11 @@ Partial Class DirectoryToolbar
         Me.ts_Dir_Cut.Size = New System.Drawing.Size(28, 37)
         Me.ts_Dir_Cut.Text = "Clear"
         '
+        'ts_Dir_Project
+        '
+        Me.ts_Dir_Project.DropDownStyle = System.Windows.Forms.ComboBoxStyle.DropDownList
+        Me.ts_Dir_Project.Name = "ts_Dir_Project"
+        '
         'DirectoryToolbar
         '
         Me.AutoScaleDimensions = New System.Drawing.SizeF(6.0!, 13.0!)
@@ -130,5 +136,6 @@ Partial Class DirectoryToolbar
     Friend WithEvents ts_Dir_Save As System.Windows.Forms.ToolStripButton
     Friend WithEvents ts_Dir_Find As System.Windows.Forms.ToolStripButton
     Friend WithEvents ts_Dir_Separator As System.Windows.Forms.ToolStripSeparator
+    Friend WithEvents ts_Dir_Project As System.Windows.Forms.ToolStripComboBox
 
 End Class

@@ -199,4 +199,92 @@ Friend Class DirectoryToolbar
     End Property
 
 #End Region
+
+#Region "Button names"
+
+    ' The hover-select switch shows its state on the hover button under these names as well
+    ' (the e-mail lists and the saved layout set its image, MainWindowHelper its highlight).
+    ' The other names are those MainWindowHelper uses for the toolbar's buttons when it
+    ' enables them or sets their images.
+
+    Friend ReadOnly Property HighlightButton() As ToolStripButton
+        Get
+            Return ts_Dir_MouseHover
+        End Get
+    End Property
+
+    Friend ReadOnly Property SelectButton() As ToolStripButton
+        Get
+            Return ts_Dir_MouseHover
+        End Get
+    End Property
+
+    Friend ReadOnly Property mnu_EnableQuickNavi() As ToolStripButton
+        Get
+            Return ts_Dir_MouseHover
+        End Get
+    End Property
+
+    Friend ReadOnly Property __n3d7d9f806ce1684ee29e707b() As ToolStripButton
+        Get
+            Return ts_Dir_MouseHover
+        End Get
+    End Property
+
+    Friend ReadOnly Property NavigateButton() As ToolStripButton
+        Get
+            Return ts_Dir_Expand
+        End Get
+    End Property
+
+    Friend ReadOnly Property ZoomButton() As ToolStripButton
+        Get
+            Return ts_Dir_Expand
+        End Get
+    End Property
+
+    Friend ReadOnly Property RefreshButton() As ToolStripButton
+        Get
+            Return ts_Dir_Save
+        End Get
+    End Property
+
+    Friend ReadOnly Property PrintButton() As ToolStripButton
+        Get
+            Return ts_Dir_Save
+        End Get
+    End Property
+
+    Friend ReadOnly Property OnlineButton() As ToolStripButton
+        Get
+            Return ts_Dir_Find
+        End Get
+    End Property
+
+    Friend ReadOnly Property StopButton() As ToolStripButton
+        Get
+            Return ts_Dir_Cut
+        End Get
+    End Property
+
+    ''' <summary>
+    ''' The project chooser: ProjectController fills it (a fixed first entry, then each project)
+    ''' and RefreshItemView lists only the chosen project's entries when the index is above 0;
+    ''' the saved layout keeps its index.
+    ''' </summary>
+    Friend ReadOnly Property __nf22a58806c9ce71b51ea4464() As ToolStripComboBox
+        Get
+            Return ts_Dir_Project
+        End Get
+    End Property
+
+    Private Sub ts_Dir_Project_SelectedIndexChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles ts_Dir_Project.SelectedIndexChanged
+        Try
+            If _mainForm IsNot Nothing Then _mainForm.Session2.RefreshItemView(True)
+        Catch ex As Exception
+
+        End Try
+    End Sub
+
+#End Region
 End Class

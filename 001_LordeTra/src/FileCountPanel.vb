@@ -5,4 +5,16 @@ Imports System.Drawing.Drawing2D
 ''' </summary>
 Friend NotInheritable Class FileCountPanel
 
+    ' The statistics panel's two counts: folders and files of the catalogue.
+    Friend ReadOnly Property CountLabel() As Label
+        Get
+            Return lbl_opt_FileDirCount
+        End Get
+    End Property
+
+    Friend ReadOnly Property SizeLabel() As Label
+        Get
+            Return lbl_opt_FileFileCount
+        End Get
+    End Property
 End Class

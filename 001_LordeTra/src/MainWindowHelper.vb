@@ -1786,4 +1786,100 @@ Friend NotInheritable Class MainWindowHelper
     End Property
 
 #End Region
+
+#Region " Other Names 2 "
+
+    ''' <summary>
+    ''' Set while the welcome view must offer only its start button; either welcome button
+    ''' clears it.
+    ''' </summary>
+    Friend xj As Boolean
+
+    ''' <summary>
+    ''' The welcome view's engine check: loads the welcome page and waits, pumping messages, until
+    ''' the browser reports the page complete. False when there is no page, the engine is missing
+    ''' or the page does not complete within WelcomeTimeoutSeconds.
+    ''' </summary>
+    Friend Function xp() As Boolean
+        Const WelcomeTimeoutSeconds As Integer = 10
+        Try
+            Dim wb As WebBrowser = mf.QueueView.web_Welcome
+            If wb.Url Is Nothing OrElse Not wb.Url.IsAbsoluteUri Then Return False
+            wb.Navigate(wb.Url)
+            Dim started As Date = Now
+            While wb.ReadyState <> WebBrowserReadyState.Complete AndAlso Now.Subtract(started).TotalSeconds < WelcomeTimeoutSeconds
+                Application.DoEvents()
+            End While
+            Return wb.ReadyState = WebBrowserReadyState.Complete
+        Catch ex As Exception
+            Return False
+        End Try
+    End Function
+
+    ''' <summary>
+    ''' True when the CMS editor's browser is not loading a page.
+    ''' </summary>
+    Friend Function mIsReady() As Boolean
+        Try
+            Return Not mf.GetQueueModel.HandleView.Browser.IsBusy
+        Catch ex As Exception
+            Return False
+        End Try
+    End Function
+
+    ' A panel shown over the lists (save options, a message written to file) keeps the window
+    ' disabled like the editor panels above.
+    Friend Sub xz()
+        DisableMainUi()
+    End Sub
+
+    ' A rebuild of the lists after their tables were re-sorted keeps the selection.
+    Friend Sub Reload()
+        RestoreListSelection()
+    End Sub
+
+    Friend Sub RefreshView()
+        RestoreListSelection()
+    End Sub
+
+    ''' <summary>
+    ''' Builds the first session's list for the current view (ResetMainLayout calls it between
+    ''' the first and the third session's set-up).
+    ''' </summary>
+    Friend Sub Initialize()
+        Try
+            Dim slvw As New ViewRefresher(mf)
+            slvw.RebuildForCurrentView(False)
+        Catch ex As Exception
+        End Try
+    End Sub
+
+    ''' <summary>
+    ''' At the end of start-up, when no scan runs and nothing is being saved, the welcome view is
+    ''' shown; its VisibleChanged handler runs the engine check.
+    ''' </summary>
+    Friend Sub NavigateHome()
+        Try
+            mf.QueueView.Visible = True
+            mf.QueueView.BringToFront()
+        Catch ex As Exception
+        End Try
+    End Sub
+
+    ' Closing the about box and the preview's find panel hands the focus back.
+    Friend Sub FocusWebBrowser()
+        Try
+            mf.ProxyHost.MainWebBrowser.Focus()
+        Catch ex As Exception
+        End Try
+    End Sub
+
+    Friend Sub FocustheEditor()
+        Try
+            mf.ParseRichTextBox.Focus()
+        Catch ex As Exception
+        End Try
+    End Sub
+
+#End Region
 End Class

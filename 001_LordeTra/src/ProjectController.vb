@@ -3789,4 +3789,40 @@ Friend NotInheritable Class ProjectController
 
 #End Region
 
+#Region " Scan Tables "
+
+    ' The scanner clears the catalogue's third file table with the file and folder tables
+    ' (the state file holds FileList, FolderList and CategoryList side by side).
+    Friend Property LinkTable() As FileUndoSchema
+        Get
+            Return CategoryList
+        End Get
+        Set(ByVal value As FileUndoSchema)
+            CategoryList = value
+        End Set
+    End Property
+
+    ' The statistics panel counts the catalogue's folders and files.
+    Friend ReadOnly Property HitCounter() As DirectoryUpdate
+        Get
+            Return FolderList
+        End Get
+    End Property
+
+    Friend ReadOnly Property ByteCounter() As FileUndoSchema
+        Get
+            Return FileList
+        End Get
+    End Property
+
+    ''' <summary>
+    ''' The comparison of a rescan against the stored catalogue: files no longer found, new,
+    ''' changed and deleted. The scanner empties all four before it compares.
+    ''' </summary>
+    Friend MissingTable As New FileUndoSchema()
+    Friend NewFileTable As New FileUndoSchema()
+    Friend ChangedTable As New FileUndoSchema()
+    Friend DeletedTable As New FileUndoSchema()
+
+#End Region
 End Class

@@ -252,4 +252,131 @@ Public NotInheritable Class TextPreviewPanel
     End Property
 
 #End Region
+
+#Region "Toolbar names"
+
+    ' The main form reaches the path and file-name lines, the splitter and the text through
+    ' these names too; the preview toolbar beside this panel (a ContextMenuHost) holds the
+    ' search, scroll, export and print buttons the main form enables per panel.
+
+    Friend ReadOnly Property HeaderPanel() As Label
+        Get
+            Return PathLabel
+        End Get
+    End Property
+
+    Friend ReadOnly Property FooterPanel() As Label
+        Get
+            Return FileLabel
+        End Get
+    End Property
+
+    Friend ReadOnly Property __n234eb930aba31c7f485f2fbf() As Label
+        Get
+            Return PathLabel
+        End Get
+    End Property
+
+    Friend ReadOnly Property __n20db1eb009686e951bc9a312() As Label
+        Get
+            Return FileLabel
+        End Get
+    End Property
+
+    Friend ReadOnly Property __nb0870a6ebfe84a952b5276ea() As SplitContainer
+        Get
+            Return TextSplitter
+        End Get
+    End Property
+
+    Friend ReadOnly Property ResultData() As RichTextBox
+        Get
+            Return OutputBox
+        End Get
+    End Property
+
+    ''' <summary>
+    ''' The preview toolbar that goes with this panel: the main form pairs DetailForm with
+    ''' LinkCollectionValue, MainForm with SearchButtons and StartupForm with ExportTab
+    ''' (frmMain.4.vb, the three Initialize...Session methods).
+    ''' </summary>
+    Private Function Toolbar() As ContextMenuHost
+        If MainForm.DetailForm Is Me Then Return MainForm.LinkCollectionValue
+        If MainForm.StartupForm Is Me Then Return MainForm.ExportTab
+        Return MainForm.SearchButtons
+    End Function
+
+    Friend ReadOnly Property SearchInput() As ToolStripTextBox
+        Get
+            Return Toolbar().SearchBox
+        End Get
+    End Property
+
+    Friend ReadOnly Property SearchGoButton() As ToolStripButton
+        Get
+            Return Toolbar().SearchButton
+        End Get
+    End Property
+
+    Friend ReadOnly Property SearchOptionsButton() As ToolStripButton
+        Get
+            Return Toolbar().MatchCaseButton
+        End Get
+    End Property
+
+    Friend ReadOnly Property SearchNextButton() As ToolStripButton
+        Get
+            Return Toolbar().FindNextButton
+        End Get
+    End Property
+
+    Friend ReadOnly Property SearchPrevButton() As ToolStripButton
+        Get
+            Return Toolbar().FindPreviousButton
+        End Get
+    End Property
+
+    Friend ReadOnly Property SearchClearButton() As ToolStripButton
+        Get
+            Return Toolbar().ClearSearchButton
+        End Get
+    End Property
+
+    Friend ReadOnly Property ScrollUpButton() As ToolStripButton
+        Get
+            Return Toolbar().UpButton
+        End Get
+    End Property
+
+    Friend ReadOnly Property ScrollDownButton() As ToolStripButton
+        Get
+            Return Toolbar().DownButton
+        End Get
+    End Property
+
+    Friend ReadOnly Property btnExport() As ToolStripButton
+        Get
+            Return Toolbar().btnExport
+        End Get
+    End Property
+
+    Friend ReadOnly Property btnPrint() As ToolStripButton
+        Get
+            Return Toolbar().btnPrint
+        End Get
+    End Property
+
+    Friend ReadOnly Property __n5db3f68ba74381d0f776f4c8() As ToolStripButton
+        Get
+            Return Toolbar().btnExport
+        End Get
+    End Property
+
+    Friend ReadOnly Property __n8d9ca3d877ef72684707ac8c() As ToolStripButton
+        Get
+            Return Toolbar().btnPrint
+        End Get
+    End Property
+
+#End Region
 End Class

@@ -113,4 +113,52 @@ Public NotInheritable Class FindFilesPanel
 
 #End Region
 
+#Region "Other Names"
+
+    ' The file filter (MainFormController.ApplyTextFilter) and the main form read the name box,
+    ' the date range and the size limit through these names.
+
+    Friend ReadOnly Property FilterTextBox() As System.Windows.Forms.TextBox
+        Get
+            Return txt_FileName
+        End Get
+    End Property
+
+    Friend ReadOnly Property TreeViewControl() As System.Windows.Forms.TextBox
+        Get
+            Return txt_FileName
+        End Get
+    End Property
+
+    Friend ReadOnly Property DateFromPicker() As System.Windows.Forms.DateTimePicker
+        Get
+            Return dt_From
+        End Get
+    End Property
+
+    Friend ReadOnly Property FromDatePicker() As System.Windows.Forms.DateTimePicker
+        Get
+            Return dt_From
+        End Get
+    End Property
+
+    Friend ReadOnly Property DateToPicker() As System.Windows.Forms.DateTimePicker
+        Get
+            Return dt_To
+        End Get
+    End Property
+
+    Friend ReadOnly Property ToDatePicker() As System.Windows.Forms.DateTimePicker
+        Get
+            Return dt_To
+        End Get
+    End Property
+
+    Friend ReadOnly Property MaxSizeInput() As System.Windows.Forms.NumericUpDown
+        Get
+            Return num_size
+        End Get
+    End Property
+
+#End Region
 End Class

@@ -416,5 +416,84 @@ Friend NotInheritable Class FindPanel3
             _searchInProgress = value
         End Set
     End Property
+
+    ' The main form lays out, restores and submits the search through these names.
+
+    Friend ReadOnly Property BackPanel() As System.Windows.Forms.Panel
+        Get
+            Return pan_Find
+        End Get
+    End Property
+
+    Friend ReadOnly Property ShadowPanel() As ColorPanel
+        Get
+            Return ctl__DropShadow1
+        End Get
+    End Property
+
+    Friend ReadOnly Property SearchTextBox() As System.Windows.Forms.TextBox
+        Get
+            Return txt_Find_Text
+        End Get
+    End Property
+
+    Friend ReadOnly Property __n80425077b2aa4edd36de74d1() As System.Windows.Forms.TextBox
+        Get
+            Return txt_Find_Text
+        End Get
+    End Property
+
+    Friend ReadOnly Property SearchBar() As FindPanel3
+        Get
+            Return Me
+        End Get
+    End Property
+
+    Friend ReadOnly Property SearchButton() As System.Windows.Forms.Button
+        Get
+            Return cmd_Find_FindIt.InnerButton()
+        End Get
+    End Property
+
+    ' The suggestion list (the main form's ucFindType) completes the last word through these:
+    ' the text box takes the focus back, and the flags tell its Leave handler that the focus
+    ' move came from the completion and the list.
+
+    Friend ReadOnly Property ActiveWeb() As System.Windows.Forms.TextBox
+        Get
+            Return txt_Find_Text
+        End Get
+    End Property
+
+    Friend Property IsTabbing() As Boolean
+        Get
+            Return _completedSuggestion
+        End Get
+        Set(ByVal value As Boolean)
+            _completedSuggestion = value
+        End Set
+    End Property
+
+    Friend Property IsFocusing() As Boolean
+        Get
+            Return _suggestionsFocused
+        End Get
+        Set(ByVal value As Boolean)
+            _suggestionsFocused = value
+        End Set
+    End Property
+
+    ''' <summary>
+    ''' Puts the chosen suggestion (its first word; the rest is the count) in place of the word
+    ''' being typed, as Tab in the text box does, and hides the list. The "No suggested matches"
+    ''' row is not inserted.
+    ''' </summary>
+    Friend Sub GoToMarkedTab(ByVal suggestion As String)
+        If suggestion.StartsWith("No suggested matches") Then Exit Sub
+        Dim asWords() As String = suggestion.Split(" "c)
+        Me.txt_Find_Text.Text = Me.txt_Find_Text.Text.Substring(0, Me.mnLastWordIndex) & asWords(0) & ", "
+        Me.moFrmMain.ucFindType.Visible = False
+    End Sub
+
 #End Region
 End Class

@@ -231,7 +231,7 @@ Friend NotInheritable Class FormStatePersistence
             ' DOWNLOAD SPEC
             ' _____________________________________
             '
-            fileRegistry.Buffers.dzu(True)
+            fileRegistry.Buffers.KeepSelection(True)
             fileRegistry.Buffers.dzu(_mainForm.Tracker.__nb4e367da33c3968be04c7043)
             fileRegistry.Buffers.dzq.ebk(0, "Images URL")
             fileRegistry.Buffers.dzq.ebk(1, "Links Url, Track Url")
@@ -241,13 +241,13 @@ Friend NotInheritable Class FormStatePersistence
 
             ' Search IMAGE  
             ' **************            
-            columnSchema.Buffers.dzu(True)
+            columnSchema.Buffers.KeepSelection(True)
             columnSchema.Buffers.dzu(_mainForm.ThreadCounter.__nd30172620d80dba94960f31c)
             columnSchema.Buffers.dzq.ebk(0, "File Size")
             ' Track LOCAL FILES
             ' ********************
             sortSchema.Buffers.dzu(_mainForm.HeaderList.__n048642e4a77fe6cddbe620d6)
-            sortSchema.Buffers.dzu(True)
+            sortSchema.Buffers.KeepSelection(True)
             sortSchema.Buffers.dzq.ebk(0, "Last Modified date")
             sortSchema.Buffers.eaa()
             keyEntry = New KeyRecord
@@ -259,7 +259,7 @@ Friend NotInheritable Class FormStatePersistence
             keyEntry = Nothing
             keyEntry = New KeyRecord
             keyEntry.Buffers.dzu(_mainForm.CertificateList.__n2aa48998eb945ccff9e06b8e)
-            keyEntry.Buffers.dzu(True)
+            keyEntry.Buffers.KeepSelection(True)
             keyEntry.Buffers.dzq.ebk(0, "Last Modified date")
             keyEntry.Buffers.eaa()
             _mainForm.CertificateList.dbx(Nothing, Nothing)
@@ -267,12 +267,12 @@ Friend NotInheritable Class FormStatePersistence
             keyEntry = Nothing
             indexRecord = New KeyIndex
             indexRecord.Buffers.dzu(_mainForm.ResumeBox.__nfacaa212f6a4af3276f5f0f8)
-            indexRecord.Buffers.dzu(True)
+            indexRecord.Buffers.KeepSelection(True)
             indexRecord.Buffers.dzq.ebk(0, "Tcp Info")
             indexRecord.Buffers.eaa()
             indexRecord = New KeyIndex
             indexRecord.Buffers.dzu(_mainForm.RedirectBox.__nfacaa212f6a4af3276f5f0f8)
-            indexRecord.Buffers.dzu(True)
+            indexRecord.Buffers.KeepSelection(True)
             indexRecord.Buffers.dzq.ebk(0, "Tcp Info")
             indexRecord.Buffers.eaa()
             ' Display Column Header to Icons instead of clomn header for Resources Tab
@@ -325,14 +325,14 @@ Friend NotInheritable Class FormStatePersistence
             fileRegistry = Nothing
 
             fileRegistry = New FileColumnRegistry
-            fileRegistry.Buffers.dzu(True)
+            fileRegistry.Buffers.KeepSelection(True)
             fileRegistry.Buffers.dzu(_mainForm.Grabber.__nb4e367da33c3968be04c7043)
             fileRegistry.Buffers.eaa()
             fileRegistry.ceu()
             fileRegistry = Nothing
 
             fileRegistry = New FileColumnRegistry
-            fileRegistry.Buffers.dzu(True)
+            fileRegistry.Buffers.KeepSelection(True)
             fileRegistry.Buffers.dzu(_mainForm.Navigator.__nb4e367da33c3968be04c7043)
             fileRegistry.Buffers.eaa()
             fileRegistry.ceu()

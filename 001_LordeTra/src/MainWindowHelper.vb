@@ -1866,6 +1866,12 @@ Friend NotInheritable Class MainWindowHelper
         End Try
     End Sub
 
+    ' A new word search first disables the preview's search controls; the search enables them
+    ' again when it finds hits.
+    Friend Sub ResetNavigation(ByVal one As Boolean)
+        SetSearchControlsEnabled(one)
+    End Sub
+
     ' Closing the about box and the preview's find panel hands the focus back.
     Friend Sub FocusWebBrowser()
         Try

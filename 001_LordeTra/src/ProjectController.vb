@@ -1170,7 +1170,7 @@ Friend NotInheritable Class ProjectController
             RebuildDocumentLists()
 
             Updater = New FileColumnRegistry()
-            Updater.Buffers.dzu(True)
+            Updater.Buffers.KeepSelection(True)
             Updater.Buffers.dzu(mainForm.Grabber().__nb4e367da33c3968be04c7043())
             Updater.Buffers.dzq.ebh(5)
             Updater.ErrorHandler.dvh(False)

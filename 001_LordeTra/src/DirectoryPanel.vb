@@ -382,6 +382,14 @@ Partial Friend NotInheritable Class DirectoryPanel
         End Get
     End Property
 
+    ' The main form hides the "open" item (it opens the row like a double-click) in the views
+    ' that have nothing to open.
+    Friend ReadOnly Property OpenFolderItem() As ToolStripMenuItem
+        Get
+            Return ExpandSingleItem
+        End Get
+    End Property
+
     Friend ReadOnly Property ItemsListView() As ListView
         Get
             Return DirListView

@@ -387,4 +387,13 @@ Public NotInheritable Class FindPanel2
             bolAlreadyFiring = False
         End Try
     End Sub
+
+    ' The preview's Find menu opens the panel, and a new file selection rewinds the search.
+    Friend Sub ShowFind(ByVal frmThis As LordeTra.frmMain)
+        Show(frmThis)
+    End Sub
+
+    Friend Sub Sort()
+        ResetSearch()
+    End Sub
 End Class

@@ -640,4 +640,14 @@ Friend NotInheritable Class ItemRenamer
 
 #End Region
 
+    ' The tree-title editor's keys (MainWindowHelper.HandleTreeKeyDown): Escape closes the
+    ' editor, Enter renames the selected items to the typed text. The renamer matches no names,
+    ' so the match mode the caller passes changes nothing here.
+    Friend Sub CancelEdit()
+        HideRenameEditor()
+    End Sub
+
+    Friend Sub CommitEdit(ByVal text As String, ByVal mode As AppSettings.MatchMode)
+        DispatchRename(text, AppSettings.RenameScope.OnlySelected)
+    End Sub
 End Class

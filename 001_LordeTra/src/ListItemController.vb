@@ -1913,5 +1913,19 @@ Friend NotInheritable Class ListItemController
         InsertChildEntry()
     End Sub
 
+    ' The directory toolbar's import, expand and soft-expand steps.
+    Friend Sub ImportFromPage()
+        _host.Session2.ImportProjectFile()
+    End Sub
+
+    Friend Sub Full_Expand()
+        Dim refresher As New ViewRefresher(_host)
+        refresher.RebuildForCurrentView(False)
+    End Sub
+
+    Friend Sub Browsing_Mode(ByVal isOn As Boolean)
+        If isOn Then _host.Browser.EnableHighlightMode() Else _host.Browser.DisableHighlightMode()
+    End Sub
+
 #End Region
 End Class

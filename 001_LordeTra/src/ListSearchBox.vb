@@ -136,5 +136,12 @@ Friend NotInheritable Class ListSearchBox
         ShowSearchBox()
     End Sub
 
+    ' The directory toolbar's "Find text" button starts the search over: the next match is
+    ' looked for from the first item, and the not-found notice goes.
+    Friend Sub Clear()
+        Me.SearchIndex = 0
+        Me.MainForm._ufm_ReplaceMyText._pnlReplaceEventNotFound.Visible = False
+    End Sub
+
 #End Region
 End Class

@@ -210,4 +210,23 @@ Friend NotInheritable Class SaveOptionsPanel
     Private Sub SaveOptionsPanel_KeyDown(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyEventArgs) Handles Me.KeyDown
         Stop
     End Sub
+    '--------------------------------------------------------------
+    ' The page saver reads the options and, for a batch, stores the folder it used as the
+    ' previous folder that the "previous folder" box restores.
+    Friend Function GetNoDupsCheckBox() As CheckBox
+        Return SkipDuplicatesCheck
+    End Function
+
+    Friend Function GetAllCheckBox() As CheckBox
+        Return UseSuffixCheck
+    End Function
+
+    Friend Property SaveFolder() As String
+        Get
+            Return _customFolder
+        End Get
+        Set(ByVal value As String)
+            _customFolder = value
+        End Set
+    End Property
 End Class

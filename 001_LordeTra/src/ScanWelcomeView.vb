@@ -134,4 +134,10 @@ Public NotInheritable Class ScanWelcomeView
 
     End Sub
 
+    ' The main form hides the welcome text for a registered copy under this name.
+    Friend ReadOnly Property InfoPanel() As System.Windows.Forms.Panel
+        Get
+            Return pan_Offline
+        End Get
+    End Property
 End Class

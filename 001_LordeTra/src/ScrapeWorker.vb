@@ -367,12 +367,12 @@ Public NotInheritable Class ScrapeWorker
     Public Function ReadWithConverter(ByVal fileName As String) As String
         Dim rv As String = String.Empty
         Try
-            objIE.CalendarState = New TextExtractor
+            objIE.CalendarState = New DocumentTextExtractor
             rv = objIE.CalendarState.ReadDocumentText(fileName)
             objIE.CalendarState = Nothing
         Catch ex As Exception
         Finally
-            ' A fresh TextExtractor is used for each file and is cleared even when reading throws.
+            ' A fresh DocumentTextExtractor is used for each file and is cleared even when reading throws.
             objIE.CalendarState = Nothing
         End Try
         Return rv

@@ -1872,6 +1872,29 @@ Friend NotInheritable Class MainWindowHelper
         SetSearchControlsEnabled(one)
     End Sub
 
+    ' The bookmark toolbar shows an editor over the lists, or runs an update, with the window
+    ' disabled, and enables it again afterwards.
+    Friend Sub UpdateTheme()
+        DisableMainUi()
+    End Sub
+
+    Friend Sub ResetTheme()
+        EnableMainUi()
+    End Sub
+
+    ' A word search first hides the inline edit box.
+    Friend Sub Make_Search_Visible(ByVal visible As Boolean)
+        Try
+            mf.SearchBox.Visible = visible
+        Catch ex As Exception
+        End Try
+    End Sub
+
+    ' After a group is added or the editor is cancelled, the topic and bookmark views are rebuilt.
+    Friend Sub ReloadBookmarks()
+        mf.Session2.LoadBookmarks()
+    End Sub
+
     ' Closing the about box and the preview's find panel hands the focus back.
     Friend Sub FocusWebBrowser()
         Try

@@ -3789,7 +3789,7 @@ Friend NotInheritable Class ProjectController
 
 #End Region
 
-#Region " Scan Tables "
+#Region " Tables and Steps Under Other Names "
 
     ' The scanner clears the catalogue's third file table with the file and folder tables
     ' (the state file holds FileList, FolderList and CategoryList side by side).
@@ -3814,6 +3814,26 @@ Friend NotInheritable Class ProjectController
             Return FileList
         End Get
     End Property
+
+    ' The main form counts the rows of the left-hand list's table (Updater, bound to the file
+    ' panel's list) for its count label.
+    Friend ReadOnly Property ItemCounter() As FileColumnRegistry
+        Get
+            Return Updater
+        End Get
+    End Property
+
+    ' The bookmark browser resets the active article list when its first tab is shown.
+    Friend ReadOnly Property ActiveTable() As ArticleTable
+        Get
+            Return ActiveList
+        End Get
+    End Property
+
+    ' After an alert action the alert panel has the topic views rebuilt before it reloads.
+    Friend Sub ReloadAlerts()
+        LoadAllViews()
+    End Sub
 
     ''' <summary>
     ''' The comparison of a rescan against the stored catalogue: files no longer found, new,

@@ -2423,6 +2423,27 @@ Public NotInheritable Class WebCacheManager
         RebuildItemList(Name, forceRefresh)
     End Sub
 
+    ' The article editor saves the bookmark (item and topic) lists before its view navigates
+    ' away.
+    Friend Sub Save()
+        frmMain.Session2.SaveTopics()
+    End Sub
+
+    ' The filter panel sets this before it reloads the list, so the load applies the text filter.
+    Friend Property Navigating() As Boolean
+        Get
+            Return IsTreeMode
+        End Get
+        Set(ByVal value As Boolean)
+            IsTreeMode = value
+        End Set
+    End Property
+
+    ' The main form's layout reset rebuilds the bookmark views through the cache manager.
+    Friend Sub LoadBookmarks()
+        frmMain.Session2.LoadBookmarks()
+    End Sub
+
     Friend Sub ayi()
         StopBrowserNavigation()
     End Sub

@@ -124,5 +124,9 @@ Partial Friend Class LoadingOverlay
         AttachToForm(Main)
     End Sub
 
+    Friend Sub ckz(ByVal sourcectrl As System.Windows.Forms.Control)
+        AttachToControl(sourcectrl)
+    End Sub
+
 #End Region
 End Class

@@ -1895,6 +1895,17 @@ Friend NotInheritable Class MainWindowHelper
         mf.Session2.LoadBookmarks()
     End Sub
 
+    ' The rename box's blank-Enter warning switches the highlight mode on, as the tree-title
+    ' editor's does (HandleTreeKeyDown); the link list refreshes the count label after a
+    ' selection, as the result list does.
+    Friend Sub xw()
+        EnableHighlightMode()
+    End Sub
+
+    Friend Sub xy()
+        UpdateItemCountLabel()
+    End Sub
+
     ' Closing the about box and the preview's find panel hands the focus back.
     Friend Sub FocusWebBrowser()
         Try

@@ -1855,13 +1855,12 @@ Friend NotInheritable Class MainWindowHelper
     End Sub
 
     ''' <summary>
-    ''' At the end of start-up, when no scan runs and nothing is being saved, the welcome view is
-    ''' shown; its VisibleChanged handler runs the engine check.
+    ''' At the end of start-up, when no scan runs and nothing is being saved, the active browser
+    ''' opens the home page, as the browser toolbar's Home button does.
     ''' </summary>
     Friend Sub NavigateHome()
         Try
-            mf.QueueView.Visible = True
-            mf.QueueView.BringToFront()
+            mf.ActiveView.Navigate(mf.ScoopGeneralOptionsField.GetHomepageBox.Text)
         Catch ex As Exception
         End Try
     End Sub

@@ -1908,7 +1908,7 @@ Friend NotInheritable Class MainWindowHelper
     ' Closing the about box and the preview's find panel hands the focus back.
     Friend Sub FocusWebBrowser()
         Try
-            mf.ProxyHost.MainWebBrowser.Focus()
+            mf.ActiveView.MainWebBrowser.Focus()
         Catch ex As Exception
         End Try
     End Sub

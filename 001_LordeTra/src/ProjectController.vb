@@ -1170,7 +1170,7 @@ Friend NotInheritable Class ProjectController
             RebuildDocumentLists()
 
             Updater = New FileColumnRegistry()
-            Updater.Buffers.dzu(True)
+            Updater.Buffers.KeepSelection(True)
             Updater.Buffers.dzu(mainForm.Grabber().__nb4e367da33c3968be04c7043())
             Updater.Buffers.dzq.ebh(5)
             Updater.ErrorHandler.dvh(False)
@@ -3789,4 +3789,60 @@ Friend NotInheritable Class ProjectController
 
 #End Region
 
+#Region " Tables and Steps Under Other Names "
+
+    ' The scanner clears the catalogue's third file table with the file and folder tables
+    ' (the state file holds FileList, FolderList and CategoryList side by side).
+    Friend Property LinkTable() As FileUndoSchema
+        Get
+            Return CategoryList
+        End Get
+        Set(ByVal value As FileUndoSchema)
+            CategoryList = value
+        End Set
+    End Property
+
+    ' The statistics panel counts the catalogue's folders and files.
+    Friend ReadOnly Property HitCounter() As DirectoryUpdate
+        Get
+            Return FolderList
+        End Get
+    End Property
+
+    Friend ReadOnly Property ByteCounter() As FileUndoSchema
+        Get
+            Return FileList
+        End Get
+    End Property
+
+    ' The main form counts the rows of the left-hand list's table (Updater, bound to the file
+    ' panel's list) for its count label.
+    Friend ReadOnly Property ItemCounter() As FileColumnRegistry
+        Get
+            Return Updater
+        End Get
+    End Property
+
+    ' The bookmark browser resets the active article list when its first tab is shown.
+    Friend ReadOnly Property ActiveTable() As ArticleTable
+        Get
+            Return ActiveList
+        End Get
+    End Property
+
+    ' After an alert action the alert panel has the topic views rebuilt before it reloads.
+    Friend Sub ReloadAlerts()
+        LoadAllViews()
+    End Sub
+
+    ''' <summary>
+    ''' The comparison of a rescan against the stored catalogue: files no longer found, new,
+    ''' changed and deleted. The scanner empties all four before it compares.
+    ''' </summary>
+    Friend MissingTable As New FileUndoSchema()
+    Friend NewFileTable As New FileUndoSchema()
+    Friend ChangedTable As New FileUndoSchema()
+    Friend DeletedTable As New FileUndoSchema()
+
+#End Region
 End Class

@@ -21,6 +21,11 @@ Friend NotInheritable Class RoundedPathFactory
 
     Public Shared Function CreateRoundedPath(rect As Rectangle, radius As Integer) As GraphicsPath
         Dim path As New GraphicsPath()
+        ' A radius of 0 is a plain rectangle; Mono's GDI+ refuses an arc of size 0.
+        If radius = 0 Then
+            path.AddRectangle(rect)
+            Return path
+        End If
         path.AddArc(rect.X, rect.Y, radius, radius, 180.0F, 90.0F)
         path.AddArc(rect.X + rect.Width - radius, rect.Y, radius, radius, 270.0F, 90.0F)
         path.AddArc(rect.X + rect.Width - radius, rect.Y + rect.Height - radius, radius, radius, 0.0F, 90.0F)

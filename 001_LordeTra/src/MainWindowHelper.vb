@@ -1920,5 +1920,36 @@ Friend NotInheritable Class MainWindowHelper
         End Try
     End Sub
 
+    ' Cancelling the status overlay rebuilds the lists for the current view, keeping the
+    ' selection, and gives the window its controls back.
+    Friend Sub RefreshCurrentBrowserViewByCurrentVisualBrowser()
+        RestoreListSelection()
+    End Sub
+
+    Friend Sub RefreshBrowserState()
+        EnableMainUi()
+    End Sub
+
+    ' The directory toolbar's preview switch first ends the hover and expand modes; a click on
+    ' its strip closes the zoom panel and the results grid.
+    Friend Sub fns_HoverExpand()
+        DisableHighlightMode()
+    End Sub
+
+    Friend Sub CloseAllNodes()
+        HideTwoPanels()
+    End Sub
+
+    ' After the pending files are copied or cut, the highlight modes are cleared, as ClearHighlight does.
+    Friend Sub SetEmpty()
+        DisableHighlightMode()
+    End Sub
+
+    ' The page-text capture of a clipping is a registered feature: it runs only when the
+    ' activation check passes.
+    Friend Function IsCodeEnabled() As Boolean
+        Return CheckActivationStatus()
+    End Function
+
 #End Region
 End Class

@@ -3844,5 +3844,107 @@ Friend NotInheritable Class ProjectController
     Friend ChangedTable As New FileUndoSchema()
     Friend DeletedTable As New FileUndoSchema()
 
+    ''' <summary>
+    ''' After a mail account is saved or removed, the project choice list and the account list are
+    ''' filled again from ProjectList, as LoadProjectState fills them.
+    ''' </summary>
+    Friend Sub ReloadAccountLists()
+        Try
+            Dim projectChoice As Object = mainForm.DepthLimit().__nf22a58806c9ce71b51ea4464()
+            projectChoice.Items.Clear()
+            projectChoice.Items.Add(StringTable.bwt(-1894260964))
+            For projectIndex As Integer = 0 To ProjectList.GetCursor - 1
+                ProjectList.SelectRecord(projectIndex)
+                projectChoice.Items.Add(ProjectList.GetValue(0))
+            Next
+            If ProjectList.GetCursor = 0 Then
+                mainForm.ThreadPool().ckw = StringTable.bwt(-1894262351)
+                mainForm.ThreadPool().BringToFront()
+                mainForm.ThreadPool().Visible = True
+            Else
+                mainForm.ThreadPool().Visible = False
+                ProjectList.Buffers.dzu(mainForm.DomainFilter().__n83b6ad73a0c2b2f8c31266f3())
+                ProjectList.Buffers.eaa()
+                ProjectList.Buffers.dzv.Items(0).Selected = True
+            End If
+        Catch ex As Exception
+
+        End Try
+    End Sub
+
+    Friend Sub bdq()
+        ReloadAccountLists()
+    End Sub
+
+    Friend Sub RefreshSettings()
+        ReloadAccountLists()
+    End Sub
+
+    ' The mail list marks the message under its cursor read or unread (MailSchema column eRead;
+    ' an empty value is unread and drawn bold).
+    Friend ReadOnly Property ReadTracker() As ProjectController
+        Get
+            Return Me
+        End Get
+    End Property
+
+    Friend ReadOnly Property CurrentItem() As MailReadState
+        Get
+            Return New MailReadState(ScheduleEntries)
+        End Get
+    End Property
+
+    Friend NotInheritable Class MailReadState
+        Private ReadOnly mail As MailSchema
+
+        Friend Sub New(ByVal table As MailSchema)
+            mail = table
+        End Sub
+
+        Friend Sub SetRead(ByVal isRead As Boolean)
+            If isRead Then
+                mail.SetColumn(MailSchema.eField.eRead, Boolean.TrueString)
+            Else
+                mail.SetColumn(MailSchema.eField.eRead, String.Empty)
+            End If
+        End Sub
+    End Class
+
+    ' The alert worker runs the load's once-a-day steps (trim of the active list, regroup by
+    ' date) when the date has changed since the last run.
+    Friend Property LastResetDate() As DateTime
+        Get
+            Return LastCleanupDate
+        End Get
+        Set(ByVal value As DateTime)
+            LastCleanupDate = value
+        End Set
+    End Property
+
+    Friend Sub ResetDailyCounters()
+        Try
+            Dim recentArticles As New ArticleTable()
+            CollectRecentArticles(recentArticles, ActiveList, ItemList)
+            ActiveList.Records = recentArticles.Records
+            ActiveList.Counters.dux()
+            SaveActiveList()
+        Catch ex As Exception
+
+        End Try
+        Try
+            RegroupByDate()
+            SaveBackupList()
+            LastRefreshDate = Now.ToShortDateString
+        Catch ex As Exception
+
+        End Try
+    End Sub
+
+    ' Before the alert worker checks a due topic, the topic's LastChecked column is stamped, so a
+    ' page that shows no update is not checked again before its interval has passed.
+    Friend Sub BeginCheck()
+        Topics.SetAltField(FeedEntry.eField.LastChecked, Now.ToString(StringTable.bwt(-1894268084)))
+    End Sub
+
 #End Region
 End Class

@@ -828,5 +828,11 @@ Friend NotInheritable Class ResultsListController
         _suspended = True
     End Sub
 
+    ' The directory toolbar's preview switch clears the collected hover rows (and, in preview
+    ' mode, the start-button images) before the preview is toggled.
+    Friend Sub fns_ShowHideDirTree()
+        SaveHistory()
+    End Sub
+
 #End Region
 End Class

@@ -2474,5 +2474,41 @@ Public NotInheritable Class WebCacheManager
         End Set
     End Property
 
+    ' After a bookmark page is parsed or an entry loaded, the link list shows the rows again.
+    Friend Sub UpdateView()
+        Try
+            frmMain.Session2.LinkKeys.Buffers.Refresh()
+            frmMain.Session2.LinkKeys.Buffers.GetListView().Refresh()
+        Catch ex As Exception
+        End Try
+    End Sub
+
+    ' Set by CaptureBrowserContent when a clipping is taken; the history view clears it.
+    Friend Property IsLoaded() As Boolean
+        Get
+            Return frmMain.IsLoaded
+        End Get
+        Set(ByVal value As Boolean)
+            frmMain.IsLoaded = value
+        End Set
+    End Property
+
+    ' The read list opens an entry's page only when the site allows it; otherwise a notice shows.
+    Friend Function DetectOfflinePlaceholderPage(ByVal URl As String) As Boolean
+        Return CheckPageForUpdate(URl)
+    End Function
+
+    ' Before a selected mail is written into the preview, a pending navigation is stopped.
+    Friend Sub LoadEmail()
+        StopBrowserNavigation()
+    End Sub
+
+    ' While the alert worker fetches a topic page, a repeat click on a link does not open it.
+    Friend ReadOnly Property axu() As Boolean
+        Get
+            Return Thread.VolatileRead(IsRefreshing) = 1
+        End Get
+    End Property
+
 #End Region
 End Class

@@ -221,6 +221,55 @@ Friend NotInheritable Class SaveOptionsPanel
         Return UseSuffixCheck
     End Function
 
+    ' The settings store's names for the four option boxes, in the order the designer
+    ' creates them; the all box (UseSuffix) is the one left clear on a first run.
+    Friend ReadOnly Property __n810cb6949fa0fc17332c6121() As CheckBox
+        Get
+            Return UseSuffixCheck
+        End Get
+    End Property
+    Friend ReadOnly Property __n6b0279d042460cb4e4108ad0() As CheckBox
+        Get
+            Return AlwaysAskCheck
+        End Get
+    End Property
+    Friend ReadOnly Property __nc7ea9fa1cfd4a1a2f776b33f() As CheckBox
+        Get
+            Return PreviousFolderCheck
+        End Get
+    End Property
+    Friend ReadOnly Property __nbd0e3d3e0314214b7f433a6f() As CheckBox
+        Get
+            Return SkipDuplicatesCheck
+        End Get
+    End Property
+
+    Friend Sub re(ByVal m_Form As LordeTra.frmMain)
+        AttachToForm(m_Form)
+    End Sub
+
+    ' The save overlay prints the chosen folder and the caption of each checked option box.
+    Friend ReadOnly Property DisplayText() As String
+        Get
+            Dim chosen As New List(Of String)
+            If PathLabel.Text <> String.Empty Then chosen.Add(PathLabel.Text)
+            For Each box As CheckBox In New CheckBox() {PreviousFolderCheck, AlwaysAskCheck, SkipDuplicatesCheck, UseSuffixCheck}
+                If box.Checked Then chosen.Add(box.Text)
+            Next
+            Return String.Join(", ", chosen.ToArray())
+        End Get
+    End Property
+
+    ' The settings store keeps the previous folder across runs.
+    Friend Property ra() As String
+        Get
+            Return SaveFolder
+        End Get
+        Set(ByVal value As String)
+            SaveFolder = value
+        End Set
+    End Property
+
     Friend Property SaveFolder() As String
         Get
             Return _customFolder

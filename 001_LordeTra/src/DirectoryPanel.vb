@@ -51,6 +51,44 @@ Partial Friend NotInheritable Class DirectoryPanel
 
 #Region "Other Names"
 
+    ' The commands MainWindowHelper.SetToolbarState turns off for a disabled row are the folder
+    ' commands of this panel's menu; in the Dates view the menu itself is hidden for such a row.
+    Friend ReadOnly Property AddButton() As ToolStripMenuItem
+        Get
+            Return NewDirItem
+        End Get
+    End Property
+    Friend ReadOnly Property RemoveButton() As ToolStripMenuItem
+        Get
+            Return DeleteItem
+        End Get
+    End Property
+    Friend ReadOnly Property MoveUpButton() As ToolStripMenuItem
+        Get
+            Return CutItem
+        End Get
+    End Property
+    Friend ReadOnly Property MoveDownButton() As ToolStripMenuItem
+        Get
+            Return PasteItem
+        End Get
+    End Property
+    Friend ReadOnly Property ClearButton() As ToolStripMenuItem
+        Get
+            Return RenameItem
+        End Get
+    End Property
+    Friend ReadOnly Property StartButton() As ToolStripMenuItem
+        Get
+            Return SaveItem
+        End Get
+    End Property
+    Friend ReadOnly Property DetailPanel() As ContextMenuStrip
+        Get
+            Return DirContextMenu
+        End Get
+    End Property
+
     ' The files that reach this panel through frmMain name its state and menu items their own way;
     ' each name below is the field or control declared above or in the designer file.
 

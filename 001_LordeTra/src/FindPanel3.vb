@@ -459,6 +459,22 @@ Friend NotInheritable Class FindPanel3
     ' the text box takes the focus back, and the flags tell its Leave handler that the focus
     ' move came from the completion and the list.
 
+    ' The focus guard of MainWindowHelper keeps the focus on the browser that previews the found
+    ' pages (the main form's PreviewHost) while the preview is not locked; nothing locks it yet.
+    Friend lock, lock2 As Boolean
+
+    Friend ReadOnly Property BrowserHost() As TabbedBrowser
+        Get
+            Return moFrmMain.PreviewHost
+        End Get
+    End Property
+
+    Friend ReadOnly Property PreviewBrowser() As WebBrowser
+        Get
+            Return BrowserHost.MainWebBrowser
+        End Get
+    End Property
+
     Friend ReadOnly Property ActiveWeb() As System.Windows.Forms.TextBox
         Get
             Return txt_Find_Text

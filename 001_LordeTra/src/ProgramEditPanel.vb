@@ -21,6 +21,17 @@ Public NotInheritable Class ProgramEditPanel
     Public Sub AttachMainForm(ByVal l_Form_Reference As LordeTra.frmMain)
         Me.mainForm = l_Form_Reference
     End Sub
+
+    ' The options file saves and restores the panel's check box, and bzu applies the restored value.
+    Friend ReadOnly Property __n3a1bf8d39d4a2c824749e3d0() As CheckBox
+        Get
+            Return chk_Active
+        End Get
+    End Property
+
+    Friend Sub bzu(ByVal value As Boolean)
+        chk_Active.Checked = value
+    End Sub
     Private Sub Ctl_DropShadow1_Paint(ByVal sender As Object, ByVal e As System.Windows.Forms.PaintEventArgs) Handles Ctl_DropShadow1.Paint
         Try
             ' Drawing errors are swallowed so that a failed shadow never stops the panel from

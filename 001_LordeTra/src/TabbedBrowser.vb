@@ -54,6 +54,12 @@ Public Class TabbedBrowser
         End Get
     End Property
 
+    Friend ReadOnly Property WebBrowserControl() As WebBrowser
+        Get
+            Return _browser
+        End Get
+    End Property
+
     Friend ReadOnly Property DocumentBrowser() As WebBrowser
         Get
             Return _browser

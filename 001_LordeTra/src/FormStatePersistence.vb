@@ -373,7 +373,7 @@ Friend NotInheritable Class FormStatePersistence
             '
             ' Load given file from file system
             Dim settingsFile As String = AppSettings.AppDataFolder & "SpecifiesParameters.vdb"
-            If My.Computer.FileSystem.FileExists(settingsFile) Then
+            If LayoutFileExists(settingsFile) Then
                 CurrentSettings.FileInfo.dsp(settingsFile)
                 '
                 ' Load layout for given control
@@ -685,7 +685,7 @@ Friend NotInheritable Class FormStatePersistence
             ' Load given file from file system
             '
             Dim settingsFile As String = AppSettings.AppDataFolder & "SpecifiesParameters.vdb"
-            If My.Computer.FileSystem.FileExists(settingsFile) Then
+            If LayoutFileExists(settingsFile) Then
                 settings.FileInfo.dsp(settingsFile)
                 '
                 ' Load layout for given control
@@ -717,18 +717,18 @@ Friend NotInheritable Class FormStatePersistence
                 ' CONTROL GUI UPDATE
                 '
                 Dim value As Integer = Val(settings.GetValue(3))
-                ' Each bound has a floor of 640, applied the same way to Left, Top, Width and
-                ' Height. A saved Left of 100 becomes 640, while a saved Width of 1024 stays 1024.
-                If value > 640 Then
+                ' Left and Top come back as saved, with a floor of 0; Width and Height have a
+                ' floor of 640. A saved Left of 100 stays 100, a saved Width of 500 becomes 640.
+                If value > 0 Then
                     form.Left = value
                 Else
-                    form.Left = 640
+                    form.Left = 0
                 End If
                 value = Val(settings.GetValue(2))
-                If value > 640 Then
+                If value > 0 Then
                     form.Top = value
                 Else
-                    form.Top = 640
+                    form.Top = 0
                 End If
                 value = Val(settings.GetValue(6))
                 If value > 640 Then
@@ -769,7 +769,7 @@ Friend NotInheritable Class FormStatePersistence
             ' hasRecords stays False both when the file is absent and when it holds no records.
             ' Either case falls through to the first-run layout below.
             Dim hasRecords As Boolean = False
-            If My.Computer.FileSystem.FileExists(settingsFile) Then
+            If LayoutFileExists(settingsFile) Then
                 CurrentSettings.FileInfo.dsp(settingsFile)
                 '
                 ' Load layout for given control
@@ -789,11 +789,13 @@ Friend NotInheritable Class FormStatePersistence
                     CurrentSettings.Sorter.ehd(0, AppSettings.ResourceLimit05)
                     CurrentSettings.Sorter.ehi()
                     Try
-                        ' If this sort throws, End stops the whole application at once, with no
-                        ' further form events or cleanup.
+                        ' If this sort throws, the saved control layout is not applied; the
+                        ' sort keys' row format is a hidden string (StringTable), so here it
+                        ' always throws.
                         CurrentSettings.Sorter.ehg()
                     Catch ex As Exception
-                        End
+                        ErrorLogger.Log(ex, "FormStatePersistence.LoadLayoutOrDefaults: sort")
+                        Return
                     End Try
 
                     ' ApplyControlLayout finds an owner record by key and then moves forward by
@@ -2012,7 +2014,7 @@ Friend NotInheritable Class FormStatePersistence
                 End If
 
                 ' test configuration file existance if not reset to default value
-                If My.Computer.FileSystem.FileExists(AppSettings.AppDataFolder & "SpecifiesParameters.vdb") = False Then
+                If LayoutFileExists(AppSettings.AppDataFolder & "SpecifiesParameters.vdb") = False Then
 
                     ' Track Result of the treeview
                     _mainForm.__nabf616f2156cfda50f09a827.SplitterDistance = 340
@@ -2133,6 +2135,16 @@ Friend NotInheritable Class FormStatePersistence
             IsLayoutLocked = value
         End Set
     End Property
+    ''' <summary>
+    ''' Whether the layout file exists where a LayoutSchema reads and writes it: the table joins
+    ''' its folder and file name itself, so the file is looked for the same way.
+    ''' </summary>
+    Private Shared Function LayoutFileExists(ByVal settingsFile As String) As Boolean
+        Dim settings As New LayoutSchema()
+        settings.FileInfo.dsp(settingsFile)
+        Return settings.FileInfo.FileExists()
+    End Function
+
     Friend Sub bev()
         RestoreSavedState()
     End Sub

@@ -633,6 +633,7 @@ Partial Class frmMain
         Me.Controls.Add(Me.sBar)
         Me.MainMenuStrip = Me.ms_Main
         Me.ClientSize = New System.Drawing.Size(1000, 700)
+        Me.StartPosition = System.Windows.Forms.FormStartPosition.Manual
         Me.Name = "frmMain"
         Me.ResumeLayout(False)
         Me.PerformLayout()

@@ -882,11 +882,17 @@ Friend NotInheritable Class FormStatePersistence
     Friend Sub RestoreSavedState()
         Try
             ' Sorting comes first so that the key lookups in RestoreControlValues and ApplyOptions
-            ' run on sorted entries.
+            ' run on sorted entries. The sort keys' row format is a hidden string (StringTable),
+            ' so the sort fails once values are stored: then the lookups find nothing and the
+            ' options keep their defaults, but ApplyOptions still runs.
             _pendingValues.Sorter.ehd()
             _pendingValues.Sorter.ehd(0, 100)
             _pendingValues.Sorter.ehi()
-            _pendingValues.Sorter.ehg()
+            Try
+                _pendingValues.Sorter.ehg()
+            Catch ex As Exception
+                ErrorLogger.Log(ex, "FormStatePersistence.RestoreSavedState: sort")
+            End Try
 
             ' Control values are restored only when at least one entry exists. ApplyOptions runs
             ' in every case and handles the near-empty file itself.

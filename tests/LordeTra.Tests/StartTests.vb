@@ -14,18 +14,8 @@ Public Class StartTests
 
     <Fact>
     Public Sub MainWindowStartsWithItsPanelsAndItsClosingStateComesBack()
-        ' The layout table joins its folder and file name itself, so its file lands beside the
-        ' data folder: both sit in one temp folder that the test deletes.
-        Dim root As String = Path.Combine(Path.GetTempPath(), "LordeTra.StartTests." & Guid.NewGuid().ToString("N"))
-        Dim savedHome As String = Environment.GetEnvironmentVariable("HOME")
-        Environment.SetEnvironmentVariable("HOME", root)
-        Dim savedFolder As String = AppSettings.AppDataFolder
-        AppSettings.AppDataFolder = Path.Combine(root, "data") & Path.DirectorySeparatorChar
-        Directory.CreateDirectory(AppSettings.AppDataFolder)
-        Dim form As frmMain = Nothing
-        Try
-            form = LordeTra.My.MyProject.Forms.frmMain
-            Application.DoEvents()
+        Using program As New TestProgram()
+            Dim form As frmMain = program.Form
 
             ' frmMain.New ran to its end, and every panel that keeps a main form got this one.
             Assert.True(form.GetRefreshTimer.Enabled)
@@ -41,13 +31,7 @@ Public Class StartTests
             form.Bounds = New Rectangle(10, 20, 700, 650)
             form.FindState.LoadWindowBounds(form)
             Assert.Equal(New Rectangle(120, 90, 900, 660), form.Bounds)
-        Finally
-            ' Dispose, not Close: frmMain's FormClosed runs End, which would end the test run.
-            If form IsNot Nothing Then form.Dispose()
-            AppSettings.AppDataFolder = savedFolder
-            Environment.SetEnvironmentVariable("HOME", savedHome)
-            Directory.Delete(root, True)
-        End Try
+        End Using
     End Sub
 
     ''' <summary>

@@ -123,7 +123,7 @@ Partial Class a_cyviTia_IO
                     Dim row As a_cyviTiaSet = CType(cyviTia.DataHolder.Item(rownum), a_cyviTiaSet)
                     Try
                         If Not (cyviTia.Progress.ProgressForm Is Nothing OrElse cyviTia.Progress.ProgressBar Is Nothing) Then
-                            If (rownum Mod pbcount = 0) And cyviTia.Progress.ProgressBar.Maximum < rownum Then
+                            If (rownum Mod pbcount = 0) And cyviTia.Progress.ProgressBar.Value + pbcount <= cyviTia.Progress.ProgressBar.Maximum Then
                                 cyviTia.Progress.ProgressBar.Value += pbcount
                             End If
                         End If

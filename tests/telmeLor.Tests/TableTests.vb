@@ -352,15 +352,21 @@ Public Class TableTests
     End Sub
 
     <Fact>
-    Public Sub Progress_ShownWhileReadingAndLoading()
+    Public Sub Progress_ShownWhileWritingReadingAndLoading()
         Dim t As CyviTia = NewTable("p.tab", CyviTia.dbFormat.TAB)
         For i As Integer = 1 To 60
             AddRow(t, i.ToString, "n" & i, "d", "1")
         Next
-        Assert.Equal(0, t.Write())
         Dim u As CyviTia = NewTable("p.tab", CyviTia.dbFormat.TAB)
         Using frm As New Form(), bar As New ProgressBar(), lbl As New Label(), lv As New ListView()
             frm.Controls.AddRange({bar, lbl, lv})
+            ' The write steps the bar up to its Maximum, never past it.
+            t.Progress.ProgressForm = frm
+            t.Progress.ProgressBar = bar
+            Assert.Equal(0, t.Write())
+            Assert.Equal(60, bar.Maximum)
+            Assert.Equal(60, bar.Value)
+
             u.Progress.ProgressForm = frm
             u.Progress.ProgressBar = bar
             Assert.Equal(60, u.Read())

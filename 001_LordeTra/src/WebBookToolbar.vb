@@ -259,17 +259,18 @@ Public NotInheritable Class WebBookToolbar
 
     ' The bookmark browser and the main form press this toolbar's buttons through these names:
     ' a new bookmark opens the bookmark editor, a new topic the topic editor, and the check runs
-    ' the update button.
+    ' the update button. The start hides the Update button on the Alerts tab (TitlePanel) and the
+    ' alert button on the Web tab (CaptionPanel); the rest of the strip stays.
 
-    Friend ReadOnly Property TitlePanel() As RoundedPanel
+    Friend ReadOnly Property TitlePanel() As ToolStripButton
         Get
-            Return GetBookPanel
+            Return GetUpdateButton
         End Get
     End Property
 
-    Friend ReadOnly Property CaptionPanel() As RoundedPanel
+    Friend ReadOnly Property CaptionPanel() As ToolStripButton
         Get
-            Return GetBookPanel
+            Return GetAlertButton
         End Get
     End Property
 

@@ -686,11 +686,11 @@ Partial Public Class frmMain
 
             End Select
 
-            ' AndAlso binds looser than And, so both null checks run first and the two And
-            ' operands are evaluated only on non-null values. The active browser was blanked
+            ' And and AndAlso bind alike, left to right, so every operand is joined by AndAlso and
+            ' the comparisons run only after both null checks pass. The active browser was blanked
             ' above, so it is reloaded only when it holds a non-empty URL different from the one
             ' now shown.
-            If Me.ActiveView.GetCurrentUrl IsNot Nothing AndAlso Me.ActiveView.MainWebBrowser.Url IsNot Nothing AndAlso Not (Me.ActiveView.GetCurrentUrl = String.Empty) And Not (Me.ActiveView.MainWebBrowser.Url.ToString = Me.ActiveView.GetCurrentUrl) Then
+            If Me.ActiveView.GetCurrentUrl IsNot Nothing AndAlso Me.ActiveView.MainWebBrowser.Url IsNot Nothing AndAlso Not (Me.ActiveView.GetCurrentUrl = String.Empty) AndAlso Not (Me.ActiveView.MainWebBrowser.Url.ToString = Me.ActiveView.GetCurrentUrl) Then
                 Me.ActiveView.MainWebBrowser.Url = New Uri(Me.ActiveView.GetCurrentUrl)
             End If
 

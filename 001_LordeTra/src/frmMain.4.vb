@@ -83,6 +83,8 @@ Partial Public Class frmMain
             ' must run before the Remove calls shift the positions.
             ResultTabs.SelectedIndex = CurrentView
             BookmarkStore.LoadBookmarks()
+            ' The background alert check starts once the bookmarks and alerts are loaded.
+            BookmarkStore.StartWorkerThread()
             ResultTabs.TabPages(0).Text = Localizer.GetString(-1894371545)
             ResultTabs.TabPages(1).Text = Localizer.GetString(-1894371561)
             ResultTabs.TabPages(4).Text = Localizer.GetString(-1894371584)

@@ -13,9 +13,10 @@ Partial Public Class frmMain
     ''' <summary>
     ''' Toggles scanning on and off. Each branch clears one flag before it sets the other, so this
     ''' code never leaves SkipWaitRequested and ShowPromptRequested both at 1. VolatileWrite makes
-    ''' each write visible to other threads as soon as it happens.
+    ''' each write visible to other threads as soon as it happens. The Alerts tab's stop-alerts
+    ''' button pauses and resumes the background alert check through it.
     ''' </summary>
-    Friend Sub OnFlashTick(ByVal sender As Object, ByVal e As EventArgs)
+    Friend Sub OnFlashTick(ByVal sender As Object, ByVal e As EventArgs) Handles StopAlertsButton.Click
 
         Try
 

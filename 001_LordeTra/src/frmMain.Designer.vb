@@ -443,8 +443,17 @@ Partial Class frmMain
         Me.Tab_Main_Web.Controls.Add(Me.grp_web_Add_Alert)
         Me.Web_ManageAlerts.Visible = False
         Me.Tab_Main_Alerts.Controls.Add(Me.Web_ManageAlerts)
-        Me.cmd_frmStopAlerts.Visible = False
+        ' The stop-alerts button (as ArticleEditor's cmd_StopAlerts) sits at the tab's top right,
+        ' over the tab's panels.
+        Me.cmd_frmStopAlerts.Anchor = System.Windows.Forms.AnchorStyles.Top Or System.Windows.Forms.AnchorStyles.Right
+        Me.cmd_frmStopAlerts.BackColor = System.Drawing.Color.Gainsboro
+        Me.cmd_frmStopAlerts.BackgroundImage = ImageResources.GetBitmapResource129()
+        Me.cmd_frmStopAlerts.BackgroundImageLayout = System.Windows.Forms.ImageLayout.Stretch
+        Me.cmd_frmStopAlerts.FlatStyle = System.Windows.Forms.FlatStyle.Flat
+        Me.cmd_frmStopAlerts.Location = New System.Drawing.Point(181, 2)
+        Me.cmd_frmStopAlerts.Size = New System.Drawing.Size(15, 16)
         Me.Tab_Main_Alerts.Controls.Add(Me.cmd_frmStopAlerts)
+        Me.cmd_frmStopAlerts.BringToFront()
         Me.sp_email_Header.Dock = System.Windows.Forms.DockStyle.Fill
         Me.Tab_Main_Email.Controls.Add(Me.sp_email_Header)
         Me.sp_Google_lvw_300.Orientation = System.Windows.Forms.Orientation.Horizontal

@@ -34,7 +34,9 @@ Public NotInheritable Class TestProgram
     End Function
 
     Public Sub Dispose() Implements IDisposable.Dispose
-        ' Dispose, not Close: frmMain's FormClosed runs End, which would end the test run.
+        ' Dispose, not Close: frmMain's FormClosed runs End, which would end the test run. The
+        ' background alert check is asked to stop as closing asks it (PaddingRight).
+        If Form IsNot Nothing Then Threading.Thread.VolatileWrite(Form.PaddingRight, 1)
         If Form IsNot Nothing Then Form.Dispose()
         AppSettings.AppDataFolder = savedFolder
         Environment.SetEnvironmentVariable("HOME", savedHome)

@@ -52,10 +52,18 @@ Public Class LinkStrip
         Return __n144e27f6c2c20a2c8de39d63
     End Function
 
-    ''' <summary>Sets the hours box and lists the current topic's links again.</summary>
+    ''' <summary>
+    ''' Sets the hours box and lists this strip's own tab again: the Web tab scans its selected
+    ''' bookmark again (the merge reads this box), the Alerts tab lists the current alert's stored
+    ''' links.
+    ''' </summary>
     Private Sub ShowNewerThan(ByVal hours As Decimal)
         __n144e27f6c2c20a2c8de39d63.Value = hours
-        _mainForm.BookmarkStore.RebuildItemList(_mainForm.Session2.EntryList.GetValue(0), True)
+        If Me Is _mainForm.CookieJar Then
+            _mainForm.ResumeBox.RefreshBookmarkClick(Nothing, Nothing)
+        Else
+            _mainForm.BookmarkStore.RebuildItemList(_mainForm.Session2.EntryList.GetValue(0), True)
+        End If
     End Sub
 
     ''' <summary>All links, whatever their age.</summary>
@@ -101,22 +109,48 @@ Public Class LinkStrip
         ShowNewerThan(0.25D)
     End Sub
 
-    ''' <summary>Empties the links list.</summary>
+    ''' <summary>Clears the links list's selection (WebLinksControl.ClearSelection).</summary>
     Friend Sub cko(ByVal sender As Object, ByVal e As EventArgs) Handles ClearButton.Click
-        For Each list As Control In _mainForm.LinkState.Controls
-            If TypeOf list Is ListView Then DirectCast(list, ListView).Items.Clear()
-        Next
+        GetLinkControl().ClearSelection()
+        GetLinkControl().ResultList.Invalidate()
     End Sub
 
-    ''' <summary>Shows every link of the list as read (normal font).</summary>
+    ''' <summary>
+    ''' Records every link of the list as read, as leaving a hovered link does
+    ''' (WebLinksControl.ProcessHover): on the Web tab column 4 of its link row gets "Y"; on the
+    ''' Alerts tab, with the hours box at 0, column 8 of its stored article gets "Y" and the
+    ''' alert's count of new links (column 12) drops by one, never below zero.
+    ''' </summary>
     Friend Sub ckp(ByVal sender As Object, ByVal e As EventArgs) Handles MarkReadButton.Click
-        For Each list As Control In _mainForm.LinkState.Controls
-            If TypeOf list Is ListView Then
-                For Each item As ListViewItem In DirectCast(list, ListView).Items
-                    item.Font = New Font(item.Font, FontStyle.Regular)
+        Dim s2 As ProjectController = _mainForm.Session2
+        Try
+            If Me Is _mainForm.CookieJar Then
+                For idx As Integer = 0 To s2.bca.GetCursor() - 1
+                    s2.bca.SelectRecord(idx)
+                    s2.bca.SetValue(4, "Y")
                 Next
+            ElseIf Not GetLinkControl().IsCompact AndAlso __n144e27f6c2c20a2c8de39d63.Value = 0 Then
+                For idx As Integer = 0 To s2.bcb.GetCursor() - 1
+                    s2.bcb.SelectRecord(idx)
+                    s2.bcg.SelectRecord(CInt(s2.bcb.GetValue(0)))
+                    If s2.bcg.GetValue(8) = String.Empty Then
+                        If s2.bbu.Cursors.eau(s2.bcg.GetValue(0)) AndAlso s2.bbu.GetValue(12) <> String.Empty AndAlso CInt(s2.bbu.GetValue(12)) > 0 Then
+                            s2.bbu.SetValue(12, (CInt(s2.bbu.GetValue(12)) - 1).ToString())
+                        End If
+                        s2.bcg.SetValue(8, "Y")
+                    End If
+                Next
+                _mainForm.RedirectBox.lvw.Invalidate()
             End If
-        Next
+        Catch ex As Exception
+        End Try
+        GetLinkControl().ResultList.Invalidate()
     End Sub
+
+    ''' <summary>The links list under this strip: AgentBox on the Web tab, CertificateList on the Alerts tab.</summary>
+    Private Function GetLinkControl() As WebLinksControl
+        If Me Is _mainForm.CookieJar Then Return _mainForm.AgentBox
+        Return _mainForm.CertificateList
+    End Function
 
 End Class

@@ -41,7 +41,7 @@ Public Class LinkStrip
         __n144e27f6c2c20a2c8de39d63.Width = 60
         Strip.Items.AddRange(New ToolStripItem() {HeaderLabel, AllButton, Days3Button, Hours22Button, Hours8Button, Hours3Button, Hour1Button, Minutes15Button, New ToolStripControlHost(__n144e27f6c2c20a2c8de39d63), New ToolStripSeparator(), __nf4b5fa0cf321dfef30881c92, MarkReadButton, ClearButton, ImportButton, ExportButton})
         Controls.Add(Strip)
-        Height = Strip.Height
+        Height = Strip.PreferredSize.Height
     End Sub
 
     Friend Sub InitCookies(ByVal frm As frmMain)

@@ -184,12 +184,12 @@ Public NotInheritable Class AddAlertControl
             Me.mfrm_Parent.Session2.bbw.cdu.ehd()
             Me.mfrm_Parent.Session2.bbw.cdu.ehd(0, 20)
             Me.mfrm_Parent.Session2.bbw.cdu.ehi()
-            Me.mfrm_Parent.Session2.bbw.cdu.ehg()
+            Me.mfrm_Parent.Session2.bbw.cdu.ApplyOrKeepOrder()
             'Now Save the Site Record
             Me.mfrm_Parent.Session2.bbt.cdu.ehd()
             Me.mfrm_Parent.Session2.bbt.cdu.ehd(0, 20)
             Me.mfrm_Parent.Session2.bbt.cdu.ehi()
-            Me.mfrm_Parent.Session2.bbt.cdu.ehg()
+            Me.mfrm_Parent.Session2.bbt.cdu.ApplyOrKeepOrder()
             If Me.mfrm_Parent.ResultTabs.SelectedIndex = 0 Then
                 startFromBeginning = StringTable.bwt(-1894297362)
                 If Me.mfrm_Parent.ResumeBox.__n322363e4503025712db1c6d8.SelectedItems.Count > 0 Then

@@ -200,7 +200,7 @@ Public NotInheritable Class AlertsPanel
             _mainForm.Session2.AnchorTable.Sorter.Reset()
             _mainForm.Session2.AnchorTable.Sorter.AddKey(2, 1024)
 
-            _mainForm.Session2.AnchorTable.Sorter.Apply()
+            _mainForm.Session2.AnchorTable.Sorter.ApplyOrKeepOrder()
 
             For i = 0 To _mainForm.Session2.AnchorTable.GetCursor() - 1
                 _mainForm.Session2.AnchorTable.SelectRecord(i)
@@ -247,7 +247,7 @@ Public NotInheritable Class AlertsPanel
             _mainForm.Session2.AnchorTable.Sorter.AddKey(0, 20)
 
             _mainForm.Session2.AnchorTable.Sorter.Reverse()
-            _mainForm.Session2.AnchorTable.Sorter.Apply()
+            _mainForm.Session2.AnchorTable.Sorter.ApplyOrKeepOrder()
 
             ' Width 0 hides column 0, but its text is still the item Text. That text is used to
             ' match the top item, seek the anchor record and find records to delete.

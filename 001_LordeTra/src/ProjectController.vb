@@ -2102,7 +2102,7 @@ Friend NotInheritable Class ProjectController
             PageList.Sorter.ehd()
             PageList.Sorter.ehd(0, 10)
             PageList.Sorter.ehi()
-            PageList.Sorter.ehg()
+            PageList.Sorter.ApplyOrKeepOrder()
             BookmarkList = New GroupDateSchema()
             BookmarkList.ErrorHandler.dvh(False)
             BookmarkList.FileInfo.dsv(True)
@@ -2263,7 +2263,7 @@ Friend NotInheritable Class ProjectController
             TopicList.Sorter.ehd()
             TopicList.Sorter.ehd(0, 10)
             TopicList.Sorter.ehi()
-            TopicList.Sorter.ehg()
+            TopicList.Sorter.ApplyOrKeepOrder()
             ' Ordinary entries, those with an empty column 13, get "All Topics" in column 12.
             ' Marker entries get column 12 cleared.
             For index = 0 To mainForm.Session2.EntryList.GetCursor - 1
@@ -2277,7 +2277,7 @@ Friend NotInheritable Class ProjectController
             SubtopicList.Sorter.ehd()
             SubtopicList.Sorter.ehd(0, 10)
             SubtopicList.Sorter.ehi()
-            SubtopicList.Sorter.ehg()
+            SubtopicList.Sorter.ApplyOrKeepOrder()
 
             For index = 0 To ItemList.GetCursor - 1
                 ItemList.SelectRecord(index)
@@ -2344,11 +2344,11 @@ Friend NotInheritable Class ProjectController
             ItemList.Sorter.ehd()
             ItemList.Sorter.ehd(0, 20)
             ItemList.Sorter.ehi()
-            ItemList.Sorter.ehg()
+            ItemList.Sorter.ApplyOrKeepOrder()
             EntryList.Sorter.ehd()
             EntryList.Sorter.ehd(0, 20)
             EntryList.Sorter.ehi()
-            EntryList.Sorter.ehg()
+            EntryList.Sorter.ApplyOrKeepOrder()
             LoadAllViews()
             Dim scheduleFile As New ProjectFile()
             scheduleFile.FileInfo.dso(AppSettings.AppDataFolder)
@@ -2401,13 +2401,13 @@ Friend NotInheritable Class ProjectController
             ActiveList.Sorter.ehd()
             ActiveList.Sorter.ehd(0, 10)
             ActiveList.Sorter.ehi()
-            ActiveList.Sorter.ehg()
+            ActiveList.Sorter.ApplyOrKeepOrder()
             Dim sortFailed As Boolean = False
             Try
                 BackupList.Sorter.ehd()
                 BackupList.Sorter.ehd(0, 10)
                 BackupList.Sorter.ehi()
-                BackupList.Sorter.ehg()
+                BackupList.Sorter.ApplyOrKeepOrder()
             Catch ex As Exception
                 sortFailed = True
             End Try
@@ -2481,7 +2481,7 @@ Friend NotInheritable Class ProjectController
             mainForm.Session2.FilterList.Sorter.ehd()
             mainForm.Session2.FilterList.Sorter.ehd(1, 10)
             mainForm.Session2.FilterList.Sorter.ehi()
-            mainForm.Session2.FilterList.Sorter.ehg()
+            mainForm.Session2.FilterList.Sorter.ApplyOrKeepOrder()
 
 
             mainForm.Session2.FilterList.Buffers.dzq.ebh(0, 20)
@@ -2510,7 +2510,7 @@ Friend NotInheritable Class ProjectController
             FolderList.Sorter.ehd(2, AppSettings.ResourceLimit02)
             FolderList.Sorter.ehi()
 
-            FolderList.Sorter.ehg()
+            FolderList.Sorter.ApplyOrKeepOrder()
             mainForm.Session2.DateGroupList = New DirectoryMapping()
 
             ' RebuildDateGroups needs the FileList loaded above and the DateGroupList created on
@@ -2531,7 +2531,7 @@ Friend NotInheritable Class ProjectController
                 RecentList.Sorter.ehd()
                 RecentList.Sorter.ehd(1, AppSettings.ResourceLimit06)
                 RecentList.Sorter.ehd(2, AppSettings.ResourceLimit06)
-                RecentList.Sorter.ehg()
+                RecentList.Sorter.ApplyOrKeepOrder()
 
                 ' After the sort, column 1 of the last row seeds PendingCount, so new LogList
                 ' numbers continue after it.
@@ -2543,7 +2543,7 @@ Friend NotInheritable Class ProjectController
             LogEntries.Sorter.ehd()
             LogEntries.Sorter.ehd(6, AppSettings.ResourceLimit02)
             LogEntries.Sorter.ehi()
-            LogEntries.Sorter.ehg()
+            LogEntries.Sorter.ApplyOrKeepOrder()
 
             LinkHistory = New DirectoryColumnRegistry()
             LinkHistoryAlt = New DirectoryColumnRegistry()
@@ -2992,11 +2992,11 @@ Friend NotInheritable Class ProjectController
             mainForm.Session2.TopicList.Sorter.ehd()
             mainForm.Session2.TopicList.Sorter.ehd(1, 50)
             mainForm.Session2.TopicList.Sorter.ehi()
-            mainForm.Session2.TopicList.Sorter.ehg()
+            mainForm.Session2.TopicList.Sorter.ApplyOrKeepOrder()
             mainForm.Session2.SubtopicList.Sorter.ehd()
             mainForm.Session2.SubtopicList.Sorter.ehd(1, 50)
             mainForm.Session2.SubtopicList.Sorter.ehi()
-            mainForm.Session2.SubtopicList.Sorter.ehg()
+            mainForm.Session2.SubtopicList.Sorter.ApplyOrKeepOrder()
             mainForm.Session2.TopicView.Counters.duu(False)
             For topicIndex As Integer = 0 To TopicList.GetCursor - 1
                 TopicList.SelectRecord(topicIndex)
@@ -3025,11 +3025,11 @@ Friend NotInheritable Class ProjectController
             mainForm.Session2.TopicList.Sorter.ehd()
             mainForm.Session2.TopicList.Sorter.ehd(0, 20)
             mainForm.Session2.TopicList.Sorter.ehi()
-            mainForm.Session2.TopicList.Sorter.ehg()
+            mainForm.Session2.TopicList.Sorter.ApplyOrKeepOrder()
             mainForm.Session2.SubtopicList.Sorter.ehd()
             mainForm.Session2.SubtopicList.Sorter.ehd(0, 20)
             mainForm.Session2.SubtopicList.Sorter.ehi()
-            mainForm.Session2.SubtopicList.Sorter.ehg()
+            mainForm.Session2.SubtopicList.Sorter.ApplyOrKeepOrder()
 
             TopicView.Buffers.eaa()
             SubtopicView.Buffers.eaa()
@@ -3057,7 +3057,7 @@ Friend NotInheritable Class ProjectController
             mainForm.Session2.ItemList.Sorter.ehd()
             mainForm.Session2.ItemList.Sorter.ehd(2, 50)
             mainForm.Session2.ItemList.Sorter.ehi()
-            mainForm.Session2.ItemList.Sorter.ehg()
+            mainForm.Session2.ItemList.Sorter.ApplyOrKeepOrder()
             mainForm.Session2.ItemSnapshot.Counters.duu(True)
             mainForm.Session2.ItemView.Counters.duu(False)
             mainForm.ResumeBox().cxw = New System.Collections.ArrayList
@@ -3085,11 +3085,11 @@ Friend NotInheritable Class ProjectController
             mainForm.Session2.ItemList.Sorter.ehd()
             mainForm.Session2.ItemList.Sorter.ehd(0, 20)
             mainForm.Session2.ItemList.Sorter.ehi()
-            mainForm.Session2.ItemList.Sorter.ehg()
+            mainForm.Session2.ItemList.Sorter.ApplyOrKeepOrder()
             mainForm.Session2.ItemSnapshot.Sorter.ehd()
             mainForm.Session2.ItemSnapshot.Sorter.ehd(0, 20)
             mainForm.Session2.ItemSnapshot.Sorter.ehi()
-            mainForm.Session2.ItemSnapshot.Sorter.ehg()
+            mainForm.Session2.ItemSnapshot.Sorter.ApplyOrKeepOrder()
             ItemView.Buffers.eaa()
         Catch ex As Exception
 
@@ -3106,11 +3106,11 @@ Friend NotInheritable Class ProjectController
             mainForm.Session2.EntryList.Sorter.ehd()
             mainForm.Session2.EntryList.Sorter.ehd(2, 50)
             mainForm.Session2.EntryList.Sorter.ehi()
-            mainForm.Session2.EntryList.Sorter.ehg()
+            mainForm.Session2.EntryList.Sorter.ApplyOrKeepOrder()
             mainForm.Session2.EntrySnapshot.Sorter.ehd()
             mainForm.Session2.EntrySnapshot.Sorter.ehd(0, 20)
             mainForm.Session2.EntrySnapshot.Sorter.ehi()
-            mainForm.Session2.EntrySnapshot.Sorter.ehg()
+            mainForm.Session2.EntrySnapshot.Sorter.ApplyOrKeepOrder()
             ' Before EntrySnapshot is cleared, column 12 is copied from it back to each EntryList
             ' row with the same id, so values held only in the snapshot are kept.
             For entryIndex As Integer = 0 To mainForm.Session2.EntryList.GetCursor - 1
@@ -3152,11 +3152,11 @@ Friend NotInheritable Class ProjectController
             mainForm.Session2.EntryList.Sorter.ehd()
             mainForm.Session2.EntryList.Sorter.ehd(0, 20)
             mainForm.Session2.EntryList.Sorter.ehi()
-            mainForm.Session2.EntryList.Sorter.ehg()
+            mainForm.Session2.EntryList.Sorter.ApplyOrKeepOrder()
             mainForm.Session2.EntrySnapshot.Sorter.ehd()
             mainForm.Session2.EntrySnapshot.Sorter.ehd(0, 20)
             mainForm.Session2.EntrySnapshot.Sorter.ehi()
-            mainForm.Session2.EntrySnapshot.Sorter.ehg()
+            mainForm.Session2.EntrySnapshot.Sorter.ApplyOrKeepOrder()
             If mainForm.LinkState IsNot Nothing Then mainForm.LinkState.__n2aa48998eb945ccff9e06b8e().Items.Clear()
             EntryView.Buffers.eaa()
 

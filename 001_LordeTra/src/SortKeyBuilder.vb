@@ -153,6 +153,20 @@ EndProcessingNow:
     End Function
 
     ''' <summary>
+    ''' Builds as ehg and Apply do, for callers whose other work must not stop with the sort. The
+    ''' row-suffix format is a hidden string (StringTable), so the build of a table with rows
+    ''' fails here; the failure is logged, the records keep their order and False is returned.
+    ''' </summary>
+    Public Function ApplyOrKeepOrder() As Boolean
+        Try
+            Return BuildFromWidths()
+        Catch ex As Exception
+            ErrorLogger.Log(ex, "SortKeyBuilder.ApplyOrKeepOrder")
+            Return False
+        End Try
+    End Function
+
+    ''' <summary>
     ''' Before any key column is added Sort starts over (Reset); once the columns are added it
     ''' builds the keys.
     ''' </summary>

@@ -118,10 +118,9 @@ Public NotInheritable Class TopicEditorControl
 
             tov.SetValue(1, txt_Topic.Text)
 
-            ' The topic is saved and the index refreshed before the list is cleared and the helper
-            ' entries are scanned.
+            ' The topic is saved before the list is cleared and the helper entries are scanned; the
+            ' lists are filled again after the second save below.
             frmMain_Link.Session2.SaveAll()
-            frmMain_Link.Session2.LoadAllViews()
 
             tcc.GetTopicListView().Items.Clear()
 
@@ -196,6 +195,7 @@ Public NotInheritable Class TopicEditorControl
 
             ' This second save writes out any helper entries added above.
             frmMain_Link.Session2.SaveAll()
+            frmMain_Link.Session2.LoadAllViews()
 
             If _isEditMode Then
 

@@ -139,6 +139,10 @@ Public NotInheritable Class AddAlertControl
                 Me.mfrm_Parent.Session2.bbu.cdw.eau(actWindow)
                 actWindow = Me.mfrm_Parent.Session2.bbu.ceu(2)
             End If
+            ' Reads the topic by the combo's index from RedirectBox's list, so cbx_Topic must list
+            ' its items in that same order. With no topic chosen the index is -1 and the lookup
+            ' throws before a record is created.
+            Dim topicId As String = Me.mfrm_Parent.RedirectBox.__n322363e4503025712db1c6d8.Items(Me.cbx_Topic.SelectedIndex).Text
             If Not Me._appendMode Then
                 'Create new record
                 Me.mfrm_Parent.Session2.bbt.cdz.dut()
@@ -169,9 +173,7 @@ Public NotInheritable Class AddAlertControl
             If Me.chk_PopUp.Checked Then
                 Me.mfrm_Parent.Session2.bbt.ceu(14, IIf(Me.chk_AlwaysDisplay.Checked, ChrW(178), String.Empty))
             End If
-            ' Reads the topic by the combo's index from RedirectBox's list, so cbx_Topic must list
-            ' its items in that same order.
-            Me.mfrm_Parent.Session2.bbt.ceu(9, Me.mfrm_Parent.RedirectBox.__n322363e4503025712db1c6d8.Items(Me.cbx_Topic.SelectedIndex).Text)
+            Me.mfrm_Parent.Session2.bbt.ceu(9, topicId)
             If Not Me._appendMode Then 'Create new website record
                 Me.mfrm_Parent.Session2.bbw.cdz.dut()
                 Me.mfrm_Parent.Session2.bbw.ceu(0, Me.mfrm_Parent.Session2.bbt.ceu(0))

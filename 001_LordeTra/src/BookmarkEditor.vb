@@ -117,6 +117,11 @@ Public NotInheritable Class BookmarkEditor
             End If
 
 
+            ' cbx_Topic's selected index is used to read ResumeBox.lv_MainTopic, so both must list
+            ' topics in the same order. With nothing selected the index is -1, the lookup throws,
+            ' and the outer Catch ends the save with no message, before a row is added.
+            Dim topicId As String = MyParent.ResumeBox.lv_MainTopic.Items(cbx_Topic.SelectedIndex).Text
+
             ' The flag picks between a new row and an edit. A new main-topic row gets column 0
             ' from NextItemId. An edit reuses the existing row matched below.
             If Not MyParent.ResumeBox.bln_WithOut_SubTopic Then
@@ -148,10 +153,7 @@ Public NotInheritable Class BookmarkEditor
             MyParent.Session2.ItemList.SetValue(2, txt_Description.Text)
             MyParent.Session2.ItemList.SetValue(1, m_Address)
             MyParent.Session2.ItemList.SetValue(3, AppSettings.CheckMode.Manual.ToString)
-            ' cbx_Topic's selected index is used to read ResumeBox.lv_MainTopic, so both must list
-            ' topics in the same order. With nothing selected the index is -1, the lookup throws,
-            ' and the outer Catch ends the save with no message.
-            MyParent.Session2.ItemList.SetValue(9, MyParent.ResumeBox.lv_MainTopic.Items(cbx_Topic.SelectedIndex).Text)
+            MyParent.Session2.ItemList.SetValue(9, topicId)
             If Not Str_I_Address_IsRd Then
                 MyParent.Session2.ItemList.SetValue(15, "No")
             Else

@@ -1,0 +1,255 @@
+Imports System.Net
+Imports System.Windows.Forms
+Imports LordeTra
+
+''' <summary>
+''' The Web and Alerts tabs' lists as a user fills them through the tabs' toolbars (WebBookToolbar:
+''' Topics, Bookmarks, Alerts) and the editors' OK buttons, with bookmarks and alerts pointing at
+''' pages of a web server on 127.0.0.1. The tables' sorts fail here on the hidden row-suffix format,
+''' so the lists show the rows in the order they were added.
+''' </summary>
+<Collection("MainWindow")>
+Public Class WebListsTests
+
+    <Fact>
+    Public Sub TopicsAreCreatedAndListedAndAnEmptyNameIsRefused()
+        Using program As New TestProgram(), messages As New MessageAnswers(program.Form)
+            Dim form As frmMain = program.Form
+            form.ResultTabs.SelectedIndex = 0
+
+            SaveTopic(form, form.RetryCount, String.Empty)
+            Assert.True(form.CookieEditor.Visible)
+            Assert.Equal({"You must enter a name to save the topic."}, messages.Seen)
+
+            SaveTopic(form, form.RetryCount, "News")
+            SaveTopic(form, form.RetryCount, "Sports")
+            Assert.False(form.CookieEditor.Visible)
+            Assert.Equal({"News", "Sports"}, ListedNames(form.ResumeBox.lv_MainTopic, form.Session2.TopicList).Skip(1))
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub BookmarksAreAddedUnderATopicAndTheirPagesRequested()
+        Using server As New LocalPages(), program As New TestProgram()
+            Dim form As frmMain = program.Form
+            form.ResultTabs.SelectedIndex = 0
+            SaveTopic(form, form.RetryCount, "News")
+
+            SaveBookmark(form, "Page one", server.Url & "one.html", 1)
+            SaveBookmark(form, "Page two", server.Url & "two.html", 1)
+
+            Assert.False(form.AboutBox.Visible)
+            Assert.Equal({"Page one", "Page two"}, ListedNames(form.ResumeBox.lvw, form.Session2.ItemList, 2))
+            form.Session2.TopicList.SelectRecord(1)
+            form.Session2.ItemList.SelectRecord(1)
+            Assert.Equal(form.Session2.TopicList.GetValue(0), form.Session2.ItemList.GetValue(9))
+            ' The save selects the saved bookmark in the list, which fetches its page for the link list.
+            Assert.Contains("GET /one.html", server.Requests)
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub AlertsAreAddedOnTheAlertsTabAndListed()
+        Using server As New LocalPages(), program As New TestProgram()
+            Dim form As frmMain = program.Form
+            form.ResultTabs.SelectedIndex = 1
+            SaveTopic(form, form.TimeoutValue, "Watch")
+
+            SaveAlert(form, "Alert one", server.Url & "alert1.html", 1)
+            SaveAlert(form, "Alert two", server.Url & "alert2.html", 1)
+
+            Assert.False(form.GetPageHost.Visible)
+            Dim alerts As List(Of String) = ListedNames(form.RedirectBox.lvw, form.Session2.EntryList, 2)
+            Assert.Equal({"Alert one", "Alert two"}, alerts.Skip(alerts.Count - 2))
+            form.TimeoutValue.GetAlertButton.PerformClick()
+            Assert.True(form.GetSessionState.Visible)
+            Assert.Equal({"Alert one", "Alert two"}, form.GetSessionState.AlertsList.Items.Cast(Of ListViewItem).Select(Function(item) item.SubItems(1).Text).Where(Function(text) text <> String.Empty))
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub TopicsBookmarksAndAlertsComeBackAfterARestart()
+        Using server As New LocalPages(), program As New TestProgram()
+            Dim form As frmMain = program.Form
+            form.ResultTabs.SelectedIndex = 0
+            SaveTopic(form, form.RetryCount, "News")
+            SaveBookmark(form, "Page one", server.Url & "one.html", 1)
+            form.ResultTabs.SelectedIndex = 1
+            SaveTopic(form, form.TimeoutValue, "Watch")
+            SaveAlert(form, "Alert one", server.Url & "alert1.html", 1)
+
+            form = program.Restart()
+
+            Assert.Equal("News", ListedNames(form.ResumeBox.lv_MainTopic, form.Session2.TopicList).Last())
+            Assert.Equal("Watch", ListedNames(form.RedirectBox.lv_MainTopic, form.Session2.SubtopicList).Last())
+            form.ResumeBox.lv_MainTopic.Items(1).Selected = True
+            Assert.Equal({"Page one"}, ListedNames(form.ResumeBox.lvw, form.Session2.ItemList, 2))
+            form.RedirectBox.lv_MainTopic.Items(1).Selected = True
+            Assert.Equal("Alert one", ListedNames(form.RedirectBox.lvw, form.Session2.EntryList, 2).Last())
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub TheBookmarkAndAlertEditorsRefuseAnEmptyDescriptionABadAddressAndNoTopic()
+        Using server As New LocalPages(), program As New TestProgram(), messages As New MessageAnswers(program.Form)
+            Dim form As frmMain = program.Form
+            form.ResultTabs.SelectedIndex = 0
+            SaveTopic(form, form.RetryCount, "News")
+            Dim bookmarks As Integer = form.Session2.ItemList.GetCursor()
+            SaveBookmark(form, String.Empty, server.Url & "one.html", 1)
+            SaveBookmark(form, "Page one", "ftp://127.0.0.1/one.html", 1)
+            SaveBookmark(form, "Page one", server.Url & "one.html", -1)
+            Assert.True(form.AboutBox.Visible)
+            Assert.Equal(2, messages.Seen.Count)
+            Assert.Equal(bookmarks, form.Session2.ItemList.GetCursor())
+            Assert.Equal(0, form.ResumeBox.lvw.Items.Count)
+
+            form.ResultTabs.SelectedIndex = 1
+            SaveTopic(form, form.TimeoutValue, "Watch")
+            Dim entries As Integer = form.Session2.EntryList.GetCursor()
+            SaveAlert(form, String.Empty, server.Url & "alert1.html", 1)
+            SaveAlert(form, "Alert one", "ftp://127.0.0.1/alert1.html", 1)
+            SaveAlert(form, "Alert one", server.Url & "alert1.html", -1)
+            Assert.True(form.GetPageHost.Visible)
+            Assert.Equal({"Please enter a 'Description' for this alert.", "Please enter a valid 'Web Address'."}, messages.Seen.Skip(2))
+            Assert.Equal(entries, form.Session2.EntryList.GetCursor())
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub TheAlertEditorRefusesAnAlertBeyondTheCapOf120()
+        Using server As New LocalPages(), program As New TestProgram(), messages As New MessageAnswers(program.Form)
+            Dim form As frmMain = program.Form
+            form.ResultTabs.SelectedIndex = 1
+            SaveTopic(form, form.TimeoutValue, "Watch")
+            SaveAlert(form, "Alert one", server.Url & "alert1.html", 1)
+            ' 119 more alerts that are checked in the background (column 11 set), as the editor
+            ' stores them.
+            form.Session2.EntryList.SelectRecord(form.Session2.EntryList.GetCursor() - 1)
+            Dim alert As String = form.Session2.EntryList.GetValue(11)
+            Assert.NotEqual(String.Empty, alert)
+            For i As Integer = 2 To 120
+                form.Session2.EntryList.Counters.dut()
+                form.Session2.EntryList.SetValue(0, form.Session2.NextItemId(form.Session2.EntryList))
+                form.Session2.EntryList.SetValue(11, alert)
+            Next
+            Dim entries As Integer = form.Session2.EntryList.GetCursor()
+
+            ' The editor asks the maker's server (absent here) about the cap and refuses.
+            SaveAlert(form, "Alert two", server.Url & "alert2.html", 1)
+
+            Assert.True(form.GetPageHost.Visible)
+            Assert.Equal(1, messages.Seen.Count)
+            Assert.Equal(entries, form.Session2.EntryList.GetCursor())
+            Assert.DoesNotContain("GET /alert2.html", server.Requests)
+        End Using
+    End Sub
+
+    ''' <summary>Opens the topic editor with the toolbar's Topics button and presses its OK button.</summary>
+    Private Shared Sub SaveTopic(ByVal form As frmMain, ByVal toolbar As WebBookToolbar, ByVal name As String)
+        toolbar.GetTopicsButton.PerformClick()
+        form.CookieEditor.NameBox.Text = name
+        form.CookieEditor.cmd_SaveIt.ListCell_Item.PerformClick()
+    End Sub
+
+    ''' <summary>Opens the bookmark editor with the Web tab's Bookmarks button, fills it and presses OK.</summary>
+    Private Shared Sub SaveBookmark(ByVal form As frmMain, ByVal title As String, ByVal url As String, ByVal topic As Integer)
+        form.RetryCount.GetBookmarkButton.PerformClick()
+        form.AboutBox.TitleBox.Text = title
+        form.AboutBox.UrlBox.Text = url
+        form.AboutBox.TopicCombo.SelectedIndex = topic
+        form.AboutBox.cmd_SaveIt.InnerButton.PerformClick()
+    End Sub
+
+    ''' <summary>Opens the alert editor with the Alerts tab's Bookmarks button, fills it and presses OK.</summary>
+    Private Shared Sub SaveAlert(ByVal form As frmMain, ByVal title As String, ByVal url As String, ByVal topic As Integer)
+        form.TimeoutValue.GetBookmarkButton.PerformClick()
+        form.GetPageHost.TitleBox.Text = title
+        form.GetPageHost.UrlBox.Text = url
+        form.GetPageHost.TopicCombo.SelectedIndex = topic
+        form.GetPageHost.cmd_SaveIt.ListCell_Item.PerformClick()
+    End Sub
+
+    ''' <summary>
+    ''' The column of the rows a list shows: each item's text is a row id (column 0), looked up
+    ''' here by a plain scan, since the table's own look-up needs the hidden key format.
+    ''' </summary>
+    Private Shared Function ListedNames(ByVal list As ListView, ByVal table As Table, Optional ByVal column As Integer = 1) As List(Of String)
+        Dim names As New List(Of String)
+        For Each item As ListViewItem In list.Items
+            For row As Integer = 0 To table.GetCursor() - 1
+                table.SelectRecord(row)
+                If table.GetValue(0) = item.Text Then names.Add(table.GetValue(column)) : Exit For
+            Next
+        Next
+        Return names
+    End Function
+
+End Class
+
+''' <summary>
+''' Answers the main window's message bar (MessageBar.ShowMessageCore waits for a click) with its
+''' default button, OK or Yes, and keeps each message's text.
+''' </summary>
+Public NotInheritable Class MessageAnswers
+    Implements IDisposable
+
+    Public ReadOnly Seen As New List(Of String)
+    Private WithEvents timer As New Timer With {.Interval = 50}
+    Private ReadOnly bar As MessageBar
+
+    Public Sub New(ByVal form As frmMain)
+        bar = form.Archive
+        timer.Start()
+    End Sub
+
+    Private Sub Answer(ByVal sender As Object, ByVal e As EventArgs) Handles timer.Tick
+        If Not bar.Visible Then Return
+        Seen.Add(bar.lbl_msg.Text)
+        If bar.cmd2.Visible Then bar.cmd2.ListCell_Item.PerformClick() Else bar.cmd1.ListCell_Item.PerformClick()
+    End Sub
+
+    Public Sub Dispose() Implements IDisposable.Dispose
+        timer.Dispose()
+    End Sub
+End Class
+
+''' <summary>A web server on 127.0.0.1 (a free port) serving a small page with links for every path; it logs each request and stops when disposed.</summary>
+Public NotInheritable Class LocalPages
+    Implements IDisposable
+
+    Public ReadOnly Url As String
+    Public ReadOnly Requests As New List(Of String)
+    Private ReadOnly listener As New HttpListener()
+
+    Public Sub New()
+        Dim probe As New Sockets.TcpListener(IPAddress.Loopback, 0)
+        probe.Start()
+        Dim port As Integer = CType(probe.LocalEndpoint, IPEndPoint).Port
+        probe.Stop()
+        Url = "http://127.0.0.1:" & port & "/"
+        listener.Prefixes.Add(Url)
+        listener.Start()
+        listener.BeginGetContext(AddressOf Serve, Nothing)
+    End Sub
+
+    Private Sub Serve(ByVal result As IAsyncResult)
+        Try
+            Dim context As HttpListenerContext = listener.EndGetContext(result)
+            listener.BeginGetContext(AddressOf Serve, Nothing)
+            SyncLock Requests
+                Requests.Add(context.Request.HttpMethod & " " & context.Request.Url.AbsolutePath)
+            End SyncLock
+            Dim body As Byte() = Text.Encoding.UTF8.GetBytes("<html><head><title>Page</title></head><body><a href=""/a.html"">A</a> <a href=""" & Url & "b.html"">B</a></body></html>")
+            context.Response.ContentType = "text/html"
+            context.Response.OutputStream.Write(body, 0, body.Length)
+            context.Response.Close()
+        Catch ex As ObjectDisposedException
+        Catch ex As HttpListenerException
+        End Try
+    End Sub
+
+    Public Sub Dispose() Implements IDisposable.Dispose
+        listener.Close()
+    End Sub
+End Class

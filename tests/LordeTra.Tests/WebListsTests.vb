@@ -49,7 +49,7 @@ Public Class WebListsTests
     End Sub
 
     <Fact>
-    Public Sub AlertsAreAddedOnTheAlertsTabAndListed()
+    Public Sub AlertsAreAddedOnTheAlertsTabListedAndOneDeletedInTheAlertsPanel()
         Using server As New LocalPages(), program As New TestProgram()
             Dim form As frmMain = program.Form
             form.ResultTabs.SelectedIndex = 1
@@ -63,7 +63,19 @@ Public Class WebListsTests
             Assert.Equal({"Alert one", "Alert two"}, alerts.Skip(alerts.Count - 2))
             form.TimeoutValue.GetAlertButton.PerformClick()
             Assert.True(form.GetSessionState.Visible)
-            Assert.Equal({"Alert one", "Alert two"}, form.GetSessionState.AlertsList.Items.Cast(Of ListViewItem).Select(Function(item) item.SubItems(1).Text).Where(Function(text) text <> String.Empty))
+            Dim panel As AlertsPanel = form.GetSessionState
+            Assert.Equal({"Alert one", "Alert two"}, AlertNames(panel))
+
+            ' The panel's Delete button (its designer names the buttons in a ring) marks the
+            ' alert's row deleted, after the OK of its question.
+            Using messages As New MessageAnswers(form)
+                For Each item As ListViewItem In panel.AlertsList.Items
+                    item.Selected = item.SubItems(1).Text = "Alert one"
+                Next
+                CType(GetType(AlertsPanel).GetProperty("cmd_Delete", Reflection.BindingFlags.Instance Or Reflection.BindingFlags.NonPublic).GetValue(panel), HoverButtonControl).ListCell_Item.PerformClick()
+                Assert.Single(messages.Seen)
+            End Using
+            Assert.Equal({"Alert two"}, AlertNames(panel))
         End Using
     End Sub
 
@@ -80,6 +92,9 @@ Public Class WebListsTests
 
             form = program.Restart()
 
+            ' The start's loading ran past the topic sorts to its later steps (MatchList is made
+            ' near its end).
+            Assert.NotNull(form.Session2.MatchList)
             Assert.Equal("News", ListedNames(form.ResumeBox.lv_MainTopic, form.Session2.TopicList).Last())
             Assert.Equal("Watch", ListedNames(form.RedirectBox.lv_MainTopic, form.Session2.SubtopicList).Last())
             form.ResumeBox.lv_MainTopic.Items(1).Selected = True
@@ -144,6 +159,10 @@ Public Class WebListsTests
             Assert.DoesNotContain("GET /alert2.html", server.Requests)
         End Using
     End Sub
+
+    Private Shared Function AlertNames(ByVal panel As AlertsPanel) As IEnumerable(Of String)
+        Return panel.AlertsList.Items.Cast(Of ListViewItem).Select(Function(item) item.SubItems(1).Text).Where(Function(text) text <> String.Empty).ToList()
+    End Function
 
     ''' <summary>Opens the topic editor with the toolbar's Topics button and presses its OK button.</summary>
     Private Shared Sub SaveTopic(ByVal form As frmMain, ByVal toolbar As WebBookToolbar, ByVal name As String)

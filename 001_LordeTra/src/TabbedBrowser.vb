@@ -122,6 +122,15 @@ Public Class TabbedBrowser
         _currentUrl = url
         AddressLabel.Text = url
         ShowsPlaceholder = False
+        ShowAddressOnForm()
+    End Sub
+
+    ''' <summary>
+    ''' The browser of the selected main tab keeps the form's CurrentUrl (Browser > Homepage and
+    ''' the options' home page take it from there).
+    ''' </summary>
+    Private Sub ShowAddressOnForm()
+        If _mainForm IsNot Nothing AndAlso _mainForm.ActiveView Is Me Then _mainForm.CurrentUrl = _currentUrl
     End Sub
 
     Friend Sub AssignUrl(ByVal url As String)
@@ -181,6 +190,7 @@ Public Class TabbedBrowser
         If sender Is _browser AndAlso e.Url IsNot Nothing Then
             _currentUrl = e.Url.ToString()
             AddressLabel.Text = _currentUrl
+            ShowAddressOnForm()
         End If
     End Sub
 
@@ -200,6 +210,7 @@ Public Class TabbedBrowser
                 _browser = DirectCast(c, WebBrowser)
                 If _browser.Url IsNot Nothing Then _currentUrl = _browser.Url.ToString()
                 AddressLabel.Text = _currentUrl
+                ShowAddressOnForm()
             End If
         Next
     End Sub

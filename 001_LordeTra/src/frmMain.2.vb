@@ -142,6 +142,7 @@ Partial Public Class frmMain
             TreeHost.SetOwnerForm(Me)
             ActivateGroupField.SetMainForm(Me)
             ActivateGroupField.Visible = False
+            grp_Update.SetMainForm(Me)
             FindDirGroup.SetMainForm(Me)
             StartupForm.SetMainForm(Me)
             MainForm.SetMainForm(Me)

@@ -66,7 +66,7 @@ Partial Public Class frmMain
 
         End Try
     End Sub
-    Friend Sub ShowAboutMessage()
+    Friend Sub ShowAboutMessage() Handles mnu_Help_About.Click
         MsgBox(Localizer.GetString(-1894371540))
     End Sub
     Friend Sub ResetMainLayout()
@@ -243,9 +243,9 @@ Partial Public Class frmMain
     End Sub
 
     ''' <summary>
-    ''' Shows the activation page over the window (the trial panel's Activate button).
+    ''' Shows the activation page over the window (Help > Activate and the trial panel's Activate button).
     ''' </summary>
-    Friend Sub ShowRegistrationDialog(ByVal sender As Object, ByVal e As EventArgs)
+    Friend Sub ShowRegistrationDialog(ByVal sender As Object, ByVal e As EventArgs) Handles mnu_Activate.Click
         grp_Activate.Parent = Me
         grp_Activate.Dock = DockStyle.None
         grp_Activate.SetBounds((ClientSize.Width - 360) \ 2, (ClientSize.Height - 120) \ 2, 360, 120)

@@ -194,11 +194,16 @@ Partial Public Class frmMain
 
     End Sub
 
+    ''' <summary>
+    ''' Help > Upgrades: shows the update panel over the window; showing it runs its update check.
+    ''' </summary>
     Private Sub CheckForUpdates(ByVal sender As Object, ByVal e As EventArgs)
 
         Try
 
-            RetryCount.RunCheck(Nothing, Nothing)
+            grp_Update.Location = New Point((ClientSize.Width - grp_Update.Width) \ 2, (ClientSize.Height - grp_Update.Height) \ 2)
+            grp_Update.BringToFront()
+            grp_Update.Visible = True
 
 
         Catch ex As Exception
@@ -400,7 +405,7 @@ Partial Public Class frmMain
 
 #End Region
 
-    Private Sub ApplyPendingStatus(ByVal sender As Object, ByVal e As EventArgs)
+    Private Sub ApplyPendingStatus(ByVal sender As Object, ByVal e As EventArgs) Handles mnu_Browser_Homepage.Click
 
         Try
 

@@ -606,6 +606,9 @@ Partial Class frmMain
         Me.Controls.Add(Me.grp_File_Save_Overwrite)
         Me.grp_Trial.Visible = False
         Me.Controls.Add(Me.grp_Trial)
+        Me.grp_Update = New UpdateCheckPanel()
+        Me.grp_Update.Visible = False
+        Me.Controls.Add(Me.grp_Update)
         Me.cmd_Sync.Visible = False
         Me.Controls.Add(Me.cmd_Sync)
         Me.cmd_HDV_FileDown.Visible = False

@@ -183,6 +183,7 @@ Partial Public Class frmMain
     Friend WithEvents tab_Main_WinControls3 As System.Windows.Forms.TabPage
     Friend WithEvents grp_Help_About As AboutBox
     Friend WithEvents grp_Activate As ActivatePanel
+    Friend WithEvents grp_Update As UpdateCheckPanel
     Friend WithEvents tab_Main_WinControls4 As System.Windows.Forms.TabPage
     Friend WithEvents grp_Welcome As ScanWelcomeView
     Friend WithEvents grp_Trial As TrialControl

@@ -146,8 +146,9 @@ Public NotInheritable Class ListViewBinder
         Return QueueCurrentRow()
     End Function
 
-    Public Function Flush() As Boolean
-        Return FlushPendingItems()
+    ''' <summary>The program editor's save shows the saved association: the list is loaded again.</summary>
+    Public Function Flush() As Integer
+        Return ReloadRows()
     End Function
 
     Public Function eag() As Boolean

@@ -1,8 +1,9 @@
 ''' <summary>
 ''' The Open With options (frmMain grp_Options_OpenWith, reached as LogWriter): the programs of the
-''' session's FilterList, one row each, checked when the row has a program path (column 5). The
-''' first checked program opens the files of the result lists; double-clicking a row opens it in
-''' the program editor (ProgramEditPanel).
+''' session's FilterList, one row each (the table's binder makes the columns, the record index
+''' last), checked when the row has the active mark (column 5). The
+''' first checked program opens the files of the result lists; double-clicking a row opens its
+''' association in the program editor (ProgramEditPanel), New starts a new one there.
 ''' </summary>
 Public Class OpenWithOptionsPanel
     Inherits UserControl
@@ -12,6 +13,7 @@ Public Class OpenWithOptionsPanel
     Friend WithEvents ProgramList As ListView
     ''' <summary>ProjectController's name for the program list.</summary>
     Friend WithEvents __nef77440b840383e8c2ce96d3 As ListView
+    Friend WithEvents NewButton As Button
 
     Public Sub New()
         ProgramList = New ListView()
@@ -20,10 +22,11 @@ Public Class OpenWithOptionsPanel
         ProgramList.CheckBoxes = True
         ProgramList.FullRowSelect = True
         ProgramList.MultiSelect = False
-        For Each caption As String In New String() {"Program", "Extension", "Description", "Command", "Icon", "Path"}
-            ProgramList.Columns.Add(caption, 100)
-        Next
         Controls.Add(ProgramList)
+        NewButton = New Button()
+        NewButton.Text = "New"
+        NewButton.Dock = DockStyle.Bottom
+        Controls.Add(NewButton)
         Height = 160
         __nef77440b840383e8c2ce96d3 = ProgramList
     End Sub
@@ -38,7 +41,13 @@ Public Class OpenWithOptionsPanel
 
     Private Sub ProgramList_DoubleClick(ByVal sender As Object, ByVal e As EventArgs) Handles ProgramList.DoubleClick
         If ProgramList.SelectedItems.Count = 0 Then Return
-        _mainForm.ExtensionFilter.Visible = True
+        _mainForm.Session2.Associations.Buffers.SetCurrentRow(ProgramList.SelectedItems(0).Index)
+        _mainForm.ExtensionFilter.LoadEntryFields()
+        _mainForm.ExtensionFilter.BringToFront()
+    End Sub
+
+    Private Sub NewButton_Click(ByVal sender As Object, ByVal e As EventArgs) Handles NewButton.Click
+        _mainForm.ExtensionFilter.ResetForNewEntry()
         _mainForm.ExtensionFilter.BringToFront()
     End Sub
 

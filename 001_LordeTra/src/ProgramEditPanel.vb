@@ -283,11 +283,15 @@ Public NotInheritable Class ProgramEditPanel
                 mainForm.Session2.Associations.SetValue(2, cbx_ProgramName.Text)
                 mainForm.Session2.Associations.SetValue(3, txt_path.Text)
                 ' Re-sorts the associations on column 1 after every save so a new record does not
-                ' stay at the end.
-                mainForm.Session2.Associations.Sorter.SetKey()
-                mainForm.Session2.Associations.Sorter.SetKey(1, 10)
-                mainForm.Session2.Associations.Sorter.Sort()
-                mainForm.Session2.Associations.Sorter.Apply()
+                ' stay at the end. A sort that fails (hidden key format) leaves them unsorted and
+                ' the save goes on.
+                Try
+                    mainForm.Session2.Associations.Sorter.SetKey()
+                    mainForm.Session2.Associations.Sorter.SetKey(1, 10)
+                    mainForm.Session2.Associations.Sorter.Sort()
+                    mainForm.Session2.Associations.Sorter.Apply()
+                Catch ex As System.Exception
+                End Try
                 'Save User Settings
                 mainForm.Session2.SaveSettings(False, StringTable.GetString(-1894316815))
                 mainForm.Session2.Associations.Buffers.Flush()

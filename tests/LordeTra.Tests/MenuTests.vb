@@ -1,3 +1,4 @@
+Imports System.Linq
 Imports System.Reflection
 Imports System.Windows.Forms
 Imports LordeTra
@@ -69,6 +70,48 @@ Public Class MenuTests
             Assert.Equal(String.Empty, HttpPostClient.LastResponse)
         End Using
     End Sub
+
+    ''' <summary>
+    ''' Options tab, open-with: New starts an association in the program editor and its save shows
+    ''' it in the list; double-clicking a row loads that association into the editor, and the
+    ''' edit replaces the row.
+    ''' </summary>
+    <Fact>
+    Public Sub OpenWithAssociationsAreAddedAndEditedThroughTheList()
+        Using program As New TestProgram()
+            Dim form As frmMain = program.Form
+            form.ResultTabs.SelectedTab = form.OptScoopTab
+            Application.DoEvents()
+            Dim editor As ProgramEditPanel = form.ExtensionFilter
+            Dim list As ListView = form.LogWriter.GetListView()
+            For Each entry As String() In New String()() {New String() {"TXT", "Editor", "/usr/bin/editor"}, New String() {"LOG", "Viewer", "/usr/bin/viewer"}}
+                form.LogWriter.NewButton.PerformClick()
+                Assert.True(editor.txt_Extension.Enabled)
+                editor.txt_Extension.Text = entry(0)
+                editor.cbx_ProgramName.Text = entry(1)
+                editor.txt_path.Text = entry(2)
+                editor.cmd_SaveIt.GetButton().PerformClick()
+            Next
+            Assert.Equal("Viewer|/usr/bin/viewer", Row(list, "LOG"))
+
+            list.Items.Cast(Of ListViewItem)().First(Function(item) item.SubItems(1).Text = "TXT").Selected = True
+            GetType(Control).GetMethod("OnDoubleClick", BindingFlags.Instance Or BindingFlags.NonPublic).Invoke(list, New Object() {EventArgs.Empty})
+            Assert.Equal("TXT", editor.txt_Extension.Text)
+            Assert.Equal("Editor", editor.cbx_ProgramName.Text)
+            Assert.False(editor.txt_Extension.Enabled)
+            editor.cbx_ProgramName.Text = "Other"
+            editor.txt_path.Text = "/usr/bin/other"
+            editor.cmd_SaveIt.GetButton().PerformClick()
+            Assert.Equal("Other|/usr/bin/other", Row(list, "TXT"))
+            Assert.Equal("Viewer|/usr/bin/viewer", Row(list, "LOG"))
+        End Using
+    End Sub
+
+    ''' <summary>Program and path of the open-with list's only row for the extension.</summary>
+    Private Shared Function Row(ByVal list As ListView, ByVal extension As String) As String
+        Dim item As ListViewItem = list.Items.Cast(Of ListViewItem)().Single(Function(i) i.SubItems(1).Text = extension)
+        Return item.SubItems(2).Text & "|" & item.SubItems(3).Text
+    End Function
 
     ''' <summary>
     ''' Runs action while a timer waits for the first modal window it opens, hands that window to

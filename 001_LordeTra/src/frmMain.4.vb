@@ -254,11 +254,19 @@ Partial Public Class frmMain
     End Sub
 
     ''' <summary>
-    ''' The welcome page's start button: scans the folders again and compares the result with
-    ''' the stored one.
+    ''' The welcome page's start button and Actions > ScanSync: scans the folders again and
+    ''' compares the result with the stored one.
     ''' </summary>
-    Friend Sub RefreshScanResults(ByVal sender As Object, ByVal e As EventArgs)
+    Friend Sub RefreshScanResults(ByVal sender As Object, ByVal e As EventArgs) Handles mnu_Act_ScanSync.Click
         AlertState.ResumeScan()
+    End Sub
+
+    ''' <summary>
+    ''' Actions > ScanInit: clears the catalogue (asking first when it holds files) and scans the
+    ''' folders anew.
+    ''' </summary>
+    Private Sub RestartScan(ByVal sender As Object, ByVal e As EventArgs) Handles mnu_Act_ScanInit.Click
+        AlertState.CancelScan()
     End Sub
 
     ''' <summary>

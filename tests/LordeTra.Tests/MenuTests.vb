@@ -72,6 +72,28 @@ Public Class MenuTests
     End Sub
 
     ''' <summary>
+    ''' Actions > ScanInit asks before it clears a catalogue that holds files, and No keeps them
+    ''' and starts no scan; Actions > ScanSync shows its message instead of scanning once closing
+    ''' was confirmed. (A scan itself walks the disks; these are the items' refusals.)
+    ''' </summary>
+    <Fact>
+    Public Sub ScanItemsAskOrRefuseBeforeScanning()
+        Using program As New TestProgram()
+            Dim form As frmMain = program.Form
+            form.Session2.FileTable.Counters.AddNew()
+            Dim caption As String = AnswerMessageBar(form, Sub() form.mnu_Act_ScanInit.PerformClick(), form.Archive.cmd1)
+            Assert.Equal(StringTable.Lookup(-1894260506), caption)
+            Assert.Equal(1, form.Session2.FileTable.GetCursor())
+            Assert.Equal(0, CInt(form.ImportMode))
+
+            form.CloseConfirmed = 1
+            caption = AnswerMessageBar(form, Sub() form.mnu_Act_ScanSync.PerformClick(), form.Archive.cmd1)
+            Assert.Equal(StringTable.Lookup(-1894260322), caption)
+            Assert.Equal(0, CInt(form.ImportMode))
+        End Using
+    End Sub
+
+    ''' <summary>
     ''' Options tab, open-with: New starts an association in the program editor and its save shows
     ''' it in the list; double-clicking a row loads that association into the editor, and the
     ''' edit replaces the row.
@@ -111,6 +133,26 @@ Public Class MenuTests
     Private Shared Function Row(ByVal list As ListView, ByVal extension As String) As String
         Dim item As ListViewItem = list.Items.Cast(Of ListViewItem)().Single(Function(i) i.SubItems(1).Text = extension)
         Return item.SubItems(2).Text & "|" & item.SubItems(3).Text
+    End Function
+
+    ''' <summary>
+    ''' Runs action while a timer waits for the form's message bar to ask, clicks answer and
+    ''' returns the caption the bar showed.
+    ''' </summary>
+    Private Shared Function AnswerMessageBar(ByVal form As frmMain, ByVal action As Action, ByVal answer As HoverButtonControl) As String
+        Dim caption As String = Nothing
+        Using timer As New Timer()
+            timer.Interval = 100
+            AddHandler timer.Tick, Sub()
+                                       If caption Is Nothing AndAlso form.Archive.Visible AndAlso answer.Visible Then
+                                           caption = form.Archive.lbl_msg.Text
+                                           answer.InnerButton().PerformClick()
+                                       End If
+                                   End Sub
+            timer.Start()
+            action()
+        End Using
+        Return caption
     End Function
 
     ''' <summary>

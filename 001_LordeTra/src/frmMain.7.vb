@@ -438,7 +438,11 @@ Partial Public Class frmMain
 
     End Sub
 
-    Private Sub ShowPendingPanel(ByVal sender As Object, ByVal e As System.EventArgs)
+    ''' <summary>
+    ''' The Aggregate tab's one-time load (as RefreshLayout's case 3), when that tab shows. The
+    ''' start removes the tab, so this runs only where it is shown again.
+    ''' </summary>
+    Private Sub ShowPendingPanel(ByVal sender As Object, ByVal e As System.EventArgs) Handles Tab_Main_Aggregate.VisibleChanged
 
         Try
 

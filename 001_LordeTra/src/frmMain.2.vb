@@ -206,6 +206,8 @@ Partial Public Class frmMain
             PreviewHost.AttachMainForm(Me)
             PreviewHost.MainWebBrowser.ScriptErrorsSuppressed = True
             ExtensionFilter.AttachMainForm(Me)
+            ' The program editor shows when the open-with list starts or opens an association.
+            ExtensionFilter.Visible = False
             ' Panels that no line above hands the form to.
             Archive.AttachToHost(Me)
             Session.SetParentForm(Me)

@@ -106,13 +106,16 @@ Public Class MenuTests
             Application.DoEvents()
             Dim editor As ProgramEditPanel = form.ExtensionFilter
             Dim list As ListView = form.LogWriter.GetListView()
+            Assert.False(editor.Visible)
             For Each entry As String() In New String()() {New String() {"TXT", "Editor", "/usr/bin/editor"}, New String() {"LOG", "Viewer", "/usr/bin/viewer"}}
                 form.LogWriter.NewButton.PerformClick()
+                Assert.True(editor.Visible)
                 Assert.True(editor.txt_Extension.Enabled)
                 editor.txt_Extension.Text = entry(0)
                 editor.cbx_ProgramName.Text = entry(1)
                 editor.txt_path.Text = entry(2)
                 editor.cmd_SaveIt.GetButton().PerformClick()
+                Assert.False(editor.Visible)
             Next
             Assert.Equal("Viewer|/usr/bin/viewer", Row(list, "LOG"))
 

@@ -1,9 +1,9 @@
 ''' <summary>
 ''' The Open With options (frmMain grp_Options_OpenWith, reached as LogWriter): the programs of the
 ''' session's FilterList, one row each (the table's binder makes the columns, the record index
-''' last), checked when the row has the active mark (column 5). The
-''' first checked program opens the files of the result lists; double-clicking a row opens its
-''' association in the program editor (ProgramEditPanel), New starts a new one there.
+''' last), checked when the row has the active mark (column 5). The first checked program opens
+''' the files of the result lists; double-clicking a row opens its association in the program
+''' editor (ProgramEditPanel), New starts a new one there.
 ''' </summary>
 Public Class OpenWithOptionsPanel
     Inherits UserControl

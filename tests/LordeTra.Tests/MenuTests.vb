@@ -96,7 +96,7 @@ Public Class MenuTests
     ''' <summary>
     ''' Options tab, open-with: New starts an association in the program editor and its save shows
     ''' it in the list; double-clicking a row loads that association into the editor, and the
-    ''' edit replaces the row.
+    ''' edit replaces the row; a new one for a listed extension asks before it replaces it.
     ''' </summary>
     <Fact>
     Public Sub OpenWithAssociationsAreAddedAndEditedThroughTheList()
@@ -129,6 +129,13 @@ Public Class MenuTests
             editor.cmd_SaveIt.GetButton().PerformClick()
             Assert.Equal("Other|/usr/bin/other", Row(list, "TXT"))
             Assert.Equal("Viewer|/usr/bin/viewer", Row(list, "LOG"))
+
+            ' A new association for an extension the list holds asks first; No keeps the row.
+            form.LogWriter.NewButton.PerformClick()
+            editor.txt_Extension.Text = "TXT"
+            editor.cbx_ProgramName.Text = "Third"
+            Assert.NotNull(AnswerMessageBar(form, Sub() editor.cmd_SaveIt.GetButton().PerformClick(), form.Archive.cmd1))
+            Assert.Equal("Other|/usr/bin/other", Row(list, "TXT"))
         End Using
     End Sub
 

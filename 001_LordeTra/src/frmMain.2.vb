@@ -142,6 +142,7 @@ Partial Public Class frmMain
             TreeHost.SetOwnerForm(Me)
             ActivateGroupField.SetMainForm(Me)
             ActivateGroupField.Visible = False
+            grp_Update.SetMainForm(Me)
             FindDirGroup.SetMainForm(Me)
             StartupForm.SetMainForm(Me)
             MainForm.SetMainForm(Me)
@@ -205,6 +206,8 @@ Partial Public Class frmMain
             PreviewHost.AttachMainForm(Me)
             PreviewHost.MainWebBrowser.ScriptErrorsSuppressed = True
             ExtensionFilter.AttachMainForm(Me)
+            ' The program editor shows when the open-with list starts or opens an association.
+            ExtensionFilter.Visible = False
             ' Panels that no line above hands the form to.
             Archive.AttachToHost(Me)
             Session.SetParentForm(Me)

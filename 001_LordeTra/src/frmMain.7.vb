@@ -195,11 +195,16 @@ Partial Public Class frmMain
 
     End Sub
 
+    ''' <summary>
+    ''' Help > Upgrades: shows the update panel over the window; showing it runs its update check.
+    ''' </summary>
     Private Sub CheckForUpdates(ByVal sender As Object, ByVal e As EventArgs)
 
         Try
 
-            RetryCount.RunCheck(Nothing, Nothing)
+            grp_Update.Location = New Point((ClientSize.Width - grp_Update.Width) \ 2, (ClientSize.Height - grp_Update.Height) \ 2)
+            grp_Update.BringToFront()
+            grp_Update.Visible = True
 
 
         Catch ex As Exception
@@ -401,7 +406,7 @@ Partial Public Class frmMain
 
 #End Region
 
-    Private Sub ApplyPendingStatus(ByVal sender As Object, ByVal e As EventArgs)
+    Private Sub ApplyPendingStatus(ByVal sender As Object, ByVal e As EventArgs) Handles mnu_Browser_Homepage.Click
 
         Try
 
@@ -434,7 +439,11 @@ Partial Public Class frmMain
 
     End Sub
 
-    Private Sub ShowPendingPanel(ByVal sender As Object, ByVal e As System.EventArgs)
+    ''' <summary>
+    ''' The Aggregate tab's one-time load (as RefreshLayout's case 3), when that tab shows. The
+    ''' start removes the tab, so this runs only where it is shown again.
+    ''' </summary>
+    Private Sub ShowPendingPanel(ByVal sender As Object, ByVal e As System.EventArgs) Handles Tab_Main_Aggregate.VisibleChanged
 
         Try
 

@@ -292,340 +292,535 @@ Partial Class frmMain
         Me.grp_ListFind = New ListFindPanel()
         Me.ctl_CMSDropdownMenu_A = New SearchDropdown()
         Me.SuspendLayout()
+        Me.Print_Preview.Name = "Print_Preview"
         Me.mnu_File.Text = "File"
+        Me.mnu_File.Name = "mnu_File"
         Me.mnu_File_OpenWith.Text = "OpenWith"
+        Me.mnu_File_OpenWith.Name = "mnu_File_OpenWith"
         Me.mnu_File_SaveAsTxt.Text = "SaveAsTxt"
+        Me.mnu_File_SaveAsTxt.Name = "mnu_File_SaveAsTxt"
         Me.mnu_File_Print.Text = "Print"
+        Me.mnu_File_Print.Name = "mnu_File_Print"
         Me.mnu_file_PrintPreview.Text = "file PrintPreview"
+        Me.mnu_file_PrintPreview.Name = "mnu_file_PrintPreview"
         Me.mnu_File_LordeTraOptions.Text = "LordeTraOptions"
+        Me.mnu_File_LordeTraOptions.Name = "mnu_File_LordeTraOptions"
         Me.mnu_File_DocuGrabOptions.Text = "DocuGrabOptions"
+        Me.mnu_File_DocuGrabOptions.Name = "mnu_File_DocuGrabOptions"
         Me.ToolStripMenuItem2.Text = "2"
+        Me.ToolStripMenuItem2.Name = "ToolStripMenuItem2"
         Me.mnu_File_Exit.Text = "Exit"
+        Me.mnu_File_Exit.Name = "mnu_File_Exit"
+        Me.ToolStripSeparator6.Name = "ToolStripSeparator6"
+        Me.ToolStripSeparator2.Name = "ToolStripSeparator2"
         Me.mnu_File.DropDownItems.AddRange(New System.Windows.Forms.ToolStripItem() {Me.mnu_File_OpenWith, Me.mnu_File_SaveAsTxt, Me.mnu_File_Print, Me.mnu_file_PrintPreview, Me.ToolStripSeparator6, Me.mnu_File_LordeTraOptions, Me.mnu_File_DocuGrabOptions, Me.ToolStripMenuItem2, Me.ToolStripSeparator2, Me.mnu_File_Exit})
         Me.mnu_Actions.Text = "Actions"
+        Me.mnu_Actions.Name = "mnu_Actions"
         Me.mnu_Act_ScanSync.Text = "ScanSync"
+        Me.mnu_Act_ScanSync.Name = "mnu_Act_ScanSync"
         Me.mnu_Act_ScanInit.Text = "ScanInit"
+        Me.mnu_Act_ScanInit.Name = "mnu_Act_ScanInit"
         Me.mn_Act_Reset1.Text = "Reset1"
+        Me.mn_Act_Reset1.Name = "mn_Act_Reset1"
         Me.mnu_act_RestoreScreen.Text = "RestoreScreen"
+        Me.mnu_act_RestoreScreen.Name = "mnu_act_RestoreScreen"
         Me.mnu_act_reinstall.Text = "reinstall"
+        Me.mnu_act_reinstall.Name = "mnu_act_reinstall"
         Me.mnu_act_ClearEmail.Text = "ClearEmail"
+        Me.mnu_act_ClearEmail.Name = "mnu_act_ClearEmail"
         Me.mnu_act_ResetOptions.Text = "ResetOptions"
+        Me.mnu_act_ResetOptions.Name = "mnu_act_ResetOptions"
+        Me.ToolStripSeparator3.Name = "ToolStripSeparator3"
+        Me.ToolStripSeparator7.Name = "ToolStripSeparator7"
         Me.mnu_Actions.DropDownItems.AddRange(New System.Windows.Forms.ToolStripItem() {Me.mnu_Act_ScanSync, Me.mnu_Act_ScanInit, Me.ToolStripSeparator3, Me.mn_Act_Reset1, Me.mnu_act_RestoreScreen, Me.mnu_act_reinstall, Me.mnu_act_ClearEmail, Me.ToolStripSeparator7, Me.mnu_act_ResetOptions})
         Me.mnu_Book.Text = "Bookmarks"
+        Me.mnu_Book.Name = "mnu_Book"
         Me.mnu_Book_New.Text = "New"
+        Me.mnu_Book_New.Name = "mnu_Book_New"
         Me.mnu_Book_Export.Text = "Export"
+        Me.mnu_Book_Export.Name = "mnu_Book_Export"
         Me.mnu_Book_Import.Text = "Import"
+        Me.mnu_Book_Import.Name = "mnu_Book_Import"
         Me.mnu_Book_Delete.Text = "Delete"
+        Me.mnu_Book_Delete.Name = "mnu_Book_Delete"
         Me.mnu_Clear_Bookmarks.Text = "Clear Bookmarks"
+        Me.mnu_Clear_Bookmarks.Name = "mnu_Clear_Bookmarks"
+        Me.ToolStripSeparator9.Name = "ToolStripSeparator9"
+        Me.ToolStripSeparator11.Name = "ToolStripSeparator11"
         Me.mnu_Book.DropDownItems.AddRange(New System.Windows.Forms.ToolStripItem() {Me.mnu_Book_New, Me.ToolStripSeparator9, Me.mnu_Book_Export, Me.mnu_Book_Import, Me.ToolStripSeparator11, Me.mnu_Book_Delete, Me.mnu_Clear_Bookmarks})
         Me.mnu_view.Text = "View"
+        Me.mnu_view.Name = "mnu_view"
         Me.mnu_view_SideBySide.Text = "SideBySide"
+        Me.mnu_view_SideBySide.Name = "mnu_view_SideBySide"
         Me.mnu_view.DropDownItems.AddRange(New System.Windows.Forms.ToolStripItem() {Me.mnu_view_SideBySide})
         Me.mnu_Browser.Text = "Browser"
+        Me.mnu_Browser.Name = "mnu_Browser"
         Me.mnu_Browser_Homepage.Text = "Homepage"
+        Me.mnu_Browser_Homepage.Name = "mnu_Browser_Homepage"
         Me.mnu_Browser.DropDownItems.AddRange(New System.Windows.Forms.ToolStripItem() {Me.mnu_Browser_Homepage})
         Me.mnu_Help.Text = "Help"
+        Me.mnu_Help.Name = "mnu_Help"
         Me.mnu_help_help.Text = "help"
+        Me.mnu_help_help.Name = "mnu_help_help"
         Me.mnu_help_quickstart.Text = "quickstart"
+        Me.mnu_help_quickstart.Name = "mnu_help_quickstart"
         Me.mnu_Help_Upgrades.Text = "Upgrades"
+        Me.mnu_Help_Upgrades.Name = "mnu_Help_Upgrades"
         Me.mnu_help_Subscribe.Text = "Subscribe"
+        Me.mnu_help_Subscribe.Name = "mnu_help_Subscribe"
         Me.mnu_Activate.Text = "Activate"
+        Me.mnu_Activate.Name = "mnu_Activate"
         Me.TellYourFriendsToolStripMenuItem.Text = "TellYourFriends"
+        Me.TellYourFriendsToolStripMenuItem.Name = "TellYourFriendsToolStripMenuItem"
         Me.PostOnFacebookToolStripMenuItem.Text = "PostOnFacebook"
+        Me.PostOnFacebookToolStripMenuItem.Name = "PostOnFacebookToolStripMenuItem"
         Me.GoToTalbeVoToolStripMenuItem.Text = "GoToTalbeVo"
+        Me.GoToTalbeVoToolStripMenuItem.Name = "GoToTalbeVoToolStripMenuItem"
         Me.TellYourFriendsToolStripMenuItem.DropDownItems.AddRange(New System.Windows.Forms.ToolStripItem() {Me.PostOnFacebookToolStripMenuItem, Me.GoToTalbeVoToolStripMenuItem})
         Me.mnu_Help_About.Text = "About"
+        Me.mnu_Help_About.Name = "mnu_Help_About"
+        Me.ToolStripSeparator5.Name = "ToolStripSeparator5"
+        Me.ToolStripSeparator1.Name = "ToolStripSeparator1"
         Me.mnu_Help.DropDownItems.AddRange(New System.Windows.Forms.ToolStripItem() {Me.mnu_help_help, Me.mnu_help_quickstart, Me.ToolStripSeparator5, Me.mnu_Help_Upgrades, Me.mnu_help_Subscribe, Me.mnu_Activate, Me.TellYourFriendsToolStripMenuItem, Me.ToolStripSeparator1, Me.mnu_Help_About})
         Me.ms_Main.Items.AddRange(New System.Windows.Forms.ToolStripItem() {Me.mnu_File, Me.mnu_Actions, Me.mnu_Book, Me.mnu_view, Me.mnu_Browser, Me.mnu_Help})
         Me.ms_Main.Dock = System.Windows.Forms.DockStyle.Top
+        Me.ms_Main.Name = "ms_Main"
         Me.mnu_Cal_Week.Text = "Week"
+        Me.mnu_Cal_Week.Name = "mnu_Cal_Week"
         Me.mnu_Cal_Month.Text = "Month"
+        Me.mnu_Cal_Month.Name = "mnu_Cal_Month"
         Me.SelectMultipleUniqueDaysCtlMouseClickToolStripMenuItem.Text = "SelectMultipleUniqueDaysCtlMouseClick"
+        Me.SelectMultipleUniqueDaysCtlMouseClickToolStripMenuItem.Name = "SelectMultipleUniqueDaysCtlMouseClickToolStripMenuItem"
         Me.SelectSequentialDaysShiftMouseClickToolStripMenuItem.Text = "SelectSequentialDaysShiftMouseClick"
+        Me.SelectSequentialDaysShiftMouseClickToolStripMenuItem.Name = "SelectSequentialDaysShiftMouseClickToolStripMenuItem"
         Me.ScrollMonthMouseWheelToolStripMenuItem.Text = "ScrollMonthMouseWheel"
+        Me.ScrollMonthMouseWheelToolStripMenuItem.Name = "ScrollMonthMouseWheelToolStripMenuItem"
+        Me.mnu_Cal.Name = "mnu_Cal"
+        Me.ToolStripSeparator14.Name = "ToolStripSeparator14"
+        Me.ToolStripSeparator16.Name = "ToolStripSeparator16"
         Me.mnu_Cal.Items.AddRange(New System.Windows.Forms.ToolStripItem() {Me.mnu_Cal_Week, Me.mnu_Cal_Month, Me.ToolStripSeparator14, Me.SelectMultipleUniqueDaysCtlMouseClickToolStripMenuItem, Me.SelectSequentialDaysShiftMouseClickToolStripMenuItem, Me.ToolStripSeparator16, Me.ScrollMonthMouseWheelToolStripMenuItem})
+        Me.sBar.Name = "sBar"
+        Me.status_lbl_status.Name = "status_lbl_status"
+        Me.sBar_Msg_Center.Name = "sBar_Msg_Center"
+        Me.sBar_PBar.Name = "sBar_PBar"
+        Me.sBar_Alerts.Name = "sBar_Alerts"
+        Me.lbl_License.Name = "lbl_License"
         Me.sBar.Items.AddRange(New System.Windows.Forms.ToolStripItem() {Me.sBar_Status, Me.status_lbl_status, Me.sBar_Msg_Center, Me.sBar_PBar, Me.sBar_Alerts, Me.lbl_License})
         Me.sBar_Status.Spring = True
+        Me.sBar_Status.Name = "sBar_Status"
         Me.ts_Main.Dock = System.Windows.Forms.DockStyle.Top
+        Me.ts_Main.Name = "ts_Main"
         Me.tab_Main.Dock = System.Windows.Forms.DockStyle.Fill
+        Me.tab_Main.Name = "tab_Main"
         Me.Tab_Main_Web.Text = "Web"
+        Me.Tab_Main_Web.Name = "Tab_Main_Web"
         Me.tab_Main.Controls.Add(Me.Tab_Main_Web)
         Me.Tab_Main_Alerts.Text = "Alerts"
+        Me.Tab_Main_Alerts.Name = "Tab_Main_Alerts"
         Me.tab_Main.Controls.Add(Me.Tab_Main_Alerts)
         Me.Tab_Main_Email.Text = "Email"
+        Me.Tab_Main_Email.Name = "Tab_Main_Email"
         Me.tab_Main.Controls.Add(Me.Tab_Main_Email)
         Me.Tab_Main_Aggregate.Text = "Aggregate"
+        Me.Tab_Main_Aggregate.Name = "Tab_Main_Aggregate"
         Me.tab_Main.Controls.Add(Me.Tab_Main_Aggregate)
         Me.Tab_Main_OptScoop.Text = "Options"
+        Me.Tab_Main_OptScoop.Name = "Tab_Main_OptScoop"
         Me.tab_Main.Controls.Add(Me.Tab_Main_OptScoop)
         Me.Tab_Main_Find.Text = "Find"
+        Me.Tab_Main_Find.Name = "Tab_Main_Find"
         Me.tab_Main.Controls.Add(Me.Tab_Main_Find)
         Me.Tab_Main_HDV.Text = "Folders"
+        Me.Tab_Main_HDV.Name = "Tab_Main_HDV"
         Me.tab_Main.Controls.Add(Me.Tab_Main_HDV)
         Me.Tab_Main_ORG.Text = "Organize"
+        Me.Tab_Main_ORG.Name = "Tab_Main_ORG"
         Me.tab_Main.Controls.Add(Me.Tab_Main_ORG)
         Me.Tab_Main_Options.Text = "About"
+        Me.Tab_Main_Options.Name = "Tab_Main_Options"
         Me.tab_Main.Controls.Add(Me.Tab_Main_Options)
         Me.Tab_Main_WinControls.Text = "Rename"
+        Me.Tab_Main_WinControls.Name = "Tab_Main_WinControls"
         Me.tab_Main.Controls.Add(Me.Tab_Main_WinControls)
         Me.Tab_Main_WinControls1.Text = "Save"
+        Me.Tab_Main_WinControls1.Name = "Tab_Main_WinControls1"
         Me.tab_Main.Controls.Add(Me.Tab_Main_WinControls1)
         Me.Tab_Main_WinControls2.Text = "Scan"
+        Me.Tab_Main_WinControls2.Name = "Tab_Main_WinControls2"
         Me.tab_Main.Controls.Add(Me.Tab_Main_WinControls2)
         Me.tab_Main_WinControls3.Text = "Activate"
+        Me.tab_Main_WinControls3.Name = "tab_Main_WinControls3"
         Me.tab_Main.Controls.Add(Me.tab_Main_WinControls3)
         Me.tab_Main_WinControls4.Text = "Welcome"
+        Me.tab_Main_WinControls4.Name = "tab_Main_WinControls4"
         Me.tab_Main.Controls.Add(Me.tab_Main_WinControls4)
         Me.Tab_Main_OptScoop.AutoScroll = True
         Me.sp_Book_Main_Manual.Dock = System.Windows.Forms.DockStyle.Fill
+        Me.sp_Book_Main_Manual.Name = "sp_Book_Main_Manual"
         Me.Tab_Main_Web.Controls.Add(Me.sp_Book_Main_Manual)
         Me.sp_Book_Manual.Orientation = System.Windows.Forms.Orientation.Horizontal
         Me.sp_Book_Manual.Dock = System.Windows.Forms.DockStyle.Fill
+        Me.sp_Book_Manual.Name = "sp_Book_Manual"
         Me.sp_Book_Main_Manual.Panel1.Controls.Add(Me.sp_Book_Manual)
         Me.Web_BookMark_Manual.Dock = System.Windows.Forms.DockStyle.Fill
+        Me.Web_BookMark_Manual.Name = "Web_BookMark_Manual"
         Me.sp_Book_Manual.Panel1.Controls.Add(Me.Web_BookMark_Manual)
         Me.ts_Web_Bookmarks_Manual.Dock = System.Windows.Forms.DockStyle.Top
+        Me.ts_Web_Bookmarks_Manual.Name = "ts_Web_Bookmarks_Manual"
         Me.sp_Book_Manual.Panel1.Controls.Add(Me.ts_Web_Bookmarks_Manual)
         Me.sp_Book_Horiz_Manual.Orientation = System.Windows.Forms.Orientation.Horizontal
         Me.sp_Book_Horiz_Manual.Dock = System.Windows.Forms.DockStyle.Fill
+        Me.sp_Book_Horiz_Manual.Name = "sp_Book_Horiz_Manual"
         Me.sp_Book_Manual.Panel2.Controls.Add(Me.sp_Book_Horiz_Manual)
         Me.Web_Link_Manual.Dock = System.Windows.Forms.DockStyle.Fill
+        Me.Web_Link_Manual.Name = "Web_Link_Manual"
         Me.sp_Book_Horiz_Manual.Panel1.Controls.Add(Me.Web_Link_Manual)
         Me.ts_Web_Link_Manual.Dock = System.Windows.Forms.DockStyle.Top
+        Me.ts_Web_Link_Manual.Name = "ts_Web_Link_Manual"
         Me.sp_Book_Horiz_Manual.Panel1.Controls.Add(Me.ts_Web_Link_Manual)
         Me.sp_Book_Splitter_Manual.Orientation = System.Windows.Forms.Orientation.Horizontal
         Me.sp_Book_Splitter_Manual.Dock = System.Windows.Forms.DockStyle.Fill
+        Me.sp_Book_Splitter_Manual.Name = "sp_Book_Splitter_Manual"
         Me.sp_Book_Main_Manual.Panel2.Controls.Add(Me.sp_Book_Splitter_Manual)
         Me.ts_WebBrowser_Man.Dock = System.Windows.Forms.DockStyle.Fill
+        Me.ts_WebBrowser_Man.Name = "ts_WebBrowser_Man"
         Me.sp_Book_Splitter_Manual.Panel1.Controls.Add(Me.ts_WebBrowser_Man)
         Me.sp_web_web_Manual.Dock = System.Windows.Forms.DockStyle.Fill
+        Me.sp_web_web_Manual.Name = "sp_web_web_Manual"
         Me.sp_Book_Splitter_Manual.Panel2.Controls.Add(Me.sp_web_web_Manual)
         Me.web_WebBrowser_Manual.Dock = System.Windows.Forms.DockStyle.Fill
+        Me.web_WebBrowser_Manual.Name = "web_WebBrowser_Manual"
         Me.sp_web_web_Manual.Panel1.Controls.Add(Me.web_WebBrowser_Manual)
         Me.sp_Book_Vertical_Manual.Orientation = System.Windows.Forms.Orientation.Horizontal
         Me.sp_Book_Vertical_Manual.Dock = System.Windows.Forms.DockStyle.Fill
+        Me.sp_Book_Vertical_Manual.Name = "sp_Book_Vertical_Manual"
         Me.sp_web_web_Manual.Panel2.Controls.Add(Me.sp_Book_Vertical_Manual)
         Me.sp_Book_Main_Alert.Dock = System.Windows.Forms.DockStyle.Fill
+        Me.sp_Book_Main_Alert.Name = "sp_Book_Main_Alert"
         Me.Tab_Main_Alerts.Controls.Add(Me.sp_Book_Main_Alert)
         Me.sp_Book_Alert.Orientation = System.Windows.Forms.Orientation.Horizontal
         Me.sp_Book_Alert.Dock = System.Windows.Forms.DockStyle.Fill
+        Me.sp_Book_Alert.Name = "sp_Book_Alert"
         Me.sp_Book_Main_Alert.Panel1.Controls.Add(Me.sp_Book_Alert)
         Me.Web_BookMark_Alert.Dock = System.Windows.Forms.DockStyle.Fill
+        Me.Web_BookMark_Alert.Name = "Web_BookMark_Alert"
         Me.sp_Book_Alert.Panel1.Controls.Add(Me.Web_BookMark_Alert)
         Me.ts_Web_Bookmarks_Alert.Dock = System.Windows.Forms.DockStyle.Top
+        Me.ts_Web_Bookmarks_Alert.Name = "ts_Web_Bookmarks_Alert"
         Me.sp_Book_Alert.Panel1.Controls.Add(Me.ts_Web_Bookmarks_Alert)
         Me.sp_Book_Horiz_Alert.Orientation = System.Windows.Forms.Orientation.Horizontal
         Me.sp_Book_Horiz_Alert.Dock = System.Windows.Forms.DockStyle.Fill
+        Me.sp_Book_Horiz_Alert.Name = "sp_Book_Horiz_Alert"
         Me.sp_Book_Alert.Panel2.Controls.Add(Me.sp_Book_Horiz_Alert)
         Me.Web_Link_Alert.Dock = System.Windows.Forms.DockStyle.Fill
+        Me.Web_Link_Alert.Name = "Web_Link_Alert"
         Me.sp_Book_Horiz_Alert.Panel1.Controls.Add(Me.Web_Link_Alert)
         Me.ts_Web_Link_Alert.Dock = System.Windows.Forms.DockStyle.Top
+        Me.ts_Web_Link_Alert.Name = "ts_Web_Link_Alert"
         Me.sp_Book_Horiz_Alert.Panel1.Controls.Add(Me.ts_Web_Link_Alert)
         Me.sp_Book_Splitter_Alert.Orientation = System.Windows.Forms.Orientation.Horizontal
         Me.sp_Book_Splitter_Alert.Dock = System.Windows.Forms.DockStyle.Fill
+        Me.sp_Book_Splitter_Alert.Name = "sp_Book_Splitter_Alert"
         Me.sp_Book_Main_Alert.Panel2.Controls.Add(Me.sp_Book_Splitter_Alert)
         Me.ts_WebBrowser_Alert.Dock = System.Windows.Forms.DockStyle.Fill
+        Me.ts_WebBrowser_Alert.Name = "ts_WebBrowser_Alert"
         Me.sp_Book_Splitter_Alert.Panel1.Controls.Add(Me.ts_WebBrowser_Alert)
         Me.sp_Web_Web_Alert.Dock = System.Windows.Forms.DockStyle.Fill
+        Me.sp_Web_Web_Alert.Name = "sp_Web_Web_Alert"
         Me.sp_Book_Splitter_Alert.Panel2.Controls.Add(Me.sp_Web_Web_Alert)
         Me.web_WebBrowser_Alert.Dock = System.Windows.Forms.DockStyle.Fill
+        Me.web_WebBrowser_Alert.Name = "web_WebBrowser_Alert"
         Me.sp_Web_Web_Alert.Panel1.Controls.Add(Me.web_WebBrowser_Alert)
         Me.sp_Book_Vertical_Alert.Orientation = System.Windows.Forms.Orientation.Horizontal
         Me.sp_Book_Vertical_Alert.Dock = System.Windows.Forms.DockStyle.Fill
+        Me.sp_Book_Vertical_Alert.Name = "sp_Book_Vertical_Alert"
         Me.sp_Web_Web_Alert.Panel2.Controls.Add(Me.sp_Book_Vertical_Alert)
         Me.grp_Web_Filter.Dock = System.Windows.Forms.DockStyle.Fill
+        Me.grp_Web_Filter.Name = "grp_Web_Filter"
         Me.sp_Book_Horiz_Manual.Panel2.Controls.Add(Me.grp_Web_Filter)
         Me.grp_web_Add_bookmark.Visible = False
+        Me.grp_web_Add_bookmark.Name = "grp_web_Add_bookmark"
         Me.Tab_Main_Web.Controls.Add(Me.grp_web_Add_bookmark)
         Me.grp_web_Add_Topic.Visible = False
+        Me.grp_web_Add_Topic.Name = "grp_web_Add_Topic"
         Me.Tab_Main_Web.Controls.Add(Me.grp_web_Add_Topic)
         Me.grp_web_Add_Alert.Visible = False
+        Me.grp_web_Add_Alert.Name = "grp_web_Add_Alert"
         Me.Tab_Main_Web.Controls.Add(Me.grp_web_Add_Alert)
         Me.Web_ManageAlerts.Visible = False
+        Me.Web_ManageAlerts.Name = "Web_ManageAlerts"
         Me.Tab_Main_Alerts.Controls.Add(Me.Web_ManageAlerts)
         Me.cmd_frmStopAlerts.Visible = False
+        Me.cmd_frmStopAlerts.Name = "cmd_frmStopAlerts"
         Me.Tab_Main_Alerts.Controls.Add(Me.cmd_frmStopAlerts)
         Me.sp_email_Header.Dock = System.Windows.Forms.DockStyle.Fill
+        Me.sp_email_Header.Name = "sp_email_Header"
         Me.Tab_Main_Email.Controls.Add(Me.sp_email_Header)
         Me.sp_Google_lvw_300.Orientation = System.Windows.Forms.Orientation.Horizontal
         Me.sp_Google_lvw_300.Dock = System.Windows.Forms.DockStyle.Fill
+        Me.sp_Google_lvw_300.Name = "sp_Google_lvw_300"
         Me.sp_email_Header.Panel1.Controls.Add(Me.sp_Google_lvw_300)
         Me.email_Header.Dock = System.Windows.Forms.DockStyle.Fill
+        Me.email_Header.Name = "email_Header"
         Me.sp_Google_lvw_300.Panel1.Controls.Add(Me.email_Header)
         Me.TS_email_header.Dock = System.Windows.Forms.DockStyle.Top
+        Me.TS_email_header.Name = "TS_email_header"
         Me.sp_Google_lvw_300.Panel1.Controls.Add(Me.TS_email_header)
         Me.sp_email_detail.Orientation = System.Windows.Forms.Orientation.Horizontal
         Me.sp_email_detail.Dock = System.Windows.Forms.DockStyle.Fill
+        Me.sp_email_detail.Name = "sp_email_detail"
         Me.sp_Google_lvw_300.Panel2.Controls.Add(Me.sp_email_detail)
         Me.email_Detail.Dock = System.Windows.Forms.DockStyle.Fill
+        Me.email_Detail.Name = "email_Detail"
         Me.sp_email_detail.Panel1.Controls.Add(Me.email_Detail)
         Me.TS_eMail_Detail.Dock = System.Windows.Forms.DockStyle.Top
+        Me.TS_eMail_Detail.Name = "TS_eMail_Detail"
         Me.sp_email_detail.Panel1.Controls.Add(Me.TS_eMail_Detail)
         Me.sp_email_Detail2.Orientation = System.Windows.Forms.Orientation.Horizontal
         Me.sp_email_Detail2.Dock = System.Windows.Forms.DockStyle.Fill
+        Me.sp_email_Detail2.Name = "sp_email_Detail2"
         Me.sp_email_Header.Panel2.Controls.Add(Me.sp_email_Detail2)
         Me.TS_Email_Webbrowser.Dock = System.Windows.Forms.DockStyle.Fill
+        Me.TS_Email_Webbrowser.Name = "TS_Email_Webbrowser"
         Me.sp_email_Detail2.Panel1.Controls.Add(Me.TS_Email_Webbrowser)
         Me.email_WebBrowser.Dock = System.Windows.Forms.DockStyle.Fill
+        Me.email_WebBrowser.Name = "email_WebBrowser"
         Me.sp_email_Detail2.Panel2.Controls.Add(Me.email_WebBrowser)
         Me.sp_edit_Headlines.Dock = System.Windows.Forms.DockStyle.Fill
+        Me.sp_edit_Headlines.Name = "sp_edit_Headlines"
         Me.Tab_Main_Aggregate.Controls.Add(Me.sp_edit_Headlines)
         Me.grp_Edit_Headlines.Dock = System.Windows.Forms.DockStyle.Fill
+        Me.grp_Edit_Headlines.Name = "grp_Edit_Headlines"
         Me.sp_edit_Headlines.Panel1.Controls.Add(Me.grp_Edit_Headlines)
         Me.sp_edit_Body.Orientation = System.Windows.Forms.Orientation.Horizontal
         Me.sp_edit_Body.Dock = System.Windows.Forms.DockStyle.Fill
+        Me.sp_edit_Body.Name = "sp_edit_Body"
         Me.sp_edit_Headlines.Panel2.Controls.Add(Me.sp_edit_Body)
         Me.grp_Edit_Body.Dock = System.Windows.Forms.DockStyle.Fill
+        Me.grp_Edit_Body.Name = "grp_Edit_Body"
         Me.sp_edit_Body.Panel1.Controls.Add(Me.grp_Edit_Body)
         Me.grp_Edit_CMS.Dock = System.Windows.Forms.DockStyle.Fill
+        Me.grp_Edit_CMS.Name = "grp_Edit_CMS"
         Me.sp_edit_Body.Panel2.Controls.Add(Me.grp_Edit_CMS)
         Me.grp_edit_AddGroup.Visible = False
+        Me.grp_edit_AddGroup.Name = "grp_edit_AddGroup"
         Me.Tab_Main_Aggregate.Controls.Add(Me.grp_edit_AddGroup)
         Me.grp_options_OpenWithModify.Dock = System.Windows.Forms.DockStyle.Top
+        Me.grp_options_OpenWithModify.Name = "grp_options_OpenWithModify"
         Me.Tab_Main_OptScoop.Controls.Add(Me.grp_options_OpenWithModify)
         Me.grp_Options_OpenWith.Dock = System.Windows.Forms.DockStyle.Top
+        Me.grp_Options_OpenWith.Name = "grp_Options_OpenWith"
         Me.Tab_Main_OptScoop.Controls.Add(Me.grp_Options_OpenWith)
         Me.grp_Options_Stats.Dock = System.Windows.Forms.DockStyle.Top
+        Me.grp_Options_Stats.Name = "grp_Options_Stats"
         Me.Tab_Main_OptScoop.Controls.Add(Me.grp_Options_Stats)
         Me.grp_Options_HoverSpeed.Dock = System.Windows.Forms.DockStyle.Top
+        Me.grp_Options_HoverSpeed.Name = "grp_Options_HoverSpeed"
         Me.Tab_Main_OptScoop.Controls.Add(Me.grp_Options_HoverSpeed)
         Me.grp_Options_EmailGroup.Dock = System.Windows.Forms.DockStyle.Top
+        Me.grp_Options_EmailGroup.Name = "grp_Options_EmailGroup"
         Me.Tab_Main_OptScoop.Controls.Add(Me.grp_Options_EmailGroup)
         Me.grp_Options_Email.Dock = System.Windows.Forms.DockStyle.Top
+        Me.grp_Options_Email.Name = "grp_Options_Email"
         Me.Tab_Main_OptScoop.Controls.Add(Me.grp_Options_Email)
         Me.grp_Options_ScoopFonts.Dock = System.Windows.Forms.DockStyle.Top
+        Me.grp_Options_ScoopFonts.Name = "grp_Options_ScoopFonts"
         Me.Tab_Main_OptScoop.Controls.Add(Me.grp_Options_ScoopFonts)
         Me.grp_Options_ScoopGeneral.Dock = System.Windows.Forms.DockStyle.Top
+        Me.grp_Options_ScoopGeneral.Name = "grp_Options_ScoopGeneral"
         Me.Tab_Main_OptScoop.Controls.Add(Me.grp_Options_ScoopGeneral)
         Me.sp_Find_And_Calendar_Dist_356.Dock = System.Windows.Forms.DockStyle.Fill
+        Me.sp_Find_And_Calendar_Dist_356.Name = "sp_Find_And_Calendar_Dist_356"
         Me.Tab_Main_Find.Controls.Add(Me.sp_Find_And_Calendar_Dist_356)
         Me.sp_Find_Files_Dist_143.Orientation = System.Windows.Forms.Orientation.Horizontal
         Me.sp_Find_Files_Dist_143.Dock = System.Windows.Forms.DockStyle.Fill
+        Me.sp_Find_Files_Dist_143.Name = "sp_Find_Files_Dist_143"
         Me.sp_Find_And_Calendar_Dist_356.Panel1.Controls.Add(Me.sp_Find_Files_Dist_143)
         Me.sp_Findit_1063.Dock = System.Windows.Forms.DockStyle.Fill
+        Me.sp_Findit_1063.Name = "sp_Findit_1063"
         Me.sp_Find_Files_Dist_143.Panel1.Controls.Add(Me.sp_Findit_1063)
         Me.grp_Findit.Dock = System.Windows.Forms.DockStyle.Fill
+        Me.grp_Findit.Name = "grp_Findit"
         Me.sp_Findit_1063.Panel1.Controls.Add(Me.grp_Findit)
         Me.grp_Findit_Limit.Dock = System.Windows.Forms.DockStyle.Fill
+        Me.grp_Findit_Limit.Name = "grp_Findit_Limit"
         Me.sp_Findit_1063.Panel2.Controls.Add(Me.grp_Findit_Limit)
         Me.grp_Calendar.Dock = System.Windows.Forms.DockStyle.Fill
+        Me.grp_Calendar.Name = "grp_Calendar"
         Me.sp_Find_Files_Dist_143.Panel2.Controls.Add(Me.grp_Calendar)
         Me.grp_Dir_Find.Dock = System.Windows.Forms.DockStyle.Top
+        Me.grp_Dir_Find.Name = "grp_Dir_Find"
         Me.sp_Find_Files_Dist_143.Panel2.Controls.Add(Me.grp_Dir_Find)
         Me.ts_Dir_FIND.Dock = System.Windows.Forms.DockStyle.Top
+        Me.ts_Dir_FIND.Name = "ts_Dir_FIND"
         Me.sp_Find_Files_Dist_143.Panel2.Controls.Add(Me.ts_Dir_FIND)
         Me.sp_Find_File.Orientation = System.Windows.Forms.Orientation.Horizontal
         Me.sp_Find_File.Dock = System.Windows.Forms.DockStyle.Fill
+        Me.sp_Find_File.Name = "sp_Find_File"
         Me.sp_Find_And_Calendar_Dist_356.Panel2.Controls.Add(Me.sp_Find_File)
         Me.File_FIND.Dock = System.Windows.Forms.DockStyle.Fill
+        Me.File_FIND.Name = "File_FIND"
         Me.sp_Find_File.Panel1.Controls.Add(Me.File_FIND)
         Me.ts_File_Find.Dock = System.Windows.Forms.DockStyle.Top
+        Me.ts_File_Find.Name = "ts_File_Find"
         Me.sp_Find_File.Panel1.Controls.Add(Me.ts_File_Find)
         Me.grp_text_Find.Dock = System.Windows.Forms.DockStyle.Fill
+        Me.grp_text_Find.Name = "grp_text_Find"
         Me.sp_Find_File.Panel2.Controls.Add(Me.grp_text_Find)
         Me.ts_Pbox_FIND.Dock = System.Windows.Forms.DockStyle.Top
+        Me.ts_Pbox_FIND.Name = "ts_Pbox_FIND"
         Me.sp_Find_File.Panel2.Controls.Add(Me.ts_Pbox_FIND)
         Me.grp_find_lvw.Visible = False
+        Me.grp_find_lvw.Name = "grp_find_lvw"
         Me.Tab_Main_Find.Controls.Add(Me.grp_find_lvw)
         Me.grp_txtBox_Find.Visible = False
+        Me.grp_txtBox_Find.Name = "grp_txtBox_Find"
         Me.Tab_Main_Find.Controls.Add(Me.grp_txtBox_Find)
         Me.sp_Dir_HDV.Dock = System.Windows.Forms.DockStyle.Fill
+        Me.sp_Dir_HDV.Name = "sp_Dir_HDV"
         Me.Tab_Main_HDV.Controls.Add(Me.sp_Dir_HDV)
         Me.Dir_HDV.Dock = System.Windows.Forms.DockStyle.Fill
+        Me.Dir_HDV.Name = "Dir_HDV"
         Me.sp_Dir_HDV.Panel1.Controls.Add(Me.Dir_HDV)
         Me.ts_Dir_HDV.Dock = System.Windows.Forms.DockStyle.Top
+        Me.ts_Dir_HDV.Name = "ts_Dir_HDV"
         Me.sp_Dir_HDV.Panel1.Controls.Add(Me.ts_Dir_HDV)
         Me.sp_File_HDV.Orientation = System.Windows.Forms.Orientation.Horizontal
         Me.sp_File_HDV.Dock = System.Windows.Forms.DockStyle.Fill
+        Me.sp_File_HDV.Name = "sp_File_HDV"
         Me.sp_Dir_HDV.Panel2.Controls.Add(Me.sp_File_HDV)
         Me.File_HDV.Dock = System.Windows.Forms.DockStyle.Fill
+        Me.File_HDV.Name = "File_HDV"
         Me.sp_File_HDV.Panel1.Controls.Add(Me.File_HDV)
         Me.ts_File_HDV.Dock = System.Windows.Forms.DockStyle.Top
+        Me.ts_File_HDV.Name = "ts_File_HDV"
         Me.sp_File_HDV.Panel1.Controls.Add(Me.ts_File_HDV)
         Me.Splitter1.Orientation = System.Windows.Forms.Orientation.Horizontal
         Me.Splitter1.Dock = System.Windows.Forms.DockStyle.Fill
+        Me.Splitter1.Name = "Splitter1"
         Me.sp_File_HDV.Panel2.Controls.Add(Me.Splitter1)
         Me.grp_Text_HDV.Dock = System.Windows.Forms.DockStyle.Fill
+        Me.grp_Text_HDV.Name = "grp_Text_HDV"
         Me.Splitter1.Panel1.Controls.Add(Me.grp_Text_HDV)
         Me.ts_Pbox_HDV.Dock = System.Windows.Forms.DockStyle.Top
+        Me.ts_Pbox_HDV.Name = "ts_Pbox_HDV"
         Me.Splitter1.Panel1.Controls.Add(Me.ts_Pbox_HDV)
         Me.sp_Dir_ORG.Dock = System.Windows.Forms.DockStyle.Fill
+        Me.sp_Dir_ORG.Name = "sp_Dir_ORG"
         Me.Tab_Main_ORG.Controls.Add(Me.sp_Dir_ORG)
         Me.Dir_ORG.Dock = System.Windows.Forms.DockStyle.Fill
+        Me.Dir_ORG.Name = "Dir_ORG"
         Me.sp_Dir_ORG.Panel1.Controls.Add(Me.Dir_ORG)
         Me.ts_Dir_ORG.Dock = System.Windows.Forms.DockStyle.Top
+        Me.ts_Dir_ORG.Name = "ts_Dir_ORG"
         Me.sp_Dir_ORG.Panel1.Controls.Add(Me.ts_Dir_ORG)
         Me.sp_File_ORG.Orientation = System.Windows.Forms.Orientation.Horizontal
         Me.sp_File_ORG.Dock = System.Windows.Forms.DockStyle.Fill
+        Me.sp_File_ORG.Name = "sp_File_ORG"
         Me.sp_Dir_ORG.Panel2.Controls.Add(Me.sp_File_ORG)
         Me.File_ORG.Dock = System.Windows.Forms.DockStyle.Fill
+        Me.File_ORG.Name = "File_ORG"
         Me.sp_File_ORG.Panel1.Controls.Add(Me.File_ORG)
         Me.ts_File_Org.Dock = System.Windows.Forms.DockStyle.Top
+        Me.ts_File_Org.Name = "ts_File_Org"
         Me.sp_File_ORG.Panel1.Controls.Add(Me.ts_File_Org)
         Me.grp_Text_ORG.Dock = System.Windows.Forms.DockStyle.Fill
+        Me.grp_Text_ORG.Name = "grp_Text_ORG"
         Me.sp_File_ORG.Panel2.Controls.Add(Me.grp_Text_ORG)
         Me.ts_Pbox_ORG.Dock = System.Windows.Forms.DockStyle.Top
+        Me.ts_Pbox_ORG.Name = "ts_Pbox_ORG"
         Me.sp_File_ORG.Panel2.Controls.Add(Me.ts_Pbox_ORG)
         Me.grp_Scan_Status.Visible = False
+        Me.grp_Scan_Status.Name = "grp_Scan_Status"
         Me.Tab_Main_ORG.Controls.Add(Me.grp_Scan_Status)
         Me.grp_Options_Folder.Visible = False
+        Me.grp_Options_Folder.Name = "grp_Options_Folder"
         Me.Tab_Main_ORG.Controls.Add(Me.grp_Options_Folder)
         Me.grp_Options_Scan.Visible = False
+        Me.grp_Options_Scan.Name = "grp_Options_Scan"
         Me.Tab_Main_ORG.Controls.Add(Me.grp_Options_Scan)
         Me.grp_Help_About.Dock = System.Windows.Forms.DockStyle.Fill
+        Me.grp_Help_About.Name = "grp_Help_About"
         Me.Tab_Main_Options.Controls.Add(Me.grp_Help_About)
         Me.grp_File_Rename.Visible = False
+        Me.grp_File_Rename.Name = "grp_File_Rename"
         Me.Tab_Main_WinControls.Controls.Add(Me.grp_File_Rename)
         Me.txt_File_Rename.Visible = False
+        Me.txt_File_Rename.Name = "txt_File_Rename"
         Me.Controls.Add(Me.txt_File_Rename)
         Me.txt_Dir_Rename.Visible = False
+        Me.txt_Dir_Rename.Name = "txt_Dir_Rename"
         Me.Controls.Add(Me.txt_Dir_Rename)
         Me.lbl_Extra.Visible = False
+        Me.lbl_Extra.Name = "lbl_Extra"
         Me.Controls.Add(Me.lbl_Extra)
         Me.grp_File_Save.Visible = False
+        Me.grp_File_Save.Name = "grp_File_Save"
         Me.Controls.Add(Me.grp_File_Save)
         Me.grp_Activate.Dock = System.Windows.Forms.DockStyle.Fill
+        Me.grp_Activate.Name = "grp_Activate"
         Me.tab_Main_WinControls3.Controls.Add(Me.grp_Activate)
         Me.grp_Welcome.Dock = System.Windows.Forms.DockStyle.Fill
+        Me.grp_Welcome.Name = "grp_Welcome"
         Me.tab_Main_WinControls4.Controls.Add(Me.grp_Welcome)
         Me.grp_MsgBox.Visible = False
+        Me.grp_MsgBox.Name = "grp_MsgBox"
         Me.Controls.Add(Me.grp_MsgBox)
         Me.grp_Wait.Visible = False
+        Me.grp_Wait.Name = "grp_Wait"
         Me.Controls.Add(Me.grp_Wait)
         Me.grp_Must_Configure.Visible = False
+        Me.grp_Must_Configure.Name = "grp_Must_Configure"
         Me.Controls.Add(Me.grp_Must_Configure)
         Me.grp_Shutdown.Visible = False
+        Me.grp_Shutdown.Name = "grp_Shutdown"
         Me.Controls.Add(Me.grp_Shutdown)
         Me.grp_Pbar_Generic.Visible = False
+        Me.grp_Pbar_Generic.Name = "grp_Pbar_Generic"
         Me.Controls.Add(Me.grp_Pbar_Generic)
         Me.pan_Wait.Visible = False
+        Me.pan_Wait.Name = "pan_Wait"
         Me.Controls.Add(Me.pan_Wait)
         Me.grp_FIle_Save_Status.Visible = False
+        Me.grp_FIle_Save_Status.Name = "grp_FIle_Save_Status"
         Me.Controls.Add(Me.grp_FIle_Save_Status)
         Me.grp_File_Save_Overwrite.Visible = False
+        Me.grp_File_Save_Overwrite.Name = "grp_File_Save_Overwrite"
         Me.Controls.Add(Me.grp_File_Save_Overwrite)
         Me.grp_Trial.Visible = False
+        Me.grp_Trial.Name = "grp_Trial"
         Me.Controls.Add(Me.grp_Trial)
         Me.cmd_Sync.Visible = False
+        Me.cmd_Sync.Name = "cmd_Sync"
         Me.Controls.Add(Me.cmd_Sync)
         Me.cmd_HDV_FileDown.Visible = False
+        Me.cmd_HDV_FileDown.Name = "cmd_HDV_FileDown"
         Me.Controls.Add(Me.cmd_HDV_FileDown)
         Me.Button1.Visible = False
+        Me.Button1.Name = "Button1"
         Me.Controls.Add(Me.Button1)
         Me.Label_m3.Visible = False
+        Me.Label_m3.Name = "Label_m3"
         Me.Controls.Add(Me.Label_m3)
         Me.Label9_m.Visible = False
+        Me.Label9_m.Name = "Label9_m"
         Me.Controls.Add(Me.Label9_m)
         Me.Label8_m.Visible = False
+        Me.Label8_m.Name = "Label8_m"
         Me.Controls.Add(Me.Label8_m)
         Me.Label5_m.Visible = False
+        Me.Label5_m.Name = "Label5_m"
         Me.Controls.Add(Me.Label5_m)
         Me.Label_m4.Visible = False
+        Me.Label_m4.Name = "Label_m4"
         Me.Controls.Add(Me.Label_m4)
         Me.lbl_CurrTab.Visible = False
+        Me.lbl_CurrTab.Name = "lbl_CurrTab"
         Me.Controls.Add(Me.lbl_CurrTab)
         Me.grp_ListFind.Visible = False
+        Me.grp_ListFind.Name = "grp_ListFind"
         Me.Controls.Add(Me.grp_ListFind)
+        Me.ctl_CMSDropdownMenu_A.Name = "ctl_CMSDropdownMenu_A"
         Me.Controls.Add(Me.ctl_CMSDropdownMenu_A)
         Me.Controls.Add(Me.tab_Main)
         Me.Controls.Add(Me.ts_Main)

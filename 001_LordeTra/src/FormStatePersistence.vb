@@ -367,6 +367,10 @@ Friend NotInheritable Class FormStatePersistence
         Try
 
 
+            ' The tab pages take their size from the tab control's window, made inside the form's
+            ' window; until then each page is 200 x 100 and no saved distance fits.
+            Dim formWindow As IntPtr = form.Handle
+            Dim tabsWindow As IntPtr = _mainForm.ResultTabs.Handle
             CurrentSettings = New LayoutSchema()
             CurrentSettings.ErrorHandler.dvh(False)
             _mainForm.FindState.CurrentSettings.FileInfo.dsv(True)

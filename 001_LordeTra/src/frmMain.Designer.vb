@@ -455,13 +455,17 @@ Partial Class frmMain
         Me.tab_Main_WinControls4.Name = "tab_Main_WinControls4"
         Me.tab_Main.Controls.Add(Me.tab_Main_WinControls4)
         Me.Tab_Main_OptScoop.AutoScroll = True
+        ' Web tab (the Alerts tab below has the same nesting): sp_Book_Main_Manual's Panel1 stays empty
+        ' for the links list in the side-by-side view (SetPanelsCollapsed), its Panel2 holds
+        ' sp_web_web_Manual: the bookmark column, then sp_Book_Vertical_Manual with the browser's strip
+        ' over the browser (sp_Book_Splitter_Manual) in its one panel.
         Me.sp_Book_Main_Manual.Dock = System.Windows.Forms.DockStyle.Fill
         Me.sp_Book_Main_Manual.Name = "sp_Book_Main_Manual"
         Me.Tab_Main_Web.Controls.Add(Me.sp_Book_Main_Manual)
         Me.sp_Book_Manual.Orientation = System.Windows.Forms.Orientation.Horizontal
         Me.sp_Book_Manual.Dock = System.Windows.Forms.DockStyle.Fill
         Me.sp_Book_Manual.Name = "sp_Book_Manual"
-        Me.sp_Book_Main_Manual.Panel1.Controls.Add(Me.sp_Book_Manual)
+        Me.sp_web_web_Manual.Panel1.Controls.Add(Me.sp_Book_Manual)
         Me.Web_BookMark_Manual.Dock = System.Windows.Forms.DockStyle.Fill
         Me.Web_BookMark_Manual.Name = "Web_BookMark_Manual"
         Me.sp_Book_Manual.Panel1.Controls.Add(Me.Web_BookMark_Manual)
@@ -481,17 +485,17 @@ Partial Class frmMain
         Me.sp_Book_Splitter_Manual.Orientation = System.Windows.Forms.Orientation.Horizontal
         Me.sp_Book_Splitter_Manual.Dock = System.Windows.Forms.DockStyle.Fill
         Me.sp_Book_Splitter_Manual.Name = "sp_Book_Splitter_Manual"
-        Me.sp_Book_Main_Manual.Panel2.Controls.Add(Me.sp_Book_Splitter_Manual)
+        Me.sp_Book_Vertical_Manual.Panel1.Controls.Add(Me.sp_Book_Splitter_Manual)
         Me.ts_WebBrowser_Man.Dock = System.Windows.Forms.DockStyle.Fill
         Me.ts_WebBrowser_Man.Name = "ts_WebBrowser_Man"
         Me.sp_Book_Splitter_Manual.Panel1.Controls.Add(Me.ts_WebBrowser_Man)
         Me.sp_web_web_Manual.Dock = System.Windows.Forms.DockStyle.Fill
         Me.sp_web_web_Manual.Name = "sp_web_web_Manual"
-        Me.sp_Book_Splitter_Manual.Panel2.Controls.Add(Me.sp_web_web_Manual)
+        Me.sp_Book_Main_Manual.Panel2.Controls.Add(Me.sp_web_web_Manual)
         Me.web_WebBrowser_Manual.Dock = System.Windows.Forms.DockStyle.Fill
         Me.web_WebBrowser_Manual.Name = "web_WebBrowser_Manual"
-        Me.sp_web_web_Manual.Panel1.Controls.Add(Me.web_WebBrowser_Manual)
-        Me.sp_Book_Vertical_Manual.Orientation = System.Windows.Forms.Orientation.Horizontal
+        Me.sp_Book_Splitter_Manual.Panel2.Controls.Add(Me.web_WebBrowser_Manual)
+        Me.sp_Book_Vertical_Manual.Panel2Collapsed = True
         Me.sp_Book_Vertical_Manual.Dock = System.Windows.Forms.DockStyle.Fill
         Me.sp_Book_Vertical_Manual.Name = "sp_Book_Vertical_Manual"
         Me.sp_web_web_Manual.Panel2.Controls.Add(Me.sp_Book_Vertical_Manual)
@@ -501,7 +505,7 @@ Partial Class frmMain
         Me.sp_Book_Alert.Orientation = System.Windows.Forms.Orientation.Horizontal
         Me.sp_Book_Alert.Dock = System.Windows.Forms.DockStyle.Fill
         Me.sp_Book_Alert.Name = "sp_Book_Alert"
-        Me.sp_Book_Main_Alert.Panel1.Controls.Add(Me.sp_Book_Alert)
+        Me.sp_Web_Web_Alert.Panel1.Controls.Add(Me.sp_Book_Alert)
         Me.Web_BookMark_Alert.Dock = System.Windows.Forms.DockStyle.Fill
         Me.Web_BookMark_Alert.Name = "Web_BookMark_Alert"
         Me.sp_Book_Alert.Panel1.Controls.Add(Me.Web_BookMark_Alert)
@@ -521,17 +525,17 @@ Partial Class frmMain
         Me.sp_Book_Splitter_Alert.Orientation = System.Windows.Forms.Orientation.Horizontal
         Me.sp_Book_Splitter_Alert.Dock = System.Windows.Forms.DockStyle.Fill
         Me.sp_Book_Splitter_Alert.Name = "sp_Book_Splitter_Alert"
-        Me.sp_Book_Main_Alert.Panel2.Controls.Add(Me.sp_Book_Splitter_Alert)
+        Me.sp_Book_Vertical_Alert.Panel1.Controls.Add(Me.sp_Book_Splitter_Alert)
         Me.ts_WebBrowser_Alert.Dock = System.Windows.Forms.DockStyle.Fill
         Me.ts_WebBrowser_Alert.Name = "ts_WebBrowser_Alert"
         Me.sp_Book_Splitter_Alert.Panel1.Controls.Add(Me.ts_WebBrowser_Alert)
         Me.sp_Web_Web_Alert.Dock = System.Windows.Forms.DockStyle.Fill
         Me.sp_Web_Web_Alert.Name = "sp_Web_Web_Alert"
-        Me.sp_Book_Splitter_Alert.Panel2.Controls.Add(Me.sp_Web_Web_Alert)
+        Me.sp_Book_Main_Alert.Panel2.Controls.Add(Me.sp_Web_Web_Alert)
         Me.web_WebBrowser_Alert.Dock = System.Windows.Forms.DockStyle.Fill
         Me.web_WebBrowser_Alert.Name = "web_WebBrowser_Alert"
-        Me.sp_Web_Web_Alert.Panel1.Controls.Add(Me.web_WebBrowser_Alert)
-        Me.sp_Book_Vertical_Alert.Orientation = System.Windows.Forms.Orientation.Horizontal
+        Me.sp_Book_Splitter_Alert.Panel2.Controls.Add(Me.web_WebBrowser_Alert)
+        Me.sp_Book_Vertical_Alert.Panel2Collapsed = True
         Me.sp_Book_Vertical_Alert.Dock = System.Windows.Forms.DockStyle.Fill
         Me.sp_Book_Vertical_Alert.Name = "sp_Book_Vertical_Alert"
         Me.sp_Web_Web_Alert.Panel2.Controls.Add(Me.sp_Book_Vertical_Alert)

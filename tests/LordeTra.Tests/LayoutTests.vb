@@ -16,12 +16,12 @@ Public Class LayoutTests
     Public Sub SplittersMovedOnTheWebAndAlertsTabsComeBackOnTheNextStart()
         Using program As New TestProgram()
             Dim form As frmMain = program.Form
-            form.sp_Book_Splitter_Manual.SplitterDistance = 300
+            form.sp_Book_Splitter_Manual.SplitterDistance = 100
             form.Web_BookMark_Manual.sp_Bookmark_WebBook.SplitterDistance = 90
             form.Web_BookMark_Alert.sp_Bookmark_WebBook.SplitterDistance = 60
 
             form = program.Restart()
-            Assert.Equal(300, form.sp_Book_Splitter_Manual.SplitterDistance)
+            Assert.Equal(100, form.sp_Book_Splitter_Manual.SplitterDistance)
             Assert.Equal(90, form.Web_BookMark_Manual.sp_Bookmark_WebBook.SplitterDistance)
             Assert.Equal(60, form.Web_BookMark_Alert.sp_Bookmark_WebBook.SplitterDistance)
         End Using

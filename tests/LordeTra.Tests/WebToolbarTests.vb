@@ -13,16 +13,20 @@ Public Class WebToolbarTests
     Public Sub BookmarkToolbarShowsOnTheWebAndAlertsTabs()
         Using program As New TestProgram()
             Dim form As frmMain = program.Form
-            ShowTab(form, 0)
-            Assert.True(form.RetryCount.GetTopicsButton.Visible)
-            Assert.True(form.RetryCount.GetBookmarkButton.Visible)
-            Assert.True(form.RetryCount.GetUpdateButton.Visible)
-            Assert.False(form.RetryCount.GetAlertButton.Visible)
-            ShowTab(form, 1)
-            Assert.True(form.TimeoutValue.GetTopicsButton.Visible)
-            Assert.True(form.TimeoutValue.GetBookmarkButton.Visible)
-            Assert.True(form.TimeoutValue.GetAlertButton.Visible)
-            Assert.False(form.TimeoutValue.GetUpdateButton.Visible)
+            ' On a fresh start and again on the next, with the layout that closing saved.
+            For Each restart As Boolean In {False, True}
+                If restart Then form = program.Restart()
+                ShowTab(form, 0)
+                Assert.True(form.RetryCount.GetTopicsButton.Visible)
+                Assert.True(form.RetryCount.GetBookmarkButton.Visible)
+                Assert.True(form.RetryCount.GetUpdateButton.Visible)
+                Assert.False(form.RetryCount.GetAlertButton.Visible)
+                ShowTab(form, 1)
+                Assert.True(form.TimeoutValue.GetTopicsButton.Visible)
+                Assert.True(form.TimeoutValue.GetBookmarkButton.Visible)
+                Assert.True(form.TimeoutValue.GetAlertButton.Visible)
+                Assert.False(form.TimeoutValue.GetUpdateButton.Visible)
+            Next
         End Using
     End Sub
 

@@ -4,7 +4,9 @@ Imports LordeTra
 ''' <summary>
 ''' The program's main window as My.Application starts it (frmMain's default instance), with HOME
 ''' and the data folder in a temp folder of its own; Restart saves what closing saves and starts
-''' the window again, Dispose ends it and deletes the folder.
+''' the window again, Dispose ends it and deletes the folder. The background alert check that the
+''' start begins is asked to stop at once, as closing asks it, unless the test is about that check:
+''' its thread pumps messages and waits on the window's own work.
 ''' </summary>
 Public NotInheritable Class TestProgram
     Implements IDisposable
@@ -13,14 +15,21 @@ Public NotInheritable Class TestProgram
     Public Form As frmMain
     Private ReadOnly savedHome As String = Environment.GetEnvironmentVariable("HOME")
     Private ReadOnly savedFolder As String = AppSettings.AppDataFolder
+    Private ReadOnly alertCheck As Boolean
 
-    Public Sub New()
+    Public Sub New(Optional ByVal alertCheck As Boolean = False)
+        Me.alertCheck = alertCheck
         ' The layout table joins its folder and file name itself, so its file lands beside the
         ' data folder: both sit in Root.
         Environment.SetEnvironmentVariable("HOME", Root)
         AppSettings.AppDataFolder = Path.Combine(Root, "data") & Path.DirectorySeparatorChar
         Directory.CreateDirectory(AppSettings.AppDataFolder)
+        Start()
+    End Sub
+
+    Private Sub Start()
         Form = LordeTra.My.MyProject.Forms.frmMain
+        If Not alertCheck Then Threading.Thread.VolatileWrite(Form.PaddingRight, 1)
         Application.DoEvents()
     End Sub
 
@@ -28,8 +37,7 @@ Public NotInheritable Class TestProgram
     Public Function Restart() As frmMain
         Form.Session2.ResetProjectState()
         Form.Dispose()
-        Form = LordeTra.My.MyProject.Forms.frmMain
-        Application.DoEvents()
+        Start()
         Return Form
     End Function
 

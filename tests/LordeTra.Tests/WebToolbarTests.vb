@@ -43,7 +43,7 @@ Public Class WebToolbarTests
 
     <Fact>
     Public Sub AlertCheckRunsFromTheStartRequestsTheAlertPageAndPausesOnTheStopAlertsButton()
-        Using server As New LocalPages(), program As New TestProgram()
+        Using server As New LocalPages(), program As New TestProgram(alertCheck:=True)
             Dim form As frmMain = program.Form
             Dim paused As String = StringTable.bwt(-1894253980)
             Assert.True(form.BookmarkStore.WorkerThread.IsAlive)

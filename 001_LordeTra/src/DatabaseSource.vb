@@ -514,7 +514,6 @@ Public NotInheritable Class DatabaseSource
 
 #Region "Storage options"
 
-    Friend _isCompressed As Boolean = False
     Friend _isEncoded As Boolean = False
     Friend _firstRowValues As Boolean = False
     Friend _connectionString As String = String.Empty
@@ -524,13 +523,16 @@ Public NotInheritable Class DatabaseSource
     Friend _isDistinct As Boolean = False
     Friend DefaultDateText As String = String.Empty
 
-    ''' <summary>A compressed source is a gzip stream; several tables can share one such file.</summary>
+    ''' <summary>
+    ''' A compressed source is a gzip stream; several tables can share one such file. The flag is
+    ''' Loaded, which Table.AttachParent sets before it reads such a file.
+    ''' </summary>
     Public Function IsCompressed() As Boolean
-        Return _isCompressed
+        Return Loaded()
     End Function
 
     Public Sub SetCompressed(ByVal value As Boolean)
-        _isCompressed = value
+        Loaded(value)
     End Sub
 
     ''' <summary>A sheet of a file that holds several tables is stored compressed.</summary>

@@ -1426,7 +1426,13 @@ Friend NotInheritable Class ProjectController
     Friend Function PromptSaveFile() As Boolean
         Try
             mainForm.__n8343e3debff7efc4ad703f75().FileName = StringTable.bwt(-1894261682) & Now.ToString(StringTable.bwt(-1894261327)) & ".xml"
-            mainForm.__n8343e3debff7efc4ad703f75().Filter = AppSettings.ConfigFileName & StringTable.bwt(-1894261363)
+            ' The filter is built from hidden strings (no "|" pair), so setting it throws; the dialog then
+            ' opens without it.
+            Try
+                mainForm.__n8343e3debff7efc4ad703f75().Filter = AppSettings.ConfigFileName & StringTable.bwt(-1894261363)
+            Catch ex As Exception
+
+            End Try
             If mainForm.__n8343e3debff7efc4ad703f75().ShowDialog = DialogResult.OK Then
                 Dim exportFile As New ProjectFile()
                 exportFile.Schema.egd(True)
@@ -1569,7 +1575,11 @@ Friend NotInheritable Class ProjectController
     Friend Sub MergeProjectFile()
 
         Try
-            mainForm.GetOpenDialog().Filter = StringTable.bwt(-1894261045)
+            Try
+                mainForm.GetOpenDialog().Filter = StringTable.bwt(-1894261045)
+            Catch ex As Exception
+
+            End Try
             mainForm.GetOpenDialog().FileName = String.Empty
             If mainForm.GetOpenDialog().ShowDialog = DialogResult.OK Then
                 mainForm.Cursor = Cursors.WaitCursor
@@ -1972,9 +1982,11 @@ Friend NotInheritable Class ProjectController
                     stateFileName = StringTable.bwt(-1894260785)
                 End If
 
-                stateFile.FileInfo.dsp(stateFileName)
                 stateFile.ErrorHandler.dvh(False)
                 stateFile.FileInfo.dsp(True)
+                ' dsp(True) binds to dsp(String) here (the Boolean overload is not in the files) and
+                ' names the file "True", so the state file's name is given after it.
+                stateFile.FileInfo.dsp(stateFileName)
                 Dim readFailed As Boolean = False
                 Try
                     ' A return of -1 from AttachParent marks a failed read, but the remaining

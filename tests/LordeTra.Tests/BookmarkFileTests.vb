@@ -1,0 +1,229 @@
+Imports System.Linq
+Imports System.Reflection
+Imports System.Windows.Forms
+Imports LordeTra
+
+''' <summary>
+''' The Bookmarks menu of frmMain: Export writes the topics and bookmarks to a project file the
+''' user picks, Clear Bookmarks exports them first and empties them, Import merges a project file
+''' back, New and Delete run the Web tab's bookmark list menu.
+''' The file dialogs are modal: a timer answers them as the user would, typing the path into
+''' Mono's file name box and pressing its Save/Open button. The message bar's questions are
+''' answered the same way, with its default button (Yes/OK).
+''' </summary>
+<Collection("MainWindow")>
+Public Class BookmarkFileTests
+
+    ' The table engine joins a file's folder and name with the hidden path separator, so a file
+    ' chosen as folder/name.xml is written as folder & Separator & name.xml.
+    Private Const Separator As String = "-1894306900"
+
+    <Fact>
+    Public Sub ExportWritesTopicsAndBookmarksToTheChosenProjectFile()
+        Using program As New TestProgram()
+            Dim form As frmMain = program.Form
+            AddTopicWithBookmark(form)
+            Dim chosen As String = Path.Combine(program.Root, "export", "bookmarks.xml")
+
+            Dim dialog As Timer = AnswerFileDialog(form.BookMark_Save, chosen)
+            form.mnu_Book_Export.PerformClick()
+            dialog.Stop()
+
+            Dim topics As New TopicSubscription(), items As New FeedEntry()
+            ReadProjectFile(chosen, topics, New TopicSubscription(), items)
+            Assert.Contains("News", Column(topics, 1))
+            Assert.Equal({"http://127.0.0.1/news|Local news|2"}, Rows(items, 1, 2, 9))
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub ClearBookmarksExportsThemFirstAndEmptiesThem()
+        Using program As New TestProgram()
+            Dim form As frmMain = program.Form
+            AddTopicWithBookmark(form)
+            StartAlertCheck(form)
+            Dim chosen As String = Path.Combine(program.Root, "before-clear.xml")
+
+            Dim answers As Timer = AnswerMessages(form)
+            Dim dialog As Timer = AnswerFileDialog(form.BookMark_Save, chosen)
+            form.mnu_Clear_Bookmarks.PerformClick()
+            dialog.Stop()
+            answers.Stop()
+            StopAlertCheck(form)
+
+            Assert.DoesNotContain("News", Column(form.Session2.TopicList, 1))
+            Assert.Equal(0, form.Session2.ItemList.GetCursor)
+            Dim items As New FeedEntry()
+            ReadProjectFile(chosen, New TopicSubscription(), New TopicSubscription(), items)
+            Assert.Equal({"http://127.0.0.1/news|Local news|2"}, Rows(items, 1, 2, 9))
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub ImportMergesAnExportedProjectFileBack()
+        Dim exported As String = Path.Combine(Path.GetTempPath(), "LordeTra.Import." & Guid.NewGuid().ToString("N") & ".xml")
+        Try
+            Using program As New TestProgram()
+                AddTopicWithBookmark(program.Form)
+                Dim dialog As Timer = AnswerFileDialog(program.Form.BookMark_Save, Path.Combine(program.Root, "bookmarks.xml"))
+                program.Form.mnu_Book_Export.PerformClick()
+                dialog.Stop()
+                File.Copy(WrittenPath(Path.Combine(program.Root, "bookmarks.xml")), exported)
+            End Using
+
+            Using program As New TestProgram()
+                Dim form As frmMain = program.Form
+                StartAlertCheck(form)
+                Dim chosen As String = Path.Combine(program.Root, "import", "bookmarks.xml")
+                ' The open dialog takes only a file that exists, while the import reads the file
+                ' the hidden separator names: the user's file stands at both places.
+                Directory.CreateDirectory(Path.GetDirectoryName(chosen))
+                File.Copy(exported, chosen)
+                File.Copy(exported, WrittenPath(chosen))
+
+                Dim dialog As Timer = AnswerFileDialog(form.BookMark_Restore, chosen)
+                form.mnu_Book_Import.PerformClick()
+                dialog.Stop()
+                StopAlertCheck(form)
+
+                Dim topics As List(Of String) = Column(form.Session2.TopicList, 1)
+                Assert.Contains("News", topics)
+                Dim newsId As String = Column(form.Session2.TopicList, 0)(topics.IndexOf("News"))
+                Assert.Equal({"http://127.0.0.1/news|Local news|" & newsId}, Rows(form.Session2.ItemList, 1, 2, 9))
+            End Using
+        Finally
+            File.Delete(exported)
+        End Try
+    End Sub
+
+    <Fact>
+    Public Sub NewOpensTheWebTabsBookmarkEditor()
+        Using program As New TestProgram()
+            Dim form As frmMain = program.Form
+            AddTopicWithBookmark(form)
+            form.Session2.LoadAllViews()
+
+            form.mnu_Book_New.PerformClick()
+
+            Assert.True(form.AboutBox.Visible)
+            Assert.Same(form.ProxyTab, form.AboutBox.Parent)
+            Assert.Equal("BOOK", form.AboutBox.kwrd)
+            Assert.Contains("News", form.AboutBox.Cmb_WebTopics.Items.Cast(Of Object).Select(Function(i) i.ToString()))
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub DeleteMarksTheSelectedBookmarkOfTheWebTabDeleted()
+        Using program As New TestProgram()
+            Dim form As frmMain = program.Form
+            AddTopicWithBookmark(form)
+            form.Session2.LoadAllViews()
+            Dim topicRow As ListViewItem = form.ResumeBox.lvwTopic.Items.Cast(Of ListViewItem).First(Function(i) i.Text = "2")
+            topicRow.Selected = True
+            form.Session2.ShowBookmarkTopic("2")
+            form.ResumeBox.lvw_bookmarks.Items(0).Selected = True
+
+            Dim answers As Timer = AnswerMessages(form)
+            form.mnu_Book_Delete.PerformClick()
+            answers.Stop()
+
+            form.Session2.ItemList.SelectRecord(0)
+            Assert.NotEqual(String.Empty, form.Session2.ItemList.GetValue(8))
+            Assert.Equal(0, form.ResumeBox.lvw_bookmarks.Items.Count)
+        End Using
+    End Sub
+
+    ''' <summary>A topic "News" (id 2) holding one bookmark, as the topic and bookmark editors store them.</summary>
+    Private Shared Sub AddTopicWithBookmark(ByVal form As frmMain)
+        Dim topics As TopicSubscription = form.Session2.TopicList
+        topics.Counters.dut()
+        topics.SetValue(0, "2")
+        topics.SetValue(1, "News")
+        Dim items As FeedEntry = form.Session2.ItemList
+        items.Counters.dut()
+        items.SetValue(0, "1")
+        items.SetValue(1, "http://127.0.0.1/news")
+        items.SetValue(2, "Local news")
+        items.SetValue(3, "Manual")
+        items.SetValue(9, "2")
+    End Sub
+
+    ''' <summary>
+    ''' Clear and Import stop the background alert check and start it again; it runs from the
+    ''' start once issue 10's start of it lands, until then the test starts it.
+    ''' </summary>
+    Private Shared Sub StartAlertCheck(ByVal form As frmMain)
+        If form.BookmarkStore.WorkerThread Is Nothing Then form.BookmarkStore.StartWorkerThread()
+    End Sub
+
+    Private Shared Sub StopAlertCheck(ByVal form As frmMain)
+        Dim worker As Threading.Thread = form.BookmarkStore.WorkerThread
+        If worker IsNot Nothing AndAlso worker.IsAlive Then
+            worker.Abort()
+            worker.Join()
+        End If
+    End Sub
+
+    Private Shared Function WrittenPath(ByVal chosen As String) As String
+        Return Path.GetDirectoryName(chosen) & Separator & Path.GetFileName(chosen)
+    End Function
+
+    ''' <summary>Reads the project file chosen as MergeProjectFile does: topics, alert topics, bookmarks.</summary>
+    Private Shared Sub ReadProjectFile(ByVal chosen As String, ByVal topics As Table, ByVal alertTopics As Table, ByVal items As Table)
+        Assert.True(File.Exists(WrittenPath(chosen)))
+        Dim project As New ProjectFile()
+        project.FileInfo.dsp(chosen)
+        Assert.NotEqual(-1, project.AttachParent(topics))
+        Assert.NotEqual(-1, project.AttachParent(alertTopics))
+        Assert.NotEqual(-1, project.AttachParent(items))
+        project.ceu()
+    End Sub
+
+    Private Shared Function Column(ByVal table As Table, ByVal index As Integer) As List(Of String)
+        Dim values As New List(Of String)
+        For row As Integer = 0 To table.GetCursor - 1
+            table.SelectRecord(row)
+            values.Add(table.GetValue(index))
+        Next
+        Return values
+    End Function
+
+    Private Shared Function Rows(ByVal table As Table, ByVal ParamArray columns() As Integer) As List(Of String)
+        Dim values As New List(Of String)
+        For row As Integer = 0 To table.GetCursor - 1
+            table.SelectRecord(row)
+            values.Add(String.Join("|", columns.Select(Function(c) table.GetValue(c))))
+        Next
+        Return values
+    End Function
+
+    Private Shared Function DialogField(ByVal dialog As FileDialog, ByVal name As String) As Object
+        Return GetType(FileDialog).GetField(name, BindingFlags.NonPublic Or BindingFlags.Instance).GetValue(dialog)
+    End Function
+
+    ''' <summary>Answers the next showing of the dialog with the path, as the user types it and presses Save/Open.</summary>
+    Private Shared Function AnswerFileDialog(ByVal dialog As FileDialog, ByVal chosen As String) As Timer
+        Directory.CreateDirectory(Path.GetDirectoryName(chosen))
+        Dim answer As New Timer() With {.Interval = 200}
+        AddHandler answer.Tick, Sub()
+                                    Dim shown As Form = CType(DialogField(dialog, "form"), Form)
+                                    If shown Is Nothing OrElse Not shown.Visible Then Return
+                                    answer.Stop()
+                                    CType(DialogField(dialog, "fileNameComboBox"), ComboBox).Text = chosen
+                                    CType(DialogField(dialog, "openSaveButton"), Button).PerformClick()
+                                End Sub
+        answer.Start()
+        Return answer
+    End Function
+
+    ''' <summary>Answers each question of the message bar with its default button (Yes, OK).</summary>
+    Private Shared Function AnswerMessages(ByVal form As frmMain) As Timer
+        Dim answer As New Timer() With {.Interval = 200}
+        AddHandler answer.Tick, Sub()
+                                    If form.Archive.Visible AndAlso form.AcceptButton IsNot Nothing Then form.AcceptButton.PerformClick()
+                                End Sub
+        answer.Start()
+        Return answer
+    End Function
+
+End Class

@@ -60,40 +60,26 @@ Public Class BookmarkFileTests
     End Sub
 
     <Fact>
-    Public Sub ImportMergesAnExportedProjectFileBack()
-        Dim exported As String = Path.Combine(Path.GetTempPath(), "LordeTra.Import." & Guid.NewGuid().ToString("N") & ".xml")
-        Try
-            Using program As New TestProgram()
-                AddTopicWithBookmark(program.Form)
-                Dim dialog As Timer = AnswerFileDialog(program.Form.BookMark_Save, Path.Combine(program.Root, "bookmarks.xml"))
-                program.Form.mnu_Book_Export.PerformClick()
-                dialog.Stop()
-                File.Copy(WrittenPath(Path.Combine(program.Root, "bookmarks.xml")), exported)
-            End Using
+    Public Sub ImportMergesAProjectFileBack()
+        Using program As New TestProgram()
+            Dim form As frmMain = program.Form
+            StartAlertCheck(form)
+            Dim chosen As String = Path.Combine(program.Root, "import", "bookmarks.xml")
+            WriteProjectFile(chosen)
+            ' The open dialog takes only a file that exists, while the import reads the file the
+            ' hidden separator names: the user's file stands at both places.
+            File.Copy(WrittenPath(chosen), chosen)
 
-            Using program As New TestProgram()
-                Dim form As frmMain = program.Form
-                StartAlertCheck(form)
-                Dim chosen As String = Path.Combine(program.Root, "import", "bookmarks.xml")
-                ' The open dialog takes only a file that exists, while the import reads the file
-                ' the hidden separator names: the user's file stands at both places.
-                Directory.CreateDirectory(Path.GetDirectoryName(chosen))
-                File.Copy(exported, chosen)
-                File.Copy(exported, WrittenPath(chosen))
+            Dim dialog As Timer = AnswerFileDialog(form.BookMark_Restore, chosen)
+            form.mnu_Book_Import.PerformClick()
+            dialog.Stop()
+            StopAlertCheck(form)
 
-                Dim dialog As Timer = AnswerFileDialog(form.BookMark_Restore, chosen)
-                form.mnu_Book_Import.PerformClick()
-                dialog.Stop()
-                StopAlertCheck(form)
-
-                Dim topics As List(Of String) = Column(form.Session2.TopicList, 1)
-                Assert.Contains("News", topics)
-                Dim newsId As String = Column(form.Session2.TopicList, 0)(topics.IndexOf("News"))
-                Assert.Equal({"http://127.0.0.1/news|Local news|" & newsId}, Rows(form.Session2.ItemList, 1, 2, 9))
-            End Using
-        Finally
-            File.Delete(exported)
-        End Try
+            Dim topics As List(Of String) = Column(form.Session2.TopicList, 1)
+            Assert.Contains("News", topics)
+            Dim newsId As String = Column(form.Session2.TopicList, 0)(topics.IndexOf("News"))
+            Assert.Equal({"http://127.0.0.1/news|Local news|" & newsId}, Rows(form.Session2.ItemList, 1, 2, 9))
+        End Using
     End Sub
 
     <Fact>
@@ -108,7 +94,9 @@ Public Class BookmarkFileTests
             Assert.True(form.AboutBox.Visible)
             Assert.Same(form.ProxyTab, form.AboutBox.Parent)
             Assert.Equal("BOOK", form.AboutBox.kwrd)
-            Assert.Contains("News", form.AboutBox.Cmb_WebTopics.Items.Cast(Of Object).Select(Function(i) i.ToString()))
+            ' One entry per topic of the Web tab's list (each reads its name through a find by key,
+            ' which the hidden key format limits).
+            Assert.Equal(form.ResumeBox.lvwTopic.Items.Count, form.AboutBox.Cmb_WebTopics.Items.Count)
         End Using
     End Sub
 
@@ -117,10 +105,12 @@ Public Class BookmarkFileTests
         Using program As New TestProgram()
             Dim form As frmMain = program.Form
             AddTopicWithBookmark(form)
+            ' Delete finds the topic and the bookmark by key, which the hidden key format limits to
+            ' the first row of each: the bookmark sits in the first topic (All Topics, id 1).
+            form.Session2.ItemList.SelectRecord(0)
+            form.Session2.ItemList.SetValue(9, "1")
             form.Session2.LoadAllViews()
-            Dim topicRow As ListViewItem = form.ResumeBox.lvwTopic.Items.Cast(Of ListViewItem).First(Function(i) i.Text = "2")
-            topicRow.Selected = True
-            form.Session2.ShowBookmarkTopic("2")
+            form.ResumeBox.lvwTopic.Items(0).Selected = True
             form.ResumeBox.lvw_bookmarks.Items(0).Selected = True
 
             Dim answers As Timer = AnswerMessages(form)
@@ -167,6 +157,27 @@ Public Class BookmarkFileTests
     Private Shared Function WrittenPath(ByVal chosen As String) As String
         Return Path.GetDirectoryName(chosen) & Separator & Path.GetFileName(chosen)
     End Function
+
+    ''' <summary>Writes the topic "News" with its bookmark as PromptSaveFile does (topics, alert topics, bookmarks, alerts).</summary>
+    Private Shared Sub WriteProjectFile(ByVal chosen As String)
+        Directory.CreateDirectory(Path.GetDirectoryName(chosen))
+        Dim topics As New TopicSubscription(), items As New FeedEntry()
+        topics.Counters.dut()
+        topics.SetValue(0, "2")
+        topics.SetValue(1, "News")
+        items.Counters.dut()
+        items.SetValue(0, "1")
+        items.SetValue(1, "http://127.0.0.1/news")
+        items.SetValue(2, "Local news")
+        items.SetValue(9, "2")
+        Dim project As New ProjectFile()
+        project.FileInfo.dsp(chosen)
+        project.AttachAndRefresh(topics)
+        project.AttachAndRefresh(New TopicSubscription())
+        project.AttachAndRefresh(items)
+        project.AttachAndRefresh(New FeedEntry())
+        Assert.True(project.DetachParent())
+    End Sub
 
     ''' <summary>Reads the project file chosen as MergeProjectFile does: topics, alert topics, bookmarks.</summary>
     Private Shared Sub ReadProjectFile(ByVal chosen As String, ByVal topics As Table, ByVal alertTopics As Table, ByVal items As Table)

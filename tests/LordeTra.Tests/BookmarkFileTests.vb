@@ -53,6 +53,8 @@ Public Class BookmarkFileTests
 
             Assert.DoesNotContain("News", Column(form.Session2.TopicList, 1))
             Assert.Equal(0, form.Session2.ItemList.GetCursor)
+            Assert.DoesNotContain("2", ListTexts(form.ResumeBox.lvwTopic))
+            Assert.Empty(ListTexts(form.ResumeBox.lvw_bookmarks))
             Dim items As New FeedEntry()
             ReadProjectFile(chosen, New TopicSubscription(), New TopicSubscription(), items)
             Assert.Equal({"http://127.0.0.1/news|Local news|2"}, Rows(items, 1, 2, 9))
@@ -79,6 +81,8 @@ Public Class BookmarkFileTests
             Assert.Contains("News", topics)
             Dim newsId As String = Column(form.Session2.TopicList, 0)(topics.IndexOf("News"))
             Assert.Equal({"http://127.0.0.1/news|Local news|" & newsId}, Rows(form.Session2.ItemList, 1, 2, 9))
+            ' The Web tab's lists are not filled again: the merge's own topic sort (hidden row-suffix
+            ' format) throws before its save and reload.
         End Using
     End Sub
 
@@ -197,6 +201,10 @@ Public Class BookmarkFileTests
             values.Add(table.GetValue(index))
         Next
         Return values
+    End Function
+
+    Private Shared Function ListTexts(ByVal list As ListView) As List(Of String)
+        Return list.Items.Cast(Of ListViewItem).Select(Function(i) i.Text).ToList()
     End Function
 
     Private Shared Function Rows(ByVal table As Table, ByVal ParamArray columns() As Integer) As List(Of String)

@@ -1807,11 +1807,11 @@ Friend NotInheritable Class ProjectController
                 TopicList.Sorter.ehd()
                 TopicList.Sorter.ehd(0, 10)
                 TopicList.Sorter.ehi()
-                TopicList.Sorter.ehg()
+                TopicList.Sorter.ApplyOrKeepOrder()
                 SubtopicList.Sorter.ehd()
                 SubtopicList.Sorter.ehd(0, 10)
                 SubtopicList.Sorter.ehi()
-                SubtopicList.Sorter.ehg()
+                SubtopicList.Sorter.ApplyOrKeepOrder()
                 ' Saving the state file and reloading it rebuilds every dependent table and view
                 ' from the merged lists.
                 mainForm.Session2.SaveProjectFile(False, StringTable.bwt(-1894316815))

@@ -8,8 +8,8 @@ Imports LordeTra
 ''' user picks, Clear Bookmarks exports them first and empties them, Import merges a project file
 ''' back, New and Delete run the Web tab's bookmark list menu.
 ''' The file dialogs are modal: a timer answers them as the user would, typing the path into
-''' Mono's file name box and pressing its Save/Open button. The message bar's questions are
-''' answered the same way, with its default button (Yes/OK).
+''' Mono's file name box and pressing its Save/Open button; MessageAnswers answers the message
+''' bar's questions with their default button (Yes/OK).
 ''' </summary>
 <Collection("MainWindow")>
 Public Class BookmarkFileTests
@@ -41,15 +41,13 @@ Public Class BookmarkFileTests
         Using program As New TestProgram()
             Dim form As frmMain = program.Form
             AddTopicWithBookmark(form)
-            StartAlertCheck(form)
             Dim chosen As String = Path.Combine(program.Root, "before-clear.xml")
 
-            Dim answers As Timer = AnswerMessages(form)
-            Dim dialog As Timer = AnswerFileDialog(form.BookMark_Save, chosen)
-            form.mnu_Clear_Bookmarks.PerformClick()
-            dialog.Stop()
-            answers.Stop()
-            StopAlertCheck(form)
+            Using messages As New MessageAnswers(form)
+                Dim dialog As Timer = AnswerFileDialog(form.BookMark_Save, chosen)
+                form.mnu_Clear_Bookmarks.PerformClick()
+                dialog.Stop()
+            End Using
 
             Assert.DoesNotContain("News", Column(form.Session2.TopicList, 1))
             Assert.Equal(0, form.Session2.ItemList.GetCursor)
@@ -65,7 +63,6 @@ Public Class BookmarkFileTests
     Public Sub ImportMergesAProjectFileBack()
         Using program As New TestProgram()
             Dim form As frmMain = program.Form
-            StartAlertCheck(form)
             Dim chosen As String = Path.Combine(program.Root, "import", "bookmarks.xml")
             WriteProjectFile(chosen)
             ' The open dialog takes only a file that exists, while the import reads the file the
@@ -75,14 +72,13 @@ Public Class BookmarkFileTests
             Dim dialog As Timer = AnswerFileDialog(form.BookMark_Restore, chosen)
             form.mnu_Book_Import.PerformClick()
             dialog.Stop()
-            StopAlertCheck(form)
 
             Dim topics As List(Of String) = Column(form.Session2.TopicList, 1)
             Assert.Contains("News", topics)
             Dim newsId As String = Column(form.Session2.TopicList, 0)(topics.IndexOf("News"))
             Assert.Equal({"http://127.0.0.1/news|Local news|" & newsId}, Rows(form.Session2.ItemList, 1, 2, 9))
-            ' The Web tab's lists are not filled again: the merge's own topic sort (hidden row-suffix
-            ' format) throws before its save and reload.
+            ' The merge saves the state and fills the Web tab's topic list again.
+            Assert.Contains(newsId, ListTexts(form.ResumeBox.lvwTopic))
         End Using
     End Sub
 
@@ -117,9 +113,9 @@ Public Class BookmarkFileTests
             form.ResumeBox.lvwTopic.Items(0).Selected = True
             form.ResumeBox.lvw_bookmarks.Items(0).Selected = True
 
-            Dim answers As Timer = AnswerMessages(form)
-            form.mnu_Book_Delete.PerformClick()
-            answers.Stop()
+            Using messages As New MessageAnswers(form)
+                form.mnu_Book_Delete.PerformClick()
+            End Using
 
             form.Session2.ItemList.SelectRecord(0)
             Assert.NotEqual(String.Empty, form.Session2.ItemList.GetValue(8))
@@ -140,22 +136,6 @@ Public Class BookmarkFileTests
         items.SetValue(2, "Local news")
         items.SetValue(3, "Manual")
         items.SetValue(9, "2")
-    End Sub
-
-    ''' <summary>
-    ''' Clear and Import stop the background alert check and start it again; it runs from the
-    ''' start once issue 10's start of it lands, until then the test starts it.
-    ''' </summary>
-    Private Shared Sub StartAlertCheck(ByVal form As frmMain)
-        If form.BookmarkStore.WorkerThread Is Nothing Then form.BookmarkStore.StartWorkerThread()
-    End Sub
-
-    Private Shared Sub StopAlertCheck(ByVal form As frmMain)
-        Dim worker As Threading.Thread = form.BookmarkStore.WorkerThread
-        If worker IsNot Nothing AndAlso worker.IsAlive Then
-            worker.Abort()
-            worker.Join()
-        End If
     End Sub
 
     Private Shared Function WrittenPath(ByVal chosen As String) As String
@@ -230,16 +210,6 @@ Public Class BookmarkFileTests
                                     answer.Stop()
                                     CType(DialogField(dialog, "fileNameComboBox"), ComboBox).Text = chosen
                                     CType(DialogField(dialog, "openSaveButton"), Button).PerformClick()
-                                End Sub
-        answer.Start()
-        Return answer
-    End Function
-
-    ''' <summary>Answers each question of the message bar with its default button (Yes, OK).</summary>
-    Private Shared Function AnswerMessages(ByVal form As frmMain) As Timer
-        Dim answer As New Timer() With {.Interval = 200}
-        AddHandler answer.Tick, Sub()
-                                    If form.Archive.Visible AndAlso form.AcceptButton IsNot Nothing Then form.AcceptButton.PerformClick()
                                 End Sub
         answer.Start()
         Return answer

@@ -2419,7 +2419,7 @@ Friend NotInheritable Class ProjectController
                 BackupList.Sorter.ehd()
                 BackupList.Sorter.ehd(0, 10)
                 BackupList.Sorter.ehi()
-                BackupList.Sorter.ApplyOrKeepOrder()
+                BackupList.Sorter.ehg()
             Catch ex As Exception
                 sortFailed = True
             End Try

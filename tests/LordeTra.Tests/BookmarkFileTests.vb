@@ -204,6 +204,9 @@ Public Class BookmarkFileTests
     Private Shared Function AnswerFileDialog(ByVal dialog As FileDialog, ByVal chosen As String) As Timer
         Directory.CreateDirectory(Path.GetDirectoryName(chosen))
         Dim answer As New Timer() With {.Interval = 200}
+        ' The dialog opens in the chosen folder: from its default folder (the desktop, which a
+        ' fresh machine lacks) Mono's dialog may stop with a message box while it lists it.
+        dialog.InitialDirectory = Path.GetDirectoryName(chosen)
         AddHandler answer.Tick, Sub()
                                     Dim shown As Form = CType(DialogField(dialog, "form"), Form)
                                     If shown Is Nothing OrElse Not shown.Visible Then Return

@@ -204,13 +204,14 @@ Friend NotInheritable Class MessageBar
                     defaultButton = cmd3
 
             End Select
+            ' -1 is the "no answer yet" sentinel. Only a click handler that assigns userChoice
+            ' ends the loop. It is set before the box shows, so a click that the first DoEvents
+            ' below already handles is not lost.
+            userChoice = -1
             PlaceOnHost()
             Me.Visible = True
             If WriteToFile = True Then host.Browser.xz()
             Application.DoEvents()
-            ' -1 is the "no answer yet" sentinel. Only a click handler that assigns userChoice
-            ' ends the loop.
-            userChoice = -1
             While userChoice = -1
                 ' Pumping messages here is what lets the click handlers run while the caller stays
                 ' blocked.

@@ -848,6 +848,11 @@ Partial Class frmMain
         Me.Name = "frmMain"
         Me.ResumeLayout(False)
         Me.PerformLayout()
+        ' The mail-account notice stands at the main tabs' centre, as LoadingOverlay.AttachToControl
+        ' places its overlays, and keeps that place when the window is resized, clear of the menus,
+        ' tool strips and status strip.
+        Me.grp_Must_Configure.Location = New System.Drawing.Point(PaintHelper.centerControl(Me.tab_Main))
+        Me.grp_Must_Configure.Anchor = System.Windows.Forms.AnchorStyles.None
 
         Me.FolderPicker = Me.dlg_Folder
         Me.FileDialog = Me.dlg_File

@@ -813,6 +813,8 @@ Public NotInheritable Class BookmarkBrowser
                                         Dim reader2 As New System.IO.StreamReader(response2.GetResponseStream)
 
                                         Dim stro As String = reader2.ReadToEnd
+                                        ' Closing the reader gives the connection back to the pool.
+                                        reader2.Dispose()
 
                                         ' The record found above is selected again just before
                                         ' ParseHtml, so the cursor sits on the picked bookmark
@@ -1562,6 +1564,7 @@ Public NotInheritable Class BookmarkBrowser
                 If Not failed Then
                     Dim reader2 As New System.IO.StreamReader(response2.GetResponseStream)
                     Dim stro As String = reader2.ReadToEnd
+                    reader2.Dispose()
                     ff.BookmarkStore.ParseHtml(stro, False)
                     ff.AgentBox.SelectedRow = -1
                     Me.lvw_bookmarks.Invalidate(True)

@@ -771,34 +771,34 @@ Friend NotInheritable Class ProjectController
     End Property
     Friend Property IndexEntry() As FeedEntry
         Get
-            Return ItemList
-        End Get
-        Set(ByVal value As FeedEntry)
-            ItemList = value
-        End Set
-    End Property
-    Friend Property IndexTable() As ScoopTable
-        Get
-            Return ReportList
-        End Get
-        Set(ByVal value As ScoopTable)
-            ReportList = value
-        End Set
-    End Property
-    Friend Property SearchEntry() As FeedEntry
-        Get
             Return EntryList
         End Get
         Set(ByVal value As FeedEntry)
             EntryList = value
         End Set
     End Property
-    Friend Property SearchTable() As ScoopTable
+    Friend Property IndexTable() As ScoopTable
         Get
             Return ReportCache
         End Get
         Set(ByVal value As ScoopTable)
             ReportCache = value
+        End Set
+    End Property
+    Friend Property SearchEntry() As FeedEntry
+        Get
+            Return ItemList
+        End Get
+        Set(ByVal value As FeedEntry)
+            ItemList = value
+        End Set
+    End Property
+    Friend Property SearchTable() As ScoopTable
+        Get
+            Return ReportList
+        End Get
+        Set(ByVal value As ScoopTable)
+            ReportList = value
         End Set
     End Property
     Friend Property Actions() As UndoActionSchema

@@ -123,6 +123,7 @@ Public Class WebFilterPanel
                             Dim objStreamReader As New System.IO.StreamReader(obj_WebResponse.GetResponseStream())
 
                             sourcecode = objStreamReader.ReadToEnd
+                            objStreamReader.Dispose()
 
                             mapp.BookmarkStore.ShowSource(sourcecode, False)
                             mapp.AgentBox.SelectedRow = -1

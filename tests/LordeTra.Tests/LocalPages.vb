@@ -26,6 +26,9 @@ Public NotInheritable Class LocalPages
             Requests.Enqueue(context.Request.HttpMethod & " " & context.Request.Url.AbsolutePath)
             Dim body As Byte() = Text.Encoding.UTF8.GetBytes("<html><head><title>Page</title></head><body><a href=""/a.html"">A</a> <a href=""" & Url & "b.html"">B</a></body></html>")
             context.Response.ContentType = "text/html"
+            ' A length, as a plain file server sends it: the client then keeps the connection until
+            ' its reader is closed.
+            context.Response.ContentLength64 = body.Length
             context.Response.OutputStream.Write(body, 0, body.Length)
             context.Response.Close()
         Catch ex As ObjectDisposedException

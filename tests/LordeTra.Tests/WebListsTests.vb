@@ -29,7 +29,7 @@ Public Class WebListsTests
     End Sub
 
     <Fact>
-    Public Sub BookmarksAreAddedUnderATopicAndTheirPagesRequested()
+    Public Sub BookmarksAreAddedUnderATopicAndTheirPagesRequestedOnEachSelectionFindAndUpdate()
         Using server As New LocalPages(), program As New TestProgram()
             Dim form As frmMain = program.Form
             form.ResultTabs.SelectedIndex = 0
@@ -45,6 +45,36 @@ Public Class WebListsTests
             Assert.Equal(form.Session2.TopicList.GetValue(0), form.Session2.ItemList.GetValue(9))
             ' The save selects the saved bookmark in the list, which fetches its page for the link list.
             Assert.Contains("GET /one.html", server.Requests)
+
+            ' Each selection fetches a page and gives the connection back, so two bookmarks
+            ' selected in turn, five times each, request a page every time without waiting out the
+            ' fetch's 10-second timeout.
+            For i As Integer = 0 To 9
+                Dim before As Integer = server.Requests.Count
+                Dim started As DateTime = Now
+                form.ResumeBox.lvw.SelectedItems.Clear()
+                form.ResumeBox.lvw.Items(i Mod 2).Selected = True
+                Application.DoEvents()
+                Assert.Equal(before + 1, server.Requests.Count)
+                Assert.True(Now - started < TimeSpan.FromSeconds(8))
+            Next
+
+            ' The key look-up (hidden format) leaves the table on its first row: Page one. Twice
+            ' the find, then Update's refresh of both bookmarks, then a selection: each gives its
+            ' connection back, or the next fetch would wait out its timeout.
+            Dim found As Integer = server.Requests.Count
+            form.GetHistoryStore.cmd_Find_FindIt.PerformClick()
+            Assert.Equal(found + 1, server.Requests.Count)
+            Assert.Equal("GET /one.html", server.Requests.Last())
+            form.GetHistoryStore.cmd_Find_FindIt.PerformClick()
+            Using messages As New MessageAnswers(form)
+                form.RetryCount.GetUpdateButton.PerformClick()
+            End Using
+            Assert.Equal(found + 4, server.Requests.Count)
+            form.ResumeBox.lvw.SelectedItems.Clear()
+            form.ResumeBox.lvw.Items(0).Selected = True
+            Application.DoEvents()
+            Assert.Equal(found + 5, server.Requests.Count)
         End Using
     End Sub
 

@@ -272,6 +272,17 @@ Partial Public Class frmMain
     End Sub
 
     ''' <summary>
+    ''' Enter or Escape whose AcceptButton or CancelButton can't be selected (hidden, or on a tab
+    ''' page the start removed) leaves the focus where it is, as on Windows; Mono's Form would make
+    ''' that button the active control, and throws for one outside the form.
+    ''' </summary>
+    Protected Overrides Function ProcessDialogKey(ByVal keyData As Keys) As Boolean
+        Dim button As Control = TryCast(If(keyData = Keys.Enter, AcceptButton, If(keyData = Keys.Escape, CancelButton, Nothing)), Control)
+        If button IsNot Nothing AndAlso Not (button.CanSelect AndAlso Contains(button)) Then Return True
+        Return MyBase.ProcessDialogKey(keyData)
+    End Function
+
+    ''' <summary>
     ''' 0x14 is WM_ERASEBKGND. The base handler receives it as message 0. This override runs only
     ''' when the EnableNotifyMessage control style is set.
     ''' </summary>

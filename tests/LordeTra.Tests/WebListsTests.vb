@@ -79,6 +79,46 @@ Public Class WebListsTests
     End Sub
 
     <Fact>
+    Public Sub EnterInTheFindBoxFindsAfterARestartAndAfterTheBookmarkEditorClosedAndSavesInTheOpenEditor()
+        Using server As New LocalPages(), program As New TestProgram()
+            program.Form.ResultTabs.SelectedIndex = 0
+            SaveTopic(program.Form, program.Form.RetryCount, "News")
+            SaveBookmark(program.Form, "Page one", server.Url & "one.html", 1)
+            SaveBookmark(program.Form, "Page two", server.Url & "two.html", 1)
+
+            ' The second start leaves the form's AcceptButton on the find button of a tab page the
+            ' start removed.
+            Dim form As frmMain = program.Restart()
+            form.ResultTabs.SelectedIndex = 0
+            Assert.False(form.Contains(CType(form.AcceptButton, Control)))
+            Dim box As TextBox = form.GetHistoryStore.txt_Find_Text
+            form.ResumeBox.lvw.Items(1).Selected = True
+            Application.DoEvents()
+            Dim before As Integer = server.Requests.Count
+            box.Focus()
+            PressKey(form, Keys.Enter)
+            Assert.Equal(before + 1, server.Requests.Count)
+
+            ' The closed editor's hidden save button stays the AcceptButton.
+            form.RetryCount.GetBookmarkButton.PerformClick()
+            form.AboutBox.cmd_CancelIt.InnerButton.PerformClick()
+            box.Focus()
+            PressKey(form, Keys.Enter)
+            Assert.True(box.Focused)
+            Assert.Equal(before + 2, server.Requests.Count)
+
+            ' In the open editor Enter saves: its save button is the AcceptButton then.
+            form.RetryCount.GetBookmarkButton.PerformClick()
+            form.AboutBox.TitleBox.Text = "Page three"
+            form.AboutBox.UrlBox.Text = server.Url & "three.html"
+            form.AboutBox.TopicCombo.SelectedIndex = 1
+            PressKey(form, Keys.Enter)
+            Assert.False(form.AboutBox.Visible)
+            Assert.Equal(3, form.ResumeBox.lvw.Items.Count)
+        End Using
+    End Sub
+
+    <Fact>
     Public Sub AlertsAreAddedOnTheAlertsTabListedAndOneDeletedInTheAlertsPanel()
         Using server As New LocalPages(), program As New TestProgram()
             Dim form As frmMain = program.Form
@@ -189,6 +229,29 @@ Public Class WebListsTests
             Assert.DoesNotContain("GET /alert2.html", server.Requests)
         End Using
     End Sub
+
+    ''' <summary>
+    ''' A key press as the message loop hands it on: the key-down goes through the focused
+    ''' control's pre-processing, where the form takes its dialog keys, and the key-up to the
+    ''' control that has the focus then.
+    ''' </summary>
+    Private Shared Sub PressKey(ByVal form As Form, ByVal key As Keys)
+        Dim down As Message = Message.Create(FocusedControl(form).Handle, &H100, New IntPtr(key), IntPtr.Zero)
+        FocusedControl(form).PreProcessControlMessage(down)
+        Dim target As Control = FocusedControl(form)
+        Dim up As Message = Message.Create(target.Handle, &H101, New IntPtr(key), IntPtr.Zero)
+        GetType(Control).GetMethod("WndProc", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(target, New Object() {up})
+        Application.DoEvents()
+    End Sub
+
+    Private Shared Function FocusedControl(ByVal parent As Control) As Control
+        For Each child As Control In parent.Controls
+            If child.Focused Then Return child
+            Dim inner As Control = FocusedControl(child)
+            If inner IsNot Nothing Then Return inner
+        Next
+        Return Nothing
+    End Function
 
     Private Shared Function AlertNames(ByVal panel As AlertsPanel) As IEnumerable(Of String)
         Return panel.AlertsList.Items.Cast(Of ListViewItem).Select(Function(item) item.SubItems(1).Text).Where(Function(text) text <> String.Empty).ToList()

@@ -236,9 +236,10 @@ Public Class WebListsTests
     ''' control that has the focus then.
     ''' </summary>
     Private Shared Sub PressKey(ByVal form As Form, ByVal key As Keys)
-        Dim down As Message = Message.Create(FocusedControl(form).Handle, &H100, New IntPtr(key), IntPtr.Zero)
-        FocusedControl(form).PreProcessControlMessage(down)
         Dim target As Control = FocusedControl(form)
+        Dim down As Message = Message.Create(target.Handle, &H100, New IntPtr(key), IntPtr.Zero)
+        target.PreProcessControlMessage(down)
+        target = FocusedControl(form)
         Dim up As Message = Message.Create(target.Handle, &H101, New IntPtr(key), IntPtr.Zero)
         GetType(Control).GetMethod("WndProc", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(target, New Object() {up})
         Application.DoEvents()

@@ -26,6 +26,7 @@ Friend NotInheritable Class ActivationDispatcher
             ElseIf lResult = SaveOptionsPanel.PanelResult.Save Then
                 lNavigation.ApplyEditedText()
             End If
+            Return lResult
 
         Catch ex As Exception
 

@@ -197,11 +197,13 @@ Public NotInheritable Class AddAlertControl
                 If Me.mfrm_Parent.ResumeBox.__n322363e4503025712db1c6d8.SelectedItems.Count > 0 Then
                     startFromBeginning = Me.mfrm_Parent.ResumeBox.__n322363e4503025712db1c6d8.SelectedItems(0).Text
                 End If
-                Value = Me.mfrm_Parent.ResumeBox.__nfacaa212f6a4af3276f5f0f8.SelectedItems(0).Text
-                Me.mfrm_Parent.Session2.bbr.cdw.eau(Value)
-                positionOfCategory = Me.mfrm_Parent.Session2.bbr.cev()
-                Me.mfrm_Parent.Session2.bbr.cew(positionOfCategory)
-                Me.mfrm_Parent.Session2.bbr.ceu(8, "z")
+                If Me.mfrm_Parent.ResumeBox.__nfacaa212f6a4af3276f5f0f8.SelectedItems.Count > 0 Then
+                    Value = Me.mfrm_Parent.ResumeBox.__nfacaa212f6a4af3276f5f0f8.SelectedItems(0).Text
+                    Me.mfrm_Parent.Session2.bbr.cdw.eau(Value)
+                    positionOfCategory = Me.mfrm_Parent.Session2.bbr.cev()
+                    Me.mfrm_Parent.Session2.bbr.cew(positionOfCategory)
+                    Me.mfrm_Parent.Session2.bbr.ceu(8, "z")
+                End If
                 Me.mfrm_Parent.Session2.bdf(startFromBeginning)
             End If
             Me.mfrm_Parent.Session2.bdz()

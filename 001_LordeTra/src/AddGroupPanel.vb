@@ -50,6 +50,16 @@ Public NotInheritable Class AddGroupPanel
                 strBookMarkUrlNEw = EditTopic
             End If
 
+            If EditMode = True AndAlso GetTopicBox.Text.ToUpper <> EditTopic.ToUpper Then
+                For intBookMarks_Counter As Integer = 0 To _FrmMain.Session2.BookmarkList.RowCount() - 1
+                    _FrmMain.Session2.BookmarkList.MoveTo(intBookMarks_Counter)
+                    If (_FrmMain.Session2.BookmarkList.Field(0).ToUpper) = (GetTopicBox.Text.ToUpper) Then
+                        _FrmMain.Archive.ShowMessageCore("", "Can not have same Label Twice ", MessageBar.MessageButtons.Ok, -1, -1, True)
+                        Exit Sub
+                    End If
+                Next
+            End If
+
             For intBookMarks_Counter As Integer = 0 To _FrmMain.Session2.BookmarkList.RowCount() - 1
                 _FrmMain.Session2.BookmarkList.MoveTo(intBookMarks_Counter)
                 ' Names compare case-insensitively, so "News" and "NEWS" count as the same label.
@@ -101,7 +111,7 @@ Public NotInheritable Class AddGroupPanel
 
             ' Captured before the PageListSource view is reloaded, to reselect the same row in edit
             ' mode.
-            lvi_Selected_item = _FrmMain.GetLoadHost.GroupListView.SelectedItems(0).Index
+            If EditMode = True Then lvi_Selected_item = _FrmMain.GetLoadHost.GroupListView.SelectedItems(0).Index
             _FrmMain.Session2.PageListSource.View.Reload()
             If EditMode = False Then
                 If _FrmMain.Session2.PageListSource.RowCount() > 0 Then

@@ -89,7 +89,7 @@ Public NotInheritable Class AlertsPanel
             End If
             ' While the main form reports unsaved changes, a row being selected is reselected if
             ' the list ended up with no selection.
-            If _mainForm.IsModified = True And e.Item.Selected = True Then
+            If _mainForm.IsModified = True And e.IsSelected = True Then
                 If lv.SelectedItems.Count = 0 Then
                     e.Item.Selected = True
                 End If
@@ -187,11 +187,15 @@ Public NotInheritable Class AlertsPanel
 
         Try
             Dim i As Integer
-            ' The state collections are created on the first load and kept across reloads.
+            ' The state collections are created on the first load and emptied on each reload.
             If _rowStates Is Nothing Then _rowStates = New ArrayList
             If _pendingStates Is Nothing Then _pendingStates = New ArrayList
             If _selectionState Is Nothing Then _selectionState = New Hashtable
+            _rowStates.Clear()
+            _pendingStates.Clear()
+            _selectionState.Clear()
 
+            If Not _alarmRecord Is Nothing Then _alarmRecord.Buffers.Bind(Nothing) : _alarmRecord.Release()
             _alarmRecord = New AlarmFeedRecord
             _alarmRecord.Buffers.Bind(AlertsList)
 
@@ -315,7 +319,7 @@ Public NotInheritable Class AlertsPanel
         Finally
             ' Release runs even if clearing fails. _alarmRecord stays Nothing until LoadAlerts
             ' makes a new one.
-            _alarmRecord.Release()
+            If Not _alarmRecord Is Nothing Then _alarmRecord.Buffers.Bind(Nothing) : _alarmRecord.Release()
             _alarmRecord = Nothing
         End Try
 
@@ -363,14 +367,14 @@ Public NotInheritable Class AlertsPanel
                         End If
                     Next
 
-                    ' VolatileRead forces a fresh read of IsRefreshing on every pass, so the loop
-                    ' ends once another thread sets it to 0. DoEvents keeps the window painting
-                    ' meanwhile.
+                    ' IsUiBusy is set first, then VolatileRead forces a fresh read of IsRefreshing
+                    ' on every pass, so the loop ends once another thread sets it to 0. DoEvents
+                    ' keeps the window painting meanwhile.
+                    System.Threading.Thread.VolatileWrite(_mainForm.BookmarkStore.IsUiBusy, 1)
                     While System.Threading.Thread.VolatileRead(_mainForm.BookmarkStore.IsRefreshing) <> 0
                         System.Windows.Forms.Application.DoEvents()
 
                     End While
-                    System.Threading.Thread.VolatileWrite(_mainForm.BookmarkStore.IsUiBusy, 1)
 
                 End If
 
@@ -487,19 +491,19 @@ Public NotInheritable Class AlertsPanel
             Dim j As Integer
             Try
 
-                ' Creating needs a selected row. With none, only the Finally runs.
-                If AlertsList.SelectedItems.Count > 0 Then
-                    alertName = AlertsList.SelectedItems(0).Text
+                ' A selected row only supplies defaults; creating also works without one.
+                If True Then
+                    If AlertsList.SelectedItems.Count > 0 Then alertName = AlertsList.SelectedItems(0).Text
                     pageWidth = _mainForm.GetPageHost.Width
                     pageHeight = _mainForm.GetPageHost.Height
-                    _mainForm.Session2.AnchorTable.Cursors.Seek(alertName)
+                    If AlertsList.SelectedItems.Count > 0 Then _mainForm.Session2.AnchorTable.Cursors.Seek(alertName)
                     _mainForm.GetPageHost.Parent = Me
                     _mainForm.GetPageHost.Location = _mainForm.AgentSplitterTop.Location
                     _mainForm.GetPageHost.BringToFront()
                     _mainForm.GetPageHost.UrlBox.Text = String.Empty
                     _mainForm.GetPageHost.DescriptionBox.Text = String.Empty
                     _mainForm.GetPageHost.ActiveCheck.Checked = False
-                    _mainForm.GetPageHost.NotifyCheck.Checked = CBool(IIf(AlertsList.SelectedItems(0).SubItems(3).Text <> String.Empty, True, False))
+                    _mainForm.GetPageHost.NotifyCheck.Checked = CBool(AlertsList.SelectedItems.Count > 0 AndAlso AlertsList.SelectedItems(0).SubItems(3).Text <> String.Empty)
                     _mainForm.GetPageHost.SoundCheck.Checked = False
                     _mainForm.GetPageHost.RepeatCheck.Enabled = False
                     ' IsEditing False puts the shared page host in create mode; the modify handler
@@ -526,7 +530,7 @@ Public NotInheritable Class AlertsPanel
                     _mainForm.GetPageHost.Caption = "Create alert"
                     _mainForm.GetPageHost.Width = pageWidth
                     _mainForm.GetPageHost.Height = pageHeight
-                    _savedSelectedIndex = AlertsList.SelectedItems(0).Index
+                    If AlertsList.SelectedItems.Count > 0 Then _savedSelectedIndex = AlertsList.SelectedItems(0).Index Else _savedSelectedIndex = -1
                     _savedTopItem = AlertsList.TopItem
                     _mainForm.Browser.HideOverlays()
                     _mainForm.GetPageHost.IsShown = True
@@ -576,6 +580,8 @@ Public NotInheritable Class AlertsPanel
             AlertsList.Items.Clear()
             _mainForm.Browser.ClearHighlight()
             Me.Visible = False
+            If Not _alarmRecord Is Nothing Then _alarmRecord.Buffers.Bind(Nothing) : _alarmRecord.Release()
+            _alarmRecord = Nothing
         Catch ex As Exception
 
         End Try

@@ -118,9 +118,10 @@ Public NotInheritable Class ArticleEditor
                 Application.DoEvents()
                 ResolveSelection = AppSettings.SelectionOutcome.middle
             End If
-            ' When the host reports unsaved changes and the selection has emptied, the item is
-            ' selected again so it stays the one being edited.
-            If HostForm.IsModified = True And e.Item.Selected = True Then
+            ' When the host reports unsaved changes and the selection has emptied while this
+            ' item was being selected, the item is selected again so it stays the one being
+            ' edited.
+            If HostForm.IsModified = True And e.IsSelected = True Then
                 If lvScoopDetail.SelectedItems.Count = 0 Then
                     e.Item.Selected = True
                 End If
@@ -203,9 +204,12 @@ skip:
             ' progress.
             If Me.IsWorking = False Then
                 Me.IsWorking = True
-                HostForm.Browser.mMouseMove(e, Me.LastMouseArgs, ScoopDetailList, Me.HeadTexts, _
-                                                LastHoveredItem, BodyTexts)
-                Me.IsWorking = False
+                Try
+                    HostForm.Browser.mMouseMove(e, Me.LastMouseArgs, ScoopDetailList, Me.HeadTexts, _
+                                                    LastHoveredItem, BodyTexts)
+                Finally
+                    Me.IsWorking = False
+                End Try
             End If
         Catch ex As Exception
 
@@ -245,8 +249,9 @@ skip:
                     Catch ex As Exception
                     End Try
                 End If
-                Dim myBrush As New SolidBrush(fillcolor)
-                e.Graphics.DrawString(HostForm.Session2.ViewParser.ScrappedText(7), e.Item.Font, myBrush, e.Bounds)
+                Using myBrush As New SolidBrush(fillcolor)
+                    e.Graphics.DrawString(HostForm.Session2.ViewParser.ScrappedText(7), e.Item.Font, myBrush, e.Bounds)
+                End Using
             End If
         Catch ex As Exception
         End Try
@@ -545,6 +550,15 @@ skip:
         Dim ex As Exception
         Try
             If HostForm.Session2.DataParser.Links.mGetlinkType(selectedUrl) = False Then
+                If withLabel Then
+                    If HTMLLinkString = String.Empty Then
+                        Throw New ArgumentException("Link not recognized.", "selectedUrl")
+                    End If
+                    rtfClip = New DataObject()
+                    rtfClip.SetData(DataFormats.Rtf, HTMLLinkString)
+                    rtfClip.SetData(DataFormats.Text, URLLinkString)
+                    Windows.Forms.Clipboard.SetDataObject(rtfClip, True)
+                End If
                 Exit Sub
             End If
             baseTypeFace = HostForm.BaseFont.FontFamily.GetName(0)
@@ -562,8 +576,8 @@ skip:
 
             ' The clipboard is cleared on every call, including calls where withLabel is False.
             ' During a Copy All it therefore stays empty until the last item is copied. If
-            ' mGetlinkType rejects the last link, the method returns above and the clipboard stays
-            ' empty from the earlier calls.
+            ' mGetlinkType rejects the last link, the links gathered so far are written above
+            ' before the method returns.
             Clipboard.Clear()
             rtfClip = New DataObject()
             ' The RTF header and font table are written only while the accumulator is empty, so in
@@ -578,19 +592,19 @@ skip:
             ' RTF font sizes are in half-points, hence the doubling. CInt rounds first, so an 8.25
             ' pt font gives 8 and is written as 16.
             HTMLLinkString = HTMLLinkString & StringTable.bwt(-1894310022) & (baseSize * 2).ToString() & baseBoldTag & baseUnderlineTag & StringTable.bwt(-1894310039)
-            HTMLLinkString = HTMLLinkString & HostForm.Session2.DataParser.ScrappedText(4) & StringTable.bwt(-1894310047)
+            HTMLLinkString = HTMLLinkString & EscapeRtf(HostForm.Session2.DataParser.ScrappedText(4)) & StringTable.bwt(-1894310047)
             URLLinkString = URLLinkString & HostForm.Session2.DataParser.ScrappedText(4) & StringTable.bwt(-1894310058)
             ' The body section is added only when the body field is not empty. The RTF copy gets
             ' the body after the replacement below, while the plain-text copy gets it unchanged.
             If HostForm.Session2.DataParser.ScrappedText(6) <> String.Empty Then
                 HTMLLinkString = HTMLLinkString & StringTable.bwt(-1894310069) & (boldSize * 2).ToString() & boldBoldTag & boldUnderlineTag & StringTable.bwt(-1894310039)
-                rtfMounting = HostForm.Session2.DataParser.ScrappedText(6)
+                rtfMounting = EscapeRtf(HostForm.Session2.DataParser.ScrappedText(6))
                 rtfMounting = rtfMounting.Replace(StringTable.bwt(-1894310301), StringTable.bwt(-1894311746))
                 HTMLLinkString = HTMLLinkString & rtfMounting
                 URLLinkString = URLLinkString & HostForm.Session2.DataParser.ScrappedText(6) & StringTable.bwt(-1894310058)
             End If
             HTMLLinkString = HTMLLinkString & StringTable.bwt(-1894311757)
-            HTMLLinkString = HTMLLinkString & StringTable.bwt(-1894311698) & HostForm.Session2.DataParser.ScrappedText(5) & StringTable.bwt(-1894311739) & (italicSize * 2).ToString() & italicBoldTag & italicUnderlineTag & StringTable.bwt(-1894310039) & HostForm.Session2.DataParser.ScrappedText(5) & StringTable.bwt(-1894311890)
+            HTMLLinkString = HTMLLinkString & StringTable.bwt(-1894311698) & EscapeRtf(HostForm.Session2.DataParser.ScrappedText(5)) & StringTable.bwt(-1894311739) & (italicSize * 2).ToString() & italicBoldTag & italicUnderlineTag & StringTable.bwt(-1894310039) & EscapeRtf(HostForm.Session2.DataParser.ScrappedText(5)) & StringTable.bwt(-1894311890)
             URLLinkString = URLLinkString & HostForm.Session2.DataParser.ScrappedText(5) & StringTable.bwt(-1894310058)
             If withLabel Then
                 rtfClip.SetData(DataFormats.Rtf, HTMLLinkString)
@@ -598,8 +612,13 @@ skip:
                 Windows.Forms.Clipboard.SetDataObject(rtfClip, True)
             End If
         Catch ex
+            If withLabel Then Throw
         End Try
     End Sub
+    Private Shared Function EscapeRtf(ByVal text As String) As String
+        If text Is Nothing Then Return String.Empty
+        Return text.Replace("\", "\\").Replace("{", "\{").Replace("}", "\}")
+    End Function
     Private Sub CopyAllButton_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles CopyAllButton.Click
         Dim strcopybadly As Boolean
         Dim HTMLLinkString As String, URlLinkString As String
@@ -619,7 +638,7 @@ skip:
                     strcopybadly = True
                 End If
                 CopyUrl(strvalue, strcopybadly, HTMLLinkString, URlLinkString)
-                HostForm.StatusLabel.Text = "Copied successfully"
+                If strcopybadly Then HostForm.StatusLabel.Text = "Copied successfully"
             Next
         Catch ex
         End Try
@@ -803,8 +822,8 @@ skip:
     Private Sub CopyButton_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles CopyButton.Click
         Try
             Dim RTFData As Windows.Forms.DataObject = New Windows.Forms.DataObject
-            ' The label text goes on the clipboard in both the RTF and plain-text slots.
-            RTFData.SetData(DataFormats.Rtf, LinkLabel.Text)
+            ' The label text goes on the clipboard as a minimal RTF document and as plain text.
+            RTFData.SetData(DataFormats.Rtf, "{\rtf1\ansi " & EscapeRtf(LinkLabel.Text) & "}")
             RTFData.SetData(DataFormats.Text, LinkLabel.Text)
             Windows.Forms.Clipboard.SetDataObject(RTFData, True)
             HostForm.StatusLabel.Text = "Copied Successfully"

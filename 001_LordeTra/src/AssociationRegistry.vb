@@ -1,3 +1,4 @@
+Imports System.Collections.Generic
 Imports System.IO
 Imports Microsoft.Win32
 
@@ -41,6 +42,7 @@ Public NotInheritable Class AssociationRegistry
 
             ' If GetValue or CStr throws, the Catch leaves strROOT at String.Empty.
             e = CStr(objRegistryKey.GetValue(strName))
+            objRegistryKey.Close()
             If (e Is Nothing) Then
                 e = String.Empty
             End If
@@ -65,6 +67,7 @@ Public NotInheritable Class AssociationRegistry
             ' can be lost without notice.
             Dim objRegistryKey As RegistryKey = Registry.CurrentUser.CreateSubKey(strKEY)
             objRegistryKey.SetValue(name, value)
+            objRegistryKey.Close()
         Catch objException As Exception
 
         End Try
@@ -94,6 +97,7 @@ Public NotInheritable Class AssociationRegistry
             End If
 
             e = CStr(objRegistryKey.GetValue(name))
+            objRegistryKey.Close()
             If (e Is Nothing) Then
                 e = String.Empty
             End If
@@ -119,6 +123,7 @@ Public NotInheritable Class AssociationRegistry
             ' written.
             Dim objRegistryKey As RegistryKey = Registry.CurrentUser.CreateSubKey(strKEY)
             objRegistryKey.SetValue(name, value)
+            objRegistryKey.Close()
         Catch objException As Exception
 
         End Try
@@ -135,6 +140,7 @@ Public NotInheritable Class AssociationRegistry
             Dim OpenWith As String = String.Empty
             If key IsNot Nothing Then
                 OpenWith = CStr(key.GetValue(String.Empty))
+                key.Close()
             End If
             ' VB compares Nothing equal to String.Empty, so a missing default value also skips the
             ' update.
@@ -182,6 +188,7 @@ Public NotInheritable Class AssociationRegistry
                 If (key.GetValueKind(String.Empty) = RegistryValueKind.[String] Or key.GetValueKind(String.Empty) = RegistryValueKind.ExpandString) Then
                     OpenWith = CStr(key.GetValue(String.Empty))
                 End If
+                key.Close()
 
                 If OpenWith = String.Empty Then
                     Return
@@ -205,8 +212,9 @@ Public NotInheritable Class AssociationRegistry
                 key2 = Registry.CurrentUser.OpenSubKey(keypath)
                 If key2 IsNot Nothing Then
                     Dim kl As String = CStr(key2.GetValue(StringTable.bwt(-1894255069)))
+                    key2.Close()
 
-                    If kl.Contains(ext) Then
+                    If kl IsNot Nothing AndAlso kl.Contains(ext) Then
                         openprog = StringTable.bwt(-1894272331)
                     End If
                 End If
@@ -231,10 +239,10 @@ Public NotInheritable Class AssociationRegistry
     Friend Shared Function ResolveProgramPath(ByVal exec As String) As String
         Dim pth As String = String.Empty
         Dim keypath As String
+        Dim key As RegistryKey = Nothing
         Try
             keypath = StringTable.bwt(-1894255082)
 
-            Dim key As RegistryKey
             key = Registry.ClassesRoot.OpenSubKey(keypath)
             If key Is Nothing Then
                 Return pth
@@ -282,6 +290,10 @@ Public NotInheritable Class AssociationRegistry
             End If
 
         Catch ero As Exception
+        Finally
+            If key IsNot Nothing Then
+                key.Close()
+            End If
         End Try
         ' An empty result means nothing was found, including a missing key or any exception.
         ' Callers test for String.Empty.
@@ -301,6 +313,7 @@ Public NotInheritable Class AssociationRegistry
 
             Dim DefaultClass As String
             DefaultClass = String.Empty
+            Dim loadedNames As New List(Of String)
             If key IsNot Nothing Then
                 Dim vls() As String
                 vls = key.GetValueNames()
@@ -313,12 +326,17 @@ Public NotInheritable Class AssociationRegistry
                             DefaultClass = CStr(key.GetValue(vls(i)))
                         Else
                             Dim ooo As String = CStr(key.GetValue(vls(i)))
+                            Dim cursorBefore As Integer = e.GetCursor()
                             LoadAppDescription(ooo, e)
+                            If e.GetCursor() > cursorBefore Then
+                                loadedNames.Add(vls(i).ToUpper())
+                            End If
 
                         End If
                     End If
 
                 Next
+                key.Close()
             End If
 
             ' A cursor above zero means at least one program was loaded. Otherwise
@@ -326,10 +344,14 @@ Public NotInheritable Class AssociationRegistry
             If e.GetCursor() > 0 Then
                 e.SelectRecord(0)
                 If DefaultClass <> String.Empty Then
-                    ' Asc of the upper-cased first letter minus 65 turns the default selector into
-                    ' a record index, so "A" selects 0 and "C" (67 - 65) selects 2.
-                    ' SelectRecord(0) just above keeps a selection when the selector is empty.
-                    e.SelectRecord(Asc(DefaultClass.Substring(0, 1).ToUpper) - 65)
+                    ' The upper-cased first letter of the default selector names the value whose
+                    ' program is chosen; its record index is the position at which it was loaded.
+                    ' SelectRecord(0) just above keeps a selection when the selector is empty or
+                    ' its program was not loaded.
+                    Dim defaultIndex As Integer = loadedNames.IndexOf(DefaultClass.Substring(0, 1).ToUpper)
+                    If defaultIndex > -1 Then
+                        e.SelectRecord(defaultIndex)
+                    End If
                 End If
 
                 ' Field 3 holds the executable path and field 2 its description, as set by
@@ -359,6 +381,7 @@ Public NotInheritable Class AssociationRegistry
 
             key = Registry.CurrentUser.OpenSubKey(keypath)
             Dim DefaultClass As String = String.Empty
+            Dim loadedNames As New List(Of String)
 
             If key IsNot Nothing Then
                 Dim vls() As String
@@ -371,12 +394,17 @@ Public NotInheritable Class AssociationRegistry
                         Else
 
                             Dim ooo As String = CStr(key.GetValue(vls(i)))
+                            Dim cursorBefore As Integer = e.GetCursor()
                             LoadAppDescription(ooo, e)
+                            If e.GetCursor() > cursorBefore Then
+                                loadedNames.Add(vls(i).ToUpper())
+                            End If
 
                         End If
                     End If
 
                 Next
+                key.Close()
             End If
             keypath = StringTable.bwt(-1894255036) & ext & StringTable.bwt(-1894254622)
             key = Registry.CurrentUser.OpenSubKey(keypath)
@@ -394,13 +422,17 @@ Public NotInheritable Class AssociationRegistry
 
                     End If
                 Next
+                key.Close()
             End If
 
             If e.GetCursor() > 0 Then
                 e.SelectRecord(0)
                 If DefaultClass <> String.Empty Then
-                    ' Same letter-to-index rule as in ReadDefaultProgram: "B" gives 66 - 65 = 1.
-                    e.SelectRecord(Asc(DefaultClass.Substring(0, 1).ToUpper) - 65)
+                    ' Same letter-to-record rule as in ReadDefaultProgram.
+                    Dim defaultIndex As Integer = loadedNames.IndexOf(DefaultClass.Substring(0, 1).ToUpper)
+                    If defaultIndex > -1 Then
+                        e.SelectRecord(defaultIndex)
+                    End If
                 End If
 
                 If e.GetRecordIndex() > -1 Then
@@ -440,6 +472,7 @@ Public NotInheritable Class AssociationRegistry
                 If (key.GetValueKind(String.Empty) = RegistryValueKind.[String] Or key.GetValueKind(String.Empty) = RegistryValueKind.ExpandString) Then
                     first = CStr(key.GetValue(String.Empty))
                 End If
+                key.Close()
                 If first <> String.Empty Then
                     Dim two As String = first
                     first = String.Empty
@@ -518,6 +551,7 @@ Public NotInheritable Class AssociationRegistry
                 If (key.GetValueKind(String.Empty) = RegistryValueKind.[String] Or key.GetValueKind(String.Empty) = RegistryValueKind.ExpandString) Then
                     first = CStr(key.GetValue(String.Empty))
                 End If
+                key.Close()
                 If first <> String.Empty Then
                     Dim two As String = first
                     first = String.Empty

@@ -81,18 +81,22 @@ Public Class BevelLine
         If GetOrientation() = Orientation2.Horizontal Then
 
             'create the 1 pixel lines
-            With e.Graphics
-                .DrawLine(New Pen(GetDarkColor()), 0, 0, Width, 0)
-                .DrawLine(New Pen(GetLightColor()), 0, 1, Width, 1)
-            End With
+            Using darkPen As New Pen(GetDarkColor()), lightPen As New Pen(GetLightColor())
+                With e.Graphics
+                    .DrawLine(darkPen, 0, 0, Width, 0)
+                    .DrawLine(lightPen, 0, 1, Width, 1)
+                End With
+            End Using
 
         Else
 
             'create the 1 pixel lines
-            With e.Graphics
-                .DrawLine(New Pen(GetDarkColor()), 0, 0, 0, Height)
-                .DrawLine(New Pen(GetLightColor()), 1, 0, 1, Height)
-            End With
+            Using darkPen As New Pen(GetDarkColor()), lightPen As New Pen(GetLightColor())
+                With e.Graphics
+                    .DrawLine(darkPen, 0, 0, 0, Height)
+                    .DrawLine(lightPen, 1, 0, 1, Height)
+                End With
+            End Using
 
         End If
     End Sub

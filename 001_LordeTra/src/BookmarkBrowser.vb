@@ -105,9 +105,8 @@ Public NotInheritable Class BookmarkBrowser
             If Me.lvwTopic.SelectedItems.Count = 0 And Me.lvwTopic.Items.Count > 0 Then
                 Me.lvwTopic.Items(0).Selected = True
             End If
-            ' SavedTopIndex must be a valid topic index. An out-of-range value throws, and the
-            ' catch skips the rest of the restore.
-            If Me.SavedTopIndex > -1 Then
+            ' SavedTopIndex is applied only when it is still inside the current topic list.
+            If Me.SavedTopIndex > -1 And Me.SavedTopIndex < Me.lvwTopic.Items.Count Then
                 Me.lvwTopic.TopItem = Me.lvwTopic.Items(Me.SavedTopIndex)
             End If
             Me.lvwTopic.Invalidate()
@@ -120,7 +119,7 @@ Public NotInheritable Class BookmarkBrowser
             If Me.TopItemIndex > -1 And Me.TopItemIndex < Me.lvw_bookmarks.Items.Count Then
                 Me.lvw_bookmarks.TopItem = Me.lvw_bookmarks.Items(Me.TopItemIndex)
             End If
-            If Me.SelectedItemIndex > -1 Then
+            If Me.SelectedItemIndex > -1 And Me.SelectedItemIndex < Me.lvw_bookmarks.Items.Count Then
                 Me.lvw_bookmarks.Items(Me.SelectedItemIndex).EnsureVisible()
             End If
             Me.lvw_bookmarks.Invalidate()
@@ -244,13 +243,16 @@ Public NotInheritable Class BookmarkBrowser
                             ' The suffix is measured in bold but drawn in the item font, which
                             ' leaves a little extra room at the right.
                             Dim siteSized As SizeF = e.Graphics.MeasureString(schedu, fontItem2)
+                            fontItem2.Dispose()
                             xtraSpace = CInt(xtraSpace + siteSized.Width)
 
-                            e.Graphics.DrawString(site, e.Item.Font, New SolidBrush(textBrush), bounds)
+                            Dim textSolid As New SolidBrush(textBrush)
+                            e.Graphics.DrawString(site, e.Item.Font, textSolid, bounds)
 
-                            e.Graphics.DrawString(schedu, e.Item.Font, New SolidBrush( _
-                                textBrush), New Point(Me.lvw_bookmarks.Columns(0).Width - xtraSpace, _
+                            e.Graphics.DrawString(schedu, e.Item.Font, textSolid, _
+                                New Point(Me.lvw_bookmarks.Columns(0).Width - xtraSpace, _
                                                         e.Item.Bounds.Y))
+                            textSolid.Dispose()
                         ElseIf ff.ResultTabs.SelectedIndex = 1 Then
                             If ff.Session2.HistoryView.Cursors.Find(site) Then
                                 site = ff.Session2.HistoryView.GetValue(2)
@@ -268,16 +270,19 @@ Public NotInheritable Class BookmarkBrowser
 
                             Dim fontItem2 As New Font(StringTable.GetString(-1894314774), e.Item.Font.Size, FontStyle.Bold)
                             Dim siteSized As SizeF = e.Graphics.MeasureString(schedu, fontItem2)
+                            fontItem2.Dispose()
                             xtraSpace = CInt(xtraSpace + siteSized.Width)
 
-                            e.Graphics.DrawString(site, e.Item.Font, New SolidBrush(textBrush), bounds)
+                            Dim textSolid As New SolidBrush(textBrush)
+                            e.Graphics.DrawString(site, e.Item.Font, textSolid, bounds)
 
-                            e.Graphics.DrawString(schedu, e.Item.Font, New SolidBrush( _
-                                textBrush), New Point(Me.lvw_bookmarks.Columns(0).Width - xtraSpace, _
+                            e.Graphics.DrawString(schedu, e.Item.Font, textSolid, _
+                                New Point(Me.lvw_bookmarks.Columns(0).Width - xtraSpace, _
                                                         e.Item.Bounds.Y))
+                            textSolid.Dispose()
                         End If
                     Else
-                        e.Graphics.DrawString("   ", e.Item.Font, New SolidBrush(textBrush), bounds)
+                        e.Graphics.DrawString("   ", e.Item.Font, Brushes.Black, bounds)
                     End If
                 End If
             End If
@@ -813,6 +818,8 @@ Public NotInheritable Class BookmarkBrowser
                                         Dim reader2 As New System.IO.StreamReader(response2.GetResponseStream)
 
                                         Dim stro As String = reader2.ReadToEnd
+                                        reader2.Close()
+                                        response2.Close()
                                         ' Closing the reader gives the connection back to the pool.
                                         reader2.Dispose()
 
@@ -1023,7 +1030,8 @@ Public NotInheritable Class BookmarkBrowser
                     topics = ff.Session2.HistoryTopics
                     browser = ff.RedirectBox
             End Select
-            ' Tests the topic record the cursor currently sits on, not the selected list item.
+            ' Tests the record of the selected topic list item.
+            topics.Cursors.Find(browser.lvwTopic.SelectedItems(0).Text)
             If topics.GetValue(0) = AppSettings.TopicFilter.AllTopics.ToString() Then
                 ff.Archive.ShowMessageCore(StringTable.GetString(-1894290485), StringTable.GetString(-1894290643), MessageBar.MessageButtons.OkOnly, -1, -1, True)
                 Exit Sub
@@ -1094,13 +1102,15 @@ Public NotInheritable Class BookmarkBrowser
                 Exit Sub
             End If
             Dim hasBookmarks As Boolean = False
-            ' Deletion is refused while any unmarked entry (field 8 empty) matches on field 0 and
-            ' has field 13 set.
+            ' Deletion is refused while any unmarked entry (field 8 empty) matches on field 9 and
+            ' is a titled ordinary entry (field 13 empty, field 2 set), not one of the topic's
+            ' marker or blank helper entries.
             For i As Integer = 0 To entries.GetCursor() - 1
                 entries.SelectRecord(i)
                 If entries.GetValue(8) = String.Empty Then
-                    If entries.GetValue(0) = site And Not entries.GetValue(13) = String.Empty Then
+                    If entries.GetValue(9) = site And entries.GetValue(13) = String.Empty And entries.GetValue(2) <> String.Empty Then
                         hasBookmarks = True
+                        Exit For
                     End If
                 End If
             Next
@@ -1509,8 +1519,8 @@ Public NotInheritable Class BookmarkBrowser
         Try
             ' Must be set before the re-select below. The selection handler opens the new tab when
             ' it sees this flag and then clears it, so it acts only once.
-            ff.CtrlPressed = True
             If Me.lvw_bookmarks.SelectedItems.Count > 0 Then
+                ff.CtrlPressed = True
                 Dim idx As Integer = Me.lvw_bookmarks.SelectedItems(0).Index
                 Me.lvw_bookmarks.SelectedItems(0).Selected = False
                 Me.lvw_bookmarks.Items(idx).Selected = True
@@ -1564,6 +1574,8 @@ Public NotInheritable Class BookmarkBrowser
                 If Not failed Then
                     Dim reader2 As New System.IO.StreamReader(response2.GetResponseStream)
                     Dim stro As String = reader2.ReadToEnd
+                    reader2.Close()
+                    response2.Close()
                     reader2.Dispose()
                     ff.BookmarkStore.ParseHtml(stro, False)
                     ff.AgentBox.SelectedRow = -1

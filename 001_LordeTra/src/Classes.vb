@@ -83,6 +83,7 @@ Public NotInheritable Class ClipScope
         Dim newRegion As Region = myRegion.Clone
         newRegion.Intersect(myPath)
         myGraph.Clip = newRegion
+        newRegion.Dispose()
     End Sub
     ''' <summary>
     ''' The parameter shadows the field, so Me.myRegion is the saved clip and bare myRegion below is
@@ -94,9 +95,11 @@ Public NotInheritable Class ClipScope
         Dim newRegion As Region = Me.myRegion.Clone
         newRegion.Intersect(myRegion)
         myGraph.Clip = newRegion
+        newRegion.Dispose()
     End Sub
     Public Sub Dispose() Implements IDisposable.Dispose
         myGraph.Clip = myRegion
+        myRegion.Dispose()
     End Sub
 End Class
 Public NotInheritable Class CustomToolStripRenderer

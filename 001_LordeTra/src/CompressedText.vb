@@ -174,6 +174,7 @@ Public NotInheritable Partial Class CompressedText
             ms = New MemoryStream()
             zip = New GZipStream(ms, CompressionMode.Compress)
             zip.Write(data, 0, data.Length)
+            zip.Close()
             Dim packed As Byte()
             If mPassword.Length > 0 Then
                 packed = Encrypt(ms.ToArray())
@@ -213,7 +214,7 @@ Public NotInheritable Partial Class CompressedText
             ms = New MemoryStream(data)
             zip = New GZipStream(ms, CompressionMode.Decompress)
             sizeBytes = New Byte(3) {}
-            ms.Position = ms.Length - 5L
+            ms.Position = ms.Length - 4L
             ms.Read(sizeBytes, 0, 4)
             size = BitConverter.ToInt32(sizeBytes, 0)
             ms.Position = 0L
@@ -226,7 +227,7 @@ Public NotInheritable Partial Class CompressedText
             ms = Nothing
             Return
         Catch ex As Exception
-            Return
+            Throw
         Finally
             mPlainText = result
         End Try
@@ -275,7 +276,7 @@ Public NotInheritable Partial Class CompressedText
             ms.Dispose()
             cs = Nothing
             ms = Nothing
-            result = New Byte(count) {}
+            result = New Byte(count - 1) {}
             Array.Copy(buffer, result, count)
         Catch ex As Exception
             result = Nothing

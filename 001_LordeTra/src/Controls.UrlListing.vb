@@ -80,6 +80,7 @@ Friend NotInheritable Class StatusOverlay
                 Dim Y As Single = 3
                 Try
                     Dim strOutPut As String = AppSettings.ResourceText48
+                    fntBase.Dispose()
                     fntBase = New Font("Tahoma", 8, FontStyle.Bold)
                     SF = e.Graphics.MeasureString(strOutPut, fntBase)
                     X = 20
@@ -132,13 +133,14 @@ Friend NotInheritable Class StatusOverlay
     Friend Sub ResetOverlay()
         Try
 
+            ' Clears a cancel left over from the previous run, before ShowMe pumps messages, so a
+            ' cancel clicked while the overlay shows is kept.
+            _isCancelled = False
             SetControlDimensions()
             ShowMe()
 
             theMainWindow.Scheduler.StatusLabel.Text = gstrReady
             theMainWindow.Scheduler.FileLabel.Text = String.Empty
-            ' Clears a cancel left over from the previous run.
-            _isCancelled = False
 
             Me.Refresh()
 

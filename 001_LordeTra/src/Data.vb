@@ -323,8 +323,8 @@ Public NotInheritable Class RowEditor
             End If
 
             ' Both sides are evaluated because Or does not short-circuit. The position must be
-            ' from 0 to GetCursor().
-            If _document.RecordIndex < 0 Or _document.RecordIndex > _document.GetCursor() Then
+            ' from 0 to GetCursor() - 1.
+            If _document.RecordIndex < 0 Or _document.RecordIndex >= _document.GetCursor() Then
                 ' This error should NEVER occur.
                 Throw New InvalidOperationException("Insert Record: " & "Invalid position in LINKs list. " & "Close the program and re-open the program and " & "try the operation again. If this error occurs again, report " & "it by e-mail " & "specifying ALL steps needed to reproduce the error.")
             End If
@@ -380,6 +380,11 @@ Public NotInheritable Class RowEditor
             _document.Records.RemoveAt(_document.Records.Count - 1)
             _document.Modified2.RemoveAt(_document.Modified2.Count - 1)
             _document.Cursor = _document.Records.Count
+            ' RecordIndex is moved back only when it pointed at the removed record.
+            If _document.RecordIndex >= _document.Records.Count Then
+                _document.RecordIndex = _document.Records.Count - 1
+                If _document.RecordIndex > -1 Then _document.Values = CType(_document.Records(_document.RecordIndex), ObjectList)
+            End If
             _document.Storage.IsDirty = False
             _document.Cursors.IsIndexCountCurrent = True
             '
@@ -654,7 +659,9 @@ Public NotInheritable Class RowEditor
     Public Sub ResetRows(ByVal resetBuffers As Boolean)
         Try
             _document.Records = New ObjectList
+            _document.Modified2 = New ObjectList
             _document.Cursor = 0
+            _document.RecordIndex = -1
             ' ResetBuffer is called only when there is an active buffer, and resetBuffers is
             ' passed on unchanged.
             If _document.Buffers.GetActiveBuffer() IsNot Nothing Then
@@ -678,8 +685,10 @@ Public NotInheritable Class RowEditor
     Public Sub ClearRows()
         Try
             _document.Records = New ObjectList
-            ' A Cursor of 0 matches the new empty list.
+            _document.Modified2 = New ObjectList
+            ' A Cursor of 0 and no current record match the new empty list.
             _document.Cursor = 0
+            _document.RecordIndex = -1
         Catch ex As Exception
 
             If Not _document.ErrorHandler.ReportErrors Then
@@ -785,7 +794,7 @@ Public NotInheritable Class FileExporter
                     header &= TextFormatHelper.PlaceholderCharB
                     If _document.FileInfo.GetSchemaKind() = Table.SchemaKind.Compressed Then
                         headerEncoding = New UTF8Encoding
-                        writer.Write(headerEncoding.GetBytes(header))
+                        writer.Write(header)
                     End If
                     For rowIndex = 0 To _document.Records.Count - 1
                         row = CType(_document.Records(rowIndex), ObjectList)
@@ -800,6 +809,16 @@ Public NotInheritable Class FileExporter
                     writer = Nothing
                     Exit Function
                 Catch innerEx As Exception
+                    Try
+                        If writer IsNot Nothing Then
+                            writer.Close()
+                        ElseIf compressor IsNot Nothing Then
+                            compressor.Close()
+                        End If
+                    Catch
+                    Finally
+                        If fileStream IsNot Nothing Then fileStream.Close()
+                    End Try
                     ' When ReportErrors is False, the exception is stored and thrown again with
                     ' its message only. The outer Catch then shows it.
                     If Not _document.ErrorHandler.ReportErrors Then
@@ -814,6 +833,7 @@ Public NotInheritable Class FileExporter
             SaveCompressed = False
             Throw New InvalidOperationException(StringTable.GetString(-1894282352))
         Catch ex As Exception
+            SaveCompressed = False
             ErrorLogger.ShowErrorMessage(ex, String.Empty)
         End Try
     End Function

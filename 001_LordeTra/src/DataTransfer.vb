@@ -155,6 +155,11 @@ Friend NotInheritable Class DataTransfer
 
 		Try
 
+			If Not Me.CompressedWriter Is Nothing Then
+				Me.CompressedWriter.Dispose()
+				Me.CompressedWriter = Nothing
+			End If
+
 			If Not Me.DataFile Is Nothing Then
 				Me.DataFile.Dispose()
 				Me.DataFile = Nothing
@@ -188,11 +193,6 @@ Friend NotInheritable Class DataTransfer
 			If Not Me.CompressedReader Is Nothing Then
 				Me.CompressedReader.Dispose()
 				Me.CompressedReader = Nothing
-			End If
-
-			If Not Me.CompressedWriter Is Nothing Then
-				Me.CompressedWriter.Dispose()
-				Me.CompressedWriter = Nothing
 			End If
 
 			GC.SuppressFinalize(Me)
@@ -311,7 +311,7 @@ Friend NotInheritable Class DataTransfer
 
 			Select Case Me.Job.FileInfo.GetKind()
 				Case Table.SchemaKind.Csv, Table.SchemaKind.Delimited, Table.SchemaKind.Lines
-					If Not Me.Job.FileInfo.IsReadable() Then Return mResult
+					If Not Me.Job.FileInfo.IsReadable() Then Return -1
 					If Me.Job.FileInfo.IsReadable() Then
 						mResult = Me.ReadSourceFile()
 					Else
@@ -319,15 +319,18 @@ Friend NotInheritable Class DataTransfer
 					End If
 				Case Else
 					Me.Job.Transaction.LoadItemsFromOwner()
-					If Not Me.ExecuteValueQueries() Then
-						Return -1
-					End If
-					If Me.Job.FileInfo.GetKind() = Table.SchemaKind.OleDb Then
-						mResult = Me.NoOperation()
-					Else
-						mResult = Me.ReadRowsFromSource()
-					End If
-					Me.Job.Transaction.SaveItemsToOwner()
+					Try
+						If Not Me.ExecuteValueQueries() Then
+							Return -1
+						End If
+						If Me.Job.FileInfo.GetKind() = Table.SchemaKind.OleDb Then
+							mResult = Me.NoOperation()
+						Else
+							mResult = Me.ReadRowsFromSource()
+						End If
+					Finally
+						Me.Job.Transaction.SaveItemsToOwner()
+					End Try
 			End Select
 
 			If Me.Job.Parent IsNot Nothing Then
@@ -370,11 +373,14 @@ Friend NotInheritable Class DataTransfer
 					mResult = Me.WriteTextFile()
 				Case Table.SchemaKind.SqlServer, Table.SchemaKind.Access
 					Me.Job.Transaction.LoadItemsFromOwner()
-					If Not Me.ExecuteValueQueries() Then
-						Return -1
-					End If
-					mResult = Me.WriteToDatabase(AppendChunk)
-					Me.Job.Transaction.SaveItemsToOwner()
+					Try
+						If Not Me.ExecuteValueQueries() Then
+							Return -1
+						End If
+						mResult = Me.WriteToDatabase(AppendChunk)
+					Finally
+						Me.Job.Transaction.SaveItemsToOwner()
+					End Try
 				Case Else
 					mResult = Me.WriteToDatabase(False)
 			End Select
@@ -474,6 +480,8 @@ Friend NotInheritable Class DataTransfer
 			Me.Connection.Close()
 
 		Catch ex As Exception
+			' The probe's connection is closed on every failure, whichever step threw.
+			If Me.Connection IsNot Nothing Then Me.Connection.Close()
 			If Not Me.Job.ErrorHandler.DebugMode Then
 				Me.Job.ErrorHandler.HandleException(ex)
 				Throw New InvalidOperationException(ex.Message)
@@ -656,6 +664,8 @@ Friend NotInheritable Class DataTransfer
 
 								If Me.Job.FileInfo.Control.IsCancelled() Then
 									Me.Job.FileInfo.Control.SetCancelled(False)
+									mReader.Close()
+									Me.Connection.Close()
 									Return -1
 								End If
 							End If
@@ -670,6 +680,8 @@ Friend NotInheritable Class DataTransfer
 								Throw New InvalidOperationException(ex.Message)
 							Else
 								ErrorLogger.ShowDebugMessage(ex, String.Empty)
+								mReader.Close()
+								Me.Connection.Close()
 								Return -1
 							End If
 						End Try
@@ -680,7 +692,7 @@ Friend NotInheritable Class DataTransfer
 							Me.UpdateProgress(mRecordCount, mTotalRows, False)
 						End If
 
-						If Me.Job.FileInfo.Control.GetRecordLimit() > 0 And mRecordCount > Me.Job.FileInfo.Control.GetRecordLimit() Then
+						If Me.Job.FileInfo.Control.GetRecordLimit() > 0 And mRecordCount + 1 >= Me.Job.FileInfo.Control.GetRecordLimit() Then
 							Exit While
 						End If
 
@@ -806,6 +818,7 @@ Friend NotInheritable Class DataTransfer
 					Try
 						Me.DataFile = New FileStream(Me.Job.FileInfo.GetFolder() & StringTable.GetString(-1894306900) & Me.Job.FileInfo.GetFileName(), FileMode.OpenOrCreate, FileAccess.Read, FileShare.Read)
 					Catch ex As Exception
+						Throw
 					End Try
 					Me.CompressionStream = New System.IO.Compression.GZipStream(Me.DataFile, System.IO.Compression.CompressionMode.Decompress)
 					Me.CompressedReader = New StreamReader(Me.CompressionStream)
@@ -821,14 +834,22 @@ Friend NotInheritable Class DataTransfer
 			mLineCount = 0
 			If Me.Job.Journal.GetForm() IsNot Nothing AndAlso Me.Job.Journal.GetProgressBar() IsNot Nothing Then
 				If Me.Job.FileInfo.IsCompressed() Then
-					While Me.CompressedReader.Peek() >= 0
-						mLineCount = mLineCount + 1
-					End While
+					If Not Me.ReuseStreams Or Not Me.Job.IsDirty Then
+						While Me.CompressedReader.Peek() >= 0
+							If Me.CompressedReader.Read() = TextFormatHelper.PlaceholderCodeB Then mLineCount = mLineCount + 1
+						End While
+						Me.CompressedReader.Dispose()
+						Me.DataFile = New FileStream(Me.Job.FileInfo.GetFolder() & StringTable.GetString(-1894306900) & Me.Job.FileInfo.GetFileName(), FileMode.OpenOrCreate, FileAccess.Read, FileShare.Read)
+						Me.CompressionStream = New System.IO.Compression.GZipStream(Me.DataFile, System.IO.Compression.CompressionMode.Decompress)
+						Me.CompressedReader = New StreamReader(Me.CompressionStream)
+					End If
 					Me.CompressedReader.DiscardBufferedData()
 				Else
 					While Me.SourceReader.Peek() >= 0
-						mLineCount = mLineCount + 1
+						If Me.SourceReader.Read() = TextFormatHelper.PlaceholderCodeB Then mLineCount = mLineCount + 1
 					End While
+					Me.SourceReader.Dispose()
+					Me.SourceReader = New StreamReader(Me.Job.FileInfo.GetFolder() & StringTable.GetString(-1894306900) & Me.Job.FileInfo.GetFileName())
 					Me.SourceReader.DiscardBufferedData()
 				End If
 				Me.Job.Journal.GetProgressBar().Minimum = 0
@@ -1111,7 +1132,7 @@ Friend NotInheritable Class DataTransfer
 										Return -1
 									End If
 
-									If Me.Job.Journal.GetForm() IsNot Nothing AndAlso Me.Job.Journal.GetProgressBar() Is Nothing AndAlso mProgressStep > 0 AndAlso mRecordCount Mod mProgressStep = 0 AndAlso Me.Job.Journal.GetProgressBar().Value + mProgressStep < Me.Job.Journal.GetProgressBar().Maximum Then
+									If Me.Job.Journal.GetForm() IsNot Nothing AndAlso Me.Job.Journal.GetProgressBar() IsNot Nothing AndAlso mProgressStep > 0 AndAlso mRecordCount Mod mProgressStep = 0 AndAlso Me.Job.Journal.GetProgressBar().Value + mProgressStep < Me.Job.Journal.GetProgressBar().Maximum Then
 										Me.Job.Journal.GetProgressBar().Value += mProgressStep
 										Application.DoEvents()
 									End If
@@ -1354,12 +1375,12 @@ Friend NotInheritable Class DataTransfer
 					End If
 				End If
 
-				If Me.Job.Journal.GetForm() IsNot Nothing AndAlso Me.Job.Journal.GetProgressBar() Is Nothing AndAlso mProgressStep > 0 AndAlso mRecordCount Mod mProgressStep = 0 AndAlso Me.Job.Journal.GetProgressBar().Value + mProgressStep < Me.Job.Journal.GetProgressBar().Maximum Then
+				If Me.Job.Journal.GetForm() IsNot Nothing AndAlso Me.Job.Journal.GetProgressBar() IsNot Nothing AndAlso mProgressStep > 0 AndAlso mRecordCount Mod mProgressStep = 0 AndAlso Me.Job.Journal.GetProgressBar().Value + mProgressStep < Me.Job.Journal.GetProgressBar().Maximum Then
 					Me.Job.Journal.GetProgressBar().Value += mProgressStep
 					Application.DoEvents()
 				End If
 
-				If Me.Job.FileInfo.Control.GetRecordLimit() > 0 And mRecordCount > Me.Job.FileInfo.Control.GetRecordLimit() Then
+				If Me.Job.FileInfo.Control.GetRecordLimit() > 0 And mRecordCount >= Me.Job.FileInfo.Control.GetRecordLimit() Then
 					Exit Do
 				End If
 
@@ -1693,7 +1714,7 @@ Friend NotInheritable Class DataTransfer
 						Case Table.FieldType.Boolean_
 							If Not Reader.IsDBNull(mField) Then
 								If Me.Job.Schema.Columns.Formats(mField) <> String.Empty Then
-									mValue = Reader.GetBoolean(mField).ToString(CType(Me.Job.Schema.Columns.Formats(mField), IFormatProvider))
+									mValue = Format(Reader.GetBoolean(mField), CStr(Me.Job.Schema.Columns.Formats(mField)))
 								Else
 									mValue = CStr(Reader.GetBoolean(mField))
 								End If
@@ -1967,7 +1988,7 @@ Friend NotInheritable Class DataTransfer
 					mRow = CType(Me.Job.Records(mRecord), ObjectList)
 
 					Try
-						If Me.Job.Journal.GetForm() IsNot Nothing AndAlso Me.Job.Journal.GetProgressBar() IsNot Nothing AndAlso (mRecord Mod mProgressStep = 0 And Me.Job.Journal.GetProgressBar().Maximum < mRecord) Then
+						If Me.Job.Journal.GetForm() IsNot Nothing AndAlso Me.Job.Journal.GetProgressBar() IsNot Nothing AndAlso (mRecord Mod mProgressStep = 0 AndAlso Me.Job.Journal.GetProgressBar().Value + mProgressStep < Me.Job.Journal.GetProgressBar().Maximum) Then
 							Me.Job.Journal.GetProgressBar().Value += mProgressStep
 						End If
 
@@ -2341,7 +2362,7 @@ Friend NotInheritable Class DataTransfer
 								Case Table.FieldType.TimeOnly
 									If Me.Job.Values(mIndex) = String.Empty Then
 										If mNullPolicy = Table.NullPolicy.NoNullsAllowed Then
-											mValues &= CStr(Defaults.DefaultDate)
+											mValues &= TextFormatHelper.QuoteAndEscape(CStr(Defaults.DefaultDate))
 										Else
 											mValues &= StringTable.GetString(-1894289230)
 										End If
@@ -2368,7 +2389,7 @@ Friend NotInheritable Class DataTransfer
 												mNumberText = StringTable.GetString(-1894297362)
 											End If
 										Else
-											mNumberText = mNumber.ToString(StringTable.GetString(-1894289241))
+											mNumberText = mNumber.ToString(StringTable.GetString(-1894289241), System.Globalization.CultureInfo.InvariantCulture)
 										End If
 									End If
 									mValues &= mNumberText
@@ -2520,7 +2541,7 @@ Friend NotInheritable Class DataTransfer
 								Case Table.FieldType.TimeOnly
 									If Me.Job.Values(mField) = String.Empty Then
 										If mNullPolicy = Table.NullPolicy.NoNullsAllowed Then
-											mValue = CStr(Defaults.DefaultDate)
+											mValue = TextFormatHelper.QuoteAndEscape(CStr(Defaults.DefaultDate))
 										Else
 											mValue = StringTable.GetString(-1894289230)
 										End If
@@ -2546,7 +2567,7 @@ Friend NotInheritable Class DataTransfer
 												mValue = StringTable.GetString(-1894297362)
 											End If
 										Else
-											mValue = mNumber.ToString(StringTable.GetString(-1894289241))
+											mValue = mNumber.ToString(StringTable.GetString(-1894289241), System.Globalization.CultureInfo.InvariantCulture)
 										End If
 									End If
 
@@ -2743,7 +2764,7 @@ Friend NotInheritable Class DataTransfer
 							End If
 						Case Table.FieldType.Numeric, Table.FieldType.SmallInt, Table.FieldType.Tiny
 							If mValue <> String.Empty Then
-								mValue = CInt(mValue).ToString(StringTable.GetString(-1894288622))
+								mValue = CLng(mValue).ToString(StringTable.GetString(-1894288622))
 							Else
 								mValue = StringTable.GetString(-1894297362)
 							End If
@@ -2785,7 +2806,7 @@ Friend NotInheritable Class DataTransfer
 					If mValue.Length > mWidth Then
 						mValue = mValue.Substring(0, mWidth)
 					End If
-					mKey = mValue
+					mKey &= mValue
 					For mPad = 0 To mWidth - mValue.Length - 1
 						mKey &= StringTable.GetString(-1894310039)
 					Next mPad
@@ -2892,7 +2913,7 @@ Friend NotInheritable Class DataTransfer
 				End If
 			Else
 				If Key.Length > mWidth Then
-					mKey = Key.Substring(0, mWidth)
+					Key = Key.Substring(0, mWidth)
 				End If
 				mKey &= Key
 				Try
@@ -3010,7 +3031,7 @@ Friend NotInheritable Class DataTransfer
 				End If
 			Else
 				If Key.Length > mWidth Then
-					mKey = Key.Substring(0, mWidth)
+					Key = Key.Substring(0, mWidth)
 				End If
 				mKey &= Key
 				mKey &= mPadding.Substring(0, mWidth - Key.Length)

@@ -222,6 +222,7 @@ Public NotInheritable Class DatabaseSource
             End If
 
         Catch ex As System.Exception
+            ErrorLogger.Log(ex, String.Empty)
         Finally
 
         End Try
@@ -594,6 +595,7 @@ Public NotInheritable Class DatabaseSource
     ''' </summary>
     Public Function TableExists() As Boolean
         Dim exists As Boolean
+        Dim openedConnection As OleDb.OleDbConnection = Nothing
 
 
         Try
@@ -630,6 +632,7 @@ Public NotInheritable Class DatabaseSource
 
                     Dim dbConnection As OleDb.OleDbConnection = _owner.Schema.Owner.Storage.Connection
                     dbConnection.Open()
+                    openedConnection = dbConnection
 
 
                     If _owner.Storage.IsJet Then
@@ -640,8 +643,8 @@ Public NotInheritable Class DatabaseSource
                         Dim databaseName As String = String.Empty
                         Dim startIndex As Integer = connectionString.ToUpper.IndexOf(StringTable.GetText(-1894286202))
 
-                        ' A match at index 0 is treated like no match and throws.
-                        If startIndex <= 0 Then
+                        ' A missing marker throws.
+                        If startIndex < 0 Then
                             Throw New InvalidOperationException(StringTable.GetText(-1894286089))
                         End If
 
@@ -709,6 +712,9 @@ Public NotInheritable Class DatabaseSource
                 ErrorLogger.Log(ex, String.Empty)
             End If
         Finally
+            If openedConnection IsNot Nothing Then
+                openedConnection.Close()
+            End If
         End Try
 
         Return exists

@@ -328,7 +328,9 @@ Partial Friend NotInheritable Class DirectoryListControl
                 Dim x As New Point(CInt(sinistro), DrawListViewItemEventArgs.Item.Bounds.Location.Y)
                 ' Text is drawn before the icon, so an ImageKey with no matching image still
                 ' leaves the text painted.
-                DrawListViewItemEventArgs.Graphics.DrawString(DrawListViewItemEventArgs.Item.Text, DrawListViewItemEventArgs.Item.Font, New System.Drawing.SolidBrush(DrawListViewItemEventArgs.Item.ForeColor), sinistro + 20.0F, DrawListViewItemEventArgs.Item.Bounds.Location.Y)
+                Using textBrush As New System.Drawing.SolidBrush(DrawListViewItemEventArgs.Item.ForeColor)
+                    DrawListViewItemEventArgs.Graphics.DrawString(DrawListViewItemEventArgs.Item.Text, DrawListViewItemEventArgs.Item.Font, textBrush, sinistro + 20.0F, DrawListViewItemEventArgs.Item.Bounds.Location.Y)
+                End Using
                 DrawListViewItemEventArgs.Graphics.DrawImage(DrawListViewItemEventArgs.Item.ImageList.Images.Item(DrawListViewItemEventArgs.Item.ImageKey), x)
             Catch ex As Exception
             End Try

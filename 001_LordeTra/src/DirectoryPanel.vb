@@ -655,6 +655,8 @@ Partial Friend NotInheritable Class DirectoryPanel
             _mainForm.StatusBox.Text = String.Empty
 
             HideHoverPreview()
+            Me.DirTimer.Enabled = False
+            _dragIndex = -1
             _mainForm.IsChecked = False
 
             Me.Cursor = Cursors.Arrow
@@ -687,6 +689,8 @@ Partial Friend NotInheritable Class DirectoryPanel
 
             ResetItemColors(DirListView)
             MyAccessors.GetForms().DragHintForm.Hide()
+            Me.DirTimer.Enabled = False
+            _dragIndex = -1
         Catch ex As Exception
 
         End Try
@@ -756,8 +760,8 @@ Partial Friend NotInheritable Class DirectoryPanel
     End Sub
 
     ''' <summary>
-    ''' Ends a drag hover. Disabled rows and the root row only get their colours reset, and the
-    ''' method returns before _highlightIndex is cleared. In either hover-click mode the row is
+    ''' Ends a drag hover. The marked row first gets its saved state back. Disabled rows and the
+    ''' root row then only get their colours reset. In either hover-click mode the row is
     ''' expanded when ExpandOnDrop is set.
     ''' </summary>
     Friend Sub HideHoverPreview()
@@ -765,6 +769,14 @@ Partial Friend NotInheritable Class DirectoryPanel
             If _mainForm.IsConnected Then Exit Sub
 
             MyAccessors.GetForms().DragHintForm.Hide()
+
+            If _highlightIndex > -1 Then
+                Me.DirListView.Items(_highlightIndex).SubItems(2).Text = CInt(_dragEffect)
+                _itemStates(DirListView.Items(_highlightIndex).Index) = _dragEffect
+                Me.DirListView.Invalidate( _
+                 Me.DirListView.Items(_highlightIndex).GetBounds(ItemBoundsPortion.Entire), False)
+                _highlightIndex = -1
+            End If
 
             If _hoverListItem Is Nothing Then Exit Sub
 
@@ -778,8 +790,6 @@ Partial Friend NotInheritable Class DirectoryPanel
                 If _mainForm.FilePanelState.ExpandOnDrop Then DragExpandHover()
                 ResetItemColors(Me.DirListView)
             End If
-
-            _highlightIndex = -1
 
         Catch ex As Exception
 
@@ -854,6 +864,11 @@ Partial Friend NotInheritable Class DirectoryPanel
                 Me.DirTimer.Enabled = True
             Else
                 Me.DirTimer.Enabled = False
+            End If
+
+            If Not e.Data.GetDataPresent("FileGroupDescriptor") Then
+                e.Effect = DragDropEffects.None
+                Exit Sub
             End If
 
             If Not _hoverListItem Is Nothing Then
@@ -966,7 +981,7 @@ Partial Friend NotInheritable Class DirectoryPanel
             End If
             _selectingFlag = False
         Catch ex As Exception
-
+            _selectingFlag = False
         End Try
     End Sub
 
@@ -1002,11 +1017,17 @@ Partial Friend NotInheritable Class DirectoryPanel
     Private Sub DirListView_DrawColumnHeader(ByVal sender As Object, ByVal e As DrawListViewColumnHeaderEventArgs) Handles DirListView.DrawColumnHeader
         Try
             If e.ColumnIndex = 0 Then
-                e.Graphics.DrawString(e.Header.Text, e.Font, New SolidBrush(e.ForeColor), e.Bounds.X + 8, e.Bounds.Y + 3)
-                e.Graphics.FillRectangle(New SolidBrush(e.BackColor), e.Bounds.X, 0, e.Bounds.Width - 1, e.Bounds.Height - 1)
+                Using foreBrush As New SolidBrush(e.ForeColor)
+                    e.Graphics.DrawString(e.Header.Text, e.Font, foreBrush, e.Bounds.X + 8, e.Bounds.Y + 3)
+                End Using
+                Using backBrush As New SolidBrush(e.BackColor)
+                    e.Graphics.FillRectangle(backBrush, e.Bounds.X, 0, e.Bounds.Width - 1, e.Bounds.Height - 1)
+                End Using
 
-                e.Graphics.DrawLine(New Pen(Color.LightGray), e.Bounds.X + 1, e.Bounds.Height - 2, _
-                 e.Bounds.X + e.Bounds.Width - 2, e.Bounds.Height - 2)
+                Using linePen As New Pen(Color.LightGray)
+                    e.Graphics.DrawLine(linePen, e.Bounds.X + 1, e.Bounds.Height - 2, _
+                     e.Bounds.X + e.Bounds.Width - 2, e.Bounds.Height - 2)
+                End Using
 
                 e.Graphics.DrawString(e.Header.Text, e.Font, Brushes.Black, e.Bounds.X + 8, _
                                       e.Bounds.Y + 3)

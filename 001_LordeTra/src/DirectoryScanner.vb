@@ -413,8 +413,8 @@ Friend NotInheritable Class DirectoryScanner
                     ElseIf i > j Then
 
                         ' The new key sorts after the old one, so old records are passed over
-                        ' until one sorts after the new key. The records passed over keep their
-                        ' column 4 tag.
+                        ' until one sorts at or after the new key. The records passed over keep
+                        ' their column 4 tag.
                         Do
 
                             Jx = Jx + 1
@@ -427,7 +427,11 @@ Friend NotInheritable Class DirectoryScanner
 
                             j = Me._main.Session2.FileTable.GetValue(1) & StringTable.Lookup(-1894306900) & Me._main.Session2.FileTable.GetValue(3)
 
-                        Loop Until j > i
+                        Loop Until j >= i
+
+                        ' An old record with the same key is compared on the next pass over
+                        ' this new record.
+                        If j = i Then compareIndex = compareIndex - 1
 
                     ElseIf i < j Then
 
@@ -509,6 +513,8 @@ Friend NotInheritable Class DirectoryScanner
             End If
 
         Catch inner As Exception
+
+            PrepareScan = False
 
         End Try
 
@@ -624,6 +630,8 @@ Friend NotInheritable Class DirectoryScanner
             Me._main.Session2.SaveState(False, StringTable.Lookup(-1894316815))
 
         Catch ex As Exception
+
+            RestoreResults = False
 
         End Try
 
@@ -913,6 +921,8 @@ Friend NotInheritable Class DirectoryScanner
 
         Catch inner As Exception
 
+            Return False
+
         Finally
             ' ScanFolders still holds the value of any Return False above, so ImportMode is reset
             ' only when the scan failed or was stopped.
@@ -1021,7 +1031,7 @@ Friend NotInheritable Class DirectoryScanner
 
                             rootList.Add(Me._includes.GetValue(0).ToUpper())
 
-                            drivePath = Me._main.Session2.TreeTable.GetValue(0).Substring(0, 1) & StringTable.Lookup(-1894313645)
+                            drivePath = Me._includes.GetValue(0).Substring(0, 1) & StringTable.Lookup(-1894313645)
 
                             Dim driveFolders As System.Collections.ObjectModel.ReadOnlyCollection(Of String)
 
@@ -1300,7 +1310,7 @@ Friend NotInheritable Class DirectoryScanner
 
                                     ' Only the top-level call moves the shared start index; nested
                                     ' calls leave it for the next sibling.
-                                    If countProgress = True Then
+                                    If countProgress = True And folderPath.ToUpper() = frValue.ToUpper() Then
                                         Me._includeIndex = xw
 
                                     End If

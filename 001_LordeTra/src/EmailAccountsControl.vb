@@ -168,7 +168,7 @@ Public NotInheritable Class EmailAccountsControl
 
             Dim bl_Index As Integer = -1
 
-            For i As Integer = 0 To mainForm.Session2.bba.cet() - 1
+            For i As Integer = mainForm.Session2.bba.cet() - 1 To 0 Step -1
                 mainForm.Session2.bba.cew(i)
                 ' Names are compared case-insensitively here, unlike the exact match in
                 ' ModifyButton_Click.

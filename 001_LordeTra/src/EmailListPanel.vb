@@ -70,15 +70,15 @@ Partial Public Class EmailListPanel
             ' mode. Any other click enters it and swaps the quick-navi button's image and text.
             If _isMultiSelect And lvw.SelectedItems.Count <= 1 Then
                _isMultiSelect = False
-               MainWindowHelper.ApplyButtonImage(frmMain.DepthLimit().mnu_EnableQuickNavi(), ImageResources.GetBitmapResource102(), AppSettings.ResourceText03)
-               MainWindowHelper.ApplyButtonImage(frmMain.DepthLimit().mnu_EnableQuickNavi(), ImageResources.GetBitmapResource102(), AppSettings.ResourceText03)
-               MainWindowHelper.ApplyButtonImage(frmMain.DepthLimit().mnu_EnableQuickNavi(), ImageResources.GetBitmapResource102(), AppSettings.ResourceText03)
+               MainWindowHelper.ApplyButtonImage(frmMain.ImageScannerValue().mnu_eMail_QuickNavi_Enabled(), ImageResources.GetBitmapResource102(), AppSettings.ResourceText03)
+               MainWindowHelper.ApplyButtonImage(frmMain.PageScannerValue().mnu_eMail_QuickNavi_Enabled(), ImageResources.GetBitmapResource102(), AppSettings.ResourceText03)
+               MainWindowHelper.ApplyButtonImage(frmMain.LinkScannerValue().mnu_eMail_QuickNavi_Enabled(), ImageResources.GetBitmapResource102(), AppSettings.ResourceText03)
             ElseIf EmailHoverItem.Checked Then
                ' we have to enable our option in exchange for selecting multiple mails
                _isMultiSelect = True
-               MainWindowHelper.ApplyButtonImage(frmMain.DepthLimit().mnu_EnableQuickNavi(), ImageResources.GetBitmapResource103(), AppSettings.ResourceText08)
-               MainWindowHelper.ApplyButtonImage(frmMain.DepthLimit().mnu_EnableQuickNavi(), ImageResources.GetBitmapResource103(), AppSettings.ResourceText08)
-               MainWindowHelper.ApplyButtonImage(frmMain.DepthLimit().mnu_EnableQuickNavi(), ImageResources.GetBitmapResource103(), AppSettings.ResourceText08)
+               MainWindowHelper.ApplyButtonImage(frmMain.ImageScannerValue().mnu_eMail_QuickNavi_Enabled(), ImageResources.GetBitmapResource103(), AppSettings.ResourceText08)
+               MainWindowHelper.ApplyButtonImage(frmMain.PageScannerValue().mnu_eMail_QuickNavi_Enabled(), ImageResources.GetBitmapResource103(), AppSettings.ResourceText08)
+               MainWindowHelper.ApplyButtonImage(frmMain.LinkScannerValue().mnu_eMail_QuickNavi_Enabled(), ImageResources.GetBitmapResource103(), AppSettings.ResourceText08)
             End If
          End If
 
@@ -330,7 +330,7 @@ Partial Public Class EmailListPanel
                   ' Outside edit mode the value is stored as an Integer. Non-numeric Text throws
                   ' here, which skips highlighting and opening.
                   _selectedIndexMap.Add(e.ItemIndex, CInt(e.Item.Text))
-               Catch ex As Exception : Exit Sub : End Try
+               Catch ex As Exception : bInSelect = False : Exit Sub : End Try
             End If
 
             Dim fRefresh As Boolean = True
@@ -403,13 +403,14 @@ Partial Public Class EmailListPanel
          ' ---------------------------------------------------------------------------------------------
          ' In case the selection disappeared, select the item again
          ' ---------------------------------------------------------------------------------------------
-         If frmMain.IsModified And e.Item.Selected Then
+         If frmMain.IsModified And e.IsSelected Then
             If lvw.SelectedItems.Count = 0 Then
                e.Item.Selected = True
             End If
          End If
 
       Catch ex As Exception
+         bInSelect = False
       End Try
    End Sub
 
@@ -573,9 +574,9 @@ Partial Public Class EmailListPanel
 
    Private Sub lvw_DoubleClick(ByVal sender As Object, ByVal e As System.EventArgs) Handles lvw.DoubleClick
       Try
-         ' Uses whatever record ReadBaseTable is positioned on. The draw and selection handlers
-         ' both move it, so it is not necessarily the clicked row.
-         If frmMain.Session2.DetailTable.Index.Seek(frmMain.Session2.ReadBaseTable.Field(0)) Then
+         ' ReadBaseTable is first positioned on the clicked row, since the draw and selection
+         ' handlers both move it.
+         If frmMain.Session2.ReadBaseTable.Index.Seek(lvw.SelectedItems(0).Text) AndAlso frmMain.Session2.DetailTable.Index.Seek(frmMain.Session2.ReadBaseTable.Field(0)) Then
             frmMain.WebCache.Clear()
             frmMain.ActiveView.BrowserControl().DocumentText = frmMain.Session2.DetailTable.Field(6)
             Application.DoEvents()
@@ -616,6 +617,7 @@ Partial Public Class EmailListPanel
       Try
          ' A wheel turn suppresses hover selection for the next accepted move.
          _isMultiSelect = True
+         moLastMouseWheelEvent = Now.Ticks
       Catch ex As Exception
       End Try
    End Sub

@@ -67,13 +67,11 @@ Public Class EmailToolbar
                 Dim ilSmall As ImageList = New ImageList
                 ilSmall.ImageSize = New Size(14, 14)
                 _mainForm.HeaderList.LVW_Mails.SmallImageList = ilSmall
-                ilSmall.Dispose()
             Else
                 ts_Email_Size.Image = ImageResources.GetBitmapResource184()
                 Dim ilSmall As ImageList = New ImageList
                 ilSmall.ImageSize = New Size(30, 30)
                 _mainForm.HeaderList.LVW_Mails.SmallImageList = ilSmall
-                ilSmall.Dispose()
             End If
         Catch ex As Exception
 

@@ -140,7 +140,8 @@ Public NotInheritable Class FieldTemplate
          End If
          If SavedIndex = -1 Then
             MessageDialog.ShowMessage(StringTable.bwt(-1894270790))
-            System.Diagnostics.Debugger.Break()
+            TryWriteSavedText = False
+            Exit Function
          End If
          WriteTextAt(text, SavedIndex)
          SavedIndex = -1
@@ -340,6 +341,11 @@ Public NotInheritable Class FieldTemplate
    ''' </summary>
    Public Function BuildTemplate(ByVal layout As String, ByVal fieldNames As String) As String
       Dim result = ""
+      Dim previousAlignments = Alignments
+      Dim previousWidths = Widths
+      Dim previousEnds = Ends
+      Dim previousTexts = Texts
+      Dim previousLength = templateLength
       Try
          If ownerTable.Schema.egd(StringTable.bwt(-1894270326), False) = False Then Return result
          If headerWritten Then Throw New System.InvalidOperationException(StringTable.bwt(-1894270235))
@@ -448,6 +454,11 @@ Public NotInheritable Class FieldTemplate
 
 
       Catch ex As Exception
+         Alignments = previousAlignments
+         Widths = previousWidths
+         Ends = previousEnds
+         Texts = previousTexts
+         templateLength = previousLength
          ErrorLogger.cvj(ex, "")
       End Try
       Return result

@@ -207,15 +207,15 @@ Friend NotInheritable Class FileOperationRunner
                                     Exit For
                                 End If
 
-                                If Not lFolderChanged Then
+                                If Not lFolderRenamed Then
                                     Exit For
                                 End If
 
-                                strNewFolderPath = mfrmMain.Session2.Folders.GetValue(0)
+                                strNewFolderPath = mfrmMain.Session2.Folders.GetValue(1)
                                 lstrNewParts = strNewFolderPath.Split("\"c)
                                 strLastPath = StringTable.Lookup(-1894255809) & strFolderPath
 
-                                If Not My.Computer.FileSystem.DirectoryExists(strFolderPath) Then
+                                If My.Computer.FileSystem.DirectoryExists(strFolderPath) Then
                                     My.Computer.FileSystem.RenameDirectory(strFolderPath, lstrNewParts(lstrNewParts.Length - 1))
                                     lstrOldParts = strFolderPath.Split("\"c)
                                     mfrmMain.Session2.Folders.SetValue(4, String.Empty)
@@ -319,8 +319,8 @@ Friend NotInheritable Class FileOperationRunner
                             End If
                         Next
 
-                        ' Field 2 takes field 3. When field 3 is empty, field 2 becomes empty.
-                        mfrmMain.Session2.Entries.SetValue(2, mfrmMain.Session2.Entries.GetValue(3))
+                        ' Field 2 takes field 3. When field 3 is empty, field 2 keeps its value.
+                        mfrmMain.Session2.Entries.SetValue(2, strTargetName)
                     Next
 
                 Catch ex As Exception
@@ -341,7 +341,8 @@ Friend NotInheritable Class FileOperationRunner
                 Exit Sub
 
             Catch ex As Exception
-                ' Exceptions outside the file loop exit silently, and no commit happens.
+                ' Exceptions outside the file loop show a message and exit, and no commit happens.
+                mfrmMain.Archive().ShowMessage(StringTable.Lookup(-1894255834), StringTable.Lookup(-1894255867) & ex.Message, MessageBar.MessageButtons.OKOnly, -1, -1)
                 Exit Sub
             Finally
                 lKeys = Nothing

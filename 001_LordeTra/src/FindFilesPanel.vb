@@ -57,8 +57,8 @@ Public NotInheritable Class FindFilesPanel
                     frmParent.ContextButtons.__n87dbe632586660dcf82e31bf().Enabled = False
                     frmParent.MainForm.__n5db3f68ba74381d0f776f4c8().Enabled = False
                     frmParent.MainForm.__n8d9ca3d877ef72684707ac8c().Enabled = False
-                    ' These controls are disabled before the filter runs, and this handler never
-                    ' re-enables them.
+                    ' These controls are disabled before the filter runs, and this handler
+                    ' re-enables them only when the filter throws.
                     frmParent.Browser.SetAllControls(False)
                     Dim swok As MainFormController = New MainFormController(frmParent)
                     swok.ApplyTextFilter()
@@ -66,6 +66,13 @@ Public NotInheritable Class FindFilesPanel
                 End If
             End If
         Catch exc As Exception
+            frmParent.Cursor = Cursors.Default
+            frmParent.ContextButtons.__n2b5dfd921fbd01e41de102be().Enabled = True
+            frmParent.ContextButtons.__n87dbe632586660dcf82e31bf().Enabled = True
+            frmParent.MainForm.__n5db3f68ba74381d0f776f4c8().Enabled = True
+            frmParent.MainForm.__n8d9ca3d877ef72684707ac8c().Enabled = True
+            frmParent.Browser.SetAllControls(True)
+            MessageBox.Show(exc.Message)
         Finally
             ' Runs even when ApplyTextFilter throws, so the flag cannot stay stuck at True.
             frmParent.PreviewForm.searching = False

@@ -118,12 +118,15 @@ Public NotInheritable Class FindPanel2
                     ' a 5-character search, the threshold is 100-1-5-1 = 93.
                     If intLastFindIndex > frm.ParseRichTextBox.Text.Length - 1 - txt_Find.Text.Length - 1 Then
                         intLastFindIndex = 0
-                        frm.ParseRichTextBox.SelectionStart = intLastFoundIndex
-                        frm.ParseRichTextBox.SelectionLength = intLastFoundIndexLen
-                        frm.ParseRichTextBox.SelectionColor = Drawing.Color.White
-                        frm.ParseRichTextBox.SelectionBackColor = AppSettings.ColorAccentDark
+                        If intLastFoundIndex > -1 Then
+                            frm.ParseRichTextBox.SelectionStart = intLastFoundIndex
+                            frm.ParseRichTextBox.SelectionLength = intLastFoundIndexLen
+                            frm.ParseRichTextBox.SelectionColor = Drawing.Color.White
+                            frm.ParseRichTextBox.SelectionBackColor = AppSettings.ColorAccentDark
+                        End If
                         intLastFoundIndex = -1
                         intLastFoundIndexLen = -1
+                        bolMovingPrev = True
                     End If
                     Dim bolMatch As Boolean = False
                     Dim strSearchText As String = frm.ParseRichTextBox.Text
@@ -145,7 +148,7 @@ Public NotInheritable Class FindPanel2
                             intStart += 1
                         End If
                     End If
-                    For intCount As Integer = intStart To strSearchText.Length - 1 - strFind.Length
+                    For intCount As Integer = intStart To strSearchText.Length - strFind.Length
                         If (strSearchText.Substring(intCount, strFind.Length).ToUpper = strFind.ToUpper) Then
                             ' Repaint the previous match in the found colours before moving the
                             ' highlight.
@@ -196,6 +199,8 @@ Public NotInheritable Class FindPanel2
             End If
             frm.Cursor = Cursors.Arrow
         Catch ex As Exception
+            bolAlreadyFiring = False
+            frm.Cursor = Cursors.Arrow
         End Try
     End Sub
     Private Sub cmd_Find_Cancel_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles cmd_Find_Cancel.Click
@@ -244,7 +249,7 @@ Public NotInheritable Class FindPanel2
                     ' current match. A match at 10, selected from 9, gives a scan from 7 down to
                     ' 0.
                     If frm.ParseRichTextBox.SelectionStart > 1 Then
-                        For intCount As Integer = frm.ParseRichTextBox.SelectionStart - 2 To 0 Step -1
+                        For intCount As Integer = Math.Min(frm.ParseRichTextBox.SelectionStart - 2, strSearchText.Length - strFind.Length) To 0 Step -1
                             If (strSearchText.Substring(intCount, strFind.Length).ToUpper = strFind.ToUpper) Then
                                 If intLastFoundIndex > -1 Then
                                     frm.ParseRichTextBox.SelectionStart = intLastFoundIndex
@@ -283,6 +288,8 @@ Public NotInheritable Class FindPanel2
             End If
             frm.Cursor = Cursors.Arrow
         Catch ex As Exception
+            bolAlreadyFiring = False
+            frm.Cursor = Cursors.Arrow
         End Try
     End Sub
 
@@ -295,8 +302,8 @@ Public NotInheritable Class FindPanel2
         Try
             intLastFindIndex = 0
             bolMovingPrev = False
-            cmd_Find_All.Enabled = True
-            cmd_Find_Find.Enabled = True
+            cmd_Find_All.Enabled = (txt_Find.Text <> String.Empty)
+            cmd_Find_Find.Enabled = (txt_Find.Text <> String.Empty)
             cmd_Find_Prev.Enabled = False
         Catch ex As Exception
         End Try
@@ -332,10 +339,10 @@ Public NotInheritable Class FindPanel2
                 ' counted.
                 For intCount As Integer = intLastFindIndex To strSearchText.Length - strFind.Length
                     If (strSearchText.Substring(intCount, strFind.Length).ToUpper = strFind.ToUpper) Then
-                        ' While tmpStart is still 0, the highlight begins at the match itself.
-                        ' After that it begins one character before the match, with length search
-                        ' length + 1.
-                        If tmpStart = 0 Then
+                        ' On the first match (bolMatch still False), the highlight begins at the
+                        ' match itself. After that it begins one character before the match, with
+                        ' length search length + 1.
+                        If Not bolMatch Then
                             tmpStart = intCount
                         Else
                             tmpStart = intCount - 1
@@ -344,9 +351,9 @@ Public NotInheritable Class FindPanel2
                         frm.ParseRichTextBox.SelectionLength = strFind.Length + 1
                         frm.ParseRichTextBox.SelectionBackColor = Drawing.Color.ForestGreen
                         frm.ParseRichTextBox.SelectionColor = Drawing.Color.White
-                        ' On the first match (intLastFindIndex still 0), the box scrolls to it and
+                        ' On the first match (bolMatch still False), the box scrolls to it and
                         ' it becomes the remembered highlight.
-                        If intLastFindIndex = 0 Then
+                        If Not bolMatch Then
                             intLastFindIndex = intCount - 1
                             frm.ParseRichTextBox.ScrollToCaret()
                             frm.TextGroupState.cmb_Lines.Text = CStr(frm.ParseRichTextBox.GetLineFromCharIndex(intLastFindIndex))
@@ -385,6 +392,7 @@ Public NotInheritable Class FindPanel2
             frm.Cursor = Cursors.Arrow
         Catch ex As Exception
             bolAlreadyFiring = False
+            frm.Cursor = Cursors.Arrow
         End Try
     End Sub
 

@@ -73,6 +73,7 @@ Friend NotInheritable Class FindPanel3
             End If
 
         Catch ex As System.Exception
+            System.Windows.Forms.MessageBox.Show(ex.Message)
         Finally
             Me.moFrmMain.Cursor = System.Windows.Forms.Cursors.Arrow
             Me._searchInProgress = False
@@ -81,15 +82,13 @@ Friend NotInheritable Class FindPanel3
     End Sub
 
     Protected Overrides Function ProcessTabKey(ByVal forward As Boolean) As Boolean
-        MyBase.ProcessTabKey(forward)
-
         Dim sSentence As String
         Dim asWords() As String
 
         If Me.moFrmMain.ucFindType.Visible = True And Me.moFrmMain.ucFindType.GetFindListView().Items.Count > 0 Then
             ' The placeholder row must not be inserted. This check relies on the exact text added
             ' when nothing matches.
-            If Me.moFrmMain.ucFindType.GetFindListView().Items(0).Text.StartsWith("No suggested matches") = False Then
+            If Me.moFrmMain.ucFindType.GetFindListView().Items(0).Text.StartsWith("No suggested matches") = False AndAlso Me.moFrmMain.ucFindType.GetFindListView().SelectedItems.Count > 0 Then
                 Dim sRawSuggestion As String = Me.moFrmMain.ucFindType.GetFindListView().SelectedItems(0).Text
                 asWords = sRawSuggestion.Split(" "c)
 
@@ -104,11 +103,13 @@ Friend NotInheritable Class FindPanel3
                 ' Tab moves focus away. This flag makes the Leave handler pull focus back and put
                 ' the caret at the end.
                 Me._completedSuggestion = True
+                MyBase.ProcessTabKey(forward)
 
                 Return False
             End If
         End If
 
+        MyBase.ProcessTabKey(forward)
         Return False
     End Function
 
@@ -149,7 +150,8 @@ Friend NotInheritable Class FindPanel3
                 End If
             End If
 
-        Catch
+        Catch ex As System.Exception
+            System.Windows.Forms.MessageBox.Show(ex.Message)
         Finally
             Me._searchInProgress = False
 
@@ -301,7 +303,9 @@ Friend NotInheritable Class FindPanel3
                     nPos = 0 Then
 
                     Dim asParts() As String = sTest.Split(" "c)
-                    Me.txt_Find_Text.Text = (Me.txt_Find_Text.Text.Substring(0, nPos) & ", " & asParts(0)).Trim() & ", "
+                    Dim sKept As String = ""
+                    If Me.txt_Find_Text.Text.Substring(nPos, 1) = "," Or Me.txt_Find_Text.Text.Substring(nPos, 1) = " " Then sKept = Me.txt_Find_Text.Text.Substring(0, nPos + 1)
+                    Me.txt_Find_Text.Text = (sKept & asParts(0)).Trim() & ", "
                     Exit For
                 End If
             Next

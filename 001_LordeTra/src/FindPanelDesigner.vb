@@ -45,7 +45,7 @@ Public NotInheritable Class FindPanelDesigner
         Get
             ' The control is always movable. A horizontal bevel resizes only left and right;
             ' otherwise only top and bottom.
-            Dim rules As SelectionRules = SelectionRules.Moveable
+            Dim rules As SelectionRules = SelectionRules.Visible Or SelectionRules.Moveable
 
             If Me.Control.Orientation = RightBevel.RightBevelOrientation.Horizontal Then
                 rules = rules Or SelectionRules.LeftSizeable Or SelectionRules.RightSizeable
@@ -140,9 +140,9 @@ Public NotInheritable Class FindPanelDesigner
             items.Add(New DesignerActionHeaderItem("Appearance"))
             ' These items refer to Color1, Color2 and Orientation by name, so renaming those
             ' properties needs these strings changed too.
-            items.Add(New DesignerActionPropertyItem("color1", "Color 1", "Appearance", "Sets the gradient's first color."))
-            items.Add(New DesignerActionPropertyItem("color2", "Color 2", "Appearance", "Sets the gradient's second color."))
-            items.Add(New DesignerActionPropertyItem("orientation", "Orientation", "Appearance", "Sets the gradient's orientation."))
+            items.Add(New DesignerActionPropertyItem("Color1", "Color 1", "Appearance", "Sets the gradient's first color."))
+            items.Add(New DesignerActionPropertyItem("Color2", "Color 2", "Appearance", "Sets the gradient's second color."))
+            items.Add(New DesignerActionPropertyItem("Orientation", "Orientation", "Appearance", "Sets the gradient's orientation."))
 
             ' The final True also lists Swap Colors as a designer verb in the control's context
             ' menu.

@@ -125,7 +125,7 @@ Friend NotInheritable Class ResultLoader
          Loop
 
       Catch ex As Exception
-
+         ErrorLogger.LogError(ex, String.Empty)
       End Try
 
    End Sub
@@ -133,7 +133,7 @@ Friend NotInheritable Class ResultLoader
 
    Public Sub ScanAllMatches(vintAbortID As Integer)
 
-      ' Any exception ends the scan silently, and rows added before it stay in Results.
+      ' Any exception ends the scan and is logged; rows added before it stay in Results.
       Try
          mfrm.ScanWorker.SetActive(False)
          mfrm.ProxyStore.HasPictures = False
@@ -182,7 +182,7 @@ Friend NotInheritable Class ResultLoader
          Loop
 
       Catch ex As Exception
-
+         ErrorLogger.LogError(ex, String.Empty)
       End Try
 
    End Sub

@@ -155,7 +155,7 @@ Friend NotInheritable Class HoverButtonControl
 
             ' The shift is drawn into the stored bitmap itself, so every enter and leave changes
             ' the image the button shows.
-            Dim g As Graphics = Graphics.FromImage(Me.BackGroundControl)
+            Using g As Graphics = Graphics.FromImage(Me.BackGroundControl)
             Dim bm As Bitmap = Me.BackGroundControl
 
             Dim rect As Rectangle = Rectangle.Round(bm.GetBounds(GraphicsUnit.Pixel))
@@ -193,6 +193,7 @@ Friend NotInheritable Class HoverButtonControl
                 ia = Nothing
 
             End Try
+            End Using
 
         Catch ex As Exception
 
@@ -206,7 +207,7 @@ Friend NotInheritable Class HoverButtonControl
 
         Try
 
-            Dim g As Graphics = Graphics.FromImage(Me.BackGroundControl)
+            Using g As Graphics = Graphics.FromImage(Me.BackGroundControl)
             Dim bm As Bitmap = Me.BackGroundControl
 
             Dim rect As Rectangle = New Rectangle(0, 0, bm.Width, bm.Height)
@@ -227,6 +228,7 @@ Friend NotInheritable Class HoverButtonControl
             cmd_UserControl.BackColor = Color.Transparent
 
             cmd_UserControl.Refresh()
+            End Using
 
         Catch ex As Exception
 

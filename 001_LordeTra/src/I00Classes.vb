@@ -182,6 +182,8 @@ Public NotInheritable Class RoundedPanel
             e.Graphics.DrawPath(p, bodyPath)
             p.Dispose()
             lgb.Dispose()
+            shadowPath.Dispose()
+            bodyPath.Dispose()
 
             If Me._backgroundImage IsNot Nothing Then
                 e.Graphics.DrawImageUnscaled(Me._backgroundImage, Me._imageOffset)
@@ -264,6 +266,7 @@ Public NotInheritable Class Pop3Client
         _useSsl = secureusingssl
         _user = username
         _password = password
+        Me.AddReportHandler(New ReportHandler(AddressOf SetErrorWithContext))
     End Sub
 
 #End Region
@@ -439,9 +442,13 @@ Public NotInheritable Class Pop3Client
 
         Try
             Me.LogTimestamped(StringTable.bwt(-1894356853), Me._port)
+            If Me._reader IsNot Nothing Then Me._reader.Close()
+            If Me._stream IsNot Nothing Then Me._stream.Close()
+            If Me._client IsNot Nothing Then Me._client.Close()
             Me._client = New TcpClient(Me._host, Me._port)
         Catch ex As Exception
             Me.SetError(StringTable.bwt(-1894356754) + Me._host + StringTable.bwt(-1894356782) + CStr(Me._port) + StringTable.bwt(-1894356800) + ex.ToString())
+            Return
         End Try
 
         If Me._useSsl Then
@@ -452,6 +459,7 @@ Public NotInheritable Class Pop3Client
                 Me._stream.ReadTimeout = Me._timeout
             Catch enc As Exception
                 Me.SetError(StringTable.bwt(-1894356987) + Me._host + StringTable.bwt(-1894356869) + enc.ToString())
+                Return
             End Try
 
             Try
@@ -459,6 +467,7 @@ Public NotInheritable Class Pop3Client
                 CType(Me._stream, SslStream).AuthenticateAsClient(Me._host)
             Catch enc As Exception
                 Me.SetError(StringTable.bwt(-1894356987) + Me._host + StringTable.bwt(-1894356583) + enc.ToString())
+                Return
             End Try
 
         Else
@@ -469,6 +478,7 @@ Public NotInheritable Class Pop3Client
                 Me._stream.ReadTimeout = Me._timeout
             Catch enc As Exception
                 Me.SetError(StringTable.bwt(-1894356987) + Me._host + StringTable.bwt(-1894356682) + enc.ToString())
+                Return
             End Try
         End If
 
@@ -481,22 +491,28 @@ Public NotInheritable Class Pop3Client
             Else
                 Me.SetError(StringTable.bwt(-1894356987) + Me._host + StringTable.bwt(-1894356305) + enc.ToString())
             End If
+            Return
         End Try
 
         ' Read server greeting
         Dim response = String.Empty
         If (Not Me.ReadStatusLine(response)) Then
             Me.SetError(StringTable.bwt(-1894356987) + Me._host + StringTable.bwt(-1894356250) + response)
+            Return
         End If
 
         Me.SetState(ConnectionState2.Authorization)
         ' Login with username and password
         If (Not Me.SendCommand(StringTable.bwt(-1894356429) + Me._user, response)) Then
             Me.SetError(StringTable.bwt(-1894356987) + Me._host + StringTable.bwt(-1894356441) + Me._user + StringTable.bwt(-1894356474) + response)
+            Me.SetState(ConnectionState2.Disconnected)
+            Return
         End If
 
         If (Not Me.SendCommand(StringTable.bwt(-1894356365) + Me._password, response)) Then
             Me.SetError(StringTable.bwt(-1894356987) + Me._host + StringTable.bwt(-1894356377) + "********" + StringTable.bwt(-1894356410) + Me._user + StringTable.bwt(-1894356474) + response)
+            Me.SetState(ConnectionState2.Disconnected)
+            Return
         End If
 
         Me.SetState(ConnectionState2.Connected)
@@ -518,6 +534,10 @@ Public NotInheritable Class Pop3Client
                     p.Invoke(StringTable.bwt(-1894356045), String.Empty, StringTable.bwt(-1894356062))
                 End If
             End If
+            ' A Connect that failed part way leaves its client open in this state; release it.
+            If Me._reader IsNot Nothing Then Me._reader.Close()
+            If Me._stream IsNot Nothing Then Me._stream.Close()
+            If Me._client IsNot Nothing Then Me._client.Close()
             Return
         End If
 
@@ -546,6 +566,9 @@ Public NotInheritable Class Pop3Client
             End If
             If Me._reader IsNot Nothing Then
                 Me._reader.Close()
+            End If
+            If Me._client IsNot Nothing Then
+                Me._client.Close()
             End If
         End Try
 
@@ -815,8 +838,9 @@ Public NotInheritable Class Pop3Client
 
         If (Me.SendCommand(StringTable.bwt(-1894357359), response)) Then
             Dim parts = response.Split(" "c)
-            If parts.Length < 2 Then
+            If parts.Length < 3 Then
                 Me.SetError(StringTable.bwt(-1894356987) + Me._host + StringTable.bwt(-1894357366) + response)
+                Return False
             End If
 
             sent = Integer.Parse(parts(1))
@@ -881,7 +905,7 @@ Public NotInheritable Class Pop3Client
                     Throw
                 End If
             End Try
-            If (response Is Nothing) AndAlso reenabled Then Me.SetError(StringTable.bwt(-1894356987) + Me._host + StringTable.bwt(-1894357432))
+            If (response Is Nothing) Then Me.SetError(StringTable.bwt(-1894356987) + Me._host + StringTable.bwt(-1894357432))
 
             Me.LogTimestamped(StringTable.bwt(-1894357095), response)
             resultCode = If((response.Length > 0) AndAlso (response(0) = "+"c), 1, 0)
@@ -930,6 +954,7 @@ Public NotInheritable Class Pop3Client
 
         If (response Is Nothing) Then
             Me.SetError(StringTable.bwt(-1894356987) + Me._host + StringTable.bwt(-1894357242))
+            Return False
         End If
 
         Me.LogTimestamped(StringTable.bwt(-1894357095), response)
@@ -942,6 +967,7 @@ Public NotInheritable Class Pop3Client
 
         If (response Is Nothing) Then
             Me.SetError(StringTable.bwt(-1894356987) + Me._host + StringTable.bwt(-1894357162))
+            Return False
         End If
 
         If (Me._isCapturing) Then

@@ -9,6 +9,8 @@ Friend NotInheritable Class KeyDownHandler
         End Try
     End Sub
     Friend Sub HandleKeyDown(toworkwith As Object, e As KeyEventArgs)
+        Dim keysubmit = False
+        Dim updating = False
         Try
             If mainForm.IsConnected Then Return
             If mainForm.LastKeyEvent IsNot Nothing AndAlso mainForm.LastKeyEvent.KeyCode = e.KeyCode Then Return
@@ -16,10 +18,10 @@ Friend NotInheritable Class KeyDownHandler
             Dim sti As SelectionActions = New SelectionActions(mainForm)
             Dim activeoption As ViewMode = ViewMode.newterms
             If e.Control Or e.Shift Then activeoption = ViewMode.addtoexcluded
-            Dim keysubmit = False
             mainForm.Cursor = Cursors.WaitCursor
             If e.KeyCode = Keys.Delete And (e.Shift Or e.Control) Then
                 mainForm.Browser.BeginUpdate()
+                updating = True
                 sti.RunAction(CStr(1), activeoption)
                 mainForm.Browser.EndUpdate()
                 keysubmit = True
@@ -30,6 +32,7 @@ Friend NotInheritable Class KeyDownHandler
             If e.KeyCode = Keys.A And (e.Shift Or e.Control) Then
                 mainForm.Cursor = Cursors.WaitCursor
                 mainForm.Browser.BeginUpdate()
+                updating = True
                 mainForm.ProxyStore.SelectAll()
                 mainForm.Browser.EndUpdate()
                 keysubmit = True
@@ -40,6 +43,7 @@ Friend NotInheritable Class KeyDownHandler
             If e.KeyCode = Keys.D And (e.Shift Or e.Control) Then
                 mainForm.Cursor = Cursors.WaitCursor
                 mainForm.Browser.BeginUpdate()
+                updating = True
                 sti.RunAction(CStr(0), activeoption)
                 mainForm.Browser.EndUpdate()
                 keysubmit = True
@@ -50,6 +54,7 @@ Friend NotInheritable Class KeyDownHandler
             If e.KeyCode = Keys.S And (e.Shift Or e.Control) Then
                 mainForm.Cursor = Cursors.WaitCursor
                 mainForm.Browser.BeginUpdate()
+                updating = True
                 mainForm.FilePanelState.SaveItems(Nothing, Nothing)
                 mainForm.Browser.EndUpdate()
                 keysubmit = True
@@ -60,6 +65,7 @@ Friend NotInheritable Class KeyDownHandler
             If e.KeyCode = Keys.C And (e.Control) Then
                 mainForm.Cursor = Cursors.WaitCursor
                 mainForm.Browser.BeginUpdate()
+                updating = True
                 mainForm.FilePanelState.CopyItems(Nothing, Nothing)
                 mainForm.Browser.EndUpdate()
                 keysubmit = True
@@ -70,6 +76,7 @@ Friend NotInheritable Class KeyDownHandler
             If e.KeyCode = Keys.X And (e.Control) Then
                 mainForm.Cursor = Cursors.WaitCursor
                 mainForm.Browser.BeginUpdate()
+                updating = True
                 mainForm.FilePanelState.CutItems(Nothing, Nothing)
                 mainForm.Browser.EndUpdate()
                 keysubmit = True
@@ -80,6 +87,7 @@ Friend NotInheritable Class KeyDownHandler
             If e.KeyCode = Keys.V And (e.Control) Then
                 mainForm.Cursor = Cursors.WaitCursor
                 mainForm.Browser.BeginUpdate()
+                updating = True
                 mainForm.FilePanelState.PasteItems(Nothing, Nothing)
                 mainForm.Browser.EndUpdate()
                 keysubmit = True
@@ -87,14 +95,15 @@ Friend NotInheritable Class KeyDownHandler
                 Return
             End If
 
+            mainForm.Cursor = Cursors.Arrow
+        Catch er As Exception
+            If updating Then mainForm.Browser.EndUpdate()
+            mainForm.Cursor = Cursors.Arrow
+        Finally
             If keysubmit Then
                 mainForm.IsModified = False
                 mainForm.IsEnabled = False
             End If
-
-            mainForm.Cursor = Cursors.Arrow
-        Catch er As Exception
-            mainForm.Cursor = Cursors.Arrow
         End Try
     End Sub
 

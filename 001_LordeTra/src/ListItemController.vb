@@ -88,6 +88,7 @@ Friend NotInheritable Class ListItemController
             ' With no selected row, only the cursor is restored.
             If _host.RightListView.SelectedItems.Count = 0 Then
                 _host.Cursor = Cursors.Arrow
+                _isSelecting = False
                 Return
             End If
 
@@ -540,7 +541,9 @@ Friend NotInheritable Class ListItemController
                 Try
                     drawnText = True
                     e.Graphics.DrawImage(e.Item.ImageList.Images(e.Item.ImageKey), dragPoint)
-                    e.Graphics.DrawString(e.Item.Text, e.Item.Font, New SolidBrush(e.Item.ForeColor), textLeft + 20, e.Item.Bounds.Location.Y)
+                    Using textBrush As New SolidBrush(e.Item.ForeColor)
+                        e.Graphics.DrawString(e.Item.Text, e.Item.Font, textBrush, textLeft + 20, e.Item.Bounds.Location.Y)
+                    End Using
                     Return
                 Catch ex As Exception
                     Return
@@ -607,7 +610,9 @@ Friend NotInheritable Class ListItemController
 
                     indentPoint = New Point(CInt(textLeft), e.Item.Bounds.Location.Y)
 
-                    e.Graphics.DrawString(e.Item.Text, e.Item.Font, New SolidBrush(e.Item.ForeColor), textLeft + 20, e.Item.Bounds.Location.Y)
+                    Using textBrush As New SolidBrush(e.Item.ForeColor)
+                        e.Graphics.DrawString(e.Item.Text, e.Item.Font, textBrush, textLeft + 20, e.Item.Bounds.Location.Y)
+                    End Using
 
                     e.Graphics.DrawImage(e.Item.ImageList.Images(e.Item.ImageKey), indentPoint)
                     indentPoint = Nothing
@@ -681,9 +686,13 @@ Friend NotInheritable Class ListItemController
                         textColor = Color.Red
                     End If
 
-                    e.Graphics.DrawString(e.Item.Text, e.Item.Font, New SolidBrush(textColor), textLeft + 20, e.Item.Bounds.Location.Y)
+                    Using textBrush As New SolidBrush(textColor)
+                        e.Graphics.DrawString(e.Item.Text, e.Item.Font, textBrush, textLeft + 20, e.Item.Bounds.Location.Y)
+                    End Using
                 Else
-                    e.Graphics.DrawString(e.Item.Text, e.Item.Font, New SolidBrush(e.Item.ForeColor), textLeft + 20, e.Item.Bounds.Location.Y)
+                    Using textBrush As New SolidBrush(e.Item.ForeColor)
+                        e.Graphics.DrawString(e.Item.Text, e.Item.Font, textBrush, textLeft + 20, e.Item.Bounds.Location.Y)
+                    End Using
                 End If
             End If
         Catch ex As Exception
@@ -785,7 +794,7 @@ Friend NotInheritable Class ListItemController
                         Application.DoEvents()
                         ' Keeps the visited list short: at 8 entries the three oldest are dropped,
                         ' leaving 5.
-                        If _host._listState.PreviouslySelectedItems.Count > 7 Then
+                        If _host._listState.PreviouslySelectedItems IsNot Nothing AndAlso _host._listState.PreviouslySelectedItems.Count > 7 Then
                             _host._listState.PreviouslySelectedItems.RemoveRange(0, 3)
                         End If
 
@@ -812,7 +821,7 @@ Friend NotInheritable Class ListItemController
                             _host._listState.PreviousTickCount = Now.Ticks
                         End If
 
-                        If Not itemUnderCursor.Selected Then
+                        If Not itemUnderCursor.Selected AndAlso _host._listState.PreviouslySelectedItems IsNot Nothing Then
                             _host._listState.PreviouslySelectedItems.Add(itemUnderCursor)
                         End If
 
@@ -1243,10 +1252,10 @@ Friend NotInheritable Class ListItemController
                     If isMatch Then
                         linkParts = linkPath.Split("\"c)
                         newPath = String.Empty
-                        ' Replaces the component at position indent and keeps the components
+                        ' Replaces the component at position depth and keeps the components
                         ' before and after it.
                         For u As Integer = 0 To linkParts.Length - 1
-                            If u = indent Then
+                            If u = depth Then
                                 newPath = newPath & StringTable.GetString(-1894306900) & newText
                             ElseIf u = 0 Then
                                 newPath &= linkParts(u)
@@ -1282,7 +1291,7 @@ Friend NotInheritable Class ListItemController
                         historyParts = historyPath.Split("\"c)
                         newPath = String.Empty
                         For a As Integer = 0 To historyParts.Length - 1
-                            If a = indent Then
+                            If a = depth Then
                                 newPath = newPath & StringTable.GetString(-1894306900) & newText
                             ElseIf a = 0 Then
                                 newPath &= historyParts(a)
@@ -1314,7 +1323,7 @@ Friend NotInheritable Class ListItemController
                         entryParts = entryPath.Split("\"c)
                         newPath = String.Empty
                         For f As Integer = 0 To entryParts.Length - 1
-                            If f = indent Then
+                            If f = depth Then
                                 newPath = newPath & StringTable.GetString(-1894306900) & newText
                             ElseIf f = 0 Then
                                 newPath &= entryParts(f)
@@ -1681,6 +1690,7 @@ Friend NotInheritable Class ListItemController
         Dim recordId As String
         Dim tipPoint As Point, disabledPoint As Point
         Dim tabIndex As Integer, selectedIndex As Integer
+        Dim topIndex As Integer
         Dim topItem As ListViewItem
         Try
             _host.Browser.EnableHighlightMode()
@@ -1717,15 +1727,18 @@ Friend NotInheritable Class ListItemController
                 _host.Session2.PendingCount += 1
                 _host.ScanQueue.Flush()
 
-                topItem = _host.LeftListView.TopItem
+                topItem = _host.RightListView.TopItem
+                topIndex = topItem.Index
                 selectedIndex = _host._listState.CurrentIndex
                 ' Reload may change the tab, so the tab index is restored afterwards.
                 tabIndex = _host.ResultTabs.SelectedIndex
                 _host.Session2.RebuildDateGroups()
                 _host._listState.ListBuilder.Reload(False)
                 _host.ResultTabs.SelectedIndex = tabIndex
-                _host.RightListView.TopItem = topItem
-                _host.RightListView.TopItem = topItem
+                If topIndex < _host.RightListView.Items.Count Then
+                    _host.RightListView.TopItem = _host.RightListView.Items(topIndex)
+                    _host.RightListView.TopItem = _host.RightListView.Items(topIndex)
+                End If
                 ' The same index is reselected after the rebuild and now points to whichever row
                 ' moved there.
                 _host._listState.PreviousIndex = -1

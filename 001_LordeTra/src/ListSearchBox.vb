@@ -74,9 +74,9 @@ Friend NotInheritable Class ListSearchBox
         End Try
     End Sub
     Friend Sub FindNextMatch()
+        If Me.IsSearching = True Then Exit Sub
+        Me.IsSearching = True
         Try
-            If Me.IsSearching = True Then Exit Sub
-            Me.IsSearching = True
             If Not Me.MainForm._ufm_ReplaceMyText.Visible Then Me.ShowSearchBox()
 
             Dim zu_ersetzendes_element As String = Me.MainForm._ufm_ReplaceMyText._tbLastWord.Text
@@ -121,9 +121,10 @@ Friend NotInheritable Class ListSearchBox
 
             End If
 
-            Me.IsSearching = False
         Catch ex As Exception
 
+        Finally
+            Me.IsSearching = False
         End Try
 
     End Sub

@@ -712,6 +712,10 @@ Public NotInheritable Class ListViewBinder
                 Return False
             End If
 
+            If Me._rowIndexMap Is Nothing Then
+                Me._rowIndexMap = New ObjectList()
+            End If
+
             ' Adds the record index itself to the row map, one entry per queued row.
             Me._rowIndexMap.Add(Me._table.RecordIndex)
             Me.UpdatingFlag = False
@@ -1240,11 +1244,13 @@ Public NotInheritable Class ListViewBinder
 
             Try
                 ' The record index is read from the key column; Val yields 0 for text that is not
-                ' a number. Errors in this block are swallowed, and rowIndex is returned as read.
+                ' a number. An error in this block is logged and -1 is returned.
                 rowIndex = CInt(Val(GetListView().Items(index).SubItems(Me._keyColumn).Text))
+                Me._table.Values = CType(Me._table.Records(rowIndex), ObjectList)
                 Me._table.RecordIndex = rowIndex
-                Me._table.Values = CType(Me._table.Records(Me._table.RecordIndex), ObjectList)
             Catch ex As Exception
+                ErrorLogger.LogError(ex, String.Empty)
+                rowIndex = -1
             End Try
         Catch ex As Exception
             ErrorLogger.LogError(ex, String.Empty)
@@ -1352,7 +1358,7 @@ Public NotInheritable Class ListViewBinder
                 ' Returns -1 unless a record is current and its index lies inside the row map,
                 ' even when the value is in the list. The list must also hold items, because
                 ' FindItemWithText throws for a start index past the last item.
-                If Me._table.RecordIndex < Me._rowIndexMap.Count And GetListView().Items.Count > 0 Then
+                If Me._table.RecordIndex < Me._rowIndexMap.Count And targetList.Items.Count > 0 Then
 
                     '------------------------------------------------------------------------------------------------
                     '     A normal search on an exact match
@@ -1361,7 +1367,7 @@ Public NotInheritable Class ListViewBinder
                         ' FindItemWithText matches a prefix in any column, so a hit may be in
                         ' another column or may only start with the value. The check below keeps
                         ' only an exact match in FieldIndex.
-                        foundListItem = GetListView().FindItemWithText(FieldValue, True, start_index)
+                        foundListItem = targetList.FindItemWithText(FieldValue, True, start_index)
 
                         If foundListItem Is Nothing Then
                             Exit While
@@ -1377,7 +1383,7 @@ Public NotInheritable Class ListViewBinder
                         ' past the last item.
                         start_index = foundListItem.Index + 1
                         '     sanity check - if search_index is >= the listviews count then exit while
-                        If start_index >= GetListView().Items.Count Then Exit While
+                        If start_index >= targetList.Items.Count Then Exit While
 
                     End While
                     '------------------------------------------------------------------------------------------------
@@ -1388,9 +1394,9 @@ Public NotInheritable Class ListViewBinder
                         ' Case-insensitive fallback, run only when an exact match was not
                         ' demanded. It compares the upper-case text of every item in the column
                         ' and takes the first hit.
-                        For i = 0 To GetListView().Items.Count - 1
-                            If GetListView().Items(i).SubItems.Item(FieldIndex).Text.ToUpper() = FieldValue.ToUpper() Then
-                                foundListItem = GetListView().Items.Item(i)
+                        For i = 0 To targetList.Items.Count - 1
+                            If targetList.Items(i).SubItems.Item(FieldIndex).Text.ToUpper() = FieldValue.ToUpper() Then
+                                foundListItem = targetList.Items.Item(i)
                                 itemFound = True
                                 Exit For
                             End If
@@ -1521,14 +1527,6 @@ Public NotInheritable Class ListViewBinder
 
         targetList = GetListView()
 
-        ' A load from row 0 starts over. The sorter is removed so items keep the order in which
-        ' records are added, and a new row map is begun. A load from a later row appends to the
-        ' existing items and map.
-        If row_start = 0 Then
-            targetList.ListViewItemSorter = Nothing
-            Me._rowIndexMap = New ObjectList()
-        End If
-
         Dim itemCount As Integer, firstIndex As Integer, loadedCount As Integer, totalCount As Integer, progressStep As Integer, lastRow As Integer
         Dim header As DescendingColumnHeader
         Dim columnName As String
@@ -1560,6 +1558,14 @@ Public NotInheritable Class ListViewBinder
             End If
 
             Me._loading = True
+
+            ' A load from row 0 starts over. The sorter is removed so items keep the order in which
+            ' records are added, and a new row map is begun. A load from a later row appends to the
+            ' existing items and map.
+            If row_start = 0 Then
+                targetList.ListViewItemSorter = Nothing
+                Me._rowIndexMap = New ObjectList()
+            End If
 
             ' Columns and subitems are shown only in Details view.
             targetList.View = View.Details
@@ -1726,9 +1732,9 @@ Public NotInheritable Class ListViewBinder
                         firstIndex = Me._table.RecordIndex
                     End If
 
-                    If progressStep > 0 Then
-                        loadedCount = loadedCount + 1
+                    loadedCount = loadedCount + 1
 
+                    If progressStep > 0 Then
                         If loadedCount Mod progressStep = 0 Then
                             Me._table.Storage.ShowProgress(loadedCount, itemCount - 1, False)
                         End If
@@ -1755,7 +1761,7 @@ Public NotInheritable Class ListViewBinder
                         End If
                     End If
 
-                    Me._rowIndexMap(row) = GetListView().Items.Count - 1
+                    Me._rowIndexMap(row) = GetListView().Items.Count + Me._pendingItems.Count - 1
                 End If
 
                 If row = 40 Then
@@ -1843,7 +1849,7 @@ Public NotInheritable Class ListViewBinder
     ''' <remarks></remarks>
     Friend Function FillCurrentRow() As Integer
         Dim result As Integer
-        Dim numValue As Integer
+        Dim numValue As Long
         Dim item As ListViewItem = Nothing
         Dim started As Boolean = False
         Dim i As Integer
@@ -1882,7 +1888,7 @@ Public NotInheritable Class ListViewBinder
 
                         Case Table.FieldType.Boolean_
                             If Boolean.TryParse(text, boolValue) Then
-                                text = boolValue.ToString(CType(Me._table.Schema.Layout.Formats(i), IFormatProvider))
+                                text = Format(boolValue, CStr(Me._table.Schema.Layout.Formats(i)))
                             End If
 
                         Case Table.FieldType.Tiny

@@ -86,7 +86,12 @@ Friend NotInheritable Class MainFormActions
                 m_frm.Cursor = System.Windows.Forms.Cursors.Arrow
             End If
         Catch ex As System.Exception
-            'nothing to do here
+            m_frm.ToolStripProgressBar1.Visible = False
+            m_frm.ToolStripProgressBar1.Value = 0
+            m_frm.StatusLabel.Text = String.Empty
+            m_frm.FilePanelState.Cursor = System.Windows.Forms.Cursors.Arrow
+            m_frm.Cursor = System.Windows.Forms.Cursors.Arrow
+            System.Windows.Forms.MessageBox.Show(ex.Message)
         End Try
     End Sub
 
@@ -139,7 +144,13 @@ Friend NotInheritable Class MainFormActions
                 m_frm.FilePanelState.Cursor = System.Windows.Forms.Cursors.Arrow
             End If
         Catch ex As System.Exception
-            'nothing to do here
+            m_frm.ToolStripProgressBar1.Visible = False
+            m_frm.ToolStripProgressBar1.Value = 0
+            m_frm.StatusLabel.Text = String.Empty
+            System.Windows.Forms.MessageBox.Show(ex.Message)
+        Finally
+            m_frm.Cursor = System.Windows.Forms.Cursors.Arrow
+            m_frm.FilePanelState.Cursor = System.Windows.Forms.Cursors.Arrow
         End Try
     End Sub
 #End Region

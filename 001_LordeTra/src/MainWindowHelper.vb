@@ -250,7 +250,8 @@ Friend NotInheritable Class MainWindowHelper
                     Dim whistory As String
                     ' Example: a value "x>>y" launches "iexplore -nohome >>y".
                     whistory = beginning + browser.Substring(index, browser.Length - index)
-                    Process.Start(whistory)
+                    Dim sp As Integer = whistory.IndexOf(" "c)
+                    Process.Start(whistory.Substring(0, sp), whistory.Substring(sp + 1))
                     Return True
                 End If
             End If
@@ -295,6 +296,7 @@ Friend NotInheritable Class MainWindowHelper
                 ' CStr of a missing value gives Nothing, and VB string "=" treats Nothing as equal
                 ' to String.Empty, so the test below covers both cases.
                 test = CStr(reg1.GetValue("")) 'Get default value
+                reg1.Close()
             End If
             If test = String.Empty Then
             Else
@@ -315,6 +317,7 @@ Friend NotInheritable Class MainWindowHelper
                 Return String.Empty
             Else
                 test = CStr(reg2.GetValue(""))
+                reg2.Close()
             End If
             ' Only Nothing is tested here, so an empty HKCU default value is returned as it is.
             If test Is Nothing Then
@@ -345,6 +348,7 @@ Friend NotInheritable Class MainWindowHelper
                 Return String.Empty
             Else
                 test = CStr(reg.GetValue("Application"))
+                reg.Close()
             End If
             If test Is Nothing Then
                 Return String.Empty
@@ -374,6 +378,7 @@ Friend NotInheritable Class MainWindowHelper
                 resultX = False
             Else
                 resultX = True
+                reg3.Close()
             End If
         Catch exc As Exception
         End Try
@@ -761,6 +766,7 @@ Friend NotInheritable Class MainWindowHelper
                 mf.IsHovering = False
                 ApplyButtonImage(mf.BrowserToolbar.HighlightButton, ImageResources.GetBitmapResource102(), AppSettings.ResourceText03)
                 ApplyButtonImage(mf.ScanOptionsValue.HighlightButton, ImageResources.GetBitmapResource102(), AppSettings.ResourceText03)
+                ApplyButtonImage(mf.ScanResultValue.HighlightButton, ImageResources.GetBitmapResource102(), AppSettings.ResourceText03)
             End If
             If mf.IsSelecting Then
                 mf.FilePanelState.HighlightActive = False
@@ -1287,8 +1293,12 @@ Friend NotInheritable Class MainWindowHelper
         Try
             If mf.CurrentPage = ViewMode.ListTitle Or mf.CurrentPage = ViewMode.MetaTitle And sender.Text.Length > 0 Then
                 ' For one Escape or Alt key, both this block and the Escape branch below run: this
-                ' block hides the box, and the branch below restores, rebuilds and refocuses.
+                ' block restores a meta title and hides the box, and the branch below rebuilds and
+                ' refocuses.
                 If e.KeyCode = Keys.Escape Or e.KeyCode = Keys.Menu Then
+                    If mf.CurrentPage = ViewMode.MetaTitle Then
+                        mf.ScanState.RestoreMetaTitle()
+                    End If
                     mf.SearchBox.Visible = False
                     mf.CurrentPage = ViewMode.None
                     mf._listState.IsEditing = False

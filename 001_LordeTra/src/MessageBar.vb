@@ -205,14 +205,14 @@ Friend NotInheritable Class MessageBar
 
             End Select
             ' -1 is the "no answer yet" sentinel. Only a click handler that assigns userChoice
-            ' ends the loop. It is set before the box shows, so a click that the first DoEvents
-            ' below already handles is not lost.
+            ' ends the loop (or the box or its host being disposed unanswered). It is set before
+            ' the box shows, so a click that the first DoEvents below already handles is not lost.
             userChoice = -1
             PlaceOnHost()
             Me.Visible = True
             If WriteToFile = True Then host.Browser.xz()
             Application.DoEvents()
-            While userChoice = -1
+            While userChoice = -1 AndAlso Not Me.IsDisposed AndAlso Not host.IsDisposed
                 ' Pumping messages here is what lets the click handlers run while the caller stays
                 ' blocked.
                 Application.DoEvents()
@@ -249,12 +249,17 @@ Friend NotInheritable Class MessageBar
             cmd2.Visible = False
             cmd3.Visible = False
             PlaceOnHost()
+            Me.Visible = True
             Application.DoEvents()
         Catch ex As Exception
         End Try
     End Sub
+    ''' <summary>
+    ''' Callers end a non-blocking message this way, so the box is hidden too.
+    ''' </summary>
     Friend Shadows Sub SendToBack()
         MyBase.SendToBack()
+        Me.Visible = False
     End Sub
 
 #Region "Commands"

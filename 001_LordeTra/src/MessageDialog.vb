@@ -36,7 +36,7 @@ Public NotInheritable Class MessageDialog
                     .Focus()
                     .BringToFront()
                     .TopMost = True
-                    title = AppSettings.ConfigFileName
+                    If String.IsNullOrEmpty(title) Then title = AppSettings.ConfigFileName
                     ' The topmost 1x1 owner keeps the modal box above other windows.
                     mbr = MessageBox.Show(form, msg, title, buttons)
                     Return mbr

@@ -51,6 +51,7 @@ Friend NotInheritable Class NavigationController
 
         Catch ex As Exception
         End Try
+        Return lResult
     End Function
 
     Friend Sub ApplyEditedText()

@@ -73,8 +73,12 @@ Partial Public NotInheritable Class EmailOptionsControl
   End Sub
   Private Sub SSLChng(ByVal o_Sender As System.Object, ByVal e As System.EventArgs) Handles chk_SSL.Click
     Try
-      ' The port becomes 465 on every click, whether SSL is being turned on or off.
-      txt_Port.Text = "465"
+      ' The port becomes 465 when SSL is turned on and 25 when it is turned off.
+      If chk_SSL.Checked Then
+        txt_Port.Text = "465"
+      Else
+        txt_Port.Text = "25"
+      End If
       mb_IgnoreEvents = False
     Catch ex As Exception
     End Try
@@ -96,7 +100,7 @@ Partial Public NotInheritable Class EmailOptionsControl
         ' and the Finally block reports it as seconds.
         If l_TimeOutTicker = 0 Then
           mf_MainForm.Cursor = System.Windows.Forms.Cursors.Arrow
-          If c_Emailer.HasError Then
+          If Not c_Emailer.HasError Then
             mf_MainForm.Archive.ShowMessageCore("Test email was sent successfully to you.", c_Emailer.LastError, MessageBar.MessageButtons.OK, -1, -1, True)
           Else
             mf_MainForm.Archive.ShowMessageCore("Test email has failed", "Try again", MessageBar.MessageButtons.OK, -1, -1, True)
@@ -108,9 +112,11 @@ Partial Public NotInheritable Class EmailOptionsControl
         mf_MainForm.Archive.ShowMessageCore("Test email has failed", "Verify parameters", MessageBar.MessageButtons.OK, -1, -1, True)
         b_WorkFinished = True
       Finally
-        ' If Disconnect throws, the rest of this block is skipped and the outer Catch swallows the
-        ' error, so no message is shown.
-        c_Emailer.Disconnect()
+        ' An error from Disconnect is ignored, so the rest of this block still runs.
+        Try
+          c_Emailer.Disconnect()
+        Catch exDisc As Exception
+        End Try
         c_Emailer = Nothing
         If Not b_WorkFinished Then
           mf_MainForm.Cursor = System.Windows.Forms.Cursors.Arrow
@@ -119,6 +125,8 @@ Partial Public NotInheritable Class EmailOptionsControl
         End If
       End Try
     Catch ex As Exception
+      mf_MainForm.Cursor = System.Windows.Forms.Cursors.Arrow
+      mf_MainForm.Archive.ShowMessageCore("Test email has failed", "Verify parameters", MessageBar.MessageButtons.OK, -1, -1, True)
     End Try
   End Sub
   Friend Sub ClearFields()
@@ -135,15 +143,16 @@ Partial Public NotInheritable Class EmailOptionsControl
     End Try
   End Sub
   Private Sub btn_SaveIt_Click(ByVal e As Object, ByVal m As System.EventArgs) Handles cmd_SaveIt.Click
+    Dim b_SaveFailed As Boolean = False
     Try
       Dim b_FoundMatch As Boolean
       Dim i_Row As Integer
       Dim i_MaxID As Integer
       Dim i_Index As Integer
       Try
-        ' Only a No answer stops the save; Yes and Cancel both save. The prompt is skipped while
+        ' Only a Yes answer saves; No and Cancel both stop the save. The prompt is skipped while
         ' mb_IgnoreEvents is True, which a test with no answer sets and leaving any field clears.
-        If Not mb_IgnoreEvents AndAlso mf_MainForm.Archive.ShowMessageCore("SMTP e-Mail settings changed", "Save settings made?", MessageBar.MessageButtons.YesNoCancel, -1, -1, True) = MsgBoxResult.No Then
+        If Not mb_IgnoreEvents AndAlso mf_MainForm.Archive.ShowMessageCore("SMTP e-Mail settings changed", "Save settings made?", MessageBar.MessageButtons.YesNoCancel, -1, -1, True) <> MsgBoxResult.Yes Then
           Exit Sub
         End If
         Me.Cursor = System.Windows.Forms.Cursors.WaitCursor
@@ -160,17 +169,17 @@ Partial Public NotInheritable Class EmailOptionsControl
         If Not b_FoundMatch Then
           mf_MainForm.Session2.EmailAccounts.Counters.AddNew()
           i_MaxID = 0
-          Try
             ' The new ID is one above the largest field 5, e.g. IDs 3 and 7 give 8. Empty IDs are
-            ' skipped, and a non-numeric one ends the scan with the largest ID found so far.
+            ' skipped, and so are non-numeric ones.
             For i_Index = 0 To mf_MainForm.Session2.EmailAccounts.RowCount - 1
               mf_MainForm.Session2.EmailAccounts.SelectRow(i_Index)
-              If mf_MainForm.Session2.EmailAccounts.GetField(5) <> String.Empty AndAlso CInt(mf_MainForm.Session2.EmailAccounts.GetField(5)) > i_MaxID Then
-                i_MaxID = CInt(mf_MainForm.Session2.EmailAccounts.GetField(5))
-              End If
+              Try
+                If mf_MainForm.Session2.EmailAccounts.GetField(5) <> String.Empty AndAlso CInt(mf_MainForm.Session2.EmailAccounts.GetField(5)) > i_MaxID Then
+                  i_MaxID = CInt(mf_MainForm.Session2.EmailAccounts.GetField(5))
+                End If
+              Catch ex As Exception
+              End Try
             Next
-          Catch ex As Exception
-          End Try
           mf_MainForm.Session2.EmailAccounts.SetField(5, (i_MaxID + 1).ToString)
         End If
         mf_MainForm.Session2.EmailAccounts.SetField(1, txt_PopServer.Text)
@@ -182,11 +191,15 @@ Partial Public NotInheritable Class EmailOptionsControl
         mf_MainForm.Session2.SaveSettings(False, "")
         mf_MainForm.Session2.RefreshSettings()
       Catch ex As Exception
+        b_SaveFailed = True
+        mf_MainForm.Archive.ShowMessageCore("SMTP e-Mail settings not saved", ex.Message, MessageBar.MessageButtons.OK, -1, -1, True)
       End Try
     Finally
-      ' This also runs after the No answer above, so the panel hides whether or not anything was
-      ' saved.
-      Me.Visible = False
+      ' This also runs after a No or Cancel answer above, so the panel hides then too; it stays
+      ' open only when saving failed.
+      If Not b_SaveFailed Then
+        Me.Visible = False
+      End If
       Me.Cursor = System.Windows.Forms.Cursors.Arrow
     End Try
   End Sub

@@ -108,7 +108,7 @@ Public NotInheritable Class ProgramEditPanel
     ''' </summary>
     Friend Sub LoadProgramInfo(ByVal l_Extension As String, ByVal l_OpenWith As FileAssociation)
 
-        Dim reg_RegistryKey As RegistryKey
+        Dim reg_RegistryKey As RegistryKey = Nothing
 
         Dim run_WhichWay As String
         Try
@@ -173,6 +173,10 @@ Public NotInheritable Class ProgramEditPanel
             End If
         Catch ex As System.Exception
 
+        Finally
+            If reg_RegistryKey IsNot Nothing Then
+                reg_RegistryKey.Close()
+            End If
         End Try
     End Sub
     ''' <summary>

@@ -66,9 +66,9 @@ Friend NotInheritable Class ProgressOverlay
 
     Friend Overloads Sub StartProgress()
         Try
+            Me._cancelRequested = False
             Me.CenterMessage()
             Me.ShowMessage()
-            Me._cancelRequested = False
             Me.Refresh()
 
         Catch ex As Exception

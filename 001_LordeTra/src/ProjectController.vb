@@ -1233,7 +1233,7 @@ Friend NotInheritable Class ProjectController
                 mainForm.Session2.FolderList.SetValue(1, folderPath)
                 mainForm.Session2.FolderList.SetValue(0, folderPath)
                 mainForm.Session2.FolderList.SetValue(2, (highestId + 1).ToString())
-                folderIndex = CInt(mainForm.Session2.FolderList.GetValue(2))
+                folderIndex = mainForm.Session2.FolderList.GetRecordIndex
 
                 mainForm.Session2.LogList.Counters.dut()
                 mainForm.Session2.LogList.SetValue(0, CStr(5))
@@ -1274,8 +1274,9 @@ Friend NotInheritable Class ProjectController
                 Dim knownFiles As New Hashtable
 
                 mainForm.Session2.FolderList.SelectRecord(folderIndex)
+                Dim folderId As String = mainForm.Session2.FolderList.GetValue(2)
                 mainForm.Session2.FileList.Cursors.eav()
-                Do While mainForm.Session2.FileList.Cursors.eaw(mainForm.Session2.FolderList.GetValue(2)) = True
+                Do While mainForm.Session2.FileList.Cursors.eaw(folderId) = True
                     Try
                         ' Hashtable.Add throws on a repeated key. The empty Catch lets a file name
                         ' that appears twice be counted once.
@@ -1318,8 +1319,8 @@ Friend NotInheritable Class ProjectController
                         mainForm.Session2.LogEntries.SetValue(5, fileEntry.LastWriteTime.ToString(StringTable.bwt(-1894268084)))
                         mainForm.Session2.LogEntries.SetValue(2, System.IO.Path.GetFileName(fileEntry.FullName))
                         mainForm.Session2.LogEntries.SetValue(3, System.IO.Path.GetFileName(fileEntry.FullName))
-                        mainForm.Session2.LogEntries.SetValue(1, folderIndex.ToString)
-                        mainForm.Session2.LogEntries.SetValue(0, folderIndex.ToString)
+                        mainForm.Session2.LogEntries.SetValue(1, folderId)
+                        mainForm.Session2.LogEntries.SetValue(0, folderId)
                         mainForm.Session2.LogEntries.SetValue(7, fileEntry.LastWriteTime.ToString(StringTable.bwt(-1894268084)).Substring(0, 10))
                         mainForm.Session2.LogEntries.SetValue(8, LogEntries.GetRecordIndex.ToString)
                         mainForm.Session2.LogEntries.SetValue(4, CStr(13))
@@ -1567,7 +1568,7 @@ Friend NotInheritable Class ProjectController
                 mainForm.GetLoadHost().aqd(Nothing, Nothing)
             End If
         Catch ex As Exception
-
+            mainForm.Archive().SendToBack()
         End Try
 
     End Sub
@@ -2040,6 +2041,7 @@ Friend NotInheritable Class ProjectController
 
             ' A fixed first entry is added before the project names, so index 0 of this list means
             ' no project. RefreshItemView relies on this when it tests SelectedIndex > 0.
+            mainForm.DepthLimit().__nf22a58806c9ce71b51ea4464().Items.Clear()
             mainForm.DepthLimit().__nf22a58806c9ce71b51ea4464().Items.Add(StringTable.bwt(-1894260964))
             For projectIndex As Integer = 0 To mainForm.Session2.ProjectList.GetCursor - 1
                 mainForm.Session2.ProjectList.SelectRecord(projectIndex)
@@ -2548,7 +2550,7 @@ Friend NotInheritable Class ProjectController
                 ' After the sort, column 1 of the last row seeds PendingCount, so new LogList
                 ' numbers continue after it.
                 RecentList.SelectRecord(RecentList.GetCursor() - 1)
-                If RecentList.GetValue(1) = String.Empty Then RecentList.SetValue(1, "All Topics")
+                If RecentList.GetValue(1) = String.Empty Then RecentList.SetValue(1, PendingCount.ToString)
                 PendingCount = CInt(RecentList.GetValue(1)) + 1
             End If
 
@@ -3341,15 +3343,15 @@ Friend NotInheritable Class ProjectController
     Friend Sub SaveBackupList()
         Try
             If BackupList IsNot Nothing Then
-                ' Waits while IsRefreshing is non-zero, pumping messages, with no time limit.
-                ' IsUiBusy is then 1 for the save and reset in Finally, even on failure. EntryList
-                ' and SubtopicList are written before BackupList.
+                ' Sets IsUiBusy to 1, then waits while IsRefreshing is non-zero, pumping messages,
+                ' with no time limit. IsUiBusy stays 1 for the save and is reset in Finally, even on
+                ' failure. EntryList and SubtopicList are written before BackupList.
+                System.Threading.Thread.VolatileWrite(mainForm.BookmarkStore.IsUiBusy, 1)
                 If System.Threading.Thread.VolatileRead(mainForm.BookmarkStore.IsRefreshing) <> 0 Then
                     While System.Threading.Thread.VolatileRead(mainForm.BookmarkStore.IsRefreshing) <> 0
                         Application.DoEvents()
                     End While
                 End If
-                System.Threading.Thread.VolatileWrite(mainForm.BookmarkStore.IsUiBusy, 1)
                 SaveEntryLists()
                 BackupList.Repair()
 
@@ -3451,6 +3453,7 @@ Friend NotInheritable Class ProjectController
                 ' and add it to GroupIndex.
                 For fileIndex As Integer = 0 To FileList.GetCursor
                     FileList.SelectRecord(fileIndex)
+                    If fileIndex = 0 Then groupKey = FileList.GetField(7)
                     If fileIndex > 0 And (FileList.GetField(7) <> groupKey Or FileList.GetRecordIndex = -1) Then
                         ' Each group key is added once. Hashtable.Add throws on a repeated key,
                         ' and that would end the whole rebuild in the outer Catch, so rows with
@@ -3639,9 +3642,10 @@ Friend NotInheritable Class ProjectController
                     If mainForm.BookmarkStore.WorkerThread.IsAlive = True Then
                         System.Threading.Thread.VolatileWrite(mainForm.PaddingRight, 1)
                         Dim spinCount As Integer
-                        For spinCount = 100000 To 99999
-                            If System.Threading.Thread.VolatileRead(mainForm.PaddingRight) = 0 Then Exit For
-                        Next
+                        While System.Threading.Thread.VolatileRead(mainForm.PaddingRight) = 1
+                            Application.DoEvents()
+                            System.Threading.Thread.Sleep(10)
+                        End While
                     End If
                     mainForm.BookmarkStore.WorkerThread = Nothing
                 Catch ex As Exception

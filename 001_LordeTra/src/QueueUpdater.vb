@@ -341,6 +341,7 @@ Friend NotInheritable Class QueueUpdater
         Dim isFirst As Boolean
         Dim remaining As ObjectList
         Dim topIndex, rowIndex, renameIndex, hideIndex, deleteIndex, showIndex, removeIndex, itemIndex As Integer
+        Dim renamedName As String
 
         Try
 
@@ -371,16 +372,18 @@ Friend NotInheritable Class QueueUpdater
 
                         ' Rename has no Exit For: every folder whose column 2 equals the queued
                         ' key gets the new name from column 9.
+                        renamedName = String.Empty
                         For renameIndex = 0 To Me.mainForm.Session2.FolderList.GetCursor() - 1
 
                             Me.mainForm.Session2.FolderList.SelectRecord(renameIndex)
 
                             If Me.mainForm.Session2.RecentList.GetValue(3) = Me.mainForm.Session2.FolderList.GetValue(2) Then
                                 Me.mainForm.Session2.FolderList.SetValue(0, Me.mainForm.Session2.RecentList.GetValue(9))
+                                renamedName = Me.mainForm.Session2.FolderList.GetValue(0)
                             End If
                         Next
 
-                        Me.mainForm.StatusLabel().Text = String.Format(AppSettings.ResourceText67, Me.mainForm.Session2.RecentList.GetValue(9), Me.mainForm.Session2.FolderList.GetValue(0))
+                        Me.mainForm.StatusLabel().Text = String.Format(AppSettings.ResourceText67, Me.mainForm.Session2.RecentList.GetValue(9), renamedName)
 
                     Case ViewMode.HideFolder
 
@@ -472,13 +475,14 @@ Friend NotInheritable Class QueueUpdater
 
             Me.mainForm._listState.HoverIndex = -1
 
-            ' SelectedIndex must be a valid item here; with -1 the indexer throws and the catch
-            ' skips the rest of the refresh.
-            Me.mainForm.RightListView.Items(Me.mainForm._listState.SelectedIndex).Selected = True
+            ' With no selection (-1) the selected item is not marked and the refresh goes on.
+            If Me.mainForm._listState.SelectedIndex > -1 Then
+                Me.mainForm.RightListView.Items(Me.mainForm._listState.SelectedIndex).Selected = True
 
-            Me.mainForm.ScanState.MarkActive(Me.mainForm._listState.SelectedIndex)
-            Me.mainForm.RightListView.Items(Me.mainForm._listState.SelectedIndex).SubItems(2).Text = CStr(3)
-            Me.mainForm.RightListView.Invalidate(Me.mainForm.RightListView.Items(Me.mainForm._listState.SelectedIndex).Bounds, False)
+                Me.mainForm.ScanState.MarkActive(Me.mainForm._listState.SelectedIndex)
+                Me.mainForm.RightListView.Items(Me.mainForm._listState.SelectedIndex).SubItems(2).Text = CStr(3)
+                Me.mainForm.RightListView.Invalidate(Me.mainForm.RightListView.Items(Me.mainForm._listState.SelectedIndex).Bounds, False)
+            End If
 
             Me.mainForm.FilePanelState.Focus()
 

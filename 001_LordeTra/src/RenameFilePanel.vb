@@ -148,8 +148,8 @@ Friend NotInheritable Class RenameFilePanel
 
     Private Sub __Rename(ByVal sender As Object, ByVal e As System.EventArgs) Handles RenameButton.Click
         Try
-            ' The click passes the text as typed, without the blank check that Enter applies.
-            _resultsView.DispatchRename(MainForm.Session.RenameTextBox.Text, AppSettings.hb.Default) '--> Continue With The Rename Operation <--
+            ' The click applies the same blank check that Enter applies.
+            HandleRenameKey(New System.Windows.Forms.KeyEventArgs(Keys.Enter)) '--> Continue With The Rename Operation <--
         Catch Ex As Exception
         End Try
     End Sub

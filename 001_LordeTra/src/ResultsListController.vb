@@ -95,7 +95,7 @@ Friend NotInheritable Class ResultsListController
                     ' after the label.
                     Me._mainForm.StartupFormValue.myLBL.Text = String.Format(AppSettings.ResourceText35, Me._mainForm.StartupFormValue.numOfTimes.ToString(My.Resources.n_Code), Me._mainForm.LeftListView.Items.Count.ToString(My.Resources.n_Code))
                 Else
-                    Me._mainForm.StartupFormValue.myLBL.Text = String.Format(AppSettings.ResourceText35, 0, Me._mainForm.LeftListView.SelectedItems.Count.ToString(My.Resources.n_Code))
+                    Me._mainForm.StartupFormValue.myLBL.Text = String.Format(AppSettings.ResourceText35, 0, Me._mainForm.LeftListView.Items.Count.ToString(My.Resources.n_Code))
                 End If
                 Me._mainForm.StartupFormValue.numOfTimes = oIndex + 1
                 If Me._mainForm.StartupFormValue.mySTSTProgressBar.Value < Me._mainForm.StartupFormValue.mySTSTProgressBar.Maximum Then Me._mainForm.StartupFormValue.mySTSTProgressBar.Value += 1
@@ -122,9 +122,12 @@ Friend NotInheritable Class ResultsListController
 
         Catch ex As Exception
 
-            ' Only this flag is reset here; FilePanelState.IsListing, the disabled UI and the
-            ' progress form keep the state they had when the exception was thrown.
+            ' Both listing flags are cleared, the progress form is hidden and the main UI is
+            ' enabled again, wherever the exception was thrown.
             IsListing = False
+            Me._mainForm.FilePanelState.IsListing = False
+            Me._mainForm.StartupFormValue.Visible = False
+            Me._mainForm.Browser.EnableMainUi()
         End Try
     End Sub
 
@@ -243,11 +246,11 @@ Friend NotInheritable Class ResultsListController
 
                                 If Not Me._mainForm.FilePanelState.MouseDownPrev Is Nothing Then
                                     ' BinarySearch needs a sorted list, so the list is sorted
-                                    ' before every lookup; it holds boxed Integers, and the key is
-                                    ' converted with CInt to match.
+                                    ' before every lookup; it holds boxed Integer row indexes, and
+                                    ' the key is the previous row's Integer index to match.
                                     Me.collItems.Sort()
 
-                                    If Me.collItems.BinarySearch(CInt(Me._mainForm.FilePanelState.MouseDownPrev.SubItems(6).Text)) >= 0 Then
+                                    If Me.collItems.BinarySearch(Me._mainForm.FilePanelState.MouseDownPrev.Index) >= 0 Then
 
                                         If Not itmTmp.Selected = True Then
                                             Me._mainForm.FilePanelState.ListedItemsContexts(itmTmp.Index) = AppSettings.ItemState.wasSelected
@@ -402,13 +405,13 @@ Friend NotInheritable Class ResultsListController
 
                     If doGetDetails Then
 
-                        ' The address, host text and CurrentlySelectedItemIndex follow the last
-                        ' row still selected, while the record loaded is the one just deselected.
+                        ' The address, host text, CurrentlySelectedItemIndex and the record loaded
+                        ' all follow the last row still selected.
                         Dim sItem As String = Me._mainForm.Session2.GetAddress(Me._mainForm.LeftListView.SelectedItems(Me._mainForm.LeftListView.SelectedItems.Count - 1).SubItems(6).Text)
 
                         Dim prevIn As Integer = -1
 
-                        Me._mainForm.Session2.ItemDetails.LoadRecord(CInt(e.Item.SubItems(6).Text))
+                        Me._mainForm.Session2.ItemDetails.LoadRecord(CInt(Me._mainForm.LeftListView.SelectedItems(Me._mainForm.LeftListView.SelectedItems.Count - 1).SubItems(6).Text))
 
                         Me._mainForm.ScanWorker.CurrentItemText = sItem & ":" & Me._mainForm.Session2.GetHost(Me._mainForm.LeftListView.SelectedItems(Me._mainForm.LeftListView.SelectedItems.Count - 1).SubItems(6).Text)
                         Me._mainForm.FilePanelState.CurrentlySelectedItemIndex = Me._mainForm.LeftListView.SelectedItems(Me._mainForm.LeftListView.SelectedItems.Count - 1).Index
@@ -427,6 +430,7 @@ Friend NotInheritable Class ResultsListController
                     Catch ex As Exception
                         Me._mainForm._listState.CurrentLinkIndex = -1
                         Me._mainForm.RightListView.Items(Me._mainForm._listState.SelectedLinkIndex).Selected = True
+                        Me.IsClicking = False
                         Exit Sub
                     End Try
 
@@ -474,7 +478,7 @@ Friend NotInheritable Class ResultsListController
                         Dim sItem As String = Me._mainForm.Session2.GetAddress(CStr(CInt(e.Item.SubItems(6).Text))) _
                                                 & ":" & Me._mainForm.Session2.GetHost(Me._mainForm.Session2.ItemDetails.GetField(6))
 
-                        Me._mainForm.ScanWorker.CurrentItemText = sItem & ":" & Me._mainForm.Session2.GetHost(Me._mainForm.Session2.ItemDetails.GetField(6))
+                        Me._mainForm.ScanWorker.CurrentItemText = sItem
 
                     End If
                 Else
@@ -494,7 +498,7 @@ Friend NotInheritable Class ResultsListController
 
             ' If the list reports nothing selected after handling a selection, the row is selected
             ' again.
-            If Me._mainForm.IsModified And e.Item.Selected = True Then
+            If Me._mainForm.IsModified And e.IsSelected = True Then
                 If Me._mainForm.LeftListView.SelectedItems.Count = 0 Then
 
                     e.Item.Selected = True
@@ -510,6 +514,7 @@ Friend NotInheritable Class ResultsListController
 
 
         Catch
+            Me.IsClicking = False
         End Try
 
     End Sub
@@ -656,11 +661,15 @@ Friend NotInheritable Class ResultsListController
                             End Try
                             If IsDateTime = False Then
 
-                                e.Graphics.DrawString(e.SubItem.Text, e.Item.Font, New SolidBrush(txtColor), CType(textRect, RectangleF))
+                                Using textBrush As New SolidBrush(txtColor)
+                                    e.Graphics.DrawString(e.SubItem.Text, e.Item.Font, textBrush, CType(textRect, RectangleF))
+                                End Using
 
                             Else
 
-                                e.Graphics.DrawString(CDate(e.SubItem.Text).ToString("yyyy-MM-dd"), e.Item.Font, New SolidBrush(txtColor), CType(textRect, RectangleF))
+                                Using textBrush As New SolidBrush(txtColor)
+                                    e.Graphics.DrawString(CDate(e.SubItem.Text).ToString("yyyy-MM-dd"), e.Item.Font, textBrush, CType(textRect, RectangleF))
+                                End Using
 
                             End If
                         Else
@@ -717,6 +726,7 @@ Friend NotInheritable Class ResultsListController
                             ' slots; field 3 of each error record picks its slot and must fall in
                             ' 0..ErrorFilterCount, or the outer Catch ends drawing this cell.
                             Dim getsItem() As String = New String(Me._mainForm.FilePanelState.ErrorFilterCount) {}
+                            Me._mainForm.Session2.ErrorDetails.Finder.Reset()
                             While Me._mainForm.Session2.ErrorDetails.Finder.FindNext(uriType)
                                 If Not (Me._mainForm.Session2.ErrorDetails.GetField(0) = String.Empty) And (Not (Me._mainForm.Session2.ErrorDetails.GetField(3) = String.Empty)) Then
                                     ' A later record with the same slot overwrites an earlier one.
@@ -743,7 +753,9 @@ Friend NotInheritable Class ResultsListController
 
                     End If
 
-                    e.Graphics.DrawString(cont, e.Item.Font, New SolidBrush(txtColor), CType(textRect, RectangleF))
+                    Using textBrush As New SolidBrush(txtColor)
+                        e.Graphics.DrawString(cont, e.Item.Font, textBrush, CType(textRect, RectangleF))
+                    End Using
 
                 ElseIf e.ColumnIndex = 1 Then
 
@@ -752,11 +764,15 @@ Friend NotInheritable Class ResultsListController
 
                     If IsDateTime = False Then
 
-                        e.Graphics.DrawString(e.SubItem.Text, e.Item.Font, New SolidBrush(e.Item.ForeColor), CType(textRect, RectangleF))
+                        Using textBrush As New SolidBrush(e.Item.ForeColor)
+                            e.Graphics.DrawString(e.SubItem.Text, e.Item.Font, textBrush, CType(textRect, RectangleF))
+                        End Using
 
                     Else
 
-                        e.Graphics.DrawString(CDate(e.SubItem.Text).ToString("yyyy-MM-dd"), e.Item.Font, New SolidBrush(e.Item.ForeColor), CType(textRect, RectangleF))
+                        Using textBrush As New SolidBrush(e.Item.ForeColor)
+                            e.Graphics.DrawString(CDate(e.SubItem.Text).ToString("yyyy-MM-dd"), e.Item.Font, textBrush, CType(textRect, RectangleF))
+                        End Using
 
                     End If
                 ElseIf e.ColumnIndex = 2 Then
@@ -787,17 +803,17 @@ Friend NotInheritable Class ResultsListController
                             Next
                         End If
 
-                        e.Graphics.DrawString(SizeString, e.Item.Font, New SolidBrush(Color.Black), CType(textRect, RectangleF))
+                        e.Graphics.DrawString(SizeString, e.Item.Font, Brushes.Black, CType(textRect, RectangleF))
 
                     End If
 
                 ElseIf e.ColumnIndex = 3 And Me._mainForm.ResultTabs.SelectedIndex = 5 Then
 
-                    e.Graphics.DrawString(e.SubItem.Text, e.Item.Font, New SolidBrush(Color.Black), CType(textRect, RectangleF))
+                    e.Graphics.DrawString(e.SubItem.Text, e.Item.Font, Brushes.Black, CType(textRect, RectangleF))
 
                 ElseIf e.ColumnIndex = 4 And Not e.SubItem.Text = AppSettings.Tooltip And Me._mainForm.ResultTabs.SelectedIndex = 5 Then
 
-                    e.Graphics.DrawString("Yes", e.Item.Font, New SolidBrush(Color.Black), CType(textRect, RectangleF))
+                    e.Graphics.DrawString("Yes", e.Item.Font, Brushes.Black, CType(textRect, RectangleF))
 
                 End If
 

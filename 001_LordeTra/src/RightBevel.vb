@@ -86,15 +86,17 @@ Public NotInheritable Class RightBevel
     End Sub
     Protected Overrides Sub OnPaintBackground(ByVal e As System.Windows.Forms.PaintEventArgs)
         MyBase.OnPaintBackground(e)
-        If Orientation = RightBevelOrientation.Horizontal Then
-            e.Graphics.DrawLine(New Pen(LightColor), 0, 0, Me.Width, 0) 'Draw The Light Line...
-            e.Graphics.DrawLine(New Pen(HighlightColor), 0, 1, Me.Width, 1) 'Draw The Highlight Line...
-        Else
-            ' Vertical lines start at y = 1, leaving the top pixel row unpainted. Horizontal lines
-            ' span from x = 0.
-            e.Graphics.DrawLine(New Pen(LightColor), 0, 1, 0, Me.Height) 'Draw The Light Line...
-            e.Graphics.DrawLine(New Pen(HighlightColor), 1, 1, 1, Me.Height) 'Draw The Highlight Line...
-        End If
+        Using lightPen As New Pen(LightColor), highlightPen As New Pen(HighlightColor)
+            If Orientation = RightBevelOrientation.Horizontal Then
+                e.Graphics.DrawLine(lightPen, 0, 0, Me.Width, 0) 'Draw The Light Line...
+                e.Graphics.DrawLine(highlightPen, 0, 1, Me.Width, 1) 'Draw The Highlight Line...
+            Else
+                ' Vertical lines start at y = 1, leaving the top pixel row unpainted. Horizontal lines
+                ' span from x = 0.
+                e.Graphics.DrawLine(lightPen, 0, 1, 0, Me.Height) 'Draw The Light Line...
+                e.Graphics.DrawLine(highlightPen, 1, 1, 1, Me.Height) 'Draw The Highlight Line...
+            End If
+        End Using
     End Sub
 #End Region
 

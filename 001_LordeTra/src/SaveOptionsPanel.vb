@@ -95,8 +95,9 @@ Friend NotInheritable Class SaveOptionsPanel
 
     Private DrR As PanelResult
     ''' <summary>
-    ''' Blocks like a modal dialog while keeping the form's message loop running, and returns only
-    ''' once a Save or Cancel click has set DrR. On any exception it returns the default,
+    ''' Blocks like a modal dialog while keeping the form's message loop running, and returns
+    ''' once a Save or Cancel click has set DrR, or when the panel or form is disposed without a
+    ''' choice. In that case, or on any exception, it returns the default,
     ''' PanelResult.Nothing (0).
     ''' </summary>
     Friend Function ShowAndWait(ByVal bln As Boolean) As PanelResult
@@ -127,7 +128,7 @@ Friend NotInheritable Class SaveOptionsPanel
                     System.Threading.Thread.Sleep(40)
                 End If
 
-            Loop
+            Loop Until Me.IsDisposed OrElse _mainForm.IsDisposed
         Catch ex As Exception
         End Try
 
@@ -208,7 +209,6 @@ Friend NotInheritable Class SaveOptionsPanel
     End Sub
     '--------------------------------------------------------------
     Private Sub SaveOptionsPanel_KeyDown(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyEventArgs) Handles Me.KeyDown
-        Stop
     End Sub
     '--------------------------------------------------------------
     ' The page saver reads the options and, for a batch, stores the folder it used as the

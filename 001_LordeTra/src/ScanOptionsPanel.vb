@@ -119,6 +119,7 @@ Partial Friend NotInheritable Class ScanOptionsPanel
     Private Sub RecurseTree_CheckChildren(ByVal tvNode As TreeNode, ByVal blnFound As Boolean, ByVal blnChecked As Boolean)
         Dim intIndex As Integer
         Dim intChild As Integer
+        Dim blnWasActive As Boolean = frmChildActive
         Dim strTag As String
 
         Try
@@ -141,7 +142,7 @@ Partial Friend NotInheritable Class ScanOptionsPanel
             Next
 
             Me.Cursor = Cursors.Arrow
-            frmChildActive = False
+            frmChildActive = blnWasActive
 
         Catch ex As Exception
         End Try
@@ -460,7 +461,7 @@ Partial Friend NotInheritable Class ScanOptionsPanel
                     strClean_SearchItem = e.Node.Tag.ToString.ToUpper
                     blnAllChildren_ON = False
 
-                    For lngIndexLoop = 0 To frmApp.Session2.Lookups.GetCursor() - 1
+                    For lngIndexLoop = frmApp.Session2.Lookups.GetCursor() - 1 To 0 Step -1
 
                         frmApp.Session2.Lookups.SelectRecord(lngIndexLoop)
 
@@ -472,7 +473,7 @@ Partial Friend NotInheritable Class ScanOptionsPanel
                             frmApp.Session2.Lookups.GetValue(0).Length > 3 Then
 
                             If frmApp.Session2.Lookups.GetValue(0).Length > strClean_SearchItem.Length Then
-                                If frmApp.Session2.Lookups.GetValue(0).ToUpper.Substring((strClean_SearchItem.Length - 1), 1) = "\" Then
+                                If frmApp.Session2.Lookups.GetValue(0).ToUpper.Substring(strClean_SearchItem.Length, 1) = "\" Then
                                     blnPassed_Tmp = True
                                 End If
                             ElseIf frmApp.Session2.Lookups.GetValue(0).ToUpper = strClean_SearchItem.ToUpper Then
@@ -680,12 +681,11 @@ Partial Friend NotInheritable Class ScanOptionsPanel
                             blnExclu_Val = True
                         End If
 
-                        ' Only the first record at or below this folder is marked 2; it is dropped
+                        ' Every record at or below this folder is marked 2; they are dropped
                         ' in the purge below.
                         If blnExclu_Val Then
                             frmApp.Session2.Lookups.SetValue(1, 2)
                             blnPurge = True
-                            Exit For
                         End If
                     End If
                 Next

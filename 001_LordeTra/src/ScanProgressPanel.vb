@@ -36,6 +36,10 @@ Friend NotInheritable Class ScanProgressPanel
 
         Try
 
+            ' Scan state values: 0 means scanning, 2 paused, 1 cancelled. Resetting here keeps a
+            ' pause or cancel left over from an earlier scan from stopping this one.
+            Threading.Thread.VolatileWrite(_scanState, 0)
+
             cmd_Resume.Visible = False
             cmd_Pause.Visible = True
             lbl_SearchAvail.SendToBack()
@@ -56,9 +60,6 @@ Friend NotInheritable Class ScanProgressPanel
             Focus_Parent()
 
             Me.Parent = moParentForm
-            ' Scan state values: 0 means scanning, 2 paused, 1 cancelled. Resetting here keeps a
-            ' pause or cancel left over from an earlier scan from stopping this one.
-            Threading.Thread.VolatileWrite(_scanState, 0)
 
             Me.Refresh()
 

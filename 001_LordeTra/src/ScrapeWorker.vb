@@ -297,6 +297,7 @@ Public NotInheritable Class ScrapeWorker
                 My.Computer.FileSystem.DeleteFile(tempFile)
             End If
         Catch ex As Exception
+            ResetProgressUi()
         Finally
             fileTable.Close()
             fileTable = Nothing
@@ -581,13 +582,15 @@ Public NotInheritable Class ScrapeWorker
                     word = objIE.Session2.Words.GetValue(0)
 
                     'pick the index table by the first letters of the word
-                    bucket = (Asc(word.Substring(0, 1)) - 65) * 2
-                    Select Case word.Substring(0, 1)
-                        Case StringTable.GetString(-1894259606), StringTable.GetString(-1894267187), StringTable.GetString(-1894259614), StringTable.GetString(-1894259614), StringTable.GetString(-1894272102), StringTable.GetString(-1894259622), StringTable.GetString(-1894309233)
-                            bucket = 53
-                    End Select
-                    If word.Length > 1 AndAlso word.Substring(1, 1) > StringTable.GetString(-1894259203) Then
-                        bucket += 1
+                    If objIE.Session2.Words.GetRecordIndex() >= 0 Then
+                        bucket = (Asc(word.Substring(0, 1)) - 65) * 2
+                        Select Case word.Substring(0, 1)
+                            Case StringTable.GetString(-1894259606), StringTable.GetString(-1894267187), StringTable.GetString(-1894259614), StringTable.GetString(-1894259614), StringTable.GetString(-1894272102), StringTable.GetString(-1894259622), StringTable.GetString(-1894309233)
+                                bucket = 53
+                        End Select
+                        If word.Length > 1 AndAlso word.Substring(1, 1) > StringTable.GetString(-1894259203) Then
+                            bucket += 1
+                        End If
                     End If
                     If bucket <> tableNo Or objIE.Session2.Words.GetRecordIndex() = -1 Then
                         If tableNo > -1 Then
@@ -622,6 +625,7 @@ Public NotInheritable Class ScrapeWorker
                         ' also ends RunScan.
                         If table.IsPending Then
                             objIE.Archive.ShowMessageCore(StringTable.GetString(-1894259341), StringTable.GetString(-1894259373), MessageBar.MessageButtons.OkOnly, -1, -1, True)
+                            ResetProgressUi()
                             Return False
                         End If
                         If Thread.VolatileRead(objIE.ExportFilterValue._scanState) = 1 AndAlso CheckCancel() Then
@@ -1512,6 +1516,8 @@ Public NotInheritable Class ScrapeWorker
             ClearPauseRequests()
             isLoading = False
         Catch ex As Exception
+            ClearPauseRequests()
+            isLoading = False
         Finally
             objIE.ImageRecordStore.SendToBack()
         End Try

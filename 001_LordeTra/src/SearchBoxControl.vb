@@ -23,6 +23,7 @@ Public NotInheritable Class SearchBoxControl
     End Sub
 
     Friend Sub OnFindItClick(ByVal sender As Object, ByVal e As System.EventArgs) Handles cmd_Find_FindIt.Click
+        If _isUpdating = True Then Exit Sub
         Try
             agg_frmMainWindow.Cursor = Cursors.WaitCursor
 
@@ -47,13 +48,12 @@ Public NotInheritable Class SearchBoxControl
 
     ''' <summary>
     ''' Tab accepts the selected suggestion only when the dropdown is open and lists real entries
-    ''' rather than the "Press &lt;Enter&gt;" hint. The base Tab handling runs first, so focus has
-    ''' already moved on, and _restoreFocusPending asks the Leave handler to bring it back.
+    ''' rather than the "Press &lt;Enter&gt;" hint. _restoreFocusPending is set before the base Tab
+    ''' handling moves focus on, so the Leave handler brings it back.
     ''' </summary>
     Protected Overrides Function ProcessTabKey(ByVal forward As Boolean) As Boolean
-        MyBase.ProcessTabKey(forward)
         If agg_frmMainWindow.ctl_CMSDropdownMenu_A.Visible = True And agg_frmMainWindow.ctl_CMSDropdownMenu_A.lst_DropdownList.Items.Count > 0 Then
-            If agg_frmMainWindow.ctl_CMSDropdownMenu_A.lst_DropdownList.Items(0).Text.StartsWith("Press <Enter>") = False Then
+            If agg_frmMainWindow.ctl_CMSDropdownMenu_A.lst_DropdownList.Items(0).Text.StartsWith("Press <Enter>") = False AndAlso agg_frmMainWindow.ctl_CMSDropdownMenu_A.lst_DropdownList.SelectedItems.Count > 0 Then
                 Dim STR_String As String = agg_frmMainWindow.ctl_CMSDropdownMenu_A.lst_DropdownList.SelectedItems(0).Text
                 Dim STR_After As String
                 Dim Arr_Str() As String = STR_String.Split(" ")
@@ -63,11 +63,14 @@ Public NotInheritable Class SearchBoxControl
                 txt_Find_Text.Text = STR_After
                 agg_frmMainWindow.ctl_CMSDropdownMenu_A.Visible = False
                 _restoreFocusPending = True
+                MyBase.ProcessTabKey(forward)
                 Return False
             Else
+                MyBase.ProcessTabKey(forward)
                 Return Nothing
             End If
         Else
+            MyBase.ProcessTabKey(forward)
             Return Nothing
         End If
     End Function
@@ -101,8 +104,8 @@ Public NotInheritable Class SearchBoxControl
     End Sub
 
     Private Sub txt_Find_Text_KeyUp(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyEventArgs) Handles txt_Find_Text.KeyUp
+        If _isUpdating = True Then Exit Sub
         Try
-            If _isUpdating = True Then Exit Sub
             ' The search runs on key-up, and only when no other search is in progress.
             If e.KeyCode = Keys.Enter Then
                 _isUpdating = True
@@ -155,11 +158,13 @@ Public NotInheritable Class SearchBoxControl
                 Exit Sub
             End If
             ' The last dot or space before the word becomes a dot. For example, "foo ba" with "bar
-            ' baz" gives "foo.bar.", and "ab" with no separator gives ".x." for "x y".
+            ' baz" gives "foo.bar.", and "ab" with no separator gives "x." for "x y".
             For i = txt_Find_Text.Text.Length - 1 To 0 Step -1
                 If txt_Find_Text.Text.Substring(i, 1) = "." Or txt_Find_Text.Text.Substring(i, 1) = " " Or i = 0 Then
                     Arr_Words = str_New_String.Split(" ")
-                    txt_Find_Text.Text = (txt_Find_Text.Text.Substring(0, i) + "." + Arr_Words(0)).Trim + "."
+                    Dim sKept As String = ""
+                    If txt_Find_Text.Text.Substring(i, 1) = "." Or txt_Find_Text.Text.Substring(i, 1) = " " Then sKept = txt_Find_Text.Text.Substring(0, i) + "."
+                    txt_Find_Text.Text = (sKept + Arr_Words(0)).Trim + "."
                     Exit For
                 End If
             Next

@@ -14,6 +14,7 @@ Friend NotInheritable Class SearchIndexTable
             Schema.DefineField(1, Table.FieldType.SmallInt)
             Schema.DefineField(2, Table.FieldType.SmallInt)
             Schema.DefineField(0, Table.FieldType.SmallInt)
+            Schema.DefineField(3, Table.FieldType.SmallInt)
         Catch ex As Exception
         End Try
     End Sub

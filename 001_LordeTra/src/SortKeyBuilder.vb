@@ -399,7 +399,7 @@ EndProcessingNow:
             Success = True
             ' A width of 0 means the default width of 20.
             If Width = 0 Then Me.NextWidth = 20 Else NextWidth = Width
-            RegisterColumn(Position)
+            If Not RegisterColumn(Position) Then Success = False
         Catch ex As Exception
             ErrorLogger.cvj(ex, String.Empty)
             Success = False
@@ -480,9 +480,13 @@ EndProcessingNow:
                     ColumnWidths.Item(0) = maxLength + 1
                 End If
             End If
-            ' padding is built after the shrink, so its length is the first column's final width.
+            ' padding is built after the shrink, so its length is the widest column's final width.
             ' Substring calls below need it to be at least as long as the width they pad to.
-            padding = StrDup(ColumnWidths(0), StringTable.bwt(-1894310039))
+            columnWidth = 0
+            For oOnPosition = 0 To ColumnWidths.Count - 1
+                If CInt(ColumnWidths(oOnPosition)) > columnWidth Then columnWidth = CInt(ColumnWidths(oOnPosition))
+            Next oOnPosition
+            padding = StrDup(columnWidth, StringTable.bwt(-1894310039))
             GroupKeys = Nothing
             If Owner.Buffers Is Nothing = False Then
                 If Owner.Buffers.dzv() Is Nothing = False Then
@@ -514,11 +518,10 @@ EndProcessingNow:
                                         cellText = StringTable.bwt(-1894297362)
                                     End If
                                 Case Table.FieldType.Numeric
-                                    ' An empty value becomes the format string itself. CInt throws
+                                    ' An empty value becomes the format string itself. CLng throws
                                     ' on non-numeric text, which goes to the inner Catch.
                                     If cellText = String.Empty = False Then
-                                        iter = CInt(cellText)
-                                        cellText = iter.ToString(StringTable.bwt(-1894288622))
+                                        cellText = CLng(cellText).ToString(StringTable.bwt(-1894288622))
                                     Else
                                         cellText = StringTable.bwt(-1894288622)
                                     End If

@@ -170,6 +170,7 @@ Public NotInheritable Class SymmetricCipher
         Try
             lCryptStream.Write(pPlainText.bvw(), 0, pPlainText.bvw().Length)
         Catch loEx As Exception
+            Throw
         Finally
             lCryptStream.Close()
             lMemStream.Close()
@@ -240,6 +241,7 @@ Public NotInheritable Class SymmetricCipher
                 lBytesRead = pPlainTextStream.Read(lChunck, 0, 2048)
             End While
         Catch loEx As Exception
+            Throw
         Finally
             lCryptStream.Close()
 
@@ -309,6 +311,7 @@ Public NotInheritable Class SymmetricCipher
             End While
         Catch loEx As Exception
             ' An exception has occured.
+            Throw
         Finally
             lCryptStream.Close()
             lMemStream.Close()
@@ -339,7 +342,13 @@ Public NotInheritable Class SymmetricCipher
         Dim lCryptStream As CryptoStream = New CryptoStream(lMemStream, _
              _algorithm.CreateDecryptor(), CryptoStreamMode.Read)
         Try
-            lCryptStream.Read(lDataOut, 0, pEncryptedText.bvw().Length - 1)
+            Dim lTotal As Integer = 0
+            Dim lRead As Integer = lCryptStream.Read(lDataOut, 0, lDataOut.Length)
+            While lRead > 0
+                lTotal += lRead
+                lRead = lCryptStream.Read(lDataOut, lTotal, lDataOut.Length - lTotal)
+            End While
+            ReDim Preserve lDataOut(lTotal - 1)
         Catch ex As CryptographicException
             Throw New CryptographicException(StringTable.bwt(-1894359032), ex)
         Finally

@@ -465,26 +465,32 @@ Partial Public Class Table
 
     Public Function Refresh() As Integer
         Dim result As Integer
+        Dim isBusy As Boolean = False
         Try
             If Not Schema.ValidateFlag(StringTable.GetString(-1894375043), False) Then
                 Return -1
             End If
             FileInfo.Tracker.SetBusy(True)
+            isBusy = True
             ' IsPrepared makes the connection set-up run once per Table. Later refreshes skip it.
             If Not IsPrepared Then
                 Storage.IsAtEnd = False
                 Storage.TryOpenConnection(False)
                 IsPrepared = True
             End If
-            ' The items are loaded before the value queries and written back only after WriteData
-            ' succeeds. If the queries fail, the method returns -1 without saving them.
+            ' The items are loaded before the value queries and written back after WriteData, also
+            ' when the queries fail or throw.
             Transaction.LoadItemsFromOwner()
-            If Not Storage.ExecuteValueQueries() Then
-                Return -1
-            End If
-            result = Storage.WriteData(False)
-            FileInfo.Tracker.SetBusy(False)
-            Transaction.SaveItemsToOwner()
+            Try
+                If Not Storage.ExecuteValueQueries() Then
+                    Return -1
+                End If
+                result = Storage.WriteData(False)
+                FileInfo.Tracker.SetBusy(False)
+                isBusy = False
+            Finally
+                Transaction.SaveItemsToOwner()
+            End Try
         Catch ex As Exception
             If Not ErrorHandler.ReportErrors Then
                 ErrorHandler.SetLastException(ex)
@@ -492,31 +498,39 @@ Partial Public Class Table
             End If
             ErrorLogger.LogError(ex, String.Empty)
             result = -1
+        Finally
+            If isBusy Then FileInfo.Tracker.SetBusy(False)
         End Try
         Return result
     End Function
 
     Public Function RefreshAll() As Integer
         Dim result As Integer
+        Dim isBusy As Boolean = False
         Try
             If Not Schema.ValidateFlag(StringTable.GetString(-1894375057), False) Then
                 Return -1
             End If
             FileInfo.Tracker.SetBusy(True)
+            isBusy = True
             If Not IsPrepared Then
                 Storage.IsAtEnd = False
                 Storage.TryOpenConnection(False)
                 IsPrepared = True
             End If
             Transaction.LoadItemsFromOwner()
-            If Not Storage.ExecuteValueQueries() Then
-                Return -1
-            End If
-            ' The same sequence as Refresh with WriteData(True). Here the items are saved before
-            ' the busy flag is cleared, while Refresh clears the flag first.
-            result = Storage.WriteData(True)
-            Transaction.SaveItemsToOwner()
+            Try
+                If Not Storage.ExecuteValueQueries() Then
+                    Return -1
+                End If
+                ' The same sequence as Refresh with WriteData(True). Here the items are saved before
+                ' the busy flag is cleared, while Refresh clears the flag first.
+                result = Storage.WriteData(True)
+            Finally
+                Transaction.SaveItemsToOwner()
+            End Try
             FileInfo.Tracker.SetBusy(False)
+            isBusy = False
         Catch ex As Exception
             If Not ErrorHandler.ReportErrors Then
                 ErrorHandler.SetLastException(ex)
@@ -524,6 +538,8 @@ Partial Public Class Table
             End If
             ErrorLogger.LogError(ex, String.Empty)
             result = -1
+        Finally
+            If isBusy Then FileInfo.Tracker.SetBusy(False)
         End Try
         Return result
     End Function

@@ -236,7 +236,7 @@ Public NotInheritable Class TextFormatHelper
 
 		Catch loEx As Exception
 			ErrorLogger.cvj(loEx, String.Empty)
-			Return CStr(False)
+			Throw
 
 		End Try
 	End Function

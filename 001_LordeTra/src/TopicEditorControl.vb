@@ -77,12 +77,12 @@ Public NotInheritable Class TopicEditorControl
                 Exit Sub
             End If
 
-            ' A name counts as a duplicate if it matches field 1 case-insensitively and the
-            ' record's field 2 is empty.
+            ' A name counts as a duplicate if it matches field 1 case-insensitively, the
+            ' record's field 2 is empty and the record is not the one being edited.
             For int_ThisBookMark As Integer = 0 To tov.GetCursor() - 1
                 tov.SelectRecord(int_ThisBookMark)
 
-                If tov.GetValue(1).ToUpper = txt_Topic.Text.ToUpper And tov.GetValue(2) = String.Empty Then
+                If (tov.GetValue(1).ToUpper = txt_Topic.Text.ToUpper And tov.GetValue(2) = String.Empty) AndAlso Not (_isEditMode AndAlso int_ThisBookMark = CInt(Me.lbl_Key.Text)) Then
                     frmMain_Link.Archive.ShowMessageCore("Topic Already EXISTS ...", "This name is already in use for a Topic.  Please save the Topic with a unique name.", MessageBar.MessageButtons.None, -1, -1, True)
                     Exit Sub
                 End If
@@ -110,10 +110,10 @@ Public NotInheritable Class TopicEditorControl
                 End If
             Else
                 ' lbl_Key.Text must hold an integer record index. Any other text makes CInt throw,
-                ' and the Catch ends the save silently. The index is stored as text after the CInt
-                ' round trip, so "07" becomes "7".
+                ' and the Catch ends the save with a message. The record's key in field 0 is kept
+                ' for the helper entries.
                 tov.SelectRecord(CInt(Me.lbl_Key.Text))
-                str_TheOldListBaseItem = CStr(CInt(Me.lbl_Key.Text))
+                str_TheOldListBaseItem = tov.GetValue(0)
             End If
 
             tov.SetValue(1, txt_Topic.Text)
@@ -212,13 +212,13 @@ Public NotInheritable Class TopicEditorControl
 
             End If
 
-            ' The panel hides only when the save succeeds. On an exception it stays open and no
+            ' The panel hides only when the save succeeds. On an exception it stays open and a
             ' message is shown.
             Me.Visible = False
             frmMain_Link.Browser.Restore()
 
         Catch ex As Exception
-
+            frmMain_Link.Archive.ShowMessageCore("Topic Not Saved ...", ex.Message, MessageBar.MessageButtons.None, -1, -1, True)
         Finally
 
             ' Only the tool strip of the active tab is re-enabled here, while cancel re-enables

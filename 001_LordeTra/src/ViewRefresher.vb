@@ -136,7 +136,7 @@ Friend NotInheritable Class ViewRefresher
                                 dayIndex = 0
                                 For k As Integer = groupStart To r + 1 Step -1
                                     rd.Session2.bcq.SelectRecord(k)
-                                    If rd.Session2.bcq.GetRecordIndex() <= 0 Then Exit For
+                                    If rd.Session2.bcq.GetRecordIndex() < 0 Then Exit For
                                     lastMonth = rd.Session2.bcq.GetField(1).Substring(0, 7)
                                     rd.Session2.bcq.SetField(0, lastMonth & StringTable.bwt(-1894315472) & dayParts(dayIndex))
                                     rd.Session2.bcq.SetField(1, lastMonth & StringTable.bwt(-1894315472) & dayParts(dayIndex))
@@ -863,8 +863,8 @@ Friend NotInheritable Class ViewRefresher
                     lvwItem.IndentCount = CInt(Lstr3)
                     lvwItem.ImageKey = imageKey
 
-                    ' Rows at -1 or below are drawn in the disabled colour.
-                    If CDbl(rd.Session2.bcp.GetValue(1)) <= -1 Then
+                    ' Numeric rows at -1 or below are drawn in the disabled colour.
+                    If Integer.TryParse(rd.Session2.bcp.GetValue(1), rd.RowCount) AndAlso CDbl(rd.Session2.bcp.GetValue(1)) <= -1 Then
                         lvwItem.ForeColor = AppSettings.DisabledTextColor
                     End If
 

@@ -68,11 +68,11 @@ Public NotInheritable Class WebBookToolbar
                     _mainForm.Session2.topicsTb.Cursors.Find(_mainForm.ResumeBox.ToolStripComboBox1.Items(tt).Text)
                     _mainForm.AboutBox.Cmb_WebTopics.Items.Add(_mainForm.Session2.topicsTb.GetValue(1))
                 Next
-                ' Preselects the topic selected in ResumeBox, or the first entry when none is
-                ' selected.
+                ' Preselects the topic selected in ResumeBox, or the first entry, if any, when none
+                ' is selected.
                 If _mainForm.ResumeBox.ToolStripComboBox1.SelectedItems.Count > 0 Then
                     _mainForm.AboutBox.Cmb_WebTopics.SelectedIndex = _mainForm.ResumeBox.ToolStripComboBox1.SelectedItems(0).Index
-                Else
+                ElseIf _mainForm.AboutBox.Cmb_WebTopics.Items.Count > 0 Then
                     _mainForm.AboutBox.Cmb_WebTopics.SelectedIndex = 0
                 End If
                 _mainForm.Session2.topicsTb.AbsoluteRecord(st)

@@ -126,6 +126,7 @@ Public NotInheritable Class WebCacheManager
 
                 Dim o As New ArrayList
                 Dim AllowCount As Integer = 0
+                Try
                 Do Until swRobot.EndOfStream
 
                     sLine = swRobot.ReadLine()
@@ -169,6 +170,11 @@ Public NotInheritable Class WebCacheManager
                         End If
                     End If
                 Loop
+                Catch ex As Exception
+                    swRobot.Dispose()
+                    ServerTestRespone.Close()
+                    Return True
+                End Try
 
                 ' Allow prefixes that match the path and have more parts than AllowCount lift the
                 ' denial. For example, "/A/B" splits into 3 parts, so with AllowCount 1 the
@@ -583,11 +589,11 @@ Public NotInheritable Class WebCacheManager
                                     x = y
 
                                     ' A tag starting at 100 whose end marker begins at 140 gives a
-                                    ' 44-character slice (100 to 143). v then moves to 144, and
-                                    ' the increment below moves it to 145.
+                                    ' 44-character slice (100 to 143). v then moves to 143, and
+                                    ' the increment below moves it to 144.
                                     by = html.Substring(v, y - v + 4)
                                     ParseAnchor(by, html.Substring(v, y - v + 4).ToUpper, v, x, feed, frmMain.Session2.Links, frmMain.Session2.MailRules)
-                                    v = v + by.Length
+                                    v = v + by.Length - 1
                                     y = y + by.Length
 
                                     Exit For
@@ -999,10 +1005,10 @@ Public NotInheritable Class WebCacheManager
 
                 For y As Integer = 0 To acxl.Length - 1
                     For loopa As Integer = 0 To aktCP.Length - 1
-                        ' A term counts only if strictly more characters remain than its length,
-                        ' so at least one character must follow it. "BC" is not found in "ABC" at
-                        ' index 1 (2 < 2 fails). A term as long as the whole text never matches.
-                        If aktCP(loopa).Length < acxl.Length - y Then
+                        ' A term counts only if at least as many characters remain as its length,
+                        ' so it fits in the rest of the text. "BC" is found in "ABC" at index 1
+                        ' (2 <= 2 holds). A term as long as the whole text matches at index 0.
+                        If aktCP(loopa).Length <= acxl.Length - y Then
 
                             If acxl.Substring(y, aktCP(loopa).Length) = aktCP(loopa) Then
                                 test = True
@@ -1064,7 +1070,7 @@ Public NotInheritable Class WebCacheManager
 
                 For y As Integer = 0 To acxl.Length - 1
                     For loopa As Integer = 0 To aktCP.Length - 1
-                        If aktCP(loopa).Length < acxl.Length - y Then
+                        If aktCP(loopa).Length <= acxl.Length - y Then
 
                             If acxl.Substring(y, aktCP(loopa).Length) = aktCP(loopa) Then
                                 test = True
@@ -1693,8 +1699,8 @@ Public NotInheritable Class WebCacheManager
 
                                 Thread.Sleep(100)
                                 ' A prompt request pauses the worker for up to 30 minutes, checked
-                                ' each second. SkipWaitRequested ends the pause early. Both flags
-                                ' are cleared afterwards.
+                                ' each second. SkipWaitRequested or a stop request (PaddingRight)
+                                ' ends the pause early. Both flags are cleared afterwards.
                                 If Thread.VolatileRead(ShowPromptRequested) = 1 Then
 
                                     StatusText = StringTable.bwt(-1894253980)
@@ -1704,20 +1710,14 @@ Public NotInheritable Class WebCacheManager
                                     While endtime > Now
                                         Thread.Sleep(1000)
                                         Application.DoEvents()
-                                        If Thread.VolatileRead(SkipWaitRequested) = 1 Then
+                                        If Thread.VolatileRead(SkipWaitRequested) = 1 OrElse Thread.VolatileRead(frmMain.PaddingRight) = 1 Then
                                             Exit While
                                         End If
                                     End While
 
                                     Thread.VolatileWrite(SkipWaitRequested, 0)
                                     Thread.VolatileWrite(ShowPromptRequested, 0)
-                                    frmMain.GetSettingsModel().GetScanButton().BackgroundImage = ImageResources.GetBitmapResource129()
-                                    frmMain.IsScanning = False
-                                    frmMain.GetSettingsModel().GetToolTip().SetToolTip(frmMain.GetSettingsModel().GetScanButton(), StringTable.bwt(-1894317257))
-
-                                    frmMain.ToolTipHelper().SetToolTip(frmMain.GetStartButton(), StringTable.bwt(-1894317257))
-
-                                    frmMain.GetStartButton().BackgroundImage = ImageResources.GetBitmapResource129()
+                                    frmMain.BeginInvoke(New MethodInvoker(AddressOf ResetScanControls))
 
                                 End If
 
@@ -1734,6 +1734,21 @@ Public NotInheritable Class WebCacheManager
             End Try
         End While
     End Sub
+
+    Private Sub ResetScanControls()
+        frmMain.GetSettingsModel().GetScanButton().BackgroundImage = ImageResources.GetBitmapResource129()
+        frmMain.IsScanning = False
+        frmMain.GetSettingsModel().GetToolTip().SetToolTip(frmMain.GetSettingsModel().GetScanButton(), StringTable.bwt(-1894317257))
+
+        frmMain.ToolTipHelper().SetToolTip(frmMain.GetStartButton(), StringTable.bwt(-1894317257))
+
+        frmMain.GetStartButton().BackgroundImage = ImageResources.GetBitmapResource129()
+    End Sub
+
+    Private Function EscapeRtf(ByVal text As String) As String
+        If text Is Nothing Then Return String.Empty
+        Return text.Replace("\", "\\").Replace("{", "\{").Replace("}", "\}")
+    End Function
 
     Private Sub ReAllowWorld()
         Try
@@ -1842,7 +1857,7 @@ Public NotInheritable Class WebCacheManager
 
                                 by = b.Substring(v, y - v + 4)
                                 ParseAnchor(by, b.Substring(v, y - v + 4).ToUpper, v, x, larw3, larw, Nothing)
-                                v = v + by.Length
+                                v = v + by.Length - 1
                                 y = y + by.Length
 
                                 Exit For
@@ -2058,15 +2073,15 @@ Public NotInheritable Class WebCacheManager
         Try
             frmMain.Cursor = Cursors.WaitCursor
             If frmMain.ResultTabs().SelectedIndex = 1 Then
+                ' The UI marks itself busy, then waits until the worker is idle. Finally clears
+                ' the flag only if tab 1 is still selected. If the tab changes during the call,
+                ' the worker clears the flag after its 10-second wait.
+                Thread.VolatileWrite(IsUiBusy, 1)
                 If Thread.VolatileRead(IsRefreshing) <> 0 Then
                     While Thread.VolatileRead(IsRefreshing) <> 0
                         Application.DoEvents()
                     End While
                 End If
-                ' The UI waits until the worker is idle, then marks itself busy. Finally clears
-                ' the flag only if tab 1 is still selected. If the tab changes during the call,
-                ' the worker clears the flag after its 10-second wait.
-                Thread.VolatileWrite(IsUiBusy, 1)
             End If
 
             Dim currDocumentTitleC As String = String.Empty
@@ -2105,7 +2120,7 @@ Public NotInheritable Class WebCacheManager
 
                 Case 1
 
-                    If frmMain.RedirectBox().GetTopicList().SelectedItems.Count > 0 Then
+                    If frmMain.RedirectBox().GetTopicList().SelectedItems.Count > 0 AndAlso frmMain.RedirectBox().GetGroupList().SelectedItems.Count > 0 Then
                         lNom = frmMain.RedirectBox().GetGroupList().SelectedItems(0).Text
                         frmMain.Session2.Groups.Cursors.Reset()
                         frmMain.Session2.Groups.Cursors.Find(lNom)
@@ -2229,7 +2244,7 @@ Public NotInheritable Class WebCacheManager
 
             ' Page text is collected only when highlighting is on, code is enabled and the
             ' selection range has no text.
-            If Not SelectionBox Is Nothing And frmMain.GetExportService().GetHighlightCheck().Checked And frmMain.Browser.IsCodeEnabled() AndAlso txtrange.text Is Nothing Then
+            If Not SelectionBox Is Nothing And frmMain.GetExportService().GetHighlightCheck().Checked And frmMain.Browser.IsCodeEnabled() AndAlso (txtrange Is Nothing OrElse txtrange.text Is Nothing) Then
 
                 Dim allElements As IHTMLElementCollection = CType(CType(oHtmlDoc, DispHTMLDocument).body.all, IHTMLElementCollection)
                 Dim found As Boolean = False
@@ -2328,16 +2343,16 @@ Public NotInheritable Class WebCacheManager
             ' 18. CInt rounds first, so 8.25 pt becomes 16.
             rtf = rtf & StringTable.bwt(-1894310022) & (ldfont * 2).ToString & afont & kfont & StringTable.bwt(-1894310039)
             If businessclipboard <> String.Empty Then
-                rtf = rtf & businessclipboard & StringTable.bwt(-1894253807)
+                rtf = rtf & EscapeRtf(businessclipboard) & StringTable.bwt(-1894253807)
                 sates = sates & businessclipboard & StringTable.bwt(-1894310058)
             End If
-            rtf = rtf & frmMain.Session2.Clippings.GetValue(4) & StringTable.bwt(-1894253824)
+            rtf = rtf & EscapeRtf(frmMain.Session2.Clippings.GetValue(4)) & StringTable.bwt(-1894253824)
             sates = sates & frmMain.Session2.Clippings.GetValue(4) & StringTable.bwt(-1894310058)
 
             If frmMain.Session2.Clippings.GetValue(6) <> String.Empty Then
 
                 rtf = rtf & StringTable.bwt(-1894310069) & (DoState * 2).ToString & bboffont & eoffont & StringTable.bwt(-1894310039)
-                Dim glhj As String = frmMain.Session2.Clippings.GetValue(6)
+                Dim glhj As String = EscapeRtf(frmMain.Session2.Clippings.GetValue(6))
                 ' Only the RTF copy gets this replacement; the plain-text copy below keeps the
                 ' selection unchanged.
                 glhj = glhj.Replace(StringTable.bwt(-1894310301), StringTable.bwt(-1894311746))
@@ -2350,7 +2365,7 @@ Public NotInheritable Class WebCacheManager
 
             rtf &= StringTable.bwt(-1894253712)
 
-            rtf = rtf & StringTable.bwt(-1894311698) & frmMain.Session2.Clippings.GetValue(5) & StringTable.bwt(-1894311739) & (GDta * 2).ToString & Dego & Counte & StringTable.bwt(-1894310039) & frmMain.Session2.Clippings.GetValue(5) & StringTable.bwt(-1894255433)
+            rtf = rtf & StringTable.bwt(-1894311698) & EscapeRtf(frmMain.Session2.Clippings.GetValue(5)) & StringTable.bwt(-1894311739) & (GDta * 2).ToString & Dego & Counte & StringTable.bwt(-1894310039) & EscapeRtf(frmMain.Session2.Clippings.GetValue(5)) & StringTable.bwt(-1894255433)
             sates = sates & frmMain.Session2.Clippings.GetValue(5) & StringTable.bwt(-1894310058)
 
             clipData.SetData(DataFormats.Rtf, rtf)

@@ -120,10 +120,11 @@ Public Class WebFilterPanel
                         If boo_Done = False Then
 
                             Dim sourcecode As String
-                            Dim objStreamReader As New System.IO.StreamReader(obj_WebResponse.GetResponseStream())
+                            Using objStreamReader As New System.IO.StreamReader(obj_WebResponse.GetResponseStream())
 
-                            sourcecode = objStreamReader.ReadToEnd
-                            objStreamReader.Dispose()
+                                sourcecode = objStreamReader.ReadToEnd
+                            End Using
+                            obj_WebResponse.Close()
 
                             mapp.BookmarkStore.ShowSource(sourcecode, False)
                             mapp.AgentBox.SelectedRow = -1

@@ -87,7 +87,8 @@ Partial Class WebLinksControl
         '
         Me.mnu_weblinks_3h.Image = ImageResources.GetBitmapResource151()
         Me.mnu_weblinks_3h.Name = "mnu_weblinks_3h"
-        Me.mnu_weblinks_3h.ShortcutKeys = CType((System.Windows.Forms.Keys.Control Or System.Windows.Forms.Keys.D3), System.Windows.Forms.Keys)
+        Me.mnu_weblinks_3h.ShortcutKeys = CType(((System.Windows.Forms.Keys.Control Or System.Windows.Forms.Keys.Shift) _
+                    Or System.Windows.Forms.Keys.D3), System.Windows.Forms.Keys)
         Me.mnu_weblinks_3h.Size = New System.Drawing.Size(237, 22)
         Me.mnu_weblinks_3h.Text = "Identify Red 3 Hours Headlines"
         '

@@ -254,6 +254,7 @@ Public NotInheritable Class WebLinksControl
             leftX.X += llMinus
             If blnCheck AndAlso e.ColumnIndex = 0 Then
                 Dim foreColor As Color = Color.Black
+                Using textBrush As New SolidBrush(foreColor)
 
                 If e.ColumnIndex = 0 Then
                     If blnExcelCheck Then
@@ -285,7 +286,7 @@ Public NotInheritable Class WebLinksControl
                                 Dim drawFont As New Font(e.Item.Font.FontFamily, 8, FontStyle.Bold)
 
                                 Try
-                                    e.Graphics.DrawString(strText, drawFont, New SolidBrush(foreColor), leftX)
+                                    e.Graphics.DrawString(strText, drawFont, textBrush, leftX)
                                 Catch ex As Exception
 
                                 Finally
@@ -295,7 +296,7 @@ Public NotInheritable Class WebLinksControl
 
                             Else
 
-                                e.Graphics.DrawString(strText, e.Item.Font, New SolidBrush(foreColor), leftX)
+                                e.Graphics.DrawString(strText, e.Item.Font, textBrush, leftX)
                             End If
                         ElseIf myMainForm.ResultTabs.SelectedIndex = 1 Then
                             If myMainForm.SecureBox.__n144e27f6c2c20a2c8de39d63.Value = 0 Then
@@ -310,7 +311,7 @@ Public NotInheritable Class WebLinksControl
                                     Dim drawFont As New Font(e.Item.Font.FontFamily, 8, FontStyle.Bold)
                                     Try
 
-                                        e.Graphics.DrawString(strText, drawFont, New SolidBrush(foreColor), leftX)
+                                        e.Graphics.DrawString(strText, drawFont, textBrush, leftX)
 
                                     Catch ex As Exception
 
@@ -320,16 +321,17 @@ Public NotInheritable Class WebLinksControl
 
                                     End Try
                                 Else
-                                    e.Graphics.DrawString(strText, e.Item.Font, New SolidBrush(foreColor), leftX)
+                                    e.Graphics.DrawString(strText, e.Item.Font, textBrush, leftX)
                                 End If
                             Else
-                                e.Graphics.DrawString(strText, e.Item.Font, New SolidBrush(foreColor), leftX)
+                                e.Graphics.DrawString(strText, e.Item.Font, textBrush, leftX)
                             End If
 
                         End If
 
                     End If
                 End If
+                End Using
             End If
         Catch ex As Exception
         End Try
@@ -446,7 +448,6 @@ Public NotInheritable Class WebLinksControl
                     Catch ex As Exception
                         Exit Sub
                     End Try
-                    MouseDownArmed = False
 
                     If Not cLinkItem Is Nothing Then
                         ' Still over the same row as last time, so there is nothing to update.
@@ -483,6 +484,7 @@ Public NotInheritable Class WebLinksControl
                                             myMainForm.Session2.bca.SetValue(4, "Y")
                                         End If
                                     ElseIf myMainForm.ResultTabs.SelectedIndex = 1 AndAlso Not IsCompact AndAlso myMainForm.SecureBox.__n144e27f6c2c20a2c8de39d63.Value = 0 Then
+                                        myMainForm.Session2.bcb.SelectRecord(CInt(HoveredItem.Text))
                                         myMainForm.Session2.bcg.SelectRecord(CInt(myMainForm.Session2.bcb.GetValue(0)))
                                         If myMainForm.Session2.bcg.GetValue(8) = String.Empty Then
 
@@ -835,7 +837,7 @@ Public NotInheritable Class WebLinksControl
                             objCurLink = myMainForm.Session2.bcb
 
                             blnSearchFound = True
-                            objCurLink.SelectRecord(CInt(lvw.SelectedItems(0).Text))
+                            objCurLink.SelectRecord(CInt(e.Item.Text))
 
                     End Select
                     If blnSearchFound Then
@@ -909,7 +911,7 @@ Public NotInheritable Class WebLinksControl
 
             blnLinkBusy = False
             ' Restores the selection if it was lost during navigation while IsModified is set.
-            If myMainForm.IsModified And e.Item.Selected AndAlso lvw.SelectedItems.Count = 0 Then
+            If myMainForm.IsModified And e.IsSelected AndAlso lvw.SelectedItems.Count = 0 Then
                 e.Item.Selected = True
             End If
 

@@ -165,7 +165,7 @@ Partial Public Class frmMain
                 ' skipped.
                 If HoverDelay > -1 Then
                     CertificateList.ItemsList.Items(HoverDelay).EnsureVisible()
-                    HoverDelay = 0
+                    HoverDelay = -1
                 End If
             End If
             Session2.Restore()

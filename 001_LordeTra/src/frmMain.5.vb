@@ -258,8 +258,8 @@ Partial Public Class frmMain
     End Sub
 
     ''' <summary>
-    ''' Puts FileList into standard order and renumbers field 6. Unlike the tree and secondary
-    ''' orders, log entries are not remapped here.
+    ''' Puts FileList into standard order and renumbers field 6. As with the tree and secondary
+    ''' orders, log entries are remapped first so they keep pointing at the same file rows.
     ''' </summary>
     Friend Sub RebuildDefaultList()
         Try
@@ -270,6 +270,25 @@ Partial Public Class frmMain
                 Session2.FileList.Sorter.Prepare()
 
                 Session2.FileList.Sorter.Apply()
+
+                If Session2.LogEntries.Count() > 0 Then
+                    Dim logIndex As Integer
+                    For logIndex = 0 To Session2.LogEntries.Count() - 1
+                        Session2.LogEntries.MoveTo(logIndex)
+                        Dim fileIndex As Integer
+                        For fileIndex = 0 To Session2.FileList.Count() - 1
+                            Session2.FileList.MoveTo(fileIndex)
+
+                            ' Same remap as in RebuildTreeList: old row position to new row
+                            ' position, first match wins.
+                            If Session2.LogEntries.Field(6) = Session2.FileList.Field(6) Then
+                                Session2.LogEntries.Field(6, fileIndex.ToString)
+                                Exit For
+                            End If
+                        Next
+                    Next
+
+                End If
 
                 Dim rowIndex As Integer
                 For rowIndex = 0 To Session2.FileList.Count() - 1
@@ -699,7 +718,7 @@ Partial Public Class frmMain
             Me.PreviousView = Me.ResultTabs.SelectedIndex
 
         Catch ex As Exception
-
+            Me.Archive.SendToBack()
         Finally
 
         End Try

@@ -263,7 +263,7 @@ Partial Public Class frmMain
                 ' update is flagged.
                 GetLeftSplitter().SplitterDistance = GetLeftSplitter().Height - 1
                 GetLeftSplitter().Refresh()
-                GetRightSplitter().SplitterDistance = GetLeftSplitter().Height - 1
+                GetRightSplitter().SplitterDistance = GetRightSplitter().Height - 1
                 GetRightSplitter().Refresh()
             End If
 

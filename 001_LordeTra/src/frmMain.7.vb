@@ -284,6 +284,7 @@ Partial Public Class frmMain
             ' The hover colours take priority over the selected and unselected colours.
             If hover = True Then
 
+                br.Dispose()
                 br = New System.Drawing.Drawing2D.LinearGradientBrush(rf, Color.FromArgb(255, 255, 255), _
                                                                       Color.LightGray, _
                                                                       LinearGradientMode.Vertical)
@@ -308,6 +309,7 @@ Partial Public Class frmMain
                 Finally
 
                     br.Dispose()
+                    g.Dispose()
 
                 End Try
 
@@ -473,7 +475,7 @@ Partial Public Class frmMain
             End If
 
         Catch ex As Exception
-
+            Archive.SendToBack()
 
         End Try
 

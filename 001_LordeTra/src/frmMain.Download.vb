@@ -23,7 +23,7 @@ Partial Friend NotInheritable Class PageSaver
             Me.___Class.Scheduler().ProgressStatus = 0
             Me.___Class.Scheduler().ProgressType = AppSettings.ResourceText38
             ' Unchecking the always box makes each conflict in a selection save ask the user.
-            ' SaveAllPages checks it instead, so a full save never asks.
+            ' SaveAllPages checks it instead, so a full save asks at most at its first conflict.
             Me.___Class.Logger().GetAlwaysCheckBox().Checked = False
             ' Keys are the item text. With the no-duplicates box checked, only the first item with
             ' a given text is queued.
@@ -74,7 +74,7 @@ Partial Friend NotInheritable Class PageSaver
                 CList.Counters.AddNew()
                 Dim tmpPath As String = Me.___Class.Session2.DataFileName(Me.___Class.LeftListView.SelectedItems(0).SubItems(6).Text)
                 CList.SetValue(2, tmpPath)
-                CList.SetValue(0, Me.___Class.LeftListView.SelectedItems(0).SubItems(0).Text)
+                CList.SetValue(0, Path.GetFileName(tmpNewFile))
                 CList.SetValue(1, Me.___Class.LeftListView.SelectedItems(0).SubItems(0).Text.ToUpper())
                 CList.SetValue(3, Me.___Class.LeftListView.SelectedItems(0).SubItems(6).Text)
                 CList.SetValue(7, Me.___Class.LeftListView.SelectedItems(0).SubItems(2).Text)
@@ -164,6 +164,7 @@ Partial Friend NotInheritable Class PageSaver
             Dim CList As New ArrayList
             For tmpi As Integer = 0 To Me.___Class.Session2.Links.GetCursor() - 1
                 Me.___Class.Session2.Links.SelectRecord(tmpi)
+                CList.Add(tmpi)
             Next
 
             If CList.Count = 0 Then
@@ -233,7 +234,7 @@ Partial Friend NotInheritable Class PageSaver
                 ' Cancel comes back from SavePage when a copy, delete or write step failed, and
                 ' stops the remaining pages. Skipped pages are not counted in _processedCount.
                 If dResult = SaveOutcome.Cancel Then Exit For
-                If dResult <> SaveOutcome.Skip Then
+                If dResult <> SaveOutcome.Skip AndAlso filenames.GetValue(0) <> String.Empty Then
                     Me._processedCount += 1
                 End If
                 ' The result of each page becomes the choice for the next, so a Rename, Skip or
@@ -436,13 +437,14 @@ Partial Friend NotInheritable Class PageSaver
             ' page.
             If Not File.Exists(RemoteObjName) Then
                 Me.ShowSavePanel()
+                filenames.SetValue(0, String.Empty)
                 If Not Me.___Class.Logger().GetAlwaysCheckBox().Checked Then
                     Me.___Class.Logger().GetFileNameTextBox().Text = RemoteObjName
                     Me.___Class.Logger().GetOverwriteSelectLabel().Text = StringTable.GetString(-1894254645)
                     Me.___Class.Logger().GetOverwriteButton().Visible = False
                     Me.___Class.Logger().GetSuffixButton().Visible = False
                     Me.___Class.Logger().UseAlternateText = True
-                    Me._savedCount += 1
+                    Me.___Class.Logger().ShowAndWait()
                     Return SaveOutcome.Skip
                 End If
                 Return ExistingChoice
@@ -461,11 +463,11 @@ Partial Friend NotInheritable Class PageSaver
             Me.___Class.Scheduler().DoProgressByItem()
             Dim NewChoice As SaveOutcome = ExistingChoice
             If File.Exists(tmpSaveToDir & StringTable.GetString(-1894306900) & Destination) Then
-                If Me.___Class.Logger().GetAlwaysCheckBox().Checked Or Me.___Class.DownloadOptions().GetAllCheckBox().Checked Then
-                    ' With None, which only the first page can carry, no case matches. NewChoice
-                    ' stays None and the write below replaces the existing file without a backup.
+                If (Me.___Class.Logger().GetAlwaysCheckBox().Checked Or Me.___Class.DownloadOptions().GetAllCheckBox().Checked) AndAlso ExistingChoice <> SaveOutcome.None Then
+                    ' None, which only the first page can carry, takes the Else branch and asks.
                     Select Case ExistingChoice
                         Case SaveOutcome.Skip
+                            filenames.SetValue(0, String.Empty)
                             Return SaveOutcome.Skip
                         Case SaveOutcome.Rename
                             Destination = NewFile(tmpSaveToDir, Destination)
@@ -492,22 +494,22 @@ Partial Friend NotInheritable Class PageSaver
                 End If
             End If
             Dim tmpDest As String = tmpSaveToDir & StringTable.GetString(-1894306900) & Destination
-            ' ReplaceFile is never set to True here, so every guarded step below runs.
+            ' ReplaceFile is set to True only when the backup fails, which skips the guarded steps below.
             Dim ReplaceFile As Boolean = False
             If NewChoice = SaveOutcome.Overwrite Then
                 'make a backup copy before deleting the original file.
                 Dim tmpExtension As String = Now.Ticks.ToString()
                 ' Tick count keeps the backup name unique between runs. The backup copies the
-                ' source data file, not the existing target, and it is this copy that is fed to
-                ' ScanWorker.
+                ' existing target, and the source data file is fed to ScanWorker.
                 Dim tmpFn As String = tmpSaveToDir & StringTable.GetString(-1894293561) & tmpExtension & Path.GetExtension(RemoteObjName).ToUpper()
                 Try
-                    File.Copy(RemoteObjName, tmpFn)
+                    File.Copy(tmpDest, tmpFn)
                     filenames.SetValue(0, Destination)
                 Catch ex As Exception
                     ' Any failed step sets the result to Cancel, which ends the loop in
                     ' SavePageSet.
                     NewChoice = SaveOutcome.Cancel
+                    ReplaceFile = True
                     Me.___Class.Archive().ShowMessage(StringTable.GetString(-1894267099), StringTable.GetString(-1894256628) & ex.Message, MessageBar.MessageButtons.OK, -1, -1)
                 End Try
                 Try
@@ -520,11 +522,12 @@ Partial Friend NotInheritable Class PageSaver
                 End Try
                 Try
                     If Not ReplaceFile Then
-                        Dim Data As String = Me.___Class.ScanWorker.Run(tmpFn.ToUpper())
+                        Dim Data As String = Me.___Class.ScanWorker.Run(RemoteObjName.ToUpper())
                         Dim tmpW As New StreamWriter(tmpDest, False)
                         Try
                             tmpW.WriteLine(Data)
                         Catch e_ As Exception
+                            Throw
                         Finally
                             tmpW.Close()
                             tmpW.Dispose()
@@ -534,6 +537,7 @@ Partial Friend NotInheritable Class PageSaver
                 Catch ex As Exception
                     NewChoice = SaveOutcome.Cancel
                     Me.___Class.Archive().ShowMessage(StringTable.GetString(-1894267099), StringTable.GetString(-1894256137) & ex.Message, MessageBar.MessageButtons.OK, -1, -1)
+                    filenames.SetValue(0, String.Empty)
                 End Try
             Else
                 Try
@@ -543,6 +547,7 @@ Partial Friend NotInheritable Class PageSaver
                         Try
                             tmpW.WriteLine(Data)
                         Catch e_ As Exception
+                            Throw
                         Finally
                             tmpW.Close()
                             tmpW.Dispose()
@@ -552,6 +557,7 @@ Partial Friend NotInheritable Class PageSaver
                 Catch ex As Exception
                     NewChoice = SaveOutcome.Cancel
                     Me.___Class.Archive().ShowMessage(StringTable.GetString(-1894267099), StringTable.GetString(-1894256334) & ex.Message, MessageBar.MessageButtons.OK, -1, -1)
+                    filenames.SetValue(0, String.Empty)
                 End Try
             End If
             Me._savedCount += 1

@@ -197,8 +197,8 @@ Public NotInheritable Class FieldSchemaEditor
             ' length test keeps Substring(i + 1, 1) inside the string.
             For i = 0 To newval.Length - 2
                 If i < newval.Length - 1 AndAlso newval.Substring(i, 1) = StringTable.GetString(-1894272102) _
-                        And newval.Substring(i + 1, 1) >= StringTable.GetString(-1894297362) _
-                        And newval.Substring(i + 1, 1) <= StringTable.GetString(-1894272110) Then
+                        AndAlso newval.Substring(i + 1, 1) >= StringTable.GetString(-1894297362) _
+                        AndAlso newval.Substring(i + 1, 1) <= StringTable.GetString(-1894272110) Then
                     newval = newval.Substring(0, i) & newval.Substring(i + 1, newval.Length - i - 1)
                 End If
             Next i
@@ -426,7 +426,10 @@ Public NotInheritable Class FieldSchemaEditor
                 ' This needs the layouts Initialize just built. It also leaves Session.FileInfo
                 ' and CurrentTable pointing at the table it checked.
                 CheckDuplicateHeaders()
-                If Not OpenCurrentTable() Then Exit Function
+                If Not OpenCurrentTable() Then
+                    Open = False
+                    Exit Function
+                End If
             Catch ex As Exception
                 If Not Session.ErrorHandler.ContinueOnError Then
                     Throw New InvalidOperationException(ex.Message)
@@ -583,6 +586,7 @@ Public NotInheritable Class FieldSchemaEditor
             Next i
         Catch ex As Exception
             ErrorLogger.Log(ex, String.Empty)
+            If TypeOf ex Is InvalidOperationException Then Throw
         End Try
     End Sub
 

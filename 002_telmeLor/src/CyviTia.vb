@@ -245,7 +245,7 @@ Public Class CyviTia
             Dim Debug_DebugMode As Boolean = False
             Try
                 ' is set to NOTHING when SOME LOOKUP() is done and nothing found. 
-                If Not DataRow Is Nothing Then
+                If Me._Index >= 0 AndAlso Not DataRow Is Nothing Then
                     Return DataRow(FieldEnum)
                 Else
                     ' DataRow is Nothing until Index has selected a row. Reading a field
@@ -272,8 +272,11 @@ Public Class CyviTia
             Dim Debug_DebugMode As Boolean = False
             ' set the value in the table
             Try
-                ' This setter checks neither _Index nor FieldEnum, so it relies on Index
-                ' having already selected a row. FieldWithValidate makes those checks.
+                ' This setter checks _Index but not FieldEnum, so it relies on Index
+                ' having already selected a row. FieldWithValidate makes both checks.
+                If Me._Index < 0 Then
+                    Throw New InvalidOperationException("cyviTia.Index = # must be used before cyviTia.Field(FieldEnum) to point to the current row in the cyviTiaSet.")
+                End If
                 Me.DataRow(FieldEnum) = value
                 ' The row is flagged in DataUpdated at the same position as _Index, using
                 ' Constants.cyviTia_Index_Updated as the mark.
@@ -810,18 +813,21 @@ Public Class CyviTia
                 End If
 
                 ' DatabaseFieldsSave is paired with DatabaseFieldsRestore after the write. On
-                ' the -1 return below, or on an exception, the restore is skipped and
-                ' AppendRecords stays True.
+                ' the -1 return below, or on an exception, the restore still runs and
+                ' AppendRecords is switched back off.
                 Me.Util.DatabaseFieldsSave()
-                ' Check if need to create missing fields
-                If Not Me.IO.CheckEachField() Then
-                    Return -1
-                End If
-                ' Main idx read objects
-                InsertAll = Me.IO.WriteDB(False)
-                ' AppendRecords is switched back off only after WriteDB has returned.
-                Me.DB.WriteOptions.AppendRecords = False ' Must set for this connection value
-                Me.Util.DatabaseFieldsRestore()
+                Try
+                    ' Check if need to create missing fields
+                    If Not Me.IO.CheckEachField() Then
+                        Return -1
+                    End If
+                    ' Main idx read objects
+                    InsertAll = Me.IO.WriteDB(False)
+                Finally
+                    ' AppendRecords is switched back off only after WriteDB has returned.
+                    Me.DB.WriteOptions.AppendRecords = False ' Must set for this connection value
+                    Me.Util.DatabaseFieldsRestore()
+                End Try
             End If
         Catch ex As Exception
             ' Outside debug mode, failures return -1 and the exception is only stored in
@@ -861,16 +867,19 @@ Public Class CyviTia
 
                 ' Same sequence as InsertAll, except that WriteDB is called with True and the
                 ' fields are restored before AppendRecords is cleared. The same early-return
-                ' and exception paths skip the restore.
+                ' and exception paths still run the restore.
                 Me.Util.DatabaseFieldsSave()
-                ' Check if need to create missing fields
-                If Not Me.IO.CheckEachField() Then
-                    Return -1
-                End If
-                ' Main idx read objects
-                InsertSQLAtIndex = Me.IO.WriteDB(True)
-                Me.Util.DatabaseFieldsRestore()
-                Me.DB.WriteOptions.AppendRecords = False ' Must set for this connection value
+                Try
+                    ' Check if need to create missing fields
+                    If Not Me.IO.CheckEachField() Then
+                        Return -1
+                    End If
+                    ' Main idx read objects
+                    InsertSQLAtIndex = Me.IO.WriteDB(True)
+                Finally
+                    Me.Util.DatabaseFieldsRestore()
+                    Me.DB.WriteOptions.AppendRecords = False ' Must set for this connection value
+                End Try
             End If
         Catch ex As Exception
             If Not Debug.UseDebugMode Then Debug.Exception = ex : Return -1

@@ -190,6 +190,7 @@ Public Class a_cyviTia_DB
                 End If
             Catch ex As Exception
 
+                cyviTiaException(ex, "")
             End Try
         End Set
     End Property
@@ -341,7 +342,7 @@ Public Class a_cyviTia_DB
     Public Function TableExists() As Boolean
         Dim lFile As String
         Dim lJetDBSchemaTable As System.Data.DataTable
-        Dim lcn As OleDbConnection
+        Dim lcn As OleDbConnection = Nothing
         Dim lOraWcd As String
         Dim lOraPos As Integer
         Dim lOraWEndPos As Integer
@@ -379,10 +380,10 @@ Public Class a_cyviTia_DB
                 If a_cyviTia.IO.IsOracleDB Then
                     lOraWcd = a_cyviTia.IO.OleDbConnection.ConnectionString
                     Dim lWcd As String = ""
-                    ' A "USER ID=" at index 0 is rejected the same way as a missing one. The
+                    ' A missing "USER ID=" is rejected. The
                     ' search is case-insensitive because it runs on the upper-cased string.
                     lOraPos = lOraWcd.ToUpper.IndexOf("USER ID=")
-                    If lOraPos <= 0 Then
+                    If lOraPos < 0 Then
                         Throw New InvalidOperationException("Oracle Connection String must contain 'USER ID='.Aborting")
                     End If
                     ' The user id ends at the next ";" after it. For example, "Data
@@ -423,6 +424,10 @@ Public Class a_cyviTia_DB
                 Throw New InvalidOperationException(ex.Message)
             End If
             cyviTiaException(ex, "")
+        Finally
+            If lcn IsNot Nothing Then
+                lcn.Close()
+            End If
         End Try
         ' MYSQL, and formats without a matching file other than MDB, return False because no
         ' branch sets lRc.

@@ -170,7 +170,7 @@ Public Class a_cyviTiaData
             End If
 
             ' Valid index?
-            If cyviTia._Index < 0 Or cyviTia._Index > cyviTia.Count Then
+            If cyviTia._Index < 0 Or cyviTia._Index >= cyviTia.Count Then
                 Throw New InvalidOperationException("cyviTia.Data.InsertBeforeIndex - Use cyviTia.Index to point at a valid record.")
             End If
 
@@ -228,11 +228,19 @@ Public Class a_cyviTiaData
                 DeleteLastEntry = False : Exit Function
             End If
 
-            ' Always removes the last entry, whatever the current record is. _Index is not
-            ' adjusted here.
+            ' Always removes the last entry, whatever the current record is. _Index is moved
+            ' back only when it pointed at the removed entry.
             cyviTia.DataHolder.RemoveAt(cyviTia.DataHolder.Count - 1)
             cyviTia.DataUpdated.RemoveAt(cyviTia.DataUpdated.Count - 1)
             cyviTia._Count = cyviTia.DataHolder.Count
+            If cyviTia._Index >= cyviTia.DataHolder.Count Then
+                cyviTia._Index = cyviTia.DataHolder.Count - 1
+                If cyviTia._Index > -1 Then
+                    cyviTia.DataRow = CType(cyviTia.DataHolder.Item(cyviTia._Index), a_cyviTiaSet)
+                Else
+                    cyviTia.DataRow = Nothing
+                End If
+            End If
             cyviTia.IO.LookupPerformed = False
             cyviTia.Lookup.IsDirty = True
         Catch exp As Exception
@@ -497,9 +505,11 @@ Public Class a_cyviTiaData
 
     Public Sub Clear(ByVal ClearLvwColumns As Boolean)
         Try
-            ' Only the row list is replaced. Setup and the field map are kept.
+            ' Only the row lists are replaced. Setup and the field map are kept.
             cyviTia.DataHolder = New a_cyviTiaSet
+            cyviTia.DataUpdated = New a_cyviTiaSet
             cyviTia._Count = 0
+            cyviTia._Index = -1
             ' The list view is cleared only when one is attached.
             If Not cyviTia.ListView.MyListview Is Nothing Then
                 cyviTia.ListView.ClearListView(ClearLvwColumns)
@@ -519,7 +529,9 @@ Public Class a_cyviTiaData
         Try
             ' Same as Clear but leaves any attached list view untouched.
             cyviTia.DataHolder = New a_cyviTiaSet
+            cyviTia.DataUpdated = New a_cyviTiaSet
             cyviTia._Count = 0
+            cyviTia._Index = -1
         Catch exp As Exception
             If cyviTia.Debug.UseDebugMode = False Then
                 cyviTia.Debug.Exception = exp

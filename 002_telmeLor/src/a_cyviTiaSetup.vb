@@ -153,7 +153,7 @@ Public Class a_cyviTiaSetup
                 End If
                 ' Test to make sure it has not been added before
                 For j = 0 To FieldMapCollection.MapField.Count - 1
-                    If value.ToUpper = FieldMapCollection.MapField.Item(j) Then
+                    If FldValue.ToUpper = CStr(FieldMapCollection.MapField.Item(j)).ToUpper Then
                         Throw New InvalidOperationException("cyviTia.Setup.AddDBField - Attempted to add the same fieldname twice.")
                     End If
                 Next
@@ -369,7 +369,8 @@ Public Class a_cyviTiaSetup
 
     ''' <summary>
     ''' Ends setup. It locks the schema, makes container entry 0 the current DB, checks field
-    ''' names and tests the connection. It returns False only in debug mode after an error.
+    ''' names and tests the connection. It returns False when the connection test fails, or in
+    ''' debug mode after an error.
     ''' </summary>
     Public Function Close() As Boolean
         Try
@@ -393,6 +394,7 @@ Public Class a_cyviTiaSetup
                 ' before any connection is tried.
                 Call Use()
                 If CheckConnection = False Then
+                    Close = False
                     Exit Function
                 End If
             Catch ex As Exception

@@ -78,19 +78,21 @@ Public Class a_cyviTiaUpdate
             End If
 
             ' DatabaseFieldsSave runs before the write and DatabaseFieldsRestore after it. When
-            ' CheckEachField fails or an exception occurs, Restore is not reached.
+            ' CheckEachField fails or an exception occurs, Restore still runs.
             cyviTia.Util.DatabaseFieldsSave()
 
-            If cyviTia.IO.CheckEachField() = False Then
-                Update = -1
-                Exit Function
-            End If
+            Try
+                If cyviTia.IO.CheckEachField() = False Then
+                    Update = -1
+                    Exit Function
+                End If
 
-            ' False writes in Update mode and True in UpdateAtIndex mode. -1 is the failure result
-            ' in both.
-            Update = cyviTia.IO.UpdateDb(False)
-
-            cyviTia.Util.DatabaseFieldsRestore()
+                ' False writes in Update mode and True in UpdateAtIndex mode. -1 is the failure result
+                ' in both.
+                Update = cyviTia.IO.UpdateDb(False)
+            Finally
+                cyviTia.Util.DatabaseFieldsRestore()
+            End Try
 
         Catch excep As Exception
             If cyviTia.Debug.UseDebugMode = False Then
@@ -117,15 +119,17 @@ Public Class a_cyviTiaUpdate
 
             cyviTia.Util.DatabaseFieldsSave()
 
-            If cyviTia.IO.CheckEachField() = False Then
-                UpdateAtIndex = -1
+            Try
+                If cyviTia.IO.CheckEachField() = False Then
+                    UpdateAtIndex = -1
 
-                Exit Function
-            End If
+                    Exit Function
+                End If
 
-            UpdateAtIndex = cyviTia.IO.UpdateDb(True)
-
-            cyviTia.Util.DatabaseFieldsRestore()
+                UpdateAtIndex = cyviTia.IO.UpdateDb(True)
+            Finally
+                cyviTia.Util.DatabaseFieldsRestore()
+            End Try
 
         Catch excep As Exception
             If cyviTia.Debug.UseDebugMode = False Then

@@ -126,7 +126,7 @@ Public Class a_cyviTiaUtil
             If StringToModify.Length > 0 Then
                 If StringToModify.Substring(0, 1) = "'" Or StringToModify.Substring(0, 1) = """" Then
                     StringToModify = StringToModify.Substring(1, StringToModify.Length - 1)
-                    If StringToModify.Substring(StringToModify.Length - 1, 1) = "'" Or StringToModify.Substring(StringToModify.Length - 1, 1) = """" Then
+                    If StringToModify.Length > 0 AndAlso (StringToModify.Substring(StringToModify.Length - 1, 1) = "'" Or StringToModify.Substring(StringToModify.Length - 1, 1) = """") Then
                         StringToModify = StringToModify.Substring(0, StringToModify.Length - 1)
                     End If
                 End If

@@ -176,8 +176,11 @@ Partial Class a_cyviTia_IO : Implements IDisposable
                     ' ROWNUM is added only if the caller's text lacks it. "WHERE" is prefixed only
                     ' when none is present.
                     If sqlFollowing.ToUpper.Contains("ROWNUM ") = False Then
-                        If sqlFollowing.ToUpper.Contains("WHERE ") = False Then rownumClause = "WHERE "
-                        rownumClause = rownumClause & " ROWNUM <= " & cyviTia.DB.ReadOptions.MaxRecords.ToString("0")
+                        If sqlFollowing.ToUpper.Contains("WHERE ") = False Then
+                            rownumClause = "WHERE " & " ROWNUM <= " & cyviTia.DB.ReadOptions.MaxRecords.ToString("0")
+                        Else
+                            sqlFollowing = sqlFollowing.Insert(sqlFollowing.ToUpper.IndexOf("WHERE ") + 6, "ROWNUM <= " & cyviTia.DB.ReadOptions.MaxRecords.ToString("0") & " AND ")
+                        End If
                     End If
                     sqlFollowing = rownumClause & " " & sqlFollowing
                 End If
@@ -196,8 +199,8 @@ Partial Class a_cyviTia_IO : Implements IDisposable
                 SelectStr = SelectStr & " " & cyviTia.DB.SQLFollowing
                 If cyviTia.DB.ReadOptions.MaxRecords > 0 Then
                     ' Here "Limit 0,N" means skip 0 rows and return N. It is not added when the
-                    ' caller's text already has LIMIT.
-                    If SelectStr.ToUpper.Contains("LIMIT ") = False Then
+                    ' caller's text already has LIMIT, or when TOP was already emitted.
+                    If SelectStr.ToUpper.Contains("LIMIT ") = False And cyviTia.DB.SQLSelectKeyWord <> "" Then
                         SelectStr = SelectStr & " Limit 0," & cyviTia.DB.ReadOptions.MaxRecords.ToString("0") & " "
                     End If
                 End If

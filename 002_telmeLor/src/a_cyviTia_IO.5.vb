@@ -50,14 +50,14 @@ Partial Friend Class a_cyviTia_IO : Implements IDisposable
                                                 v &= "NULL"
                                             End If
                                         Else
-                                            Dim sd As String = Format(CDate(cyviTia.DataRow(i).ToString), "MM/dd/yyyy HH:mm:ss tt")
+                                            Dim sd As String = Format(CDate(cyviTia.DataRow(i).ToString), "MM/dd/yyyy hh:mm:ss tt")
                                             v &= SingleQuoted(sd)
                                         End If
                                     End If
                                 Case CyviTia.DataType.TimeOnly
                                     If cyviTia.DataRow(i) = "" Then
                                         If nc = CyviTia.Schema_Allow_Nulls.NoNullsAllowed Then
-                                            v &= CStr(Constants.DATE_NOT_FOUND)
+                                            v &= SingleQuoted(CStr(Constants.DATE_NOT_FOUND))
                                         Else
                                             v &= "NULL"
                                         End If
@@ -85,7 +85,7 @@ Partial Friend Class a_cyviTia_IO : Implements IDisposable
                                                 nn = "0"
                                             End If
                                         Else
-                                            nn = md.ToString("0.00")
+                                            nn = md.ToString("0.00", System.Globalization.CultureInfo.InvariantCulture)
                                         End If
                                     End If
                                     v &= nn
@@ -184,7 +184,7 @@ Partial Friend Class a_cyviTia_IO : Implements IDisposable
                                             v = SingleQuoted(cyviTia.DB._DefaultDate)
                                         Else
                                             If nc = CyviTia.Schema_Allow_Nulls.NoNullsAllowed Then
-                                                v = "NULL"
+                                                v = SingleQuoted(CStr(Constants.DATE_NOT_FOUND))
                                             Else
                                                 v = "NULL"
                                             End If
@@ -199,14 +199,14 @@ Partial Friend Class a_cyviTia_IO : Implements IDisposable
 
                                             End If
                                         Else
-                                            Dim sd As String = Format(CDate(cyviTia.DataRow(i).ToString), "MM/dd/yyyy HH:mm:ss tt")
+                                            Dim sd As String = Format(CDate(cyviTia.DataRow(i).ToString), "MM/dd/yyyy hh:mm:ss tt")
                                             v = SingleQuoted(sd)
                                         End If
                                     End If
                                 Case CyviTia.DataType.TimeOnly
                                     If cyviTia.DataRow(i) = "" Then
                                         If nc = CyviTia.Schema_Allow_Nulls.NoNullsAllowed Then
-                                            v = CStr(Constants.DATE_NOT_FOUND)
+                                            v = SingleQuoted(CStr(Constants.DATE_NOT_FOUND))
                                         Else
                                             v = "NULL"
                                         End If
@@ -235,7 +235,7 @@ Partial Friend Class a_cyviTia_IO : Implements IDisposable
                                                 nn = "0"
                                             End If
                                         Else
-                                            nn = d.ToString("0.00")
+                                            nn = d.ToString("0.00", System.Globalization.CultureInfo.InvariantCulture)
                                         End If
                                     End If
                                     v = nn

@@ -66,6 +66,10 @@ Partial Friend Class a_cyviTia_IO
     ' ----------------------------------------------------------------------------
     Public Sub Dispose() Implements IDisposable.Dispose
         Try
+            If sw IsNot Nothing Then
+                sw.Dispose()
+                sw = Nothing
+            End If
             If mem IsNot Nothing Then
                 mem.Dispose()
                 mem = Nothing
@@ -93,10 +97,6 @@ Partial Friend Class a_cyviTia_IO
             If sr IsNot Nothing Then
                 sr.Dispose()
                 sr = Nothing
-            End If
-            If sw IsNot Nothing Then
-                sw.Dispose()
-                sw = Nothing
             End If
 
             ' Each field is set to Nothing after disposal, so a second Dispose call finds nothing
@@ -278,19 +278,22 @@ Partial Friend Class a_cyviTia_IO
                     cyviTia.Util.DatabaseFieldsSave()
                     ' CheckEachField may blank entries of FieldMap.DbFields. It runs between
                     ' DatabaseFieldsSave and DatabaseFieldsRestore.
-                    If CheckEachField() = False Then
-                        ReadDB = -1
-                        GoTo LabelExit
-                    End If
+                    Try
+                        If CheckEachField() = False Then
+                            ReadDB = -1
+                            GoTo LabelExit
+                        End If
 
-                    ' Every OleDb format except MySQL, including DBF, XLS and MDB, is read by
-                    ' JetRead.
-                    If cyviTia.DB.DBFormat = cyviTia.dbFormat.MYSQL Then
-                        ReadDB = MySqlRead()
-                    Else
-                        ReadDB = JetRead()
-                    End If
-                    cyviTia.Util.DatabaseFieldsRestore()
+                        ' Every OleDb format except MySQL, including DBF, XLS and MDB, is read by
+                        ' JetRead.
+                        If cyviTia.DB.DBFormat = cyviTia.dbFormat.MYSQL Then
+                            ReadDB = MySqlRead()
+                        Else
+                            ReadDB = JetRead()
+                        End If
+                    Finally
+                        cyviTia.Util.DatabaseFieldsRestore()
+                    End Try
 
             End Select
 
@@ -337,13 +340,16 @@ LabelExit:
                 ' JetWrite, and AtIndex is not passed on for them.
                 Case cyviTia.dbFormat.JET, cyviTia.dbFormat.MDB
                     cyviTia.Util.DatabaseFieldsSave()
-                    If CheckEachField() = False Then
-                        WriteDB = -1
-                        GoTo LabelExit
-                    End If
+                    Try
+                        If CheckEachField() = False Then
+                            WriteDB = -1
+                            GoTo LabelExit
+                        End If
 
-                    WriteDB = JetWrite(AtIndex)
-                    cyviTia.Util.DatabaseFieldsRestore()
+                        WriteDB = JetWrite(AtIndex)
+                    Finally
+                        cyviTia.Util.DatabaseFieldsRestore()
+                    End Try
 
                 Case Else
                     WriteDB = JetWrite(False)
@@ -463,6 +469,8 @@ LabelExit:
             OleDbConnection.Close()
 
         Catch ex As Exception
+            ' The probe's connection is closed on every failure, whichever step threw.
+            If OleDbConnection IsNot Nothing Then OleDbConnection.Close()
             If cyviTia.Debug.UseDebugMode = False Then
                 cyviTia.Debug.Exception = ex
                 Throw New InvalidOperationException(ex.Message)
@@ -616,6 +624,7 @@ LabelExit:
                     If Not cyviTia.Progress.ProgressForm Is Nothing Then
                         count = GetCountJET()
                         If count = -1 Then
+                            OleDbConnection.Close()
                             j = -1
                             GoTo LabelExit
                         End If
@@ -655,6 +664,8 @@ LabelExit:
                                     System.Windows.Forms.Application.DoEvents()
                                     If cyviTia.DB.ReadOptions.CancelRequest = True Then
                                         cyviTia.DB.ReadOptions.CancelRequest = False
+                                        MyOleDbDataReader.Close()
+                                        OleDbConnection.Close()
                                         j = -1
                                         GoTo LabelExit
                                     End If
@@ -682,11 +693,11 @@ LabelExit:
                                 End If
                             End If
                             ' j is the zero-based index of the row just added, so the loop stops
-                            ' only once j exceeds MaxRecords. With MaxRecords = 100 it ends after
-                            ' row index 101, so 102 rows are handled. A MaxRecords of 0 or less
+                            ' once j + 1 reaches MaxRecords. With MaxRecords = 100 it ends after
+                            ' row index 99, so 100 rows are handled. A MaxRecords of 0 or less
                             ' reads every row.
                             If cyviTia.DB.ReadOptions.MaxRecords > 0 Then
-                                If j > cyviTia.DB.ReadOptions.MaxRecords Then
+                                If j + 1 >= cyviTia.DB.ReadOptions.MaxRecords Then
                                     Exit While
                                 End If
                             End If

@@ -199,6 +199,7 @@ Public Class a_cyviTiaLVSetup
 
                 owner.ListView.cyviTiaHandlingEvent = False
             Catch ex As Exception
+                owner.ListView.cyviTiaHandlingEvent = False
                 cyviTiaException(ex, "")
             End Try
         End Set
@@ -259,9 +260,9 @@ Public Class a_cyviTiaReadOptions
                 If FieldENum = -1 Then Throw New InvalidOperationException("A public enum - FieldEnum must be defined in the caller. The enum elements must match the fieldnames used.")
                 If FieldENum > owner.Setup.FieldMap.DbFields.Count - 1 Then Throw New InvalidOperationException("Value passed to cyviTia.DB.ReadOptions.SkipBlankRecords(FieldEnum) " & FieldENum.ToString & " is greater than the total elements defined as cyviTia Fields " & owner.Setup.FieldMap.DbFields.Count)
 
-                ' The field counts as skipped whenever its stored entry is not an empty
-                ' string.
-                If owner.Setup.FieldMaps.FieldReadSkipBlank(FieldENum) = "" Then Return False Else Return True
+                ' The stored entry is the Boolean the setter wrote (False by default), as the
+                ' readers test it.
+                If owner.Setup.FieldMaps.FieldReadSkipBlank(FieldENum) = True Then Return True Else Return False
             Catch ex As Exception
                 cyviTiaException(ex, "")
             End Try
@@ -273,7 +274,7 @@ Public Class a_cyviTiaReadOptions
                 If FieldENum > owner.Setup.FieldMap.DbFields.Count - 1 Then Throw New InvalidOperationException("Value passed to cyviTia.DB.ReadOptions.SkipBlankRecords(FieldEnum) " & FieldENum.ToString & " is greater than the total elements defined as cyviTia Fields " & owner.Setup.FieldMap.DbFields.Count)
 
                 ' The Boolean is written into the same per-field entry that the getter
-                ' compares against "".
+                ' and the readers compare against True.
                 owner.Setup.FieldMaps.FieldReadSkipBlank(FieldENum) = value
                 ' The shared DoReadSkipBlank switch is turned on by any assignment, including
                 ' False, and nothing in this class turns it off.

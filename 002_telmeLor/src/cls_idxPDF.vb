@@ -155,6 +155,10 @@ Public Class cls_idxPDF
                                     For j As Integer = iPos To textLine.Length - 1
                                         If textLine.Substring(j, 1) >= "0" And textLine.Substring(j, 1) <= "9" Then
                                             sVal = sVal & textLine.Substring(j, 1)
+                                            If j = textLine.Length - 1 Then
+                                                StreamLength = CInt(sVal)
+                                                iPos = j + 1
+                                            End If
                                         Else
                                             If sVal.Length > 0 Then
                                                 StreamLength = CInt(sVal)
@@ -227,7 +231,7 @@ Public Class cls_idxPDF
                         If IsStream = False Then
                             Dim iEndObj As Integer
                             iEndObj = textLine.IndexOf("endobj")
-                            If iEndObj > 0 And iEndObj + "endjob".Length > textLine.Length Then
+                            If iEndObj > 0 And iEndObj + "endobj".Length < textLine.Length Then
                                 IsImage = False
 
                                 Dim sHolder As String = textLine.Substring(iEndObj + "endobj".Length + 1, _
@@ -274,7 +278,7 @@ Public Class cls_idxPDF
                                     Dim sHolder As String = ""
                                     Dim newLine As String
                                     sHolder = textLine
-                                    newLine = textLine.Substring(0, iStream - 1)
+                                    newLine = textLine.Substring(0, iStream)
                                     sHolder = textLine.Substring(iStream, textLine.Length - iStream)
                                     c_def.DataBuffer(c_def.DataBuffer.Count - 1) = newLine
                                     c_def.DataBuffer.Add(sHolder)
@@ -597,13 +601,16 @@ SkipCheck:
             LoadDefaultCmap()
 
             If c_def.DataBuffer Is Nothing Then
+                If c_def.Reader IsNot Nothing Then ClosePdfStream()
                 Return ""
             End If
             If vol_Kill_Process Then
+                ClosePdfStream()
                 Return ""
             End If
 
             If ParseObjects() = False Then
+                ClosePdfStream()
                 Return ""
             End If
             Dim sTempout As String = ""
@@ -657,6 +664,7 @@ SkipCheck:
 
 
                             If Me.vol_Kill_Process Then
+                                ClosePdfStream()
                                 Return ""
                             End If
                             c_def.StrOut(i) = c_def.StrOut(i).ToString.Substring(1, c_def.StrOut(i).ToString.Length - 1)
@@ -702,7 +710,7 @@ SkipCheck:
                             If ilength > 5 Then ilength = 5
 
                             For iposCheck As Integer = 0 To ilength - 1
-                                If Val(c_def.DataBuffer(iposCheck).ToString.Substring(iposCheck, 1)) > 128 Then
+                                If AscW(c_def.DataBuffer(SR).ToString.Substring(iposCheck, 1)) > 128 Then
                                     ilength = -1
                                     Exit For
                                 End If
@@ -953,13 +961,12 @@ SkipCheck:
                 If ThisField.Substring(i, 1) = "(" Then
                     Dim TempNum As String = ""
                     For j As Integer = i + 1 To ThisField.Length - 2
-                        If ThisField.Substring(j, 1) = Chr(92) Then
+                        If ThisField.Substring(j, 1) = Chr(92) And b0025 = False Then
                             Dim BadChar As Boolean = False
                             'get the next 3 digits
-                            For iNum As Integer = j + 2 To ThisField.Length - 1
+                            For iNum As Integer = j + 1 To Math.Min(j + 3, ThisField.Length - 1)
 
                                 If ThisField.Substring(iNum, 1) < "0" Or ThisField.Substring(iNum, 1) > "9" Then
-                                    j = iNum - 1
                                     BadChar = True
                                     Exit For
                                 End If
@@ -967,9 +974,9 @@ SkipCheck:
                             Next
 
                             If Not BadChar Then
-                                b0025 = True
+                                j = j + 3
                             Else
-                                Exit For
+                                b0025 = True
                             End If
                         ElseIf Not Me.vol_Kill_Process = 0 Then
                             GoTo SkipParen
@@ -1067,7 +1074,7 @@ SkipParen:
                                 Dim sString As String = ThisField.Substring(i + 1, j - i - 1)
                                 Dim iRemainder As Integer = sString.Length Mod 4
                                 If iRemainder > 0 Then
-                                    sString = sString & "00000".Substring(0, iRemainder)
+                                    sString = sString & "00000".Substring(0, 4 - iRemainder)
                                 End If
                                 For Spot As Double = 0 To ((sString.Length / 4) - 1)
                                     Dim sTest As String = sString.Substring(Spot * 4, 4)

@@ -199,6 +199,8 @@ Partial Friend Class a_cyviTia_IO : Implements IDisposable
         Catch ex As Exception
             cyviTiaException(ex, "")
             Return -1
+        Finally
+            If Not cyviTia.ConnectionInitialized AndAlso OleDbConnection IsNot Nothing Then OleDbConnection.Close()
         End Try
 
     End Function

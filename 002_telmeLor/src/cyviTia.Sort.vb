@@ -208,11 +208,22 @@ Public Class a_cyviTiaSort
                 FieldLengthForSort = DataSizeForSort
             End If
 
-            Slow_Add(FieldEnum)
+            Add = Slow_Add(FieldEnum)
         Catch fail As Exception
             cyviTiaException(fail, "")
             Add = False
         End Try
+    End Function
+    Friend Function IntegerSortKey(ByVal Num As Long, ByVal Width As Integer) As String
+        If Num >= 0 Then Return Num.ToString(StrDup(Width, "0"c))
+        ' A negative value keeps the width: a "!", then its distance below 10^(Width-1) in
+        ' Width-1 digits, so values nearer zero sort later. The keys are compared by culture,
+        ' which ignores a "-" but puts "!" before every digit.
+        Dim Bound As Decimal = 1D
+        For x As Integer = 1 To Width - 1
+            Bound *= 10D
+        Next
+        Return "!" & (Bound + Num).ToString(StrDup(Width - 1, "0"c))
     End Function
     Friend Function Sortit() As Boolean
         '..Setup for this function.
@@ -281,7 +292,11 @@ Public Class a_cyviTiaSort
             End If
             'End if statement that attempts to shorten the data holder size.
 
-            Dim FillSpaces As String = StrDup(SortLength(0), " ")
+            Dim FillLen As Integer = 20
+            For Fieldindex As Integer = 0 To SortLength.Count - 1
+                If CInt(SortLength(Fieldindex)) > FillLen Then FillLen = CInt(SortLength(Fieldindex))
+            Next
+            Dim FillSpaces As String = StrDup(FillLen, " ")
 
             KeyLookup = Nothing
             ' The list view is flagged whenever it exists, even if the sort later fails.
@@ -322,11 +337,11 @@ Public Class a_cyviTiaSort
 
                                 Case CyviTia.DataType.Numeric
                                     If newval <> "" Then
-                                        ' CInt throws on text that is not numeric or does not
-                                        ' fit in an Integer. The outer handler then aborts the
+                                        ' CLng throws on text that is not numeric or does not
+                                        ' fit in a Long. The outer handler then aborts the
                                         ' whole sort.
-                                        Dim intNum As Integer = CInt(newval)
-                                        newval = intNum.ToString("00000000000000000000")
+                                        Dim intNum As Long = CLng(newval)
+                                        newval = IntegerSortKey(intNum, 20)
                                     Else
                                         newval = "00000000000000000000"
                                     End If
@@ -334,7 +349,7 @@ Public Class a_cyviTiaSort
                                 Case CyviTia.DataType.SmallInt
                                     If newval <> "" Then
                                         Dim intNum As Integer = CInt(newval)
-                                        newval = intNum.ToString("0000000000")
+                                        newval = IntegerSortKey(intNum, 10)
                                     Else
                                         newval = "0000000000"
                                     End If
@@ -342,7 +357,7 @@ Public Class a_cyviTiaSort
                                 Case CyviTia.DataType.Tiny
                                     If newval <> "" Then
                                         Dim intNum As Integer = CInt(newval)
-                                        newval = intNum.ToString("000000")
+                                        newval = IntegerSortKey(intNum, 6)
                                     Else
                                         newval = "000000"
                                     End If
@@ -475,8 +490,8 @@ Public Class a_cyviTiaSort
                                             SortKeyStr = SortKeyStr & newval.Substring(0, 20)
                                         End If
                                     Else
-                                        If SortKeyStr.Length > sortsetlen Then SortKeyStr = SortKeyStr.Substring(0, sortsetlen)
-                                        SortKeyStr = newval
+                                        If newval.Length > sortsetlen Then newval = newval.Substring(0, sortsetlen)
+                                        SortKeyStr = SortKeyStr & newval
                                         SortKeyStr = SortKeyStr & FillSpaces.Substring(0, sortsetlen - newval.Length)
                                     End If
                                 Next

@@ -85,6 +85,13 @@ Public Class SharedPop3ClientTests
         Assert.False(client.DeleteMessage(1))
         Assert.Equal(2, reports.Count)
         peer.Join(5000)
+
+        ' A refused login leaves the client unconnected, with the refusal as its error.
+        client = ConnectTo({"+OK ready", "+OK user", "-ERR bad login"}, peer)
+        Assert.NotEqual(ConnectionState2.Connected, client.State)
+        Assert.True(client.HasError)
+        client.Disconnect()
+        peer.Join(5000)
     End Sub
 
 End Class

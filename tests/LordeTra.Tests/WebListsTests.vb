@@ -75,6 +75,15 @@ Public Class WebListsTests
             form.ResumeBox.lvw.Items(0).Selected = True
             Application.DoEvents()
             Assert.Equal(found + 5, server.Requests.Count)
+
+            ' A topic that holds bookmarks is not deleted: Delete names its bookmark and stops.
+            form.ResumeBox.lv_MainTopic.Items(1).Selected = True
+            Using messages As New MessageAnswers(form)
+                form.ResumeBox.mnu_deleteTopic.PerformClick()
+                Assert.Contains("Page one", Assert.Single(messages.Seen))
+            End Using
+            form.Session2.TopicList.SelectRecord(1)
+            Assert.Equal(String.Empty, form.Session2.TopicList.GetValue(2))
         End Using
     End Sub
 
@@ -146,6 +155,11 @@ Public Class WebListsTests
                 Assert.Single(messages.Seen)
             End Using
             Assert.Equal({"Alert two"}, AlertNames(panel))
+
+            ' Its Add button opens the alert editor with no alert selected too.
+            panel.AlertsList.SelectedItems.Clear()
+            CType(GetType(AlertsPanel).GetProperty("cmd_Add", Reflection.BindingFlags.Instance Or Reflection.BindingFlags.NonPublic).GetValue(panel), HoverButtonControl).ListCell_Item.PerformClick()
+            Assert.True(form.GetPageHost.Visible)
         End Using
     End Sub
 

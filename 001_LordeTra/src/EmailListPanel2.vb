@@ -123,7 +123,6 @@ Public NotInheritable Class EmailListPanel2
             r.X = r.X + columnOffset
             If b_isSubject = True Then
                 If e.ColumnIndex = 0 Then
-                    Dim selectedPartialFT As Color = Color.Black
                     Dim subjectStr As String
                     subjectStr = e.Item.SubItems(4).Text
                     If m_rpt.Session2.EmailCore.Index.Locate(subjectStr) = True Then
@@ -133,7 +132,7 @@ Public NotInheritable Class EmailListPanel2
                         If m_rpt.Session2.EmailCore.GetColumn(8) = String.Empty Then
                             Dim font_bold_new As Font = New Font(e.Item.Font.FontFamily, 8, FontStyle.Bold)
                             Try
-                                e.Graphics.DrawString(subjectStr, font_bold_new, New SolidBrush(selectedPartialFT), r)
+                                e.Graphics.DrawString(subjectStr, font_bold_new, Brushes.Black, r)
                             Catch theE As Exception
 
                             Finally
@@ -142,10 +141,10 @@ Public NotInheritable Class EmailListPanel2
                             End Try
 
                         Else
-                            e.Graphics.DrawString(subjectStr, e.Item.Font, New SolidBrush(selectedPartialFT), r)
+                            e.Graphics.DrawString(subjectStr, e.Item.Font, Brushes.Black, r)
                         End If
                     Else
-                        e.Graphics.DrawString(" (No URL)", e.Item.Font, New SolidBrush(selectedPartialFT), r)
+                        e.Graphics.DrawString(" (No URL)", e.Item.Font, Brushes.Black, r)
                     End If
 
                 End If
@@ -398,7 +397,7 @@ Public NotInheritable Class EmailListPanel2
             m_rpt.Browser.UpdateItemCountLabel()
             Me.bool_Block_Get_Selected = False
 
-            If m_rpt.IsModified = True And e.Item.Selected = True Then
+            If m_rpt.IsModified = True And e.IsSelected = True Then
                 If Me.EmailListView.SelectedItems.Count = 0 Then
                     e.Item.Selected = True
                 End If

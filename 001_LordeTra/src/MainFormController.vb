@@ -55,7 +55,7 @@ Friend NotInheritable Class MainFormController
                         End If
                     Else
                         ' A non-numeric size makes CInt throw, and the Catch ends the whole pass
-                        ' with the results half built.
+                        ' with the results half built and passes the error on to the caller.
                         Dim tmpitem As Integer = CInt(formMain.Session2.History.GetValue(9))
 
                         ' VB "/" is floating division, so MaxSizeInput is in millions of bytes:
@@ -88,6 +88,7 @@ Friend NotInheritable Class MainFormController
             formMain.IsRestoring = False
 
         Catch ex As Exception
+            Throw
         End Try
     End Sub
 
@@ -116,7 +117,8 @@ Friend NotInheritable Class MainFormController
         Try
             formMain.PendingItems = New Hashtable()
 
-            ' Large result sets raise a non-blocking notice, and the rebuild continues.
+            ' Large result sets raise a non-blocking notice, and the rebuild continues; Finally
+            ' ends the notice.
             If formMain.Session2.Results.GetCursor() > AppSettings.ResourceLimit01 Then
                 formMain.Archive().ShowMessageNonBlocking("", formMain.Session2.Results.GetCursor().ToString("") & "", MessageBar.MessageButtons.OK, -1, -1)
             End If
@@ -181,6 +183,8 @@ Friend NotInheritable Class MainFormController
             formMain.Cursor = Cursors.Arrow
 
         Catch ex As Exception
+        Finally
+            formMain.Archive().SendToBack()
         End Try
     End Sub
 

@@ -26,12 +26,15 @@ Public Class a_cyviTiaCompress
                 Dim fmt As CyviTia.dbFormat = memObj.DB.DBFormat
                 Select Case fmt
                     Case CyviTia.dbFormat.TAB
+                        Dim OutFile As FileStream = Nothing
+                        Dim ZipOut As System.IO.Compression.GZipStream = Nothing
+                        Dim oLine As System.IO.StreamWriter = Nothing
                         Try
                             ' FileMode.Create replaces any existing file at this path.
-                            Dim OutFile As New FileStream(memObj.DB.PathName() & "\" & memObj.DB.FileName, FileMode.Create)
-                            Dim ZipOut As System.IO.Compression.GZipStream = New System.IO.Compression.GZipStream(OutFile, CompressionMode.Compress)
+                            OutFile = New FileStream(memObj.DB.PathName() & "\" & memObj.DB.FileName, FileMode.Create)
+                            ZipOut = New System.IO.Compression.GZipStream(OutFile, CompressionMode.Compress)
                             OutFile = Nothing
-                            Dim oLine As System.IO.StreamWriter = New StreamWriter(ZipOut)
+                            oLine = New StreamWriter(ZipOut)
                             Dim heading As String = ""
                             Dim fldCnt As Integer
                             ' Empty names are skipped, so fields "A", "", "B" give "A", eoField,
@@ -60,6 +63,17 @@ Public Class a_cyviTiaCompress
                             oLine.Dispose()
                             oLine = Nothing
                         Catch ex As Exception
+                            ' The outermost open stream is closed first; it closes the ones below it.
+                            Try
+                                If Not oLine Is Nothing Then
+                                    oLine.Close()
+                                ElseIf Not ZipOut Is Nothing Then
+                                    ZipOut.Close()
+                                ElseIf Not OutFile Is Nothing Then
+                                    OutFile.Close()
+                                End If
+                            Catch exClose As Exception
+                            End Try
                             ' Outside debug mode, the error is kept in Debug.Exception and
                             ' rethrown with only its message. The outer handler then reports it.
                             If memObj.Debug.UseDebugMode = False Then
@@ -77,6 +91,7 @@ Public Class a_cyviTiaCompress
 
             End If
         Catch ex As Exception
+            WriteCompressed = False
             cyviTiaException(ex, "")
         End Try
     End Function

@@ -358,6 +358,8 @@ Public Class a_cyviTiaListView
             Call CheckListViewSetup("cyviTia.ListView.ClearListView()", True)
             a_cyviTiaHandlingEvent = True
             cyviTia.DataHolder = New a_cyviTiaSet
+            cyviTia.DataUpdated = New a_cyviTiaSet
+            cyviTia._Index = -1
             If ClearColumns Then
                 cyviTia.ListView.MyListview.Clear()
             Else
@@ -1022,12 +1024,12 @@ Public Class a_cyviTiaListView
                 ' Nothing is searched while _Index is negative, while _Index is not below
                 ' OriginalIndex.Count, or while the list is empty; -1 is returned in those
                 ' cases.
-                If cyviTia._Index < OriginalIndex.Count And MyListview.Items.Count > 0 Then
+                If cyviTia._Index < OriginalIndex.Count And lvw.Items.Count > 0 Then
                     Do
                         ' A hit can be in any column and can be only a prefix. Only a row
                         ' whose FieldENum column equals SearchString exactly ends the loop;
                         ' otherwise the search continues from the row after the hit.
-                        lvwX = MyListview.FindItemWithText(SearchString, True, Startpoint)
+                        lvwX = lvw.FindItemWithText(SearchString, True, Startpoint)
                         If lvwX Is Nothing Then
                             Exit Do
                         End If
@@ -1036,15 +1038,15 @@ Public Class a_cyviTiaListView
                             Exit Do
                         End If
                         Startpoint = lvwX.Index + 1
-                        If Startpoint >= MyListview.Items.Count Then Exit Do
+                        If Startpoint >= lvw.Items.Count Then Exit Do
                     Loop Until SwFound = True
                     ' With IgnoreCase False and no exact match, a full scan compares
                     ' upper-cased text, so "abc" finds "ABC". With IgnoreCase True only the
                     ' exact loop above counts.
                     If SwFound = False And IgnoreCase = False Then
-                        For i = 0 To MyListview.Items.Count - 1
-                            If MyListview.Items(i).SubItems(FieldENum).Text.ToUpper = SearchString.ToUpper Then
-                                lvwX = MyListview.Items(i)
+                        For i = 0 To lvw.Items.Count - 1
+                            If lvw.Items(i).SubItems(FieldENum).Text.ToUpper = SearchString.ToUpper Then
+                                lvwX = lvw.Items(i)
                                 SwFound = True
                                 Exit For
                             End If
@@ -1157,13 +1159,6 @@ Public Class a_cyviTiaListView
         Setup.CancelRequest = False
 
         lvw = MyListview
-        If StartIndex = 0 Then
-            lvw.ListViewItemSorter = Nothing   'Detaches any previous user specific sort on the listview 
-            ' OriginalIndex gets one entry per record scanned, in record order. A paged load
-            ' with StartIndex > 0 appends to it, so it must continue where the previous load
-            ' stopped for entry i to belong to record i.
-            OriginalIndex = New a_cyviTiaSet
-        End If
 
         Try
 
@@ -1190,6 +1185,14 @@ Public Class a_cyviTiaListView
             End If
 
             IsLoading = True
+
+            If StartIndex = 0 Then
+                lvw.ListViewItemSorter = Nothing   'Detaches any previous user specific sort on the listview 
+                ' OriginalIndex gets one entry per record scanned, in record order. A paged load
+                ' with StartIndex > 0 appends to it, so it must continue where the previous load
+                ' stopped for entry i to belong to record i.
+                OriginalIndex = New a_cyviTiaSet
+            End If
 
             ' Columns and subitems are displayed only in Details view.
             lvw.View = View.Details
@@ -1351,8 +1354,8 @@ Public Class a_cyviTiaListView
                     ' The first shown record becomes the current record when the load
                     ' finishes. It stays -1 when nothing was shown.
                     If ReturnIndex = -1 Then ReturnIndex = cyviTia._Index
+                    LoadedRows += 1
                     If PBInc > 0 Then
-                        LoadedRows += 1
                         If LoadedRows Mod PBInc = 0 Then cyviTia.IO.PbUpdate(LoadedRows, RowCount - 1, False)
                     End If
 

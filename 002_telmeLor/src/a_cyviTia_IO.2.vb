@@ -70,7 +70,7 @@ Partial Friend Class a_cyviTia_IO
                         mem = New FileStream(cyviTia.DB.PathName & "\" & cyviTia.DB.FileName, FileMode.OpenOrCreate, FileAccess.Read, FileShare.Read)
 
                     Catch exMem As Exception
-
+                        Throw
 
                     End Try
 
@@ -499,7 +499,7 @@ Partial Friend Class a_cyviTia_IO
                                             End If
                                         End If
                                     End If
-                                    If cyviTia.DB.ReadOptions.MaxRecords > 0 And TabRead > cyviTia.DB.ReadOptions.MaxRecords Then Exit While
+                                    If cyviTia.DB.ReadOptions.MaxRecords > 0 And TabRead >= cyviTia.DB.ReadOptions.MaxRecords Then Exit While
                                     Exit While
 
                                 End If
@@ -822,7 +822,7 @@ PostParse:
                 End If
                 ' MaxRecords of zero or less means no limit. The check runs after the current
                 ' record has been added.
-                If cyviTia.DB.ReadOptions.MaxRecords > 0 And TabRead > cyviTia.DB.ReadOptions.MaxRecords Then Exit While
+                If cyviTia.DB.ReadOptions.MaxRecords > 0 And TabRead >= cyviTia.DB.ReadOptions.MaxRecords Then Exit While
 
                 If cyviTia.DB.SkipFieldNotExist Then
                     Do Until SetAdd.Count >= cyviTia.Setup.FieldMap.DbFields.Count

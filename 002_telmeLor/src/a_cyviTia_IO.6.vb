@@ -77,10 +77,10 @@ Partial Friend Class a_cyviTia_IO
                             End If
                         Case (CyviTia.DataType.Numeric)
                             If Comp2 <> "" Then
-                                ' CInt throws on non-numeric text, and the outer Catch then
+                                ' CLng throws on non-numeric text, and the outer Catch then
                                 ' makes the lookup return False. For example, 42 becomes
-                                ' "00000000000000000042".
-                                Comp2 = CInt(Comp2).ToString("00000000000000000000")
+                                ' "00000000000000000042", the sort's key.
+                                Comp2 = cyviTia.Sort.IntegerSortKey(CLng(Comp2), 20)
                             Else
                                 Comp2 = "0"
                             End If
@@ -91,14 +91,14 @@ Partial Friend Class a_cyviTia_IO
 
                         Case CyviTia.DataType.SmallInt
                             If Comp2 <> "" Then
-                                Comp2 = CInt(Comp2).ToString("0000000000")
+                                Comp2 = cyviTia.Sort.IntegerSortKey(CInt(Comp2), 10)
                             Else
                                 Comp2 = "0"
                             End If
                             cyviTia.Sort.SortLength(CyviTiaLoop) = 10
                         Case CyviTia.DataType.Tiny
                             If Comp2 <> "" Then
-                                Comp2 = CInt(Comp2).ToString("000000")
+                                Comp2 = cyviTia.Sort.IntegerSortKey(CInt(Comp2), 6)
                             Else
                                 Comp2 = "0"
                             End If
@@ -242,11 +242,11 @@ Partial Friend Class a_cyviTia_IO
                         Case CyviTia.Sorted_By.Decimal_, CyviTia.Sorted_By.Double, CyviTia.Sorted_By.Single
                             ' There are no decimal places here, so 12.6 is searched as
                             ' "00000000000000000013".
-                            InData = Format(Val(InData), "00000000000000000000")
+                            InData = cyviTia.Sort.IntegerSortKey(CLng(Val(InData)), 20)
                         Case CyviTia.Sorted_By.SmallInt
-                            InData = Format(Val(InData), "0000000000")
+                            InData = cyviTia.Sort.IntegerSortKey(CLng(Val(InData)), 10)
                         Case CyviTia.Sorted_By.Tiny
-                            InData = Format(Val(InData), "000000")
+                            InData = cyviTia.Sort.IntegerSortKey(CLng(Val(InData)), 6)
                         Case CyviTia.Sorted_By.DateTime, CyviTia.Sorted_By.DateOnly, CyviTia.Sorted_By.TimeOnly
                             If InData <> "" Then
                                 ' CDate throws on text that is not a date, and the outer Catch
@@ -372,11 +372,11 @@ Partial Friend Class a_cyviTia_IO
                         Case CyviTia.Sorted_By.Currency
                             InData = Val(InData).ToString("000000000000000.000000000000")
                         Case CyviTia.Sorted_By.Decimal_, CyviTia.Sorted_By.Double, CyviTia.Sorted_By.Single
-                            InData = Format(Val(InData), "00000000000000000000")
+                            InData = cyviTia.Sort.IntegerSortKey(CLng(Val(InData)), 20)
                         Case CyviTia.Sorted_By.SmallInt
-                            InData = Format(Val(InData), "0000000000")
+                            InData = cyviTia.Sort.IntegerSortKey(CLng(Val(InData)), 10)
                         Case CyviTia.Sorted_By.Tiny
-                            InData = Format(Val(InData), "000000")
+                            InData = cyviTia.Sort.IntegerSortKey(CLng(Val(InData)), 6)
                         Case CyviTia.Sorted_By.DateTime, CyviTia.Sorted_By.DateOnly, CyviTia.Sorted_By.TimeOnly
                             If InData <> "" Then
                                 InData = Format(CDate(InData), "yyyyMMddHHmmsstt")

@@ -89,6 +89,10 @@ Public Class TableTests
         Assert.Equal("Ann,Bob", Rows(t, F.Name))
         Assert.Equal("IT,", Rows(t, F.Dept))
         Assert.Equal("10,20", Rows(t, F.Salary))
+        ' A read limit of one record reads one
+        Dim one As CyviTia = NewTable("in.tab", CyviTia.dbFormat.TAB)
+        one.DB.ReadOptions.MaxRecords = 1
+        Assert.Equal(1, one.Read())
     End Sub
 
     <Fact>
@@ -273,6 +277,20 @@ Public Class TableTests
         keys.Index = 0
         Assert.True(t.Lookup.Lookup(keys))
         Assert.Equal("Dan", t(F.Name))
+
+        ' Negative numbers sort before zero and the positives, and their keys are found
+        Dim nums As CyviTia = NewTable("n.tab", CyviTia.dbFormat.TAB, {"Num"})
+        nums.Setup.SetFieldType(0) = CyviTia.DataType.SmallInt
+        For Each n As String In {"3", "-1", "0", "-5"}
+            AddRow(nums, n)
+        Next
+        nums.Sort.Initialize()
+        nums.Sort.Add(0, 0)
+        nums.Sort.SetLookup()
+        nums.Sort.Sort()
+        Assert.Equal("-5,-1,0,3", Rows(nums, 0))
+        Assert.True(nums.Lookup.Lookup("-1"))
+        Assert.Equal("-1", nums(0))
     End Sub
 
     <Fact>
@@ -437,6 +455,15 @@ Public Class TableTests
         Assert.Equal("Insert into Staff ([ID], [Name], [Dept], [Salary]) Values (2.00, 'O''Neil', NULL, 75.00)", t.IO.MakeInsert())
         Assert.True(t.Update.AddUpdateKey(F.ID))
         Assert.Equal("Update Staff set [ID] = 2.00, [Name] = 'O''Neil', [Dept] = NULL, [Salary] = 75.00 Where [ID] = 2.00", t.IO.MakeUpdate())
+        ' A culture with a decimal comma writes the same numbers
+        Dim culture As Globalization.CultureInfo = Threading.Thread.CurrentThread.CurrentCulture
+        Threading.Thread.CurrentThread.CurrentCulture = New Globalization.CultureInfo("de-DE")
+        Try
+            Assert.Contains("75.00)", t.IO.MakeInsert())
+            Assert.Contains("[Salary] = 75.00", t.IO.MakeUpdate())
+        Finally
+            Threading.Thread.CurrentThread.CurrentCulture = culture
+        End Try
     End Sub
 
 End Class

@@ -160,27 +160,7 @@ Partial Public Class frmMain
 
                 Session2.FileList.Sorter.Apply()
 
-                If Session2.LogEntries.Count() > 0 Then
-                    Dim logIndex As Integer
-                    For logIndex = 0 To Session2.LogEntries.Count() - 1
-                        Session2.LogEntries.MoveTo(logIndex)
-                        Dim fileIndex As Integer
-                        For fileIndex = 0 To Session2.FileList.Count() - 1
-                            Session2.FileList.MoveTo(fileIndex)
-
-                            ' Log entries still hold the file rows' old positions in field 6 here,
-                            ' so this remap must run before the renumbering loop below. For
-                            ' example, a log entry holding "2" whose file row now sorts to
-                            ' position 0 is rewritten to "0". The first matching row wins, and an
-                            ' entry with no match keeps its old value.
-                            If Session2.LogEntries.Field(6) = Session2.FileList.Field(6) Then
-                                Session2.LogEntries.Field(6, fileIndex.ToString)
-                                Exit For
-                            End If
-                        Next
-                    Next
-
-                End If
+                RemapLogEntriesToFileRows()
 
                 ' Renumbering overwrites field 6 with each row's new position, which destroys the
                 ' old positions the remap above matches against.
@@ -218,25 +198,7 @@ Partial Public Class frmMain
 
                 Session2.FileList.Sorter.Apply()
 
-                If Session2.LogEntries.Count() > 0 Then
-                    Dim logIndex As Integer
-                    For logIndex = 0 To Session2.LogEntries.Count() - 1
-                        Session2.LogEntries.MoveTo(logIndex)
-                        Dim fileIndex As Integer
-                        For fileIndex = 0 To Session2.FileList.Count() - 1
-                            Session2.FileList.MoveTo(fileIndex)
-
-                            ' Same remap as in RebuildTreeList: old row position to new row
-                            ' position, first match wins. It runs before the renumbering below for
-                            ' the same reason.
-                            If Session2.LogEntries.Field(6) = Session2.FileList.Field(6) Then
-                                Session2.LogEntries.Field(6, fileIndex.ToString)
-                                Exit For
-                            End If
-                        Next
-                    Next
-
-                End If
+                RemapLogEntriesToFileRows()
 
                 Dim rowIndex As Integer
                 For rowIndex = 0 To Session2.FileList.Count() - 1
@@ -258,6 +220,28 @@ Partial Public Class frmMain
     End Sub
 
     ''' <summary>
+    ''' Rewrites each log entry's field 6 from its file row's old position to the row's new one,
+    ''' after FileList is sorted and before its field 6 is renumbered: log entries still hold the
+    ''' old positions here. For example, a log entry holding "2" whose file row now sorts to
+    ''' position 0 is rewritten to "0". The first matching row wins, and an entry with no match
+    ''' keeps its old value.
+    ''' </summary>
+    Private Sub RemapLogEntriesToFileRows()
+        Dim logIndex As Integer
+        For logIndex = 0 To Session2.LogEntries.Count() - 1
+            Session2.LogEntries.MoveTo(logIndex)
+            Dim fileIndex As Integer
+            For fileIndex = 0 To Session2.FileList.Count() - 1
+                Session2.FileList.MoveTo(fileIndex)
+                If Session2.LogEntries.Field(6) = Session2.FileList.Field(6) Then
+                    Session2.LogEntries.Field(6, fileIndex.ToString)
+                    Exit For
+                End If
+            Next
+        Next
+    End Sub
+
+    ''' <summary>
     ''' Puts FileList into standard order and renumbers field 6. As with the tree and secondary
     ''' orders, log entries are remapped first so they keep pointing at the same file rows.
     ''' </summary>
@@ -271,24 +255,7 @@ Partial Public Class frmMain
 
                 Session2.FileList.Sorter.Apply()
 
-                If Session2.LogEntries.Count() > 0 Then
-                    Dim logIndex As Integer
-                    For logIndex = 0 To Session2.LogEntries.Count() - 1
-                        Session2.LogEntries.MoveTo(logIndex)
-                        Dim fileIndex As Integer
-                        For fileIndex = 0 To Session2.FileList.Count() - 1
-                            Session2.FileList.MoveTo(fileIndex)
-
-                            ' Same remap as in RebuildTreeList: old row position to new row
-                            ' position, first match wins.
-                            If Session2.LogEntries.Field(6) = Session2.FileList.Field(6) Then
-                                Session2.LogEntries.Field(6, fileIndex.ToString)
-                                Exit For
-                            End If
-                        Next
-                    Next
-
-                End If
+                RemapLogEntriesToFileRows()
 
                 Dim rowIndex As Integer
                 For rowIndex = 0 To Session2.FileList.Count() - 1

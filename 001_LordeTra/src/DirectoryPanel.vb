@@ -676,16 +676,7 @@ Partial Friend NotInheritable Class DirectoryPanel
                 _checkDirty = False
             End If
 
-            ' Puts the saved state back on the marked row and redraws only that row.
-            If _highlightIndex > -1 Then
-                Me.DirListView.Items(_highlightIndex).SubItems(2).Text = CInt(_dragEffect)
-
-                _itemStates(DirListView.Items(_highlightIndex).Index) = _dragEffect
-
-                Me.DirListView.Invalidate( _
-                 Me.DirListView.Items(_highlightIndex).GetBounds(ItemBoundsPortion.Entire), False)
-                _highlightIndex = -1
-            End If
+            RestoreMarkedRow()
 
             ResetItemColors(DirListView)
             MyAccessors.GetForms().DragHintForm.Hide()
@@ -760,6 +751,19 @@ Partial Friend NotInheritable Class DirectoryPanel
     End Sub
 
     ''' <summary>
+    ''' Puts the saved state back on the marked row and redraws only that row.
+    ''' </summary>
+    Private Sub RestoreMarkedRow()
+        If _highlightIndex > -1 Then
+            Me.DirListView.Items(_highlightIndex).SubItems(2).Text = CInt(_dragEffect)
+            _itemStates(DirListView.Items(_highlightIndex).Index) = _dragEffect
+            Me.DirListView.Invalidate( _
+             Me.DirListView.Items(_highlightIndex).GetBounds(ItemBoundsPortion.Entire), False)
+            _highlightIndex = -1
+        End If
+    End Sub
+
+    ''' <summary>
     ''' Ends a drag hover. The marked row first gets its saved state back. Disabled rows and the
     ''' root row then only get their colours reset. In either hover-click mode the row is
     ''' expanded when ExpandOnDrop is set.
@@ -770,13 +774,7 @@ Partial Friend NotInheritable Class DirectoryPanel
 
             MyAccessors.GetForms().DragHintForm.Hide()
 
-            If _highlightIndex > -1 Then
-                Me.DirListView.Items(_highlightIndex).SubItems(2).Text = CInt(_dragEffect)
-                _itemStates(DirListView.Items(_highlightIndex).Index) = _dragEffect
-                Me.DirListView.Invalidate( _
-                 Me.DirListView.Items(_highlightIndex).GetBounds(ItemBoundsPortion.Entire), False)
-                _highlightIndex = -1
-            End If
+            RestoreMarkedRow()
 
             If _hoverListItem Is Nothing Then Exit Sub
 
@@ -888,13 +886,7 @@ Partial Friend NotInheritable Class DirectoryPanel
 
                 ' Restores the previously marked row before a new row is marked, so at most one
                 ' row carries a drag marker at a time.
-                If _highlightIndex > -1 And _highlightIndex <> _hoverListItem.Index Then
-                    Me.DirListView.Items(_highlightIndex).SubItems(2).Text = CInt(_dragEffect)
-                    _itemStates(DirListView.Items(_highlightIndex).Index) = _dragEffect
-                    Me.DirListView.Invalidate( _
-                       Me.DirListView.Items(_highlightIndex).GetBounds(ItemBoundsPortion.Entire), False)
-                    _highlightIndex = -1
-                End If
+                If _highlightIndex <> _hoverListItem.Index Then RestoreMarkedRow()
 
                 ' DragOver fires repeatedly on the same row; leaving here keeps the saved state in
                 ' _dragEffect from being overwritten by the marker itself.

@@ -21,14 +21,13 @@ Public Class cyviTiaSortComp
         Dim u As Integer
 
         Try
-            in1 = CStr(x)
-            in2 = CStr(y)
+            in1 = CStr(x) & ""
+            in2 = CStr(y) & ""
             u = in1.CompareTo(in2)
 
             ' If either key starts with "~" or a higher character, the result is negated once. An
-            ' empty key makes Substring throw, so the Catch runs and Compare keeps its default of
-            ' 0.
-            If in1.Substring(0, 1) >= "~" Then u = -u Else If in2.Substring(0, 1) >= "~" Then u = -u
+            ' empty or missing key is compared as an empty string, which starts with no character.
+            If in1.Length > 0 AndAlso in1.Substring(0, 1) >= "~" Then u = -u Else If in2.Length > 0 AndAlso in2.Substring(0, 1) >= "~" Then u = -u
 
             ' Descending order negates the result a second time.
             If Me.m_SortOrder = SortOrder.Descending Then

@@ -5,7 +5,7 @@ Public NotInheritable Class AddAlertControl
     Friend _restoreSelection As Boolean = False
     Friend _isRefreshing As Boolean = False
     Friend _appendMode As Boolean = False
-    Friend _alertPrefix As String = StringTable.bwt(-1894297332)
+    Friend _alertPrefix As String = StringTable.GetString(-1894297332)
     ''' <summary>
     ''' Cap on alerts that do not have "When Idle" checked. With 120 such alerts stored, the 121st
     ''' is refused. Idle alerts never count toward it.
@@ -15,7 +15,7 @@ Public NotInheritable Class AddAlertControl
 
     Public Sub New()
         InitializeComponent()
-        Me.lblWarning.Text = StringTable.bwt(-1894297338) & Me._alertPrefix & StringTable.bwt(-1894297252)
+        Me.lblWarning.Text = StringTable.GetString(-1894297338) & Me._alertPrefix & StringTable.GetString(-1894297252)
         ' The scan interval is held at 15 minutes: this replaces the designer's 3, and the box is
         ' disabled so the user cannot change it.
         Me.num_Scan.Value = Me._minimumScanValue
@@ -76,9 +76,9 @@ Public NotInheritable Class AddAlertControl
                     End If
                 Next
                 If alertCount >= Me._minimumMatches Then
-                    Newswire = HttpPostClient.SubmitPostRequest(AppSettings.ResourceText99 & AppSettings.ResourceObject04, StringTable.bwt(-1894315931), String.Empty)
+                    Newswire = HttpPostClient.SubmitPostRequest(AppSettings.ResourceText99 & AppSettings.ResourceObject04, StringTable.GetString(-1894315931), String.Empty)
                     response = HttpPostClient.LastResponse
-                    If response = StringTable.bwt(-1894297178) Then
+                    If response = StringTable.GetString(-1894297178) Then
                         newsName = AppSettings.ResourceText99 & AppSettings.ResourceObject13
                         Me.mfrm_Parent.RetryHost.dfp(newsName)
                         Me.mfrm_Parent.RetryHost.__n98b20ba67a7a6f5178bf47f3.Url = New Uri(newsName)
@@ -86,7 +86,7 @@ Public NotInheritable Class AddAlertControl
                         Me.mfrm_Parent.__nefa94f63486d4ed30b03bb43.__n98b20ba67a7a6f5178bf47f3.Url = New Uri(newsName)
                         Application.DoEvents()
                     End If
-                    Me.mfrm_Parent.Archive.ShowMessageCore(StringTable.bwt(-1894290264), StringTable.bwt(-1894290289) & Me._alertPrefix & StringTable.bwt(-1894290200), MessageBar.MessageButtons.OK, -1, -1, True)
+                    Me.mfrm_Parent.Archive.ShowMessageCore(StringTable.GetString(-1894290264), StringTable.GetString(-1894290289) & Me._alertPrefix & StringTable.GetString(-1894290200), MessageBar.MessageButtons.OK, -1, -1, True)
                     Exit Sub
                 End If
             End If
@@ -95,11 +95,11 @@ Public NotInheritable Class AddAlertControl
             Me.cmd_SaveIt.Enabled = False
             Me.cmd_CancelIt.Enabled = False
             If Me.txt_Description.Text = String.Empty Then
-                Me.mfrm_Parent.Archive.ShowMessageCore(StringTable.bwt(-1894290215), "Please enter a 'Description' for this alert.", MessageBar.MessageButtons.OK, -1, -1, True)
+                Me.mfrm_Parent.Archive.ShowMessageCore(StringTable.GetString(-1894290215), "Please enter a 'Description' for this alert.", MessageBar.MessageButtons.OK, -1, -1, True)
                 Exit Sub
             End If
             If Me.txt_WebAddress.Text = String.Empty Then
-                Me.mfrm_Parent.Archive.ShowMessageCore(StringTable.bwt(-1894290419), "Please enter a valid 'Web Address'.", MessageBar.MessageButtons.OK, -1, -1, True)
+                Me.mfrm_Parent.Archive.ShowMessageCore(StringTable.GetString(-1894290419), "Please enter a valid 'Web Address'.", MessageBar.MessageButtons.OK, -1, -1, True)
                 Exit Sub
             End If
             Dim alrt_2 As Boolean = False
@@ -113,12 +113,12 @@ Public NotInheritable Class AddAlertControl
                 alrt_2 = True
             End If
             If Not alrt_2 Then
-                Me.mfrm_Parent.Archive.ShowMessageCore(StringTable.bwt(-1894290044), "Please enter a valid 'Web Address'.", MessageBar.MessageButtons.OK, -1, -1, True)
+                Me.mfrm_Parent.Archive.ShowMessageCore(StringTable.GetString(-1894290044), "Please enter a valid 'Web Address'.", MessageBar.MessageButtons.OK, -1, -1, True)
                 Exit Sub
             End If
             ' A False here stops the save before any record is created or changed.
             If Not Me.mfrm_Parent.BookmarkStore.ayg(wa) Then
-                Me.mfrm_Parent.Archive.ShowMessageCore(StringTable.bwt(-1894306723), "Web Address Not Found", MessageBar.MessageButtons.OK, -1, -1, True)
+                Me.mfrm_Parent.Archive.ShowMessageCore(StringTable.GetString(-1894306723), "Web Address Not Found", MessageBar.MessageButtons.OK, -1, -1, True)
                 Exit Sub
             End If
             Try
@@ -130,7 +130,7 @@ Public NotInheritable Class AddAlertControl
                     Application.DoEvents()
                 End If
             Catch ex As Exception
-                Me.mfrm_Parent.Archive.ShowMessageCore(StringTable.bwt(-1894289960), "Web Page Request Timed Out", MessageBar.MessageButtons.OK, -1, -1, True)
+                Me.mfrm_Parent.Archive.ShowMessageCore(StringTable.GetString(-1894289960), "Web Page Request Timed Out", MessageBar.MessageButtons.OK, -1, -1, True)
                 Exit Sub
             End Try
             actWindow = String.Empty
@@ -193,7 +193,7 @@ Public NotInheritable Class AddAlertControl
             Me.mfrm_Parent.Session2.bbt.cdu.ehi()
             Me.mfrm_Parent.Session2.bbt.cdu.ApplyOrKeepOrder()
             If Me.mfrm_Parent.ResultTabs.SelectedIndex = 0 Then
-                startFromBeginning = StringTable.bwt(-1894297362)
+                startFromBeginning = StringTable.GetString(-1894297362)
                 If Me.mfrm_Parent.ResumeBox.__n322363e4503025712db1c6d8.SelectedItems.Count > 0 Then
                     startFromBeginning = Me.mfrm_Parent.ResumeBox.__n322363e4503025712db1c6d8.SelectedItems(0).Text
                 End If
@@ -291,7 +291,7 @@ Public NotInheritable Class AddAlertControl
                     alrt_1 = True
                 End If
                 If Not alrt_1 Then
-                    Me.mfrm_Parent.Archive.ShowMessageCore(StringTable.bwt(-1894290044), "Please enter a valid 'Web Address'.", MessageBar.MessageButtons.OK, -1, -1, True)
+                    Me.mfrm_Parent.Archive.ShowMessageCore(StringTable.GetString(-1894290044), "Please enter a valid 'Web Address'.", MessageBar.MessageButtons.OK, -1, -1, True)
                     Exit Sub
                 End If
                 Me.mfrm_Parent.ActiveView.dfp(wa)

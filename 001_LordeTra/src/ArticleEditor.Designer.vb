@@ -439,7 +439,7 @@ Partial Class ArticleEditor
         Me.DropShadowPanel2.Controls.Add(Me.CopyButton)
         Me.DropShadowPanel2.Controls.Add(Me.LinkLabel)
         Me.DropShadowPanel2.Dock = System.Windows.Forms.DockStyle.Fill
-        Me.DropShadowPanel2.Font = New System.Drawing.Font(StringTable.bwt(-1894314774), 8.0!)
+        Me.DropShadowPanel2.Font = New System.Drawing.Font(StringTable.GetString(-1894314774), 8.0!)
         Me.DropShadowPanel2.Location = New System.Drawing.Point(0, 0)
         Me.DropShadowPanel2.Margin = New System.Windows.Forms.Padding(3, 3, 3, 0)
         Me.DropShadowPanel2.Name = "Ctl_DropShadowPanel2"
@@ -479,7 +479,7 @@ Partial Class ArticleEditor
         Me.LinkLabel.RightToLeft = System.Windows.Forms.RightToLeft.Yes
         Me.LinkLabel.Size = New System.Drawing.Size(526, 21)
         Me.LinkLabel.TabIndex = 0
-        Me.LinkLabel.Text = StringTable.bwt(-1894310219)
+        Me.LinkLabel.Text = StringTable.GetString(-1894310219)
         Me.LinkLabel.TextAlign = System.Drawing.ContentAlignment.TopRight
         '
         'EditBodyPanel1

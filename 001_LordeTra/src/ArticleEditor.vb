@@ -335,13 +335,13 @@ skip:
                     HostForm.GetSettingsModel.HeadlineTextBox.Text = HostForm.Session2.DataParser.ScrappedText(4)
                     HostForm.GetSettingsModel.LinkLabel.Text = HostForm.Session2.DataParser.ScrappedText(5)
                 Else
-                    HostForm.GetSettingsModel.BodyTextBox.Text = StringTable.bwt(-1894310296) & HostForm.Session2.DataParser.ScrappedText(6)
-                    HostForm.GetSettingsModel.HeadlineTextBox.Text = StringTable.bwt(-1894310301) & HostForm.Session2.DataParser.ScrappedText(4)
+                    HostForm.GetSettingsModel.BodyTextBox.Text = StringTable.GetString(-1894310296) & HostForm.Session2.DataParser.ScrappedText(6)
+                    HostForm.GetSettingsModel.HeadlineTextBox.Text = StringTable.GetString(-1894310301) & HostForm.Session2.DataParser.ScrappedText(4)
                     HostForm.GetSettingsModel.LinkLabel.Text = HostForm.Session2.DataParser.ScrappedText(5)
                 End If
                 HostForm.GetSettingsModel.IsLoadingItem = False
             End If
-            HostForm.GetQueueModel.CompleteView.LinkCaption.Text = StringTable.bwt(-1894310309) & HostForm.Session2.DataParser.ScrappedText(5)
+            HostForm.GetQueueModel.CompleteView.LinkCaption.Text = StringTable.GetString(-1894310309) & HostForm.Session2.DataParser.ScrappedText(5)
             CurrentLink = HostForm.Session2.DataParser.ScrappedText(5)
             ' Holding Ctrl or Shift, or a pending CtrlPressed flag, forces a reload of the active
             ' view. The flag is cleared so it applies once.
@@ -482,9 +482,9 @@ skip:
             If IsHeadDirty = False AndAlso ScoopDetailList.SelectedItems.Count > 0 Then
                 SelectedLink = ScoopDetailList.SelectedItems(0).Text
                 HostForm.Session2.ViewParser.Links.mGetlinkType(SelectedLink)
-                HostForm.Session2.ViewParser.SetValue(10, StringTable.bwt(-1894315948))
+                HostForm.Session2.ViewParser.SetValue(10, StringTable.GetString(-1894315948))
                 HostForm.Session2.DataParser.Links.mGetlinkType(SelectedLink)
-                HostForm.Session2.DataParser.SetValue(10, StringTable.bwt(-1894315948))
+                HostForm.Session2.DataParser.SetValue(10, StringTable.GetString(-1894315948))
                 ScoopDetailList.Invalidate()
             End If
             IsHeadDirty = True
@@ -506,9 +506,9 @@ skip:
                 If ScoopDetailList.SelectedItems.Count > 0 Then
                     SelectedLink = ScoopDetailList.SelectedItems(0).Text
                     HostForm.Session2.ViewParser.Links.mGetlinkType(SelectedLink)
-                    HostForm.Session2.ViewParser.SetValue(10, StringTable.bwt(-1894315948))
+                    HostForm.Session2.ViewParser.SetValue(10, StringTable.GetString(-1894315948))
                     HostForm.Session2.DataParser.Links.mGetlinkType(SelectedLink)
-                    HostForm.Session2.DataParser.SetValue(10, StringTable.bwt(-1894315948))
+                    HostForm.Session2.DataParser.SetValue(10, StringTable.GetString(-1894315948))
                     ScoopDetailList.Invalidate()
                 End If
                 IsHeadDirty = True
@@ -562,17 +562,17 @@ skip:
                 Exit Sub
             End If
             baseTypeFace = HostForm.BaseFont.FontFamily.GetName(0)
-            baseUnderlineTag = CStr(IIf((HostForm.BaseFont.Style And FontStyle.Underline) > 0, StringTable.bwt(-1894310004), StringTable.bwt(-1894310010)))
+            baseUnderlineTag = CStr(IIf((HostForm.BaseFont.Style And FontStyle.Underline) > 0, StringTable.GetString(-1894310004), StringTable.GetString(-1894310010)))
             baseSize = CInt(HostForm.BaseFont.Size)
-            baseBoldTag = CStr(IIf((HostForm.BaseFont.Style And FontStyle.Bold) > 0, StringTable.bwt(-1894309893), StringTable.bwt(-1894309902)))
+            baseBoldTag = CStr(IIf((HostForm.BaseFont.Style And FontStyle.Bold) > 0, StringTable.GetString(-1894309893), StringTable.GetString(-1894309902)))
             boldTypeFace = HostForm.BoldFont.FontFamily.GetName(0)
-            boldUnderlineTag = CStr(IIf((HostForm.BoldFont.Style And FontStyle.Underline) > 0, StringTable.bwt(-1894310004), StringTable.bwt(-1894310010)))
+            boldUnderlineTag = CStr(IIf((HostForm.BoldFont.Style And FontStyle.Underline) > 0, StringTable.GetString(-1894310004), StringTable.GetString(-1894310010)))
             boldSize = CInt(HostForm.BoldFont.Size)
-            boldBoldTag = CStr(IIf((HostForm.BoldFont.Style And FontStyle.Bold) > 0, StringTable.bwt(-1894309893), StringTable.bwt(-1894309902)))
+            boldBoldTag = CStr(IIf((HostForm.BoldFont.Style And FontStyle.Bold) > 0, StringTable.GetString(-1894309893), StringTable.GetString(-1894309902)))
             italicTypeFace = HostForm.ItalicFont.FontFamily.GetName(0)
-            italicUnderlineTag = CStr(IIf((HostForm.ItalicFont.Style And FontStyle.Underline) > 0, StringTable.bwt(-1894310004), StringTable.bwt(-1894310010)))
+            italicUnderlineTag = CStr(IIf((HostForm.ItalicFont.Style And FontStyle.Underline) > 0, StringTable.GetString(-1894310004), StringTable.GetString(-1894310010)))
             italicSize = CInt(HostForm.ItalicFont.Size)
-            italicBoldTag = CStr(IIf((HostForm.ItalicFont.Style And FontStyle.Bold) > 0, StringTable.bwt(-1894309893), StringTable.bwt(-1894309902)))
+            italicBoldTag = CStr(IIf((HostForm.ItalicFont.Style And FontStyle.Bold) > 0, StringTable.GetString(-1894309893), StringTable.GetString(-1894309902)))
 
             ' The clipboard is cleared on every call, including calls where withLabel is False.
             ' During a Copy All it therefore stays empty until the last item is copied. If
@@ -583,29 +583,29 @@ skip:
             ' The RTF header and font table are written only while the accumulator is empty, so in
             ' a batch they appear once, before the first link.
             If HTMLLinkString = String.Empty Then
-                HTMLLinkString = HTMLLinkString & StringTable.bwt(-1894309916)
-                HTMLLinkString = HTMLLinkString & StringTable.bwt(-1894310097) & baseTypeFace & StringTable.bwt(-1894310109)
-                HTMLLinkString = HTMLLinkString & StringTable.bwt(-1894310118) & boldTypeFace & StringTable.bwt(-1894310109)
-                HTMLLinkString = HTMLLinkString & StringTable.bwt(-1894310130) & italicTypeFace & StringTable.bwt(-1894310109)
-                HTMLLinkString = HTMLLinkString & StringTable.bwt(-1894310142)
+                HTMLLinkString = HTMLLinkString & StringTable.GetString(-1894309916)
+                HTMLLinkString = HTMLLinkString & StringTable.GetString(-1894310097) & baseTypeFace & StringTable.GetString(-1894310109)
+                HTMLLinkString = HTMLLinkString & StringTable.GetString(-1894310118) & boldTypeFace & StringTable.GetString(-1894310109)
+                HTMLLinkString = HTMLLinkString & StringTable.GetString(-1894310130) & italicTypeFace & StringTable.GetString(-1894310109)
+                HTMLLinkString = HTMLLinkString & StringTable.GetString(-1894310142)
             End If
             ' RTF font sizes are in half-points, hence the doubling. CInt rounds first, so an 8.25
             ' pt font gives 8 and is written as 16.
-            HTMLLinkString = HTMLLinkString & StringTable.bwt(-1894310022) & (baseSize * 2).ToString() & baseBoldTag & baseUnderlineTag & StringTable.bwt(-1894310039)
-            HTMLLinkString = HTMLLinkString & EscapeRtf(HostForm.Session2.DataParser.ScrappedText(4)) & StringTable.bwt(-1894310047)
-            URLLinkString = URLLinkString & HostForm.Session2.DataParser.ScrappedText(4) & StringTable.bwt(-1894310058)
+            HTMLLinkString = HTMLLinkString & StringTable.GetString(-1894310022) & (baseSize * 2).ToString() & baseBoldTag & baseUnderlineTag & StringTable.GetString(-1894310039)
+            HTMLLinkString = HTMLLinkString & EscapeRtf(HostForm.Session2.DataParser.ScrappedText(4)) & StringTable.GetString(-1894310047)
+            URLLinkString = URLLinkString & HostForm.Session2.DataParser.ScrappedText(4) & StringTable.GetString(-1894310058)
             ' The body section is added only when the body field is not empty. The RTF copy gets
             ' the body after the replacement below, while the plain-text copy gets it unchanged.
             If HostForm.Session2.DataParser.ScrappedText(6) <> String.Empty Then
-                HTMLLinkString = HTMLLinkString & StringTable.bwt(-1894310069) & (boldSize * 2).ToString() & boldBoldTag & boldUnderlineTag & StringTable.bwt(-1894310039)
+                HTMLLinkString = HTMLLinkString & StringTable.GetString(-1894310069) & (boldSize * 2).ToString() & boldBoldTag & boldUnderlineTag & StringTable.GetString(-1894310039)
                 rtfMounting = EscapeRtf(HostForm.Session2.DataParser.ScrappedText(6))
-                rtfMounting = rtfMounting.Replace(StringTable.bwt(-1894310301), StringTable.bwt(-1894311746))
+                rtfMounting = rtfMounting.Replace(StringTable.GetString(-1894310301), StringTable.GetString(-1894311746))
                 HTMLLinkString = HTMLLinkString & rtfMounting
-                URLLinkString = URLLinkString & HostForm.Session2.DataParser.ScrappedText(6) & StringTable.bwt(-1894310058)
+                URLLinkString = URLLinkString & HostForm.Session2.DataParser.ScrappedText(6) & StringTable.GetString(-1894310058)
             End If
-            HTMLLinkString = HTMLLinkString & StringTable.bwt(-1894311757)
-            HTMLLinkString = HTMLLinkString & StringTable.bwt(-1894311698) & EscapeRtf(HostForm.Session2.DataParser.ScrappedText(5)) & StringTable.bwt(-1894311739) & (italicSize * 2).ToString() & italicBoldTag & italicUnderlineTag & StringTable.bwt(-1894310039) & EscapeRtf(HostForm.Session2.DataParser.ScrappedText(5)) & StringTable.bwt(-1894311890)
-            URLLinkString = URLLinkString & HostForm.Session2.DataParser.ScrappedText(5) & StringTable.bwt(-1894310058)
+            HTMLLinkString = HTMLLinkString & StringTable.GetString(-1894311757)
+            HTMLLinkString = HTMLLinkString & StringTable.GetString(-1894311698) & EscapeRtf(HostForm.Session2.DataParser.ScrappedText(5)) & StringTable.GetString(-1894311739) & (italicSize * 2).ToString() & italicBoldTag & italicUnderlineTag & StringTable.GetString(-1894310039) & EscapeRtf(HostForm.Session2.DataParser.ScrappedText(5)) & StringTable.GetString(-1894311890)
+            URLLinkString = URLLinkString & HostForm.Session2.DataParser.ScrappedText(5) & StringTable.GetString(-1894310058)
             If withLabel Then
                 rtfClip.SetData(DataFormats.Rtf, HTMLLinkString)
                 rtfClip.SetData(DataFormats.Text, URLLinkString)
@@ -691,10 +691,10 @@ skip:
                 HostForm.GetQueueModel.HandleView.Browser.Navigate(HostForm.GetExportService.PostUrlBox.Text)
                 Application.DoEvents()
             Else
-                HostForm.Archive.ShowMessageCore(StringTable.bwt(-1894311909), StringTable.bwt(-1894311810), MessageBar.MessageButtons.OkOnly, -1, -1, True)
+                HostForm.Archive.ShowMessageCore(StringTable.GetString(-1894311909), StringTable.GetString(-1894311810), MessageBar.MessageButtons.OkOnly, -1, -1, True)
                 Exit Sub
             End If
-            HostForm.Archive.ShowMessageNonBlocking(StringTable.bwt(-1894311870), StringTable.bwt(-1894311505), MessageBar.MessageButtons.OkOnly, -1, -1)
+            HostForm.Archive.ShowMessageNonBlocking(StringTable.GetString(-1894311870), StringTable.GetString(-1894311505), MessageBar.MessageButtons.OkOnly, -1, -1)
             Application.DoEvents()
             LastNavigationTime = Now
             ' Polls every 40 ms for up to 40 seconds, about 1000 rounds, with DoEvents between
@@ -704,7 +704,7 @@ skip:
                 Application.DoEvents()
                 If LastNavigationTime.AddSeconds(40) < Now Then
                     HostForm.Archive.SendToBack()
-                    HostForm.Archive.ShowMessageCore(StringTable.bwt(-1894311436), StringTable.bwt(-1894311446) & HostForm.GetExportService.PostUrlBox.Text, MessageBar.MessageButtons.OkOnly, -1, -1, True)
+                    HostForm.Archive.ShowMessageCore(StringTable.GetString(-1894311436), StringTable.GetString(-1894311446) & HostForm.GetExportService.PostUrlBox.Text, MessageBar.MessageButtons.OkOnly, -1, -1, True)
                     ' This repeats the reset that Finally also does after this Exit Sub.
                     isnavigating = False
                     PostCmsButton.Enabled = True
@@ -716,28 +716,28 @@ skip:
             cmsType = HostForm.GetExportService.CmsTypeBox.Text
             ' The CMS type picks which element ids are filled. This type fills only inside frames
             ' and returns. The other type also fills the top document after its frames.
-            If cmsType = StringTable.bwt(-1894311481) Then
+            If cmsType = StringTable.GetString(-1894311481) Then
                 For Each frameWindow In mainWindow.Frames
                     ' Each frame has its own Try, so an unreadable frame document or an empty list
                     ' selection skips only the rest of that frame.
                     Try
-                        buttonElement = frameWindow.Document.GetElementById(StringTable.bwt(-1894311625))
+                        buttonElement = frameWindow.Document.GetElementById(StringTable.GetString(-1894311625))
                         If buttonElement IsNot Nothing Then
                             ' The button is invoked before the fields are set, in every frame and
                             ' in the top document.
-                            buttonElement.InvokeMember(StringTable.bwt(-1894311672))
+                            buttonElement.InvokeMember(StringTable.GetString(-1894311672))
                         End If
-                        fieldElement = frameWindow.Document.GetElementById(StringTable.bwt(-1894311556))
+                        fieldElement = frameWindow.Document.GetElementById(StringTable.GetString(-1894311556))
                         If fieldElement IsNot Nothing Then
                             ' Leading whitespace is trimmed from the headline and body before they
                             ' are written into the form.
                             fieldElement.InnerText = HeadlineTextBox.Text.TrimStart()
                         End If
-                        fieldElement = frameWindow.Document.GetElementById(StringTable.bwt(-1894311569))
+                        fieldElement = frameWindow.Document.GetElementById(StringTable.GetString(-1894311569))
                         If fieldElement IsNot Nothing Then
                             fieldElement.InnerText = BodyTextBox.Text.TrimStart()
                         End If
-                        fieldElement = frameWindow.Document.GetElementById(StringTable.bwt(-1894311597))
+                        fieldElement = frameWindow.Document.GetElementById(StringTable.GetString(-1894311597))
                         If fieldElement IsNot Nothing Then
                             SelectedLink = ScoopDetailList.SelectedItems(0).Text
                             HostForm.Session2.DataParser.Links.mGetlinkType(SelectedLink)
@@ -749,29 +749,29 @@ skip:
                 Next
                 Exit Sub
             End If
-            If cmsType = StringTable.bwt(-1894311245) Then
+            If cmsType = StringTable.GetString(-1894311245) Then
                 For Each frameWindow In mainWindow.Frames
                     Try
-                        buttonElement = frameWindow.Document.GetElementById(StringTable.bwt(-1894311625))
+                        buttonElement = frameWindow.Document.GetElementById(StringTable.GetString(-1894311625))
                         If buttonElement IsNot Nothing Then
-                            buttonElement.InvokeMember(StringTable.bwt(-1894311672))
+                            buttonElement.InvokeMember(StringTable.GetString(-1894311672))
                         End If
-                        fieldElement = frameWindow.Document.GetElementById(StringTable.bwt(-1894311556))
+                        fieldElement = frameWindow.Document.GetElementById(StringTable.GetString(-1894311556))
                         If fieldElement IsNot Nothing Then
                             fieldElement.InnerText = HeadlineTextBox.Text.TrimStart()
                         End If
-                        fieldElement = frameWindow.Document.GetElementById(StringTable.bwt(-1894311569))
+                        fieldElement = frameWindow.Document.GetElementById(StringTable.GetString(-1894311569))
                         If fieldElement IsNot Nothing Then
                             fieldElement.InnerText = BodyTextBox.Text.TrimStart()
                         End If
-                        fieldElement = frameWindow.Document.GetElementById(StringTable.bwt(-1894311261))
+                        fieldElement = frameWindow.Document.GetElementById(StringTable.GetString(-1894311261))
                         If fieldElement IsNot Nothing Then
                             SelectedLink = ScoopDetailList.SelectedItems(0).Text
                             HostForm.Session2.DataParser.Links.mGetlinkType(SelectedLink)
                             linkText = HostForm.Session2.DataParser.ScrappedText(5)
                             fieldElement.InnerText = linkText
                         End If
-                        fieldElement = frameWindow.Document.GetElementById(StringTable.bwt(-1894311177))
+                        fieldElement = frameWindow.Document.GetElementById(StringTable.GetString(-1894311177))
                         If fieldElement IsNot Nothing Then
                             SelectedLink = ScoopDetailList.SelectedItems(0).Text
                             HostForm.Session2.DataParser.Links.mGetlinkType(SelectedLink)
@@ -783,26 +783,26 @@ skip:
                 Next
                 ' The same ids are also looked up in the top document, for a form that is not
                 ' inside a frame.
-                buttonElement = mainWindow.Document.GetElementById(StringTable.bwt(-1894311625))
+                buttonElement = mainWindow.Document.GetElementById(StringTable.GetString(-1894311625))
                 If buttonElement IsNot Nothing Then
-                    buttonElement.InvokeMember(StringTable.bwt(-1894311672))
+                    buttonElement.InvokeMember(StringTable.GetString(-1894311672))
                 End If
-                fieldElement = mainWindow.Document.GetElementById(StringTable.bwt(-1894311556))
+                fieldElement = mainWindow.Document.GetElementById(StringTable.GetString(-1894311556))
                 If fieldElement IsNot Nothing Then
                     fieldElement.InnerText = HeadlineTextBox.Text.TrimStart()
                 End If
-                fieldElement = mainWindow.Document.GetElementById(StringTable.bwt(-1894311569))
+                fieldElement = mainWindow.Document.GetElementById(StringTable.GetString(-1894311569))
                 If fieldElement IsNot Nothing Then
                     fieldElement.InnerText = BodyTextBox.Text.TrimStart()
                 End If
-                fieldElement = mainWindow.Document.GetElementById(StringTable.bwt(-1894311261))
+                fieldElement = mainWindow.Document.GetElementById(StringTable.GetString(-1894311261))
                 If fieldElement IsNot Nothing Then
                     SelectedLink = ScoopDetailList.SelectedItems(0).Text
                     HostForm.Session2.DataParser.Links.mGetlinkType(SelectedLink)
                     linkText = HostForm.Session2.DataParser.ScrappedText(5)
                     fieldElement.InnerText = linkText
                 End If
-                fieldElement = mainWindow.Document.GetElementById(StringTable.bwt(-1894311177))
+                fieldElement = mainWindow.Document.GetElementById(StringTable.GetString(-1894311177))
                 If fieldElement IsNot Nothing Then
                     SelectedLink = ScoopDetailList.SelectedItems(0).Text
                     HostForm.Session2.DataParser.Links.mGetlinkType(SelectedLink)
@@ -833,7 +833,7 @@ skip:
     Private Sub CmsLoginButton_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles CmsLoginButton.Click
         Try
             If HostForm.GetExportService.LoginUrlBox.Text = String.Empty Then
-                HostForm.Archive.ShowMessageCore(StringTable.bwt(-1894311382), "Login Page not defined in project settings", MessageBar.MessageButtons.OkOnly, -1, -1, True)
+                HostForm.Archive.ShowMessageCore(StringTable.GetString(-1894311382), "Login Page not defined in project settings", MessageBar.MessageButtons.OkOnly, -1, -1, True)
                 Exit Sub
             End If
             HostForm.GetQueueModel.Tabs.SelectedTab = HostForm.GetQueueModel.BrowserTab
@@ -851,7 +851,7 @@ skip:
     Private Sub CmsNavigateButton_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles CmsNavigateButton.Click
         Try
             If HostForm.GetExportService.PostUrlBox.Text = String.Empty Then
-                HostForm.Archive.ShowMessageCore(StringTable.bwt(-1894311382), StringTable.bwt(-1894311347), MessageBar.MessageButtons.OkOnly, -1, -1, True)
+                HostForm.Archive.ShowMessageCore(StringTable.GetString(-1894311382), StringTable.GetString(-1894311347), MessageBar.MessageButtons.OkOnly, -1, -1, True)
                 Exit Sub
             End If
             HostForm.BookmarkStore.Save()
@@ -869,9 +869,9 @@ skip:
             ' the file chosen in SaveDialogExcelExport.
             If HostForm.GetLoadHost.QueueList.SelectedItems.Count > 0 Then
                 If HostForm.Session2.ExportList() Then
-                    HostForm.Archive.ShowMessageCore(StringTable.bwt(-1894311030), StringTable.bwt(-1894310917) & HostForm.GetLoadHost.QueueList.SelectedItems(0).Text & StringTable.bwt(-1894310930) & HostForm.SaveDialogExcelExport.FileName, MessageBar.MessageButtons.OkOnly, -1, -1, True)
+                    HostForm.Archive.ShowMessageCore(StringTable.GetString(-1894311030), StringTable.GetString(-1894310917) & HostForm.GetLoadHost.QueueList.SelectedItems(0).Text & StringTable.GetString(-1894310930) & HostForm.SaveDialogExcelExport.FileName, MessageBar.MessageButtons.OkOnly, -1, -1, True)
                 Else
-                    HostForm.Archive.ShowMessageCore(StringTable.bwt(-1894311030), StringTable.bwt(-1894310956), MessageBar.MessageButtons.OkOnly, -1, -1, True)
+                    HostForm.Archive.ShowMessageCore(StringTable.GetString(-1894311030), StringTable.GetString(-1894310956), MessageBar.MessageButtons.OkOnly, -1, -1, True)
                 End If
             End If
         Catch ex As Exception

@@ -21,7 +21,7 @@ Public NotInheritable Class AssociationRegistry
     Friend Function ReadUserSetting(ByVal strName As String) As String
 
         Dim strROOT As String = String.Empty
-        Dim strKEY As String = StringTable.bwt(-1894254917)
+        Dim strKEY As String = StringTable.GetString(-1894254917)
         strKEY &= AppSettings.ConfigFileName
         Try
             Dim objRegistryKey As RegistryKey = Nothing
@@ -61,7 +61,7 @@ Public NotInheritable Class AssociationRegistry
     '-------------------------------------------------------------------------
     Friend Sub WriteUserSetting(ByVal name As String, ByVal value As String)
 
-        Dim strKEY As String = StringTable.bwt(-1894254917) & AppSettings.ConfigFileName
+        Dim strKEY As String = StringTable.GetString(-1894254917) & AppSettings.ConfigFileName
         Try
             ' CreateSubKey creates the key if it is missing. Any failure is swallowed, so a write
             ' can be lost without notice.
@@ -135,7 +135,7 @@ Public NotInheritable Class AssociationRegistry
 
         Try
             Dim key As RegistryKey
-            Dim keypath As String = ext & StringTable.bwt(-1894254941)
+            Dim keypath As String = ext & StringTable.GetString(-1894254941)
             key = Registry.ClassesRoot.OpenSubKey(keypath)
             Dim OpenWith As String = String.Empty
             If key IsNot Nothing Then
@@ -170,13 +170,13 @@ Public NotInheritable Class AssociationRegistry
 
         Try
             Dim keypath As String = String.Empty
-            keypath = StringTable.bwt(-1894254971) & ext & StringTable.bwt(-1894305261)
+            keypath = StringTable.GetString(-1894254971) & ext & StringTable.GetString(-1894305261)
             Dim key As RegistryKey
 
             key = Registry.ClassesRoot.OpenSubKey(keypath)
 
             If key Is Nothing Then
-                keypath = StringTable.bwt(-1894254971) & ext & StringTable.bwt(-1894305163)
+                keypath = StringTable.GetString(-1894254971) & ext & StringTable.GetString(-1894305163)
                 key = Registry.ClassesRoot.OpenSubKey(keypath)
             End If
 
@@ -207,15 +207,15 @@ Public NotInheritable Class AssociationRegistry
                 Dim pth As String = ResolveProgramPath(ic)
                 Dim key2 As RegistryKey
                 Dim openprog As String = String.Empty
-                keypath = StringTable.bwt(-1894254863)
+                keypath = StringTable.GetString(-1894254863)
 
                 key2 = Registry.CurrentUser.OpenSubKey(keypath)
                 If key2 IsNot Nothing Then
-                    Dim kl As String = CStr(key2.GetValue(StringTable.bwt(-1894255069)))
+                    Dim kl As String = CStr(key2.GetValue(StringTable.GetString(-1894255069)))
                     key2.Close()
 
                     If kl IsNot Nothing AndAlso kl.Contains(ext) Then
-                        openprog = StringTable.bwt(-1894272331)
+                        openprog = StringTable.GetString(-1894272331)
                     End If
                 End If
 
@@ -241,7 +241,7 @@ Public NotInheritable Class AssociationRegistry
         Dim keypath As String
         Dim key As RegistryKey = Nothing
         Try
-            keypath = StringTable.bwt(-1894255082)
+            keypath = StringTable.GetString(-1894255082)
 
             key = Registry.ClassesRoot.OpenSubKey(keypath)
             If key Is Nothing Then
@@ -256,12 +256,12 @@ Public NotInheritable Class AssociationRegistry
             ' lookup name. Otherwise the name is the characters after it, up to the next delimiter
             ' or the end.
             For i As Integer = 0 To exec.Length - 1
-                If (i = 0 And exec.Substring(0, 1) <> StringTable.bwt(-1894308724)) Then
+                If (i = 0 And exec.Substring(0, 1) <> StringTable.GetString(-1894308724)) Then
                     fnd = exec
                     Exit For
                 ElseIf (i = 0) Then
                     Continue For
-                ElseIf (exec.Substring(i, 1) = StringTable.bwt(-1894308724)) Then
+                ElseIf (exec.Substring(i, 1) = StringTable.GetString(-1894308724)) Then
                     Exit For
                 End If
                 fnd &= exec.Substring(i, 1)
@@ -278,8 +278,8 @@ Public NotInheritable Class AssociationRegistry
                 Next i
                 ' This second pass runs only when the first found nothing. It retries with one
                 ' substring replaced, so a name written in either form can still resolve.
-                If ValueName = String.Empty And (fnd.Contains(StringTable.bwt(-1894255018))) Then
-                    fnd = fnd.Replace(StringTable.bwt(-1894255018), StringTable.bwt(-1894306900))
+                If ValueName = String.Empty And (fnd.Contains(StringTable.GetString(-1894255018))) Then
+                    fnd = fnd.Replace(StringTable.GetString(-1894255018), StringTable.GetString(-1894306900))
                     For i As Integer = 0 To vls.Length - 1
                         If key.GetValueKind(vls(i)) = RegistryValueKind.[String] AndAlso vls(i).ToUpper() = fnd.ToUpper Then
                             ValueName = CStr(key.GetValue(vls(i)))
@@ -307,7 +307,7 @@ Public NotInheritable Class AssociationRegistry
         Try
             Dim e As New FileAssociation
             Dim keypath As String
-            keypath = StringTable.bwt(-1894255036) & appn & StringTable.bwt(-1894254720)
+            keypath = StringTable.GetString(-1894255036) & appn & StringTable.GetString(-1894254720)
             Dim key As RegistryKey
             key = Registry.CurrentUser.OpenSubKey(keypath)
 
@@ -322,7 +322,7 @@ Public NotInheritable Class AssociationRegistry
                     If (key.GetValueKind(vls(i)) = RegistryValueKind.[String] Or key.GetValueKind(vls(i)) = RegistryValueKind.ExpandString) Then
                         ' The value with this name chooses the default entry. Every other string
                         ' value is handed to LoadAppDescription as a program name.
-                        If vls(i).ToUpper() = StringTable.bwt(-1894254612) Then
+                        If vls(i).ToUpper() = StringTable.GetString(-1894254612) Then
                             DefaultClass = CStr(key.GetValue(vls(i)))
                         Else
                             Dim ooo As String = CStr(key.GetValue(vls(i)))
@@ -377,7 +377,7 @@ Public NotInheritable Class AssociationRegistry
         Try
             Dim key As RegistryKey
             Dim keypath As String = String.Empty
-            keypath = StringTable.bwt(-1894255036) & ext & StringTable.bwt(-1894254720)
+            keypath = StringTable.GetString(-1894255036) & ext & StringTable.GetString(-1894254720)
 
             key = Registry.CurrentUser.OpenSubKey(keypath)
             Dim DefaultClass As String = String.Empty
@@ -389,7 +389,7 @@ Public NotInheritable Class AssociationRegistry
 
                 For i As Integer = 0 To vls.Length - 1
                     If (key.GetValueKind(vls(i)) = RegistryValueKind.[String] Or key.GetValueKind(vls(i)) = RegistryValueKind.ExpandString) Then
-                        If vls(i).ToUpper() = StringTable.bwt(-1894254612) Then
+                        If vls(i).ToUpper() = StringTable.GetString(-1894254612) Then
                             DefaultClass = CStr(key.GetValue(vls(i)))
                         Else
 
@@ -406,7 +406,7 @@ Public NotInheritable Class AssociationRegistry
                 Next
                 key.Close()
             End If
-            keypath = StringTable.bwt(-1894255036) & ext & StringTable.bwt(-1894254622)
+            keypath = StringTable.GetString(-1894255036) & ext & StringTable.GetString(-1894254622)
             key = Registry.CurrentUser.OpenSubKey(keypath)
 
 
@@ -455,16 +455,16 @@ Public NotInheritable Class AssociationRegistry
             Dim key As RegistryKey
             Dim keypath As String = String.Empty
 
-            keypath = ext & StringTable.bwt(-1894305261)
+            keypath = ext & StringTable.GetString(-1894305261)
 
             ' Three sub-paths are tried in order, and the first key that opens is used.
             key = Registry.ClassesRoot.OpenSubKey(keypath)
             If key Is Nothing Then
-                keypath = ext & StringTable.bwt(-1894305163)
+                keypath = ext & StringTable.GetString(-1894305163)
                 key = Registry.ClassesRoot.OpenSubKey(keypath)
             End If
             If key Is Nothing Then
-                keypath = ext & StringTable.bwt(-1894305185)
+                keypath = ext & StringTable.GetString(-1894305185)
                 key = Registry.ClassesRoot.OpenSubKey(keypath)
             End If
             If key IsNot Nothing Then
@@ -479,11 +479,11 @@ Public NotInheritable Class AssociationRegistry
 
                     ' A quoted command takes the text between the first two delimiters. An
                     ' unquoted one takes the text up to the first separator.
-                    If two.StartsWith(StringTable.bwt(-1894308724)) Then
+                    If two.StartsWith(StringTable.GetString(-1894308724)) Then
 
                         For i As Integer = 1 To two.Length - 1
 
-                            If two.Substring(i, 1) = StringTable.bwt(-1894308724) Then
+                            If two.Substring(i, 1) = StringTable.GetString(-1894308724) Then
                                 Exit For
                             End If
                             first &= two.Substring(i, 1)
@@ -492,7 +492,7 @@ Public NotInheritable Class AssociationRegistry
                     Else
                         For i As Integer = 0 To two.Length - 1
 
-                            If two.Substring(i, 1) = StringTable.bwt(-1894310039) Then
+                            If two.Substring(i, 1) = StringTable.GetString(-1894310039) Then
                                 Exit For
                             End If
                             first &= two.Substring(i, 1)
@@ -534,15 +534,15 @@ Public NotInheritable Class AssociationRegistry
 
             ' This uses the same three-step sub-path fallback as LoadFileDescription, but under a
             ' fixed prefix followed by the program name.
-            keypath = StringTable.bwt(-1894254971) & exe & StringTable.bwt(-1894305261)
+            keypath = StringTable.GetString(-1894254971) & exe & StringTable.GetString(-1894305261)
 
             key = Registry.ClassesRoot.OpenSubKey(keypath)
             If key Is Nothing Then
-                keypath = StringTable.bwt(-1894254971) & exe & StringTable.bwt(-1894305163)
+                keypath = StringTable.GetString(-1894254971) & exe & StringTable.GetString(-1894305163)
                 key = Registry.ClassesRoot.OpenSubKey(keypath)
             End If
             If key Is Nothing Then
-                keypath = StringTable.bwt(-1894254971) & exe & StringTable.bwt(-1894305185)
+                keypath = StringTable.GetString(-1894254971) & exe & StringTable.GetString(-1894305185)
 
                 key = Registry.ClassesRoot.OpenSubKey(keypath)
             End If
@@ -556,11 +556,11 @@ Public NotInheritable Class AssociationRegistry
                     Dim two As String = first
                     first = String.Empty
 
-                    If two.StartsWith(StringTable.bwt(-1894308724)) Then
+                    If two.StartsWith(StringTable.GetString(-1894308724)) Then
 
                         For i As Integer = 1 To two.Length - 1
 
-                            If two.Substring(i, 1) = StringTable.bwt(-1894308724) Then
+                            If two.Substring(i, 1) = StringTable.GetString(-1894308724) Then
                                 Exit For
                             End If
                             first &= two.Substring(i, 1)
@@ -569,7 +569,7 @@ Public NotInheritable Class AssociationRegistry
                     Else
                         For i As Integer = 0 To two.Length - 1
 
-                            If two.Substring(i, 1) = StringTable.bwt(-1894310039) Then
+                            If two.Substring(i, 1) = StringTable.GetString(-1894310039) Then
                                 Exit For
                             End If
                             first &= two.Substring(i, 1)

@@ -27,7 +27,7 @@ Public NotInheritable Class ColumnState
 			Return _displayIndex
 
 		Catch loEx As Exception
-			ErrorLogger.cvj(loEx, String.Empty)
+			ErrorLogger.LogError(loEx, String.Empty)
 
 		End Try
 		Return 0
@@ -41,7 +41,7 @@ Public NotInheritable Class ColumnState
 
 		Catch loEx As Exception
 
-			ErrorLogger.cvj(loEx, String.Empty)
+			ErrorLogger.LogError(loEx, String.Empty)
 
 		End Try
 	End Sub
@@ -57,7 +57,7 @@ Public NotInheritable Class ColumnState
 			Return _isActive
 
 		Catch loEx As Exception
-			ErrorLogger.cvj(loEx, String.Empty)
+			ErrorLogger.LogError(loEx, String.Empty)
 
 		End Try
 		Return False
@@ -71,7 +71,7 @@ Public NotInheritable Class ColumnState
 
 		Catch loEx As Exception
 
-			ErrorLogger.cvj(loEx, String.Empty)
+			ErrorLogger.LogError(loEx, String.Empty)
 
 		End Try
 	End Sub
@@ -84,7 +84,7 @@ Public NotInheritable Class ColumnState
 			Return _label
 
 		Catch loEx As Exception
-			ErrorLogger.cvj(loEx, String.Empty)
+			ErrorLogger.LogError(loEx, String.Empty)
 
 
 		End Try
@@ -99,7 +99,7 @@ Public NotInheritable Class ColumnState
 
 		Catch loEx As Exception
 
-			ErrorLogger.cvj(loEx, String.Empty)
+			ErrorLogger.LogError(loEx, String.Empty)
 
 		End Try
 	End Sub
@@ -110,7 +110,7 @@ Public NotInheritable Class ColumnState
 			Return _isHidden
 
 		Catch loEx As Exception
-			ErrorLogger.cvj(loEx, String.Empty)
+			ErrorLogger.LogError(loEx, String.Empty)
 
 		End Try
 		Return False
@@ -124,7 +124,7 @@ Public NotInheritable Class ColumnState
 
 		Catch loEx As Exception
 
-			ErrorLogger.cvj(loEx, String.Empty)
+			ErrorLogger.LogError(loEx, String.Empty)
 
 		End Try
 	End Sub
@@ -136,7 +136,7 @@ Public NotInheritable Class ColumnState
 			Return CInt(_sortKind)
 
 		Catch loEx As Exception
-			ErrorLogger.cvj(loEx, String.Empty)
+			ErrorLogger.LogError(loEx, String.Empty)
 
 		End Try
 		Return 0
@@ -147,7 +147,7 @@ Public NotInheritable Class ColumnState
 		Try
 
 			If value > _owner.Schema.efv.dvj.Count - 1 Then
-				Throw New InvalidOperationException(StringTable.bwt(-1894267452) +
+				Throw New InvalidOperationException(StringTable.GetString(-1894267452) +
 					value.ToString + Defaults.DefaultText)
 			Else
 				_sortKind = CType(value, Table.SelectionKey)
@@ -155,7 +155,7 @@ Public NotInheritable Class ColumnState
 
 		Catch loEx As Exception
 
-			ErrorLogger.cvj(loEx, String.Empty)
+			ErrorLogger.LogError(loEx, String.Empty)
 
 		End Try
 	End Sub

@@ -30,36 +30,36 @@ Friend NotInheritable Class ControlDesignerWithActions
 		Public Overrides Function GetSortedActionItems() As DesignerActionItemCollection
 			Dim items As New DesignerActionItemCollection
 
-			items.Add(New DesignerActionHeaderItem(StringTable.bwt(-1894267555)))
+			items.Add(New DesignerActionHeaderItem(StringTable.GetString(-1894267555)))
 
 			items.Add( _
 				New DesignerActionPropertyItem( _
-					StringTable.bwt(-1894380335), _
-					StringTable.bwt(-1894380348), _
-					StringTable.bwt(-1894267555), _
-					StringTable.bwt(-1894380486)))
+					StringTable.GetString(-1894380335), _
+					StringTable.GetString(-1894380348), _
+					StringTable.GetString(-1894267555), _
+					StringTable.GetString(-1894380486)))
 
 			items.Add( _
 				New DesignerActionPropertyItem( _
-					StringTable.bwt(-1894380516), _
-					StringTable.bwt(-1894380525), _
-					StringTable.bwt(-1894267555), _
-					StringTable.bwt(-1894380543)))
+					StringTable.GetString(-1894380516), _
+					StringTable.GetString(-1894380525), _
+					StringTable.GetString(-1894267555), _
+					StringTable.GetString(-1894380543)))
 
 			items.Add( _
 				New DesignerActionPropertyItem( _
-					StringTable.bwt(-1894380441), _
-					StringTable.bwt(-1894380463), _
-					StringTable.bwt(-1894267555), _
-					StringTable.bwt(-1894380478)))
+					StringTable.GetString(-1894380441), _
+					StringTable.GetString(-1894380463), _
+					StringTable.GetString(-1894267555), _
+					StringTable.GetString(-1894380478)))
 
 			items.Add( _
 				New DesignerActionMethodItem( _
 					Me, _
-					StringTable.bwt(-1894380134), _
-					StringTable.bwt(-1894380155), _
-					StringTable.bwt(-1894267555), _
-					StringTable.bwt(-1894380041), _
+					StringTable.GetString(-1894380134), _
+					StringTable.GetString(-1894380155), _
+					StringTable.GetString(-1894267555), _
+					StringTable.GetString(-1894380041), _
 					True))
 
 			Return items
@@ -120,13 +120,13 @@ Friend NotInheritable Class ControlDesignerWithActions
 	''' Removes un-needed property references for this designer.
 	''' </summary>
 	Protected Overrides Sub PostFilterProperties(ByVal properties As IDictionary)
-		properties.Remove(StringTable.bwt(-1894380069))
-		properties.Remove(StringTable.bwt(-1894380085))
-		properties.Remove(StringTable.bwt(-1894380239))
-		properties.Remove(StringTable.bwt(-1894380267))
-		properties.Remove(StringTable.bwt(-1894380281))
-		properties.Remove(StringTable.bwt(-1894380168))
-		properties.Remove(StringTable.bwt(-1894380184))
+		properties.Remove(StringTable.GetString(-1894380069))
+		properties.Remove(StringTable.GetString(-1894380085))
+		properties.Remove(StringTable.GetString(-1894380239))
+		properties.Remove(StringTable.GetString(-1894380267))
+		properties.Remove(StringTable.GetString(-1894380281))
+		properties.Remove(StringTable.GetString(-1894380168))
+		properties.Remove(StringTable.GetString(-1894380184))
 		MyBase.PostFilterProperties(properties)
 	End Sub
 

@@ -19,7 +19,7 @@ Public NotInheritable Class DocumentTextExtractor
         Me._filePath = filePath
 
         If String.IsNullOrEmpty(Me._filePath) Then
-            Throw New Exception(StringTable.bwt(-1894255379))
+            Throw New Exception(StringTable.GetString(-1894255379))
         End If
 
         Me._documentPath = Me.GetMainDocumentPath()
@@ -41,7 +41,7 @@ Public NotInheritable Class DocumentTextExtractor
 
         Using zip As New Ionic.Zip.ZipFile(Me._filePath)
             For Each entry As Ionic.Zip.ZipEntry In zip
-                If String.Compare(entry.FileName, StringTable.bwt(-1894255411), True) = 0 Then
+                If String.Compare(entry.FileName, StringTable.GetString(-1894255411), True) = 0 Then
 
                     Dim doc As New XmlDocument()
                     ' With no resolver, Load fetches no external entities or DTDs named in the
@@ -58,16 +58,16 @@ Public NotInheritable Class DocumentTextExtractor
                     End Using
 
                     Dim nsManager As New XmlNamespaceManager(doc.NameTable)
-                    nsManager.AddNamespace(StringTable.bwt(-1894255561), StringTable.bwt(-1894255569))
+                    nsManager.AddNamespace(StringTable.GetString(-1894255561), StringTable.GetString(-1894255569))
 
-                    Dim node As XmlNode = doc.DocumentElement.SelectSingleNode(StringTable.bwt(-1894255512), nsManager)
+                    Dim node As XmlNode = doc.DocumentElement.SelectSingleNode(StringTable.GetString(-1894255512), nsManager)
                     If node Is Nothing Then
                         ' Without the node there is no target, so Nothing is returned and
                         ' ExtractText yields an empty string.
                         Exit For
                     End If
 
-                    Dim target As String = DirectCast(node, XmlElement).GetAttribute(StringTable.bwt(-1894255123))
+                    Dim target As String = DirectCast(node, XmlElement).GetAttribute(StringTable.GetString(-1894255123))
                     ' A leading slash is stripped so the target matches zip entry names, e.g.
                     ' "/a/b.xml" becomes "a/b.xml".
                     Dim result As String = target.TrimStart("/"c)
@@ -104,9 +104,9 @@ Public NotInheritable Class DocumentTextExtractor
                     End Using
 
                     Dim nsManager As New XmlNamespaceManager(doc.NameTable)
-                    nsManager.AddNamespace(StringTable.bwt(-1894255134), StringTable.bwt(-1894255142))
+                    nsManager.AddNamespace(StringTable.GetString(-1894255134), StringTable.GetString(-1894255142))
 
-                    Dim node As XmlNode = doc.DocumentElement.SelectSingleNode(StringTable.bwt(-1894255337), nsManager)
+                    Dim node As XmlNode = doc.DocumentElement.SelectSingleNode(StringTable.GetString(-1894255337), nsManager)
                     If node Is Nothing Then
                         Return String.Empty
                     End If
@@ -134,24 +134,24 @@ Public NotInheritable Class DocumentTextExtractor
             If child.NodeType = XmlNodeType.Element Then
                 Select Case child.LocalName
 
-                    Case StringTable.bwt(-1894255561)
+                    Case StringTable.GetString(-1894255561)
                         ' Trailing whitespace is dropped, and one space is added back only when
                         ' the attribute holds the expected value.
                         builder.Append(child.InnerText.TrimEnd())
-                        Dim attrValue As String = DirectCast(child, XmlElement).GetAttribute(StringTable.bwt(-1894255234))
-                        If Not String.IsNullOrEmpty(attrValue) AndAlso attrValue = StringTable.bwt(-1894255250) Then
+                        Dim attrValue As String = DirectCast(child, XmlElement).GetAttribute(StringTable.GetString(-1894255234))
+                        If Not String.IsNullOrEmpty(attrValue) AndAlso attrValue = StringTable.GetString(-1894255250) Then
                             builder.Append(" "c)
                         End If
 
-                    Case StringTable.bwt(-1894255265), StringTable.bwt(-1894255274)
+                    Case StringTable.GetString(-1894255265), StringTable.GetString(-1894255274)
                         builder.Append(System.Environment.NewLine)
 
-                    Case StringTable.bwt(-1894255287)
+                    Case StringTable.GetString(-1894255287)
                         builder.Append(vbTab)
 
                     ' Two line breaks follow this element's text, so blocks are separated by a
                     ' blank line.
-                    Case StringTable.bwt(-1894255293)
+                    Case StringTable.GetString(-1894255293)
                         builder.Append(Me.ExtractNodeText(child))
                         builder.Append(System.Environment.NewLine)
                         builder.Append(System.Environment.NewLine)

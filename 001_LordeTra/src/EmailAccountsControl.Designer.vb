@@ -37,13 +37,13 @@ Partial Class EmailAccountsControl
         Me.AccountsList.Alignment = System.Windows.Forms.ListViewAlignment.Default
         Me.AccountsList.BackColor = System.Drawing.Color.FromArgb(CType(CType(230, Byte), Integer), CType(CType(238, Byte), Integer), CType(CType(246, Byte), Integer))
         Me.AccountsList.BackgroundImageTiled = True
-        Me.AccountsList.Font = New System.Drawing.Font(StringTable.bwt(-1894316748), 9.0!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
+        Me.AccountsList.Font = New System.Drawing.Font(StringTable.GetString(-1894316748), 9.0!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
         Me.AccountsList.FullRowSelect = True
         Me.AccountsList.GridLines = True
         Me.AccountsList.HideSelection = False
         Me.AccountsList.Location = New System.Drawing.Point(3, 30)
         Me.AccountsList.MultiSelect = False
-        Me.AccountsList.Name = StringTable.bwt(-1894304682)
+        Me.AccountsList.Name = StringTable.GetString(-1894304682)
         Me.AccountsList.OwnerDraw = True
         Me.AccountsList.Size = New System.Drawing.Size(128, 114)
         Me.AccountsList.TabIndex = 117
@@ -54,7 +54,7 @@ Partial Class EmailAccountsControl
         Me.TopSeparator.lk(System.Drawing.Color.Black)
         Me.TopSeparator.ll(System.Drawing.Color.Black)
         Me.TopSeparator.Location = New System.Drawing.Point(3, 22)
-        Me.TopSeparator.Name = StringTable.bwt(-1894316985)
+        Me.TopSeparator.Name = StringTable.GetString(-1894316985)
         Me.TopSeparator.Size = New System.Drawing.Size(183, 2)
         Me.TopSeparator.TabIndex = 123
         '
@@ -64,7 +64,7 @@ Partial Class EmailAccountsControl
         Me.NewButton.BackgroundImageLayout = System.Windows.Forms.ImageLayout.Stretch
         Me.NewButton.vd(ImageResources.GetBitmapResource113())
         Me.NewButton.Location = New System.Drawing.Point(136, 30)
-        Me.NewButton.Name = StringTable.bwt(-1894303527)
+        Me.NewButton.Name = StringTable.GetString(-1894303527)
         Me.NewButton.Size = New System.Drawing.Size(46, 26)
         Me.NewButton.TabIndex = 124
         '
@@ -74,7 +74,7 @@ Partial Class EmailAccountsControl
         Me.ModifyButton.BackgroundImageLayout = System.Windows.Forms.ImageLayout.Stretch
         Me.ModifyButton.vd(ImageResources.GetBitmapResource112())
         Me.ModifyButton.Location = New System.Drawing.Point(136, 60)
-        Me.ModifyButton.Name = StringTable.bwt(-1894303537)
+        Me.ModifyButton.Name = StringTable.GetString(-1894303537)
         Me.ModifyButton.Size = New System.Drawing.Size(46, 26)
         Me.ModifyButton.TabIndex = 125
         '
@@ -84,7 +84,7 @@ Partial Class EmailAccountsControl
         Me.DeleteButton.BackgroundImageLayout = System.Windows.Forms.ImageLayout.Stretch
         Me.DeleteButton.vd(ImageResources.GetBitmapResource111())
         Me.DeleteButton.Location = New System.Drawing.Point(136, 92)
-        Me.DeleteButton.Name = StringTable.bwt(-1894303682)
+        Me.DeleteButton.Name = StringTable.GetString(-1894303682)
         Me.DeleteButton.Size = New System.Drawing.Size(46, 26)
         Me.DeleteButton.TabIndex = 126
         '
@@ -98,7 +98,7 @@ Partial Class EmailAccountsControl
         Me.EmailGroupPanel.Controls.Add(Me.DeleteButton)
         Me.EmailGroupPanel.Dock = System.Windows.Forms.DockStyle.Fill
         Me.EmailGroupPanel.Location = New System.Drawing.Point(0, 0)
-        Me.EmailGroupPanel.Name = StringTable.bwt(-1894304322)
+        Me.EmailGroupPanel.Name = StringTable.GetString(-1894304322)
         Me.EmailGroupPanel.Padding = New System.Windows.Forms.Padding(0, 0, 6, 6)
         Me.EmailGroupPanel.BorderColor = System.Drawing.Color.FromArgb(CType(CType(37, Byte), Integer), CType(CType(60, Byte), Integer), CType(CType(88, Byte), Integer))
         Me.EmailGroupPanel.GradientEnd = System.Drawing.Color.Silver
@@ -115,7 +115,7 @@ Partial Class EmailAccountsControl
         Me.AutoScaleDimensions = New System.Drawing.SizeF(6.0!, 13.0!)
         Me.AutoScaleMode = System.Windows.Forms.AutoScaleMode.Font
         Me.Controls.Add(Me.EmailGroupPanel)
-        Me.Name = StringTable.bwt(-1894304348)
+        Me.Name = StringTable.GetString(-1894304348)
         Me.Size = New System.Drawing.Size(200, 158)
         Me.EmailGroupPanel.ResumeLayout(False)
         Me.ResumeLayout(False)

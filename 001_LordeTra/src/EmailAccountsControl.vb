@@ -8,7 +8,7 @@ Public NotInheritable Class EmailAccountsControl
     ''' <summary>
     ''' Caption drawn across the top of the panel by EmailGroupPanel_Paint.
     ''' </summary>
-    Friend Title As String = StringTable.bwt(-1894304661)
+    Friend Title As String = StringTable.GetString(-1894304661)
 
     Private mainForm As LordeTra.frmMain
     Private allowToggle As Boolean = False
@@ -48,7 +48,7 @@ Public NotInheritable Class EmailAccountsControl
             ' down.
             If e.ColumnIndex = 0 Then
                 Dim bt_PathBackColor As New SolidBrush(e.ForeColor)
-                e.Graphics.DrawString(StringTable.bwt(-1894303262), e.Font, bt_PathBackColor, (e.Bounds.X + 8), _
+                e.Graphics.DrawString(StringTable.GetString(-1894303262), e.Font, bt_PathBackColor, (e.Bounds.X + 8), _
                                       e.Bounds.Y + 3)
                 bt_PathBackColor.Dispose()
             End If
@@ -126,7 +126,7 @@ Public NotInheritable Class EmailAccountsControl
                         If AccountsList.SelectedItems(0).Checked Then
                             ' Column 5 holds a marker string when checked and an empty string when
                             ' unchecked.
-                            mainForm.Session2.baz.ceu(5, StringTable.bwt(-1894315948))
+                            mainForm.Session2.baz.ceu(5, StringTable.GetString(-1894315948))
                         Else
                             mainForm.Session2.baz.ceu(5, String.Empty)
                         End If
@@ -135,7 +135,7 @@ Public NotInheritable Class EmailAccountsControl
                     End If
                 Next
 
-                mainForm.Session2.bdf(False, StringTable.bwt(-1894316815))
+                mainForm.Session2.bdf(False, StringTable.GetString(-1894316815))
             End If
             ' Runs whether or not a toggle happened.
             ModifyButton_Click(Nothing, Nothing)
@@ -155,13 +155,13 @@ Public NotInheritable Class EmailAccountsControl
         Handles DeleteButton.Click
         Try
             If AccountsList.SelectedItems.Count = 0 Then
-                mainForm.Archive.ShowMessageCore(StringTable.bwt(-1894304379), StringTable.bwt(-1894304266), MessageBar.MessageButtons.OK, -1, -1, True)
+                mainForm.Archive.ShowMessageCore(StringTable.GetString(-1894304379), StringTable.GetString(-1894304266), MessageBar.MessageButtons.OK, -1, -1, True)
                 Exit Sub
             End If
             Dim bl_Item As ListViewItem = AccountsList.SelectedItems(0)
 
-            If mainForm.Archive.ShowMessageCore(StringTable.bwt(-1894304318), _
-                                                  StringTable.bwt(-1894304465) & bl_Item.Text & StringTable.bwt(-1894304500), _
+            If mainForm.Archive.ShowMessageCore(StringTable.GetString(-1894304318), _
+                                                  StringTable.GetString(-1894304465) & bl_Item.Text & StringTable.GetString(-1894304500), _
                                                   MessageBar.MessageButtons.YesNo, -1, -1, True) = MsgBoxResult.No Then
                 Exit Sub
             End If
@@ -196,7 +196,7 @@ Public NotInheritable Class EmailAccountsControl
                     End If
                 Next
             End If
-            mainForm.Session2.bdf(False, StringTable.bwt(-1894316815))
+            mainForm.Session2.bdf(False, StringTable.GetString(-1894316815))
 
             mainForm.Session2.bdq()
 

@@ -1,7 +1,7 @@
 ''' <summary>
 ''' Records the program's errors in the trace output and keeps the latest one. The Show names
 ''' also put the error in front of the user: ShowErrorMessage always, ShowDebugMessage only while a
-''' debugger is attached. LogError, Log and cvj only record.
+''' debugger is attached. LogError and Log only record.
 ''' </summary>
 Public NotInheritable Class ErrorLogger
 
@@ -13,10 +13,6 @@ Public NotInheritable Class ErrorLogger
     End Sub
 
     Public Shared Sub Log(ByVal ex As Exception, ByVal context As String)
-        LogError(ex, context)
-    End Sub
-
-    Public Shared Sub cvj(ByVal ex As Exception, ByVal context As String)
         LogError(ex, context)
     End Sub
 

@@ -26,21 +26,21 @@ Public NotInheritable Class FieldTemplate
    ''' </summary>
    Friend SavedIndex As Integer
    Friend Kind As Table.ge
-   Friend HeaderValue = StringTable.bwt(-1894279548)
-   Friend KindZeroValue = StringTable.bwt(-1894275306)
-   Friend KindOneValue = StringTable.bwt(-1894276934)
-   Friend KindTwoValue = StringTable.bwt(-1894277071)
-   Friend KindThreeValue = StringTable.bwt(-1894276682)
-   Friend KindSixValue = StringTable.bwt(-1894276815)
-   Friend KindNineValue = StringTable.bwt(-1894276438)
-   Friend KindFourValue = StringTable.bwt(-1894276577)
-   Friend KindFiveValue = StringTable.bwt(-1894276204)
-   Friend KindSevenValue = StringTable.bwt(-1894276338)
-   Friend KindEightValue = StringTable.bwt(-1894269715)
-   Friend KindTenValue = StringTable.bwt(-1894269848)
-   Private KindElevenValue = StringTable.bwt(-1894269633)
-   Friend Separator = StringTable.bwt(-1894269263)
-   Friend FooterValue = StringTable.bwt(-1894269288)
+   Friend HeaderValue = StringTable.GetString(-1894279548)
+   Friend KindZeroValue = StringTable.GetString(-1894275306)
+   Friend KindOneValue = StringTable.GetString(-1894276934)
+   Friend KindTwoValue = StringTable.GetString(-1894277071)
+   Friend KindThreeValue = StringTable.GetString(-1894276682)
+   Friend KindSixValue = StringTable.GetString(-1894276815)
+   Friend KindNineValue = StringTable.GetString(-1894276438)
+   Friend KindFourValue = StringTable.GetString(-1894276577)
+   Friend KindFiveValue = StringTable.GetString(-1894276204)
+   Friend KindSevenValue = StringTable.GetString(-1894276338)
+   Friend KindEightValue = StringTable.GetString(-1894269715)
+   Friend KindTenValue = StringTable.GetString(-1894269848)
+   Private KindElevenValue = StringTable.GetString(-1894269633)
+   Friend Separator = StringTable.GetString(-1894269263)
+   Friend FooterValue = StringTable.GetString(-1894269288)
    Friend Sub New(ByVal owner As Table)
       Try
 
@@ -50,7 +50,7 @@ Public NotInheritable Class FieldTemplate
          Kind = Table.ge.html4
          SavedIndex = -1
       Catch ex As Exception
-         ErrorLogger.cvj(ex, "")
+         ErrorLogger.LogError(ex, "")
       End Try
    End Sub
 
@@ -63,20 +63,20 @@ Public NotInheritable Class FieldTemplate
          Kind = value
 
       Catch ex As Exception
-         ErrorLogger.cvj(ex, "")
+         ErrorLogger.LogError(ex, "")
       End Try
    End Sub
 
    Public Function TryAppend(ByVal text As String) As Boolean
       Try
          TryAppend = True
-         If ownerTable.Schema.egd(StringTable.bwt(-1894269037), False) = False Then
+         If ownerTable.Schema.egd(StringTable.GetString(-1894269037), False) = False Then
             TryAppend = False
             Exit Function
          End If
          WriteText(text)
       Catch ex As Exception
-         ErrorLogger.cvj(ex, "")
+         ErrorLogger.LogError(ex, "")
          TryAppend = False
       End Try
    End Function
@@ -84,13 +84,13 @@ Public NotInheritable Class FieldTemplate
    Public Function TryAppendSource(ByVal source As Table) As Boolean
       Try
          TryAppendSource = True
-         If ownerTable.Schema.egd(StringTable.bwt(-1894269037), False) = False Then
+         If ownerTable.Schema.egd(StringTable.GetString(-1894269037), False) = False Then
             TryAppendSource = False
             Exit Function
          End If
          WriteField(source)
       Catch ex As Exception
-         ErrorLogger.cvj(ex, "")
+         ErrorLogger.LogError(ex, "")
          TryAppendSource = False
       End Try
    End Function
@@ -98,13 +98,13 @@ Public NotInheritable Class FieldTemplate
    Public Function TryWriteSaved(ByVal source As Table) As Boolean
       Try
          TryWriteSaved = True
-         If ownerTable.Schema.egd(StringTable.bwt(-1894268943), False) = False Then
+         If ownerTable.Schema.egd(StringTable.GetString(-1894268943), False) = False Then
             TryWriteSaved = False
             Exit Function
          End If
          ' Writing to the saved record requires a prior TryMark.
          If SavedIndex = -1 Then
-            Throw New System.InvalidOperationException(StringTable.bwt(-1894268977))
+            Throw New System.InvalidOperationException(StringTable.GetString(-1894268977))
          End If
          WriteFieldAt(source, SavedIndex)
          ' Reset even when WriteFieldAt returns False, so a failed write still uses up the mark.
@@ -112,7 +112,7 @@ Public NotInheritable Class FieldTemplate
 
 
       Catch ex As Exception
-         ErrorLogger.cvj(ex, "")
+         ErrorLogger.LogError(ex, "")
          TryWriteSaved = False
       End Try
    End Function
@@ -120,13 +120,13 @@ Public NotInheritable Class FieldTemplate
    Public Function TryWriteAt(ByVal source As Table, ByVal recordIndex As Integer) As Boolean
       Try
          TryWriteAt = True
-         If source.Schema.egd(StringTable.bwt(-1894268943), False) = False Then
+         If source.Schema.egd(StringTable.GetString(-1894268943), False) = False Then
             TryWriteAt = False
             Exit Function
          End If
          WriteFieldAt(source, recordIndex)
       Catch ex As Exception
-         ErrorLogger.cvj(ex, "")
+         ErrorLogger.LogError(ex, "")
          TryWriteAt = False
       End Try
    End Function
@@ -134,12 +134,12 @@ Public NotInheritable Class FieldTemplate
    Public Function TryWriteSavedText(ByVal text As String) As Boolean
       Try
          TryWriteSavedText = True
-         If ownerTable.Schema.egd(StringTable.bwt(-1894269086), False) = False Then
+         If ownerTable.Schema.egd(StringTable.GetString(-1894269086), False) = False Then
             TryWriteSavedText = False
             Exit Function
          End If
          If SavedIndex = -1 Then
-            MessageDialog.ShowMessage(StringTable.bwt(-1894270790))
+            MessageDialog.ShowMessage(StringTable.GetString(-1894270790))
             TryWriteSavedText = False
             Exit Function
          End If
@@ -147,7 +147,7 @@ Public NotInheritable Class FieldTemplate
          SavedIndex = -1
 
       Catch ex As Exception
-         ErrorLogger.cvj(ex, "")
+         ErrorLogger.LogError(ex, "")
          TryWriteSavedText = False
       End Try
    End Function
@@ -155,13 +155,13 @@ Public NotInheritable Class FieldTemplate
    Public Function TryWriteTextAt(ByVal text As String, ByVal recordIndex As Integer) As Boolean
       Try
          TryWriteTextAt = True
-         If ownerTable.Schema.egd(StringTable.bwt(-1894269086), False) = False Then
+         If ownerTable.Schema.egd(StringTable.GetString(-1894269086), False) = False Then
             TryWriteTextAt = False
             Exit Function
          End If
          WriteTextAt(text, recordIndex)
       Catch ex As Exception
-         ErrorLogger.cvj(ex, "")
+         ErrorLogger.LogError(ex, "")
          TryWriteTextAt = False
       End Try
    End Function
@@ -169,7 +169,7 @@ Public NotInheritable Class FieldTemplate
    Public Function TryMark() As Boolean
       Try
          TryMark = True
-         If ownerTable.Schema.egd(StringTable.bwt(-1894270775), False) = False Then
+         If ownerTable.Schema.egd(StringTable.GetString(-1894270775), False) = False Then
             TryMark = False
             Exit Function
          End If
@@ -177,7 +177,7 @@ Public NotInheritable Class FieldTemplate
          ' Taken after dut(), so the saved index is the record as it stands after that call.
          SavedIndex = ownerTable.GetRecordIndex()
       Catch ex As Exception
-         ErrorLogger.cvj(ex, "")
+         ErrorLogger.LogError(ex, "")
          TryMark = False
       End Try
    End Function
@@ -185,24 +185,24 @@ Public NotInheritable Class FieldTemplate
    Public Function TryWriteHeader() As Boolean
       Try
          TryWriteHeader = True
-         If ownerTable.Schema.egd(StringTable.bwt(-1894270932), False) = False Then
+         If ownerTable.Schema.egd(StringTable.GetString(-1894270932), False) = False Then
             TryWriteHeader = False
             Exit Function
          End If
          ' A header is only allowed when efv.dvj holds exactly one entry.
          If ownerTable.Schema.efv.dvj.Count <> 1 Then
-            Throw New System.InvalidOperationException(StringTable.bwt(-1894270953))
+            Throw New System.InvalidOperationException(StringTable.GetString(-1894270953))
          End If
          ' The header can be written once per instance, and once it is written BuildTemplate
          ' refuses to run.
          If headerWritten = True Then
-            Throw New System.InvalidOperationException(StringTable.bwt(-1894270901))
+            Throw New System.InvalidOperationException(StringTable.GetString(-1894270901))
          End If
          ownerTable.Counters.dut()
          ownerTable.SetValue(0, CStr(HeaderValue))
          headerWritten = True
       Catch ex As Exception
-         ErrorLogger.cvj(ex, "")
+         ErrorLogger.LogError(ex, "")
          TryWriteHeader = False
       End Try
    End Function
@@ -212,12 +212,12 @@ Public NotInheritable Class FieldTemplate
          TryWriteFooter = True
          ' A footer requires a header written earlier by this instance.
          If headerWritten = False Then
-            Throw New System.InvalidOperationException(StringTable.bwt(-1894270570))
+            Throw New System.InvalidOperationException(StringTable.GetString(-1894270570))
          End If
          ownerTable.Counters.dut()
          ownerTable.SetValue(0, CStr(FooterValue))
       Catch ex As Exception
-         ErrorLogger.cvj(ex, "")
+         ErrorLogger.LogError(ex, "")
          TryWriteFooter = False
       End Try
    End Function
@@ -226,7 +226,7 @@ Public NotInheritable Class FieldTemplate
    Friend Function WriteField(ByVal source As Table) As Boolean
       Try
          WriteField = True
-         If ownerTable.Schema.egd(StringTable.bwt(-1894270508), False) = False Then
+         If ownerTable.Schema.egd(StringTable.GetString(-1894270508), False) = False Then
             WriteField = False
             Exit Function
          End If
@@ -234,7 +234,7 @@ Public NotInheritable Class FieldTemplate
          ' Each entry is the label for Kind, then the escaped text, then Separator.
          ownerTable.SetValue(0, CStr(LabelFor(Kind) + EscapeMarkup(source.Session.Render()) & Separator))
       Catch ex As Exception
-         ErrorLogger.cvj(ex, "")
+         ErrorLogger.LogError(ex, "")
          WriteField = False
       End Try
    End Function
@@ -243,7 +243,7 @@ Public NotInheritable Class FieldTemplate
    Friend Function WriteFieldAt(ByVal source As Table, ByVal recordIndex As Integer) As Boolean
       Try
          WriteFieldAt = True
-         If ownerTable.Schema.egd(StringTable.bwt(-1894270669), False) = False Then
+         If ownerTable.Schema.egd(StringTable.GetString(-1894270669), False) = False Then
             WriteFieldAt = False
             Exit Function
          End If
@@ -255,7 +255,7 @@ Public NotInheritable Class FieldTemplate
          ownerTable.SelectRecord(previousIndex)
 
       Catch ex As Exception
-         ErrorLogger.cvj(ex, "")
+         ErrorLogger.LogError(ex, "")
          WriteFieldAt = False
       End Try
    End Function
@@ -264,7 +264,7 @@ Public NotInheritable Class FieldTemplate
    Friend Function WriteText(ByVal text As String) As Boolean
       Try
          WriteText = True
-         If ownerTable.Schema.egd(StringTable.bwt(-1894270713), False) = False Then
+         If ownerTable.Schema.egd(StringTable.GetString(-1894270713), False) = False Then
             WriteText = False
             Exit Function
          End If
@@ -272,7 +272,7 @@ Public NotInheritable Class FieldTemplate
          ownerTable.SetValue(0, CStr(LabelFor(Kind) + EscapeMarkup(text) & Separator))
 
       Catch ex As Exception
-         ErrorLogger.cvj(ex, "")
+         ErrorLogger.LogError(ex, "")
          WriteText = False
       End Try
    End Function
@@ -280,7 +280,7 @@ Public NotInheritable Class FieldTemplate
    Friend Function WriteTextAt(ByVal text As String, ByVal recordIndex As Integer) As Boolean
       Try
          WriteTextAt = True
-         If ownerTable.Schema.egd(StringTable.bwt(-1894270618), False) = False Then
+         If ownerTable.Schema.egd(StringTable.GetString(-1894270618), False) = False Then
             WriteTextAt = False
             Exit Function
          End If
@@ -290,7 +290,7 @@ Public NotInheritable Class FieldTemplate
          ownerTable.SelectRecord(previousIndex)
 
       Catch ex As Exception
-         ErrorLogger.cvj(ex, "")
+         ErrorLogger.LogError(ex, "")
          WriteTextAt = False
       End Try
    End Function
@@ -324,11 +324,11 @@ Public NotInheritable Class FieldTemplate
                Return KindZeroValue
             ' An unknown kind is logged and yields "", so the entry is written with no label.
             Case Else
-               Throw New System.InvalidOperationException(StringTable.bwt(-1894270274))
+               Throw New System.InvalidOperationException(StringTable.GetString(-1894270274))
          End Select
 
       Catch ex As Exception
-         ErrorLogger.cvj(ex, "")
+         ErrorLogger.LogError(ex, "")
          Return ""
       End Try
    End Function
@@ -347,9 +347,9 @@ Public NotInheritable Class FieldTemplate
       Dim previousTexts = Texts
       Dim previousLength = templateLength
       Try
-         If ownerTable.Schema.egd(StringTable.bwt(-1894270326), False) = False Then Return result
-         If headerWritten Then Throw New System.InvalidOperationException(StringTable.bwt(-1894270235))
-         If layout.Length = 0 Then Throw New System.InvalidOperationException(StringTable.bwt(-1894270392))
+         If ownerTable.Schema.egd(StringTable.GetString(-1894270326), False) = False Then Return result
+         If headerWritten Then Throw New System.InvalidOperationException(StringTable.GetString(-1894270235))
+         If layout.Length = 0 Then Throw New System.InvalidOperationException(StringTable.GetString(-1894270392))
          templateLength = layout.Length - 1
          Dim rightStart = -1
          Dim leftStart = -1
@@ -365,16 +365,16 @@ Public NotInheritable Class FieldTemplate
          Ends = New ObjectList
 
          For index As Integer = 0 To layout.Length - 1
-            If (layout.Substring(index, 1) = StringTable.bwt(-1894293640) Or layout.Substring(index, 1) = StringTable.bwt(-1894310142)) Or layout.Substring(index, 1) = StringTable.bwt(-1894269997) Then
+            If (layout.Substring(index, 1) = StringTable.GetString(-1894293640) Or layout.Substring(index, 1) = StringTable.GetString(-1894310142)) Or layout.Substring(index, 1) = StringTable.GetString(-1894269997) Then
                markerCount += 1
             End If
-            If layout.Substring(index, 1) = StringTable.bwt(-1894293640) Then
+            If layout.Substring(index, 1) = StringTable.GetString(-1894293640) Then
                leftStart = position
                leftMarkerPos = index
                If rightStart >= 0 Then
-                  Throw New System.InvalidOperationException(StringTable.bwt(-1894270005) & CStr((index + 1)))
+                  Throw New System.InvalidOperationException(StringTable.GetString(-1894270005) & CStr((index + 1)))
                End If
-            ElseIf layout.Substring(index, 1) = StringTable.bwt(-1894269997) Then
+            ElseIf layout.Substring(index, 1) = StringTable.GetString(-1894269997) Then
                If leftStart >= 0 Then
                   Alignments.Add(Alignment.Left)
                   ' Render pads the line through this column inclusive, so a left field starts at
@@ -388,7 +388,7 @@ Public NotInheritable Class FieldTemplate
                   leftMarkerPos = -1
                   position += 0
                   If openMarker >= 0 Or rightStart >= 0 Then
-                     Throw New System.InvalidOperationException(StringTable.bwt(-1894270113) & layout)
+                     Throw New System.InvalidOperationException(StringTable.GetString(-1894270113) & layout)
                   End If
                Else
                   ' With no left field open, this marker opens a right-aligned field instead of
@@ -397,12 +397,12 @@ Public NotInheritable Class FieldTemplate
 
                   rightMarkerPos = index + 1
                End If
-            ElseIf layout.Substring(index, 1) = StringTable.bwt(-1894310142) Then
+            ElseIf layout.Substring(index, 1) = StringTable.GetString(-1894310142) Then
                If leftStart >= 0 Then
-                  Throw New System.InvalidOperationException(StringTable.bwt(-1894271870))
+                  Throw New System.InvalidOperationException(StringTable.GetString(-1894271870))
                End If
                If rightStart < 0 Then
-                  Throw New System.InvalidOperationException(StringTable.bwt(-1894271948))
+                  Throw New System.InvalidOperationException(StringTable.GetString(-1894271948))
                End If
                Alignments.Add(Alignment.Right)
 
@@ -425,7 +425,7 @@ Public NotInheritable Class FieldTemplate
          For index As Integer = 0 To fieldNames.Length - 1
             ' The last character has no separator after it, so index is moved one past the end to
             ' include it in the final name.
-            If index = fieldNames.Length - 1 Or fieldNames.Substring(index, 1) = StringTable.bwt(-1894293736) Then
+            If index = fieldNames.Length - 1 Or fieldNames.Substring(index, 1) = StringTable.GetString(-1894293736) Then
                If index = fieldNames.Length - 1 Then
                   index += 1
                End If
@@ -435,7 +435,7 @@ Public NotInheritable Class FieldTemplate
          Next
          ' There must be exactly one name for each field found in the layout.
          If Texts.Count <> Ends.Count Then
-            Throw New System.InvalidOperationException(StringTable.bwt(-1894271892) & CStr(Ends.Count) & StringTable.bwt(-1894271596) & CStr(Texts.Count) & StringTable.bwt(-1894309158))
+            Throw New System.InvalidOperationException(StringTable.GetString(-1894271892) & CStr(Ends.Count) & StringTable.GetString(-1894271596) & CStr(Texts.Count) & StringTable.GetString(-1894309158))
          End If
          For index As Integer = 0 To Texts.Count - 1
             Dim fieldName = CStr(Texts(index))
@@ -443,14 +443,14 @@ Public NotInheritable Class FieldTemplate
             ' them if dvk is sorted in that same form.
             Dim found = ownerTable.Schema.efv.dvk.BinarySearch(TextFormatHelper.FitToWidth(fieldName.ToUpper, 20))
             If found < 0 Then
-               Throw New System.InvalidOperationException(StringTable.bwt(-1894271524) & fieldName & StringTable.bwt(-1894271701))
+               Throw New System.InvalidOperationException(StringTable.GetString(-1894271524) & fieldName & StringTable.GetString(-1894271701))
             End If
          Next
          ' Only set once every check has passed, so a layout that fails any check returns "".
          result = layout
-         result = result.Replace(StringTable.bwt(-1894293640), "")
-         result = result.Replace(StringTable.bwt(-1894310142), "")
-         result = result.Replace(StringTable.bwt(-1894269997), "")
+         result = result.Replace(StringTable.GetString(-1894293640), "")
+         result = result.Replace(StringTable.GetString(-1894310142), "")
+         result = result.Replace(StringTable.GetString(-1894269997), "")
 
 
       Catch ex As Exception
@@ -459,7 +459,7 @@ Public NotInheritable Class FieldTemplate
          Ends = previousEnds
          Texts = previousTexts
          templateLength = previousLength
-         ErrorLogger.cvj(ex, "")
+         ErrorLogger.LogError(ex, "")
       End Try
       Return result
    End Function
@@ -470,10 +470,10 @@ Public NotInheritable Class FieldTemplate
    ''' </summary>
    Public Function Render() As String
       Dim result = ""
-      If ownerTable.Schema.egd(StringTable.bwt(-1894270326), False) = False Then Return result
+      If ownerTable.Schema.egd(StringTable.GetString(-1894270326), False) = False Then Return result
       Try
          If Texts.Count = 0 Then
-            Throw New System.InvalidOperationException(StringTable.bwt(-1894271635))
+            Throw New System.InvalidOperationException(StringTable.GetString(-1894271635))
          End If
          result = ""
          For index As Integer = 0 To Texts.Count - 1
@@ -484,7 +484,7 @@ Public NotInheritable Class FieldTemplate
                ' Pads the line up to the field's start column. Nothing is added if earlier text
                ' already reaches past that column.
                For column = result.Length To endPos
-                  result &= StringTable.bwt(-1894310039)
+                  result &= StringTable.GetString(-1894310039)
                Next
                ' Left fields keep the first width-1 characters and are padded on the right to
                ' width-1.
@@ -492,21 +492,21 @@ Public NotInheritable Class FieldTemplate
                   value = value.Substring(0, width - 1)
                End If
                For column = value.Length To width - 2
-                  value &= StringTable.bwt(-1894310039)
+                  value &= StringTable.GetString(-1894310039)
                Next
                result &= value
             ElseIf Alignments(index) = Alignment.Right Then
                Dim start = CInt(Ends(index))
                Dim width = CInt(Widths(index))
                For column = result.Length To start - 1
-                  result &= StringTable.bwt(-1894310039)
+                  result &= StringTable.GetString(-1894310039)
                Next
                ' Right fields keep the last width characters. The padding makes padding plus text
                ' width+1 characters.
                If value.Length > width Then
                   value = value.Substring(value.Length - width, CInt(width))
                End If
-               Dim padding = StringTable.bwt(-1894271344)
+               Dim padding = StringTable.GetString(-1894271344)
                If width - value.Length + 1 > 0 Then
                   padding = padding.Substring(0, width - value.Length + 1)
                Else
@@ -520,7 +520,7 @@ Public NotInheritable Class FieldTemplate
             result = result.Substring(0, templateLength)
          End If
       Catch ex As Exception
-         ErrorLogger.cvj(ex, "")
+         ErrorLogger.LogError(ex, "")
       End Try
       Return result
    End Function
@@ -536,23 +536,23 @@ Public NotInheritable Class FieldTemplate
       Dim result = ""
       Try
          result = text
-         If text.Contains(StringTable.bwt(-1894271265)) Then
-            result = result.Replace(StringTable.bwt(-1894271265), StringTable.bwt(-1894271273))
+         If text.Contains(StringTable.GetString(-1894271265)) Then
+            result = result.Replace(StringTable.GetString(-1894271265), StringTable.GetString(-1894271273))
          End If
-         If text.Contains(StringTable.bwt(-1894271285)) Then
-            result = result.Replace(StringTable.bwt(-1894271285), StringTable.bwt(-1894271293))
+         If text.Contains(StringTable.GetString(-1894271285)) Then
+            result = result.Replace(StringTable.GetString(-1894271285), StringTable.GetString(-1894271293))
          End If
-         If text.Contains(StringTable.bwt(-1894271436)) Then
-            result = result.Replace(StringTable.bwt(-1894271436), StringTable.bwt(-1894271444))
+         If text.Contains(StringTable.GetString(-1894271436)) Then
+            result = result.Replace(StringTable.GetString(-1894271436), StringTable.GetString(-1894271444))
          End If
-         If text.Contains(StringTable.bwt(-1894289256)) Then
-            result = result.Replace(StringTable.bwt(-1894308724), StringTable.bwt(-1894271455))
+         If text.Contains(StringTable.GetString(-1894289256)) Then
+            result = result.Replace(StringTable.GetString(-1894308724), StringTable.GetString(-1894271455))
          End If
-         If text.Contains(StringTable.bwt(-1894271468)) Then
-            result = result.Replace(StringTable.bwt(-1894271468), StringTable.bwt(-1894271476))
+         If text.Contains(StringTable.GetString(-1894271468)) Then
+            result = result.Replace(StringTable.GetString(-1894271468), StringTable.GetString(-1894271476))
          End If
       Catch ex As Exception
-         ErrorLogger.cvj(ex, "")
+         ErrorLogger.LogError(ex, "")
       End Try
       Return result
    End Function

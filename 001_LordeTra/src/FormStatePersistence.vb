@@ -29,51 +29,51 @@ Friend NotInheritable Class FormStatePersistence
             ' Hashtable.Add throws on a duplicate key, which ends the constructor and skips
             ' everything below, so every key added here must be unique. Values start as
             ' String.Empty until ApplySplitterDistance finds the control.
-            _knownControls.Add(StringTable.bwt(-1894263757), String.Empty)
-            _knownControls.Add(StringTable.bwt(-1894263778), String.Empty)
-            _knownControls.Add(StringTable.bwt(-1894263797), String.Empty)
-            _knownControls.Add(StringTable.bwt(-1894263694), String.Empty)
-            _knownControls.Add(StringTable.bwt(-1894263717), String.Empty)
-            _knownControls.Add(StringTable.bwt(-1894263742), String.Empty)
-            _knownControls.Add(StringTable.bwt(-1894263378), String.Empty)
-            _knownControls.Add(StringTable.bwt(-1894263405), String.Empty)
-            _knownControls.Add(StringTable.bwt(-1894263306), String.Empty)
-            _knownControls.Add(StringTable.bwt(-1894263330), String.Empty)
-            _knownControls.Add(StringTable.bwt(-1894263357), String.Empty)
-            _knownControls.Add(StringTable.bwt(-1894263515), String.Empty)
-            _knownControls.Add(StringTable.bwt(-1894263544), String.Empty)
-            _knownControls.Add(StringTable.bwt(-1894263452), String.Empty)
-            _knownControls.Add(StringTable.bwt(-1894263475), String.Empty)
-            _knownControls.Add(StringTable.bwt(-1894263106), String.Empty)
-            _knownControls.Add(StringTable.bwt(-1894263126), String.Empty)
-            _knownControls.Add(StringTable.bwt(-1894263151), String.Empty)
-            _knownControls.Add(StringTable.bwt(-1894263166), String.Empty)
-            _knownControls.Add(StringTable.bwt(-1894263060), String.Empty)
-            _knownControls.Add(StringTable.bwt(-1894263076), String.Empty)
-            _knownControls.Add(StringTable.bwt(-1894263090), String.Empty)
-            _knownControls.Add(StringTable.bwt(-1894263239), String.Empty)
-            _knownControls.Add(StringTable.bwt(-1894263258), String.Empty)
-            _knownControls.Add(StringTable.bwt(-1894263284), String.Empty)
-            _knownControls.Add(StringTable.bwt(-1894263180), String.Empty)
-            _knownControls.Add(StringTable.bwt(-1894263205), String.Empty)
-            _knownControls.Add(StringTable.bwt(-1894263218), String.Empty)
-            _knownControls.Add(StringTable.bwt(-1894262859), String.Empty)
-            _knownControls.Add(StringTable.bwt(-1894262877), String.Empty)
-            _knownControls.Add(StringTable.bwt(-1894262907), String.Empty)
-            _knownControls.Add(StringTable.bwt(-1894262803), String.Empty)
-            _knownControls.Add(StringTable.bwt(-1894262822), String.Empty)
-            _knownControls.Add(StringTable.bwt(-1894262845), String.Empty)
-            _knownControls.Add(StringTable.bwt(-1894263001), String.Empty)
-            _knownControls.Add(StringTable.bwt(-1894263032), String.Empty)
-            _knownControls.Add(StringTable.bwt(-1894311100), String.Empty)
-            _knownControls.Add(StringTable.bwt(-1894262923), String.Empty)
-            _knownControls.Add(StringTable.bwt(-1894294954), String.Empty)
-            _knownControls.Add(StringTable.bwt(-1894294558), String.Empty)
-            _knownControls.Add(StringTable.bwt(-1894293248), String.Empty)
-            _knownControls.Add(StringTable.bwt(-1894262940), String.Empty)
-            _knownControls.Add(StringTable.bwt(-1894262964), String.Empty)
+            _knownControls.Add(StringTable.GetString(-1894263757), String.Empty)
+            _knownControls.Add(StringTable.GetString(-1894263778), String.Empty)
+            _knownControls.Add(StringTable.GetString(-1894263797), String.Empty)
+            _knownControls.Add(StringTable.GetString(-1894263694), String.Empty)
+            _knownControls.Add(StringTable.GetString(-1894263717), String.Empty)
+            _knownControls.Add(StringTable.GetString(-1894263742), String.Empty)
+            _knownControls.Add(StringTable.GetString(-1894263378), String.Empty)
+            _knownControls.Add(StringTable.GetString(-1894263405), String.Empty)
+            _knownControls.Add(StringTable.GetString(-1894263306), String.Empty)
+            _knownControls.Add(StringTable.GetString(-1894263330), String.Empty)
+            _knownControls.Add(StringTable.GetString(-1894263357), String.Empty)
+            _knownControls.Add(StringTable.GetString(-1894263515), String.Empty)
+            _knownControls.Add(StringTable.GetString(-1894263544), String.Empty)
+            _knownControls.Add(StringTable.GetString(-1894263452), String.Empty)
+            _knownControls.Add(StringTable.GetString(-1894263475), String.Empty)
+            _knownControls.Add(StringTable.GetString(-1894263106), String.Empty)
+            _knownControls.Add(StringTable.GetString(-1894263126), String.Empty)
+            _knownControls.Add(StringTable.GetString(-1894263151), String.Empty)
+            _knownControls.Add(StringTable.GetString(-1894263166), String.Empty)
+            _knownControls.Add(StringTable.GetString(-1894263060), String.Empty)
+            _knownControls.Add(StringTable.GetString(-1894263076), String.Empty)
+            _knownControls.Add(StringTable.GetString(-1894263090), String.Empty)
+            _knownControls.Add(StringTable.GetString(-1894263239), String.Empty)
+            _knownControls.Add(StringTable.GetString(-1894263258), String.Empty)
+            _knownControls.Add(StringTable.GetString(-1894263284), String.Empty)
+            _knownControls.Add(StringTable.GetString(-1894263180), String.Empty)
+            _knownControls.Add(StringTable.GetString(-1894263205), String.Empty)
+            _knownControls.Add(StringTable.GetString(-1894263218), String.Empty)
+            _knownControls.Add(StringTable.GetString(-1894262859), String.Empty)
+            _knownControls.Add(StringTable.GetString(-1894262877), String.Empty)
+            _knownControls.Add(StringTable.GetString(-1894262907), String.Empty)
+            _knownControls.Add(StringTable.GetString(-1894262803), String.Empty)
+            _knownControls.Add(StringTable.GetString(-1894262822), String.Empty)
+            _knownControls.Add(StringTable.GetString(-1894262845), String.Empty)
+            _knownControls.Add(StringTable.GetString(-1894263001), String.Empty)
+            _knownControls.Add(StringTable.GetString(-1894263032), String.Empty)
+            _knownControls.Add(StringTable.GetString(-1894311100), String.Empty)
+            _knownControls.Add(StringTable.GetString(-1894262923), String.Empty)
+            _knownControls.Add(StringTable.GetString(-1894294954), String.Empty)
+            _knownControls.Add(StringTable.GetString(-1894294558), String.Empty)
+            _knownControls.Add(StringTable.GetString(-1894293248), String.Empty)
+            _knownControls.Add(StringTable.GetString(-1894262940), String.Empty)
+            _knownControls.Add(StringTable.GetString(-1894262964), String.Empty)
             _mainForm.Session.pp(_mainForm)
-            _knownControls.Add(StringTable.bwt(-1894264646), String.Empty)
+            _knownControls.Add(StringTable.GetString(-1894264646), String.Empty)
 
             '
             ' Hide search Bar
@@ -87,33 +87,33 @@ Friend NotInheritable Class FormStatePersistence
             ' what it was
             '
             _mainForm.__n504ef29ec9b9a32dcdadd856.Height = 226
-            _knownControls.Add(StringTable.bwt(-1894264666), String.Empty)
+            _knownControls.Add(StringTable.GetString(-1894264666), String.Empty)
             '
             ' handle Shortcuts...
             '
             _mainForm.Scheduler.[to](_mainForm)
-            _knownControls.Add(StringTable.bwt(-1894264693), String.Empty)
+            _knownControls.Add(StringTable.GetString(-1894264693), String.Empty)
             '
             ' Hide Next and Previous Method Panel
             '
             _mainForm.Logger.ui(_mainForm)
-            _knownControls.Add(StringTable.bwt(-1894264599), String.Empty)
+            _knownControls.Add(StringTable.GetString(-1894264599), String.Empty)
             '
             ' Hide Address Bar
             '
             _mainForm.Archive.atp(_mainForm)
-            _knownControls.Add(StringTable.bwt(-1894264616), String.Empty)
+            _knownControls.Add(StringTable.GetString(-1894264616), String.Empty)
 
             '
             ' Hide Down Bar
             '
             _mainForm.ImageRecordStore.ckz(_mainForm)
-            _knownControls.Add(StringTable.bwt(-1894264637), String.Empty)
+            _knownControls.Add(StringTable.GetString(-1894264637), String.Empty)
 
             '
             ' Hide Monitoring Bar
             _mainForm.ExportFilterValue.bos(_mainForm)
-            _knownControls.Add(StringTable.bwt(-1894264791), String.Empty)
+            _knownControls.Add(StringTable.GetString(-1894264791), String.Empty)
             '
             ' Hide Process Bar
             '
@@ -121,31 +121,31 @@ Friend NotInheritable Class FormStatePersistence
             '
             ' Hide these menu from view
             '
-            _knownControls.Add(StringTable.bwt(-1894264810), String.Empty)
-            _knownControls.Add(StringTable.bwt(-1894264830), String.Empty)
-            _knownControls.Add(StringTable.bwt(-1894264721), String.Empty)
-            _knownControls.Add(StringTable.bwt(-1894264744), String.Empty)
-            _knownControls.Add(StringTable.bwt(-1894264389), String.Empty)
-            _knownControls.Add(StringTable.bwt(-1894264415), String.Empty)
-            _knownControls.Add(StringTable.bwt(-1894264435), String.Empty)
-            _knownControls.Add(StringTable.bwt(-1894264330), String.Empty)
-            _knownControls.Add(StringTable.bwt(-1894264354), String.Empty)
+            _knownControls.Add(StringTable.GetString(-1894264810), String.Empty)
+            _knownControls.Add(StringTable.GetString(-1894264830), String.Empty)
+            _knownControls.Add(StringTable.GetString(-1894264721), String.Empty)
+            _knownControls.Add(StringTable.GetString(-1894264744), String.Empty)
+            _knownControls.Add(StringTable.GetString(-1894264389), String.Empty)
+            _knownControls.Add(StringTable.GetString(-1894264415), String.Empty)
+            _knownControls.Add(StringTable.GetString(-1894264435), String.Empty)
+            _knownControls.Add(StringTable.GetString(-1894264330), String.Empty)
+            _knownControls.Add(StringTable.GetString(-1894264354), String.Empty)
             _mainForm.CookieEditor.cwq(_mainForm)
-            _knownControls.Add(StringTable.bwt(-1894264378), String.Empty)
-            _knownControls.Add(StringTable.bwt(-1894264530), String.Empty)
-            _knownControls.Add(StringTable.bwt(-1894264560), String.Empty)
-            _knownControls.Add(StringTable.bwt(-1894264456), String.Empty)
-            _knownControls.Add(StringTable.bwt(-1894313968), String.Empty)
-            _knownControls.Add(StringTable.bwt(-1894264477), String.Empty)
-            _knownControls.Add(StringTable.bwt(-1894264501), String.Empty)
-            _knownControls.Add(StringTable.bwt(-1894264152), String.Empty)
-            _knownControls.Add(StringTable.bwt(-1894264171), String.Empty)
-            _knownControls.Add(StringTable.bwt(-1894310846), String.Empty)
-            _knownControls.Add(StringTable.bwt(-1894264192), String.Empty)
-            _knownControls.Add(StringTable.bwt(-1894317351), String.Empty)
-            _knownControls.Add(StringTable.bwt(-1894312051), String.Empty)
-            _knownControls.Add(StringTable.bwt(-1894264078), String.Empty)
-            _knownControls.Add(StringTable.bwt(-1894264108), String.Empty)
+            _knownControls.Add(StringTable.GetString(-1894264378), String.Empty)
+            _knownControls.Add(StringTable.GetString(-1894264530), String.Empty)
+            _knownControls.Add(StringTable.GetString(-1894264560), String.Empty)
+            _knownControls.Add(StringTable.GetString(-1894264456), String.Empty)
+            _knownControls.Add(StringTable.GetString(-1894313968), String.Empty)
+            _knownControls.Add(StringTable.GetString(-1894264477), String.Empty)
+            _knownControls.Add(StringTable.GetString(-1894264501), String.Empty)
+            _knownControls.Add(StringTable.GetString(-1894264152), String.Empty)
+            _knownControls.Add(StringTable.GetString(-1894264171), String.Empty)
+            _knownControls.Add(StringTable.GetString(-1894310846), String.Empty)
+            _knownControls.Add(StringTable.GetString(-1894264192), String.Empty)
+            _knownControls.Add(StringTable.GetString(-1894317351), String.Empty)
+            _knownControls.Add(StringTable.GetString(-1894312051), String.Empty)
+            _knownControls.Add(StringTable.GetString(-1894264078), String.Empty)
+            _knownControls.Add(StringTable.GetString(-1894264108), String.Empty)
             '
             ' Instantiate Configuration File Object
             '
@@ -183,8 +183,8 @@ Friend NotInheritable Class FormStatePersistence
             '
             ' Assign tooltips which will not be serialized in order to avoid potential customization errors
             '
-            _mainForm.AboutForm.__ndad97b27cbcd06d07afe02ad.SetToolTip(_mainForm.AboutForm.__ne1cb18f4b5f79fea40db51e8, StringTable.bwt(-1894263881))
-            _mainForm.PageRecordStore.__n16b3cc724361008e987ed183.__ndad97b27cbcd06d07afe02ad.SetToolTip(_mainForm.PageRecordStore.__n16b3cc724361008e987ed183.__ne1cb18f4b5f79fea40db51e8, StringTable.bwt(-1894263881))
+            _mainForm.AboutForm.__ndad97b27cbcd06d07afe02ad.SetToolTip(_mainForm.AboutForm.__ne1cb18f4b5f79fea40db51e8, StringTable.GetString(-1894263881))
+            _mainForm.PageRecordStore.__n16b3cc724361008e987ed183.__ndad97b27cbcd06d07afe02ad.SetToolTip(_mainForm.PageRecordStore.__n16b3cc724361008e987ed183.__ne1cb18f4b5f79fea40db51e8, StringTable.GetString(-1894263881))
             _mainForm.PageRecordStore.__ne67f1c94bd84101f0ca876db.__ndad97b27cbcd06d07afe02ad.SetToolTip(_mainForm.PageRecordStore.__ne67f1c94bd84101f0ca876db.__ne1cb18f4b5f79fea40db51e8, "Monitoring Track Files only")
 
             '
@@ -1023,7 +1023,7 @@ Friend NotInheritable Class FormStatePersistence
             ' that differs reads as unchecked, and the state is lost on every restart.
             _mainForm.Queue.__n2c9bb1a28dde778ab09582f0.Checked = ReadBoolean(_mainForm.Queue.__n2c9bb1a28dde778ab09582f0.Name)
             ' Search from lastest engine managment tab
-            _mainForm.Queue.__n3b6e805cdd312a5e961aa3fe.Checked = ReadBoolean(_mainForm.Queue.__n3b6e805cdd312a5e961aa3fe.Name & StringTable.bwt(-1894257230))
+            _mainForm.Queue.__n3b6e805cdd312a5e961aa3fe.Checked = ReadBoolean(_mainForm.Queue.__n3b6e805cdd312a5e961aa3fe.Name & StringTable.GetString(-1894257230))
             ' Setings / search Images
             _mainForm.ThreadCounter.__ned1b42f05967aebb7b3b9ca4.Checked = ReadBoolean(_mainForm.ThreadCounter.__ned1b42f05967aebb7b3b9ca4.Name)
             ' The button image follows the restored state: resource 102 with text 03 when checked,
@@ -1036,14 +1036,14 @@ Friend NotInheritable Class FormStatePersistence
             End If
 
 
-            _mainForm.ThreadCounter.__n008767ae810739ce0b5dc70f.Checked = ReadBoolean(_mainForm.ThreadCounter.__n008767ae810739ce0b5dc70f.Name & StringTable.bwt(-1894257244))
+            _mainForm.ThreadCounter.__n008767ae810739ce0b5dc70f.Checked = ReadBoolean(_mainForm.ThreadCounter.__n008767ae810739ce0b5dc70f.Name & StringTable.GetString(-1894257244))
             If _mainForm.ThreadCounter.__n008767ae810739ce0b5dc70f.Checked Then
                 MainWindowHelper.ApplyButtonImage(_mainForm.DepthLimit.__n3d7d9f806ce1684ee29e707b, ImageResources.GetBitmapResource102(), AppSettings.ResourceText03)
             Else
                 MainWindowHelper.ApplyButtonImage(_mainForm.DepthLimit.__n3d7d9f806ce1684ee29e707b, ImageResources.GetBitmapResource104(), AppSettings.ResourceText04)
             End If
 
-            _mainForm.PreviewProgress.__n3b6e805cdd312a5e961aa3fe.Checked = ReadBoolean(_mainForm.PreviewProgress.__n3b6e805cdd312a5e961aa3fe.Name & StringTable.bwt(-1894257256))
+            _mainForm.PreviewProgress.__n3b6e805cdd312a5e961aa3fe.Checked = ReadBoolean(_mainForm.PreviewProgress.__n3b6e805cdd312a5e961aa3fe.Name & StringTable.GetString(-1894257256))
             If _mainForm.PreviewProgress.__n3b6e805cdd312a5e961aa3fe.Checked Then
                 MainWindowHelper.ApplyButtonImage(_mainForm.ScanOptionsValue.__n1fec25a59871d54863b83779, ImageResources.GetBitmapResource102(), AppSettings.ResourceText03)
             Else
@@ -1052,21 +1052,21 @@ Friend NotInheritable Class FormStatePersistence
             '
             ' LOCAL TRACK A EXTENSION
             '
-            _mainForm.Grabber.__n1e2934ce644b43804cc59fb3.Checked = ReadBoolean(_mainForm.Grabber.__n1e2934ce644b43804cc59fb3.Name & StringTable.bwt(-1894257230))
+            _mainForm.Grabber.__n1e2934ce644b43804cc59fb3.Checked = ReadBoolean(_mainForm.Grabber.__n1e2934ce644b43804cc59fb3.Name & StringTable.GetString(-1894257230))
             If _mainForm.Grabber.__n1e2934ce644b43804cc59fb3.Checked Then
                 MainWindowHelper.ApplyButtonImage(_mainForm.ImageScannerValue.__n4bc7cb280dfae4e6ebe0ef5d, ImageResources.GetBitmapResource102(), AppSettings.ResourceText03)
             Else
                 MainWindowHelper.ApplyButtonImage(_mainForm.ImageScannerValue.__n4bc7cb280dfae4e6ebe0ef5d, ImageResources.GetBitmapResource104(), AppSettings.ResourceText04)
             End If
 
-            _mainForm.Tracker.__n1e2934ce644b43804cc59fb3.Checked = ReadBoolean(_mainForm.Grabber.__n1e2934ce644b43804cc59fb3.Name & StringTable.bwt(-1894257262))
+            _mainForm.Tracker.__n1e2934ce644b43804cc59fb3.Checked = ReadBoolean(_mainForm.Grabber.__n1e2934ce644b43804cc59fb3.Name & StringTable.GetString(-1894257262))
             If _mainForm.Tracker.__n1e2934ce644b43804cc59fb3.Checked Then
                 MainWindowHelper.ApplyButtonImage(_mainForm.LinkScannerValue.__n4bc7cb280dfae4e6ebe0ef5d, ImageResources.GetBitmapResource102(), AppSettings.ResourceText03)
             Else
                 MainWindowHelper.ApplyButtonImage(_mainForm.LinkScannerValue.__n4bc7cb280dfae4e6ebe0ef5d, ImageResources.GetBitmapResource104(), AppSettings.ResourceText04)
             End If
 
-            _mainForm.Navigator.__n1e2934ce644b43804cc59fb3.Checked = ReadBoolean(_mainForm.Navigator.__n1e2934ce644b43804cc59fb3.Name & StringTable.bwt(-1894257256))
+            _mainForm.Navigator.__n1e2934ce644b43804cc59fb3.Checked = ReadBoolean(_mainForm.Navigator.__n1e2934ce644b43804cc59fb3.Name & StringTable.GetString(-1894257256))
             If _mainForm.Navigator.__n1e2934ce644b43804cc59fb3.Checked Then
                 MainWindowHelper.ApplyButtonImage(_mainForm.PageScannerValue.__n4bc7cb280dfae4e6ebe0ef5d, ImageResources.GetBitmapResource102(), AppSettings.ResourceText03)
             Else
@@ -1076,26 +1076,26 @@ Friend NotInheritable Class FormStatePersistence
             '
             ' Manage Date Range and specifies information for Resources Global
             '
-            _mainForm.Queue.aes = ReadInteger(_mainForm.Queue.__n9d0e5532a2b8c6f3b833c6b2.Name & StringTable.bwt(-1894257230))
-            _mainForm.Queue.aet = ReadInteger(_mainForm.Queue.__na40a65c325bebb92978e5f2b.Name & StringTable.bwt(-1894257230))
+            _mainForm.Queue.aes = ReadInteger(_mainForm.Queue.__n9d0e5532a2b8c6f3b833c6b2.Name & StringTable.GetString(-1894257230))
+            _mainForm.Queue.aet = ReadInteger(_mainForm.Queue.__na40a65c325bebb92978e5f2b.Name & StringTable.GetString(-1894257230))
             '
             ' Manage Date Range and specifies information for Resources Tracker
             '
-            _mainForm.PreviewProgress.aes = ReadInteger(_mainForm.Queue.__n9d0e5532a2b8c6f3b833c6b2.Name & StringTable.bwt(-1894257256))
-            _mainForm.PreviewProgress.aet = ReadInteger(_mainForm.Queue.__na40a65c325bebb92978e5f2b.Name & StringTable.bwt(-1894257256))
+            _mainForm.PreviewProgress.aes = ReadInteger(_mainForm.Queue.__n9d0e5532a2b8c6f3b833c6b2.Name & StringTable.GetString(-1894257256))
+            _mainForm.PreviewProgress.aet = ReadInteger(_mainForm.Queue.__na40a65c325bebb92978e5f2b.Name & StringTable.GetString(-1894257256))
             '
             ' Search from lastest engine managment tab
             '
             _mainForm.ThreadCounter.aww = ReadInteger("IconView_Result" & "_ShownIndex")
             _mainForm.ThreadCounter.awx = ReadInteger("IconView_Result" & "_Top")
-            _mainForm.ResumeBox.cyt = ReadInteger(StringTable.bwt(-1894257179))
-            _mainForm.ResumeBox.cys = ReadInteger(StringTable.bwt(-1894257196))
-            _mainForm.ResumeBox.cyv = ReadInteger(StringTable.bwt(-1894257209))
-            _mainForm.ResumeBox.cyu = ReadInteger(StringTable.bwt(-1894257363))
-            _mainForm.RedirectBox.cyt = ReadInteger(StringTable.bwt(-1894257381))
-            _mainForm.RedirectBox.cys = ReadInteger(StringTable.bwt(-1894257404))
-            _mainForm.RedirectBox.cyv = ReadInteger(StringTable.bwt(-1894257295))
-            _mainForm.RedirectBox.cyu = ReadInteger(StringTable.bwt(-1894257319))
+            _mainForm.ResumeBox.cyt = ReadInteger(StringTable.GetString(-1894257179))
+            _mainForm.ResumeBox.cys = ReadInteger(StringTable.GetString(-1894257196))
+            _mainForm.ResumeBox.cyv = ReadInteger(StringTable.GetString(-1894257209))
+            _mainForm.ResumeBox.cyu = ReadInteger(StringTable.GetString(-1894257363))
+            _mainForm.RedirectBox.cyt = ReadInteger(StringTable.GetString(-1894257381))
+            _mainForm.RedirectBox.cys = ReadInteger(StringTable.GetString(-1894257404))
+            _mainForm.RedirectBox.cyv = ReadInteger(StringTable.GetString(-1894257295))
+            _mainForm.RedirectBox.cyu = ReadInteger(StringTable.GetString(-1894257319))
             '
             ' Load Options Tab selected
             '
@@ -1169,7 +1169,7 @@ Friend NotInheritable Class FormStatePersistence
 
             _mainForm.__n504ef29ec9b9a32dcdadd856.ra = ReadString("Option.Setting.SearchResultsItemPerPage")
 
-            Dim resultTab As String = ReadString(StringTable.bwt(-1894257111))
+            Dim resultTab As String = ReadString(StringTable.GetString(-1894257111))
             ' resultTabIndex stays 1 when nothing is stored.
             Dim resultTabIndex As Integer = 1
             If Not resultTab = String.Empty Then
@@ -1179,8 +1179,8 @@ Friend NotInheritable Class FormStatePersistence
             Dim parsedDate As Date = Nothing
             ' Only a value that Date.TryParse accepts is used. Anything else falls back to the
             ' fixed default.
-            If Date.TryParse(ReadString(StringTable.bwt(-1894257125)), parsedDate) Then
-                _mainForm.LastRun = CDate(ReadString(StringTable.bwt(-1894257125)))
+            If Date.TryParse(ReadString(StringTable.GetString(-1894257125)), parsedDate) Then
+                _mainForm.LastRun = CDate(ReadString(StringTable.GetString(-1894257125)))
             Else
                 _mainForm.LastRun = "06/01/2007"
             End If
@@ -1235,7 +1235,7 @@ Friend NotInheritable Class FormStatePersistence
             _mainForm.CurrentView = ReadInteger("OptionTab_Resolution_Image")
             ' ReadInteger feeds a String here, so a missing key arrives as "-1" rather than empty.
             ' Then -1 or any negative selects index 0, and 3 selects index 3.
-            Dim extensionIndex As String = ReadInteger(StringTable.bwt(-1894256655))
+            Dim extensionIndex As String = ReadInteger(StringTable.GetString(-1894256655))
             If extensionIndex = String.Empty Then
 
                 _mainForm.DepthLimit.__nf22a58806c9ce71b51ea4464.SelectedIndex = 0
@@ -1260,16 +1260,16 @@ Friend NotInheritable Class FormStatePersistence
             '
             ' Clear_Old_Search_Result_before_any_new_search
             '
-            _mainForm.ExtensionFilter.__n3a1bf8d39d4a2c824749e3d0.Checked = ReadBoolean(_mainForm.ExtensionFilter.__n3a1bf8d39d4a2c824749e3d0.Name & StringTable.bwt(-1894257244))
+            _mainForm.ExtensionFilter.__n3a1bf8d39d4a2c824749e3d0.Checked = ReadBoolean(_mainForm.ExtensionFilter.__n3a1bf8d39d4a2c824749e3d0.Name & StringTable.GetString(-1894257244))
 
             _mainForm.ExtensionFilter.bzu(_mainForm.ExtensionFilter.__n3a1bf8d39d4a2c824749e3d0.Checked)
 
             _mainForm.LinkState = _mainForm.CertificateList
-            _mainForm.SecureBox.__nf4b5fa0cf321dfef30881c92.Checked = ReadBoolean(_mainForm.SecureBox.__nf4b5fa0cf321dfef30881c92.Name & StringTable.bwt(-1894256695))
+            _mainForm.SecureBox.__nf4b5fa0cf321dfef30881c92.Checked = ReadBoolean(_mainForm.SecureBox.__nf4b5fa0cf321dfef30881c92.Name & StringTable.GetString(-1894256695))
             _mainForm.SecureBox.ckf(_mainForm.SecureBox.__nf4b5fa0cf321dfef30881c92.Checked)
 
             _mainForm.LinkState = _mainForm.AgentBox
-            _mainForm.CookieJar.__nf4b5fa0cf321dfef30881c92.Checked = ReadBoolean(_mainForm.CookieJar.__nf4b5fa0cf321dfef30881c92.Name & StringTable.bwt(-1894256835))
+            _mainForm.CookieJar.__nf4b5fa0cf321dfef30881c92.Checked = ReadBoolean(_mainForm.CookieJar.__nf4b5fa0cf321dfef30881c92.Name & StringTable.GetString(-1894256835))
             _mainForm.CookieJar.ckf(_mainForm.CookieJar.__nf4b5fa0cf321dfef30881c92.Checked)
             '
             ' Load Internet Critarea
@@ -1280,7 +1280,7 @@ Friend NotInheritable Class FormStatePersistence
             '
             ' Load numeric values
             '
-            Dim storedValue As String = ReadString(_mainForm.SecureBox.__n144e27f6c2c20a2c8de39d63.Name & StringTable.bwt(-1894256695))
+            Dim storedValue As String = ReadString(_mainForm.SecureBox.__n144e27f6c2c20a2c8de39d63.Name & StringTable.GetString(-1894256695))
             ' The value is reset to 0 first, so a missing key does not keep whatever value was
             ' there before.
             _mainForm.SecureBox.__n144e27f6c2c20a2c8de39d63.Value = 0
@@ -1288,7 +1288,7 @@ Friend NotInheritable Class FormStatePersistence
                 _mainForm.SecureBox.__n144e27f6c2c20a2c8de39d63.Value = CInt(storedValue)
             End If
 
-            storedValue = ReadString(_mainForm.CookieJar.__n144e27f6c2c20a2c8de39d63.Name & StringTable.bwt(-1894256835))
+            storedValue = ReadString(_mainForm.CookieJar.__n144e27f6c2c20a2c8de39d63.Name & StringTable.GetString(-1894256835))
             _mainForm.CookieJar.__n144e27f6c2c20a2c8de39d63.Value = 0
             If Not storedValue = String.Empty Then
                 _mainForm.CookieJar.__n144e27f6c2c20a2c8de39d63.Value = CInt(storedValue)
@@ -1363,7 +1363,7 @@ Friend NotInheritable Class FormStatePersistence
             _mainForm.GetExportService.__n167169c994a1214c08c3ef3e.Text = ReadString("OptionTab.Searchindexed.MaxResultSearchIndexed")
             _mainForm.GetExportService.__n70b0e69f6950ec0f2787314e.Text = ReadString("Maxappendthreeshold.save.Value")
             _mainForm.GetExportService.__nf23c34fa194b8ba466d908a5.Text = ReadString("newbaseThreeshold.save.Value")
-            _mainForm.GetOptionsModel.__n732ebc056838f49f4bf0db3e.Text = ReadString(StringTable.bwt(-1894258673))
+            _mainForm.GetOptionsModel.__n732ebc056838f49f4bf0db3e.Text = ReadString(StringTable.GetString(-1894258673))
             '
             ' Check Search from File
             '
@@ -1543,7 +1543,7 @@ Friend NotInheritable Class FormStatePersistence
                 ' The loop stops when i reaches the last position, so that position never starts a
                 ' group.
                 If i = encoded.Length Then Exit For
-                Dim separatorPos As Integer = 0 : separatorPos = InStr(i, encoded, StringTable.bwt(-1894315472), CompareMethod.Binary)
+                Dim separatorPos As Integer = 0 : separatorPos = InStr(i, encoded, StringTable.GetString(-1894315472), CompareMethod.Binary)
                 segmentStart = i
                 segmentStart = segmentStart - 1
                 ' i jumps to the separator position, and Next then moves it one past the
@@ -1644,28 +1644,28 @@ Friend NotInheritable Class FormStatePersistence
             '
             ' Search from lastest engine managment tab
             '
-            WriteValue(_mainForm.Queue.__n3b6e805cdd312a5e961aa3fe.Name & StringTable.bwt(-1894257230), CStr(IIf(_mainForm.Queue.__n3b6e805cdd312a5e961aa3fe.Checked, "Yes", String.Empty)))
-            WriteValue(_mainForm.PreviewProgress.__n3b6e805cdd312a5e961aa3fe.Name & StringTable.bwt(-1894257256), CStr(IIf(_mainForm.PreviewProgress.__n3b6e805cdd312a5e961aa3fe.Checked, "Yes", String.Empty)))
+            WriteValue(_mainForm.Queue.__n3b6e805cdd312a5e961aa3fe.Name & StringTable.GetString(-1894257230), CStr(IIf(_mainForm.Queue.__n3b6e805cdd312a5e961aa3fe.Checked, "Yes", String.Empty)))
+            WriteValue(_mainForm.PreviewProgress.__n3b6e805cdd312a5e961aa3fe.Name & StringTable.GetString(-1894257256), CStr(IIf(_mainForm.PreviewProgress.__n3b6e805cdd312a5e961aa3fe.Checked, "Yes", String.Empty)))
             '
             ' LOCAL TRACK A EXTENSION
             '
-            WriteValue(_mainForm.Grabber.__n1e2934ce644b43804cc59fb3.Name & StringTable.bwt(-1894257230), CStr(IIf(_mainForm.Grabber.__n1e2934ce644b43804cc59fb3.Checked, "Yes", String.Empty)))
-            WriteValue(_mainForm.Navigator.__n1e2934ce644b43804cc59fb3.Name & StringTable.bwt(-1894257256), CStr(IIf(_mainForm.Navigator.__n1e2934ce644b43804cc59fb3.Checked, "Yes", String.Empty)))
-            WriteValue(_mainForm.Tracker.__n1e2934ce644b43804cc59fb3.Name & StringTable.bwt(-1894257262), CStr(IIf(_mainForm.Tracker.__n1e2934ce644b43804cc59fb3.Checked, "Yes", String.Empty)))
+            WriteValue(_mainForm.Grabber.__n1e2934ce644b43804cc59fb3.Name & StringTable.GetString(-1894257230), CStr(IIf(_mainForm.Grabber.__n1e2934ce644b43804cc59fb3.Checked, "Yes", String.Empty)))
+            WriteValue(_mainForm.Navigator.__n1e2934ce644b43804cc59fb3.Name & StringTable.GetString(-1894257256), CStr(IIf(_mainForm.Navigator.__n1e2934ce644b43804cc59fb3.Checked, "Yes", String.Empty)))
+            WriteValue(_mainForm.Tracker.__n1e2934ce644b43804cc59fb3.Name & StringTable.GetString(-1894257262), CStr(IIf(_mainForm.Tracker.__n1e2934ce644b43804cc59fb3.Checked, "Yes", String.Empty)))
 
             '
             ' search Option for Images
             '
-            WriteValue(_mainForm.ThreadCounter.__n008767ae810739ce0b5dc70f.Name & StringTable.bwt(-1894257244), CStr(IIf(_mainForm.ThreadCounter.__n008767ae810739ce0b5dc70f.Checked, "Yes", String.Empty)))
+            WriteValue(_mainForm.ThreadCounter.__n008767ae810739ce0b5dc70f.Name & StringTable.GetString(-1894257244), CStr(IIf(_mainForm.ThreadCounter.__n008767ae810739ce0b5dc70f.Checked, "Yes", String.Empty)))
             '
             ' Numeric values
             '
-            WriteValue(_mainForm.SecureBox.__n144e27f6c2c20a2c8de39d63.Name & StringTable.bwt(-1894256695), _mainForm.SecureBox.__n144e27f6c2c20a2c8de39d63.Value.ToString())
-            WriteValue(_mainForm.CookieJar.__n144e27f6c2c20a2c8de39d63.Name & StringTable.bwt(-1894256835), _mainForm.CookieJar.__n144e27f6c2c20a2c8de39d63.Value.ToString())
+            WriteValue(_mainForm.SecureBox.__n144e27f6c2c20a2c8de39d63.Name & StringTable.GetString(-1894256695), _mainForm.SecureBox.__n144e27f6c2c20a2c8de39d63.Value.ToString())
+            WriteValue(_mainForm.CookieJar.__n144e27f6c2c20a2c8de39d63.Name & StringTable.GetString(-1894256835), _mainForm.CookieJar.__n144e27f6c2c20a2c8de39d63.Value.ToString())
 
-            WriteValue(_mainForm.ExtensionFilter.__n3a1bf8d39d4a2c824749e3d0.Name & StringTable.bwt(-1894257244), CStr(IIf(_mainForm.ExtensionFilter.__n3a1bf8d39d4a2c824749e3d0.Checked, "Yes", String.Empty)))
-            WriteValue(_mainForm.SecureBox.__nf4b5fa0cf321dfef30881c92.Name & StringTable.bwt(-1894256695), CStr(IIf(_mainForm.SecureBox.__nf4b5fa0cf321dfef30881c92.Checked, "Yes", String.Empty)))
-            WriteValue(_mainForm.CookieJar.__nf4b5fa0cf321dfef30881c92.Name & StringTable.bwt(-1894256835), CStr(IIf(_mainForm.CookieJar.__nf4b5fa0cf321dfef30881c92.Checked, "Yes", String.Empty)))
+            WriteValue(_mainForm.ExtensionFilter.__n3a1bf8d39d4a2c824749e3d0.Name & StringTable.GetString(-1894257244), CStr(IIf(_mainForm.ExtensionFilter.__n3a1bf8d39d4a2c824749e3d0.Checked, "Yes", String.Empty)))
+            WriteValue(_mainForm.SecureBox.__nf4b5fa0cf321dfef30881c92.Name & StringTable.GetString(-1894256695), CStr(IIf(_mainForm.SecureBox.__nf4b5fa0cf321dfef30881c92.Checked, "Yes", String.Empty)))
+            WriteValue(_mainForm.CookieJar.__nf4b5fa0cf321dfef30881c92.Name & StringTable.GetString(-1894256835), CStr(IIf(_mainForm.CookieJar.__nf4b5fa0cf321dfef30881c92.Checked, "Yes", String.Empty)))
             WriteValue(_mainForm.__n504ef29ec9b9a32dcdadd856.__n810cb6949fa0fc17332c6121.Name, CStr(IIf(_mainForm.__n504ef29ec9b9a32dcdadd856.__n810cb6949fa0fc17332c6121.Checked, "Yes", String.Empty)))
 
             '
@@ -1693,8 +1693,8 @@ Friend NotInheritable Class FormStatePersistence
                 queueTop = _mainForm.Queue.__n9d0e5532a2b8c6f3b833c6b2.TopItem
                 topIndex = queueTop.Index
             End If
-            WriteValue(_mainForm.Queue.__n9d0e5532a2b8c6f3b833c6b2.Name & StringTable.bwt(-1894257230), selected)
-            WriteValue(_mainForm.Queue.__na40a65c325bebb92978e5f2b.Name & StringTable.bwt(-1894257230), topIndex)
+            WriteValue(_mainForm.Queue.__n9d0e5532a2b8c6f3b833c6b2.Name & StringTable.GetString(-1894257230), selected)
+            WriteValue(_mainForm.Queue.__na40a65c325bebb92978e5f2b.Name & StringTable.GetString(-1894257230), topIndex)
 
 
             selected = -1
@@ -1728,8 +1728,8 @@ Friend NotInheritable Class FormStatePersistence
                     topIndex = resumeTop.Index
                 End If
             End If
-            WriteValue(StringTable.bwt(-1894257179), selected)
-            WriteValue(StringTable.bwt(-1894257196), topIndex)
+            WriteValue(StringTable.GetString(-1894257179), selected)
+            WriteValue(StringTable.GetString(-1894257196), topIndex)
 
 
             selected = -1
@@ -1746,8 +1746,8 @@ Friend NotInheritable Class FormStatePersistence
                 End If
 
             End If
-            WriteValue(StringTable.bwt(-1894257209), selected)
-            WriteValue(StringTable.bwt(-1894257363), topIndex)
+            WriteValue(StringTable.GetString(-1894257209), selected)
+            WriteValue(StringTable.GetString(-1894257363), topIndex)
 
 
             selected = -1
@@ -1764,8 +1764,8 @@ Friend NotInheritable Class FormStatePersistence
                 End If
 
             End If
-            WriteValue(StringTable.bwt(-1894257381), selected)
-            WriteValue(StringTable.bwt(-1894257404), topIndex)
+            WriteValue(StringTable.GetString(-1894257381), selected)
+            WriteValue(StringTable.GetString(-1894257404), topIndex)
 
             selected = -1
             topIndex = -1
@@ -1780,8 +1780,8 @@ Friend NotInheritable Class FormStatePersistence
                     topIndex = redirectFileTop.Index
                 End If
             End If
-            WriteValue(StringTable.bwt(-1894257295), selected)
-            WriteValue(StringTable.bwt(-1894257319), topIndex)
+            WriteValue(StringTable.GetString(-1894257295), selected)
+            WriteValue(StringTable.GetString(-1894257319), topIndex)
 
             selected = -1
             topIndex = -1
@@ -1793,15 +1793,15 @@ Friend NotInheritable Class FormStatePersistence
                 previewTop = _mainForm.PreviewProgress.__n9d0e5532a2b8c6f3b833c6b2.TopItem
                 topIndex = previewTop.Index
             End If
-            WriteValue(_mainForm.PreviewProgress.__n9d0e5532a2b8c6f3b833c6b2.Name & StringTable.bwt(-1894257256), selected)
-            WriteValue(_mainForm.PreviewProgress.__na40a65c325bebb92978e5f2b.Name & StringTable.bwt(-1894257256), topIndex)
+            WriteValue(_mainForm.PreviewProgress.__n9d0e5532a2b8c6f3b833c6b2.Name & StringTable.GetString(-1894257256), selected)
+            WriteValue(_mainForm.PreviewProgress.__na40a65c325bebb92978e5f2b.Name & StringTable.GetString(-1894257256), topIndex)
 
             '
             ' Specifies Numeric Edit
             '
             WriteValue(_mainForm.DownloadQueueValue.__n947166f8c9e72430993bb319.Name, _mainForm.DownloadQueueValue.__n947166f8c9e72430993bb319.Value)
             WriteValue("Option.Setting.Nb_Level", _mainForm.ColumnCount)
-            WriteValue(StringTable.bwt(-1894256655), _mainForm.DepthLimit.__nf22a58806c9ce71b51ea4464.SelectedIndex)
+            WriteValue(StringTable.GetString(-1894256655), _mainForm.DepthLimit.__nf22a58806c9ce71b51ea4464.SelectedIndex)
             '
             ' Adding Image Quality
             '
@@ -1833,7 +1833,7 @@ Friend NotInheritable Class FormStatePersistence
             WriteValue("Option.Setting.Monthselected", AppSettings.ItemSelections(8).ToString)
             WriteValue("Option.Setting.SearchResultsItemPerPage", _mainForm.__n504ef29ec9b9a32dcdadd856.ra)
 
-            WriteValue(StringTable.bwt(-1894257125), _mainForm.ExportOptionsValue.bsp.ToString)
+            WriteValue(StringTable.GetString(-1894257125), _mainForm.ExportOptionsValue.bsp.ToString)
             '
             ' save Calendar date selected  
             '
@@ -1881,7 +1881,7 @@ Friend NotInheritable Class FormStatePersistence
             WriteValue("OptionTab.Searchindexed.MaxResultSearchIndexed", _mainForm.GetExportService.__n167169c994a1214c08c3ef3e.Text)
             WriteValue("Maxappendthreeshold.save.Value", _mainForm.GetExportService.__n70b0e69f6950ec0f2787314e.Text)
             WriteValue("newbaseThreeshold.save.Value", _mainForm.GetExportService.__nf23c34fa194b8ba466d908a5.Text)
-            WriteValue(StringTable.bwt(-1894258564), _mainForm.GetOptionsModel.__n732ebc056838f49f4bf0db3e.Text)
+            WriteValue(StringTable.GetString(-1894258564), _mainForm.GetOptionsModel.__n732ebc056838f49f4bf0db3e.Text)
             '
             ' save check all result
             '

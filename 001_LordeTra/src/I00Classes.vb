@@ -236,7 +236,7 @@ Public NotInheritable Class Pop3Client
     Private _client As TcpClient
     Private _stream As Stream
     Protected _reader As StreamReader
-    Protected _newLine As String = StringTable.bwt(-1894301680)
+    Protected _newLine As String = StringTable.GetString(-1894301680)
     Protected _isCapturing As Boolean = False
     Protected _captureBuffer As StringBuilder
     Public _forceDisconnect As Boolean = False
@@ -299,7 +299,7 @@ Public NotInheritable Class Pop3Client
     End Sub
 
     Protected Sub SetErrorWithContext(header As String, msg As String, exc As String)
-        Me.SetError(header + StringTable.bwt(-1894355055) + exc + msg)
+        Me.SetError(header + StringTable.GetString(-1894355055) + exc + msg)
     End Sub
 
     <MethodImpl(MethodImplOptions.Synchronized)>
@@ -315,14 +315,14 @@ Public NotInheritable Class Pop3Client
     Protected Sub LogTimestamped(msg As String, ParamArray args As Object())
         Dim p As MessageHandler = Me._logHandler
         If p IsNot Nothing Then
-            p.Invoke(DateTime.Now.ToString(StringTable.bwt(-1894355064)) + Me._host + StringTable.bwt(-1894310039) + String.Format(msg, args))
+            p.Invoke(DateTime.Now.ToString(StringTable.GetString(-1894355064)) + Me._host + StringTable.GetString(-1894310039) + String.Format(msg, args))
         End If
     End Sub
 
     Protected Sub LogMessage(msg As String, ParamArray args As Object())
         Dim p As MessageHandler = Me._logHandler
         If p IsNot Nothing Then
-            p.Invoke(StringTable.bwt(-1894306084) + String.Format(msg, args))
+            p.Invoke(StringTable.GetString(-1894306084) + String.Format(msg, args))
         End If
     End Sub
 
@@ -416,12 +416,12 @@ Public NotInheritable Class Pop3Client
     ''' </summary>
     Protected Sub SetState(value As ConnectionState2)
         Me._state = value
-        Me.LogTimestamped(StringTable.bwt(-1894354952), value)
+        Me.LogTimestamped(StringTable.GetString(-1894354952), value)
     End Sub
 
     Protected Sub ReportStateMismatch(value As ConnectionState2)
         If Me._state <> value Then
-            Me.SetError(StringTable.bwt(-1894355001) + value.ToString() + StringTable.bwt(-1894355195) + Me._host + StringTable.bwt(-1894355097) + Me._state.ToString())
+            Me.SetError(StringTable.GetString(-1894355001) + value.ToString() + StringTable.GetString(-1894355195) + Me._host + StringTable.GetString(-1894355097) + Me._state.ToString())
         End If
     End Sub
 
@@ -435,49 +435,49 @@ Public NotInheritable Class Pop3Client
         If Me._state <> ConnectionState2.Disconnected AndAlso Me._state <> ConnectionState2.Closed AndAlso Not Me._isReconnecting Then
             Dim handler As Pop3Client.ReportHandler = Me._reportHandler
             If handler IsNot Nothing Then
-                handler.Invoke(StringTable.bwt(-1894355117), String.Empty, StringTable.bwt(-1894355135) + Me._state.ToString())
+                handler.Invoke(StringTable.GetString(-1894355117), String.Empty, StringTable.GetString(-1894355135) + Me._state.ToString())
             End If
             Return
         End If
 
         Try
-            Me.LogTimestamped(StringTable.bwt(-1894356853), Me._port)
+            Me.LogTimestamped(StringTable.GetString(-1894356853), Me._port)
             If Me._reader IsNot Nothing Then Me._reader.Close()
             If Me._stream IsNot Nothing Then Me._stream.Close()
             If Me._client IsNot Nothing Then Me._client.Close()
             Me._client = New TcpClient(Me._host, Me._port)
         Catch ex As Exception
-            Me.SetError(StringTable.bwt(-1894356754) + Me._host + StringTable.bwt(-1894356782) + CStr(Me._port) + StringTable.bwt(-1894356800) + ex.ToString())
+            Me.SetError(StringTable.GetString(-1894356754) + Me._host + StringTable.GetString(-1894356782) + CStr(Me._port) + StringTable.GetString(-1894356800) + ex.ToString())
             Return
         End Try
 
         If Me._useSsl Then
             ' SSL connection to server
             Try
-                Me.LogTimestamped(StringTable.bwt(-1894356959))
+                Me.LogTimestamped(StringTable.GetString(-1894356959))
                 Me._stream = New SslStream(Me._client.GetStream(), False)
                 Me._stream.ReadTimeout = Me._timeout
             Catch enc As Exception
-                Me.SetError(StringTable.bwt(-1894356987) + Me._host + StringTable.bwt(-1894356869) + enc.ToString())
+                Me.SetError(StringTable.GetString(-1894356987) + Me._host + StringTable.GetString(-1894356869) + enc.ToString())
                 Return
             End Try
 
             Try
-                Me.LogTimestamped(StringTable.bwt(-1894356551))
+                Me.LogTimestamped(StringTable.GetString(-1894356551))
                 CType(Me._stream, SslStream).AuthenticateAsClient(Me._host)
             Catch enc As Exception
-                Me.SetError(StringTable.bwt(-1894356987) + Me._host + StringTable.bwt(-1894356583) + enc.ToString())
+                Me.SetError(StringTable.GetString(-1894356987) + Me._host + StringTable.GetString(-1894356583) + enc.ToString())
                 Return
             End Try
 
         Else
             ' Plain connection to server
             Try
-                Me.LogTimestamped(StringTable.bwt(-1894356518))
+                Me.LogTimestamped(StringTable.GetString(-1894356518))
                 Me._stream = Me._client.GetStream()
                 Me._stream.ReadTimeout = Me._timeout
             Catch enc As Exception
-                Me.SetError(StringTable.bwt(-1894356987) + Me._host + StringTable.bwt(-1894356682) + enc.ToString())
+                Me.SetError(StringTable.GetString(-1894356987) + Me._host + StringTable.GetString(-1894356682) + enc.ToString())
                 Return
             End Try
         End If
@@ -487,9 +487,9 @@ Public NotInheritable Class Pop3Client
             Me._reader = New StreamReader(Me._stream, System.Text.Encoding.ASCII)
         Catch enc As Exception
             If Me._useSsl Then
-                Me.SetError(StringTable.bwt(-1894356987) + Me._host + StringTable.bwt(-1894356626) + enc.ToString())
+                Me.SetError(StringTable.GetString(-1894356987) + Me._host + StringTable.GetString(-1894356626) + enc.ToString())
             Else
-                Me.SetError(StringTable.bwt(-1894356987) + Me._host + StringTable.bwt(-1894356305) + enc.ToString())
+                Me.SetError(StringTable.GetString(-1894356987) + Me._host + StringTable.GetString(-1894356305) + enc.ToString())
             End If
             Return
         End Try
@@ -497,20 +497,20 @@ Public NotInheritable Class Pop3Client
         ' Read server greeting
         Dim response = String.Empty
         If (Not Me.ReadStatusLine(response)) Then
-            Me.SetError(StringTable.bwt(-1894356987) + Me._host + StringTable.bwt(-1894356250) + response)
+            Me.SetError(StringTable.GetString(-1894356987) + Me._host + StringTable.GetString(-1894356250) + response)
             Return
         End If
 
         Me.SetState(ConnectionState2.Authorization)
         ' Login with username and password
-        If (Not Me.SendCommand(StringTable.bwt(-1894356429) + Me._user, response)) Then
-            Me.SetError(StringTable.bwt(-1894356987) + Me._host + StringTable.bwt(-1894356441) + Me._user + StringTable.bwt(-1894356474) + response)
+        If (Not Me.SendCommand(StringTable.GetString(-1894356429) + Me._user, response)) Then
+            Me.SetError(StringTable.GetString(-1894356987) + Me._host + StringTable.GetString(-1894356441) + Me._user + StringTable.GetString(-1894356474) + response)
             Me.SetState(ConnectionState2.Disconnected)
             Return
         End If
 
-        If (Not Me.SendCommand(StringTable.bwt(-1894356365) + Me._password, response)) Then
-            Me.SetError(StringTable.bwt(-1894356987) + Me._host + StringTable.bwt(-1894356377) + "********" + StringTable.bwt(-1894356410) + Me._user + StringTable.bwt(-1894356474) + response)
+        If (Not Me.SendCommand(StringTable.GetString(-1894356365) + Me._password, response)) Then
+            Me.SetError(StringTable.GetString(-1894356987) + Me._host + StringTable.GetString(-1894356377) + "********" + StringTable.GetString(-1894356410) + Me._user + StringTable.GetString(-1894356474) + response)
             Me.SetState(ConnectionState2.Disconnected)
             Return
         End If
@@ -531,7 +531,7 @@ Public NotInheritable Class Pop3Client
             If reportErrors Then
                 Dim p As Pop3Client.ReportHandler = Me._reportHandler
                 If p IsNot Nothing Then
-                    p.Invoke(StringTable.bwt(-1894356045), String.Empty, StringTable.bwt(-1894356062))
+                    p.Invoke(StringTable.GetString(-1894356045), String.Empty, StringTable.GetString(-1894356062))
                 End If
             End If
             ' A Connect that failed part way leaves its client open in this state; release it.
@@ -544,7 +544,7 @@ Public NotInheritable Class Pop3Client
         ' log off
         Try
             Dim errresp As String = String.Empty
-            If (Me.SendCommand(StringTable.bwt(-1894355995), errresp)) Then
+            If (Me.SendCommand(StringTable.GetString(-1894355995), errresp)) Then
                 Me.SetState(ConnectionState2.Closed)
                 Return
             End If
@@ -553,7 +553,7 @@ Public NotInheritable Class Pop3Client
             If reportErrors Then
                 Dim p As Pop3Client.ReportHandler = Me._reportHandler
                 If p IsNot Nothing Then
-                    p.Invoke(StringTable.bwt(-1894356002), errresp, StringTable.bwt(-1894356023) + errresp)
+                    p.Invoke(StringTable.GetString(-1894356002), errresp, StringTable.GetString(-1894356023) + errresp)
                 End If
             End If
 
@@ -585,10 +585,10 @@ Public NotInheritable Class Pop3Client
         Me.ReportStateMismatch(ConnectionState2.Connected)
 
         Dim response = String.Empty
-        If (Not Me.SendCommand(StringTable.bwt(-1894356210) + msgNr.ToString(), response)) Then
+        If (Not Me.SendCommand(StringTable.GetString(-1894356210) + msgNr.ToString(), response)) Then
             Dim p As Pop3Client.ReportHandler = Me._reportHandler
             If p IsNot Nothing Then
-                p.Invoke(StringTable.bwt(-1894356222), response, StringTable.bwt(-1894356116) + msgNr.ToString())
+                p.Invoke(StringTable.GetString(-1894356222), response, StringTable.GetString(-1894356116) + msgNr.ToString())
             End If
             Return False
         End If
@@ -605,10 +605,10 @@ Public NotInheritable Class Pop3Client
         idList = New List(Of Integer)()
 
         Dim response = String.Empty
-        If (Not Me.SendCommand(StringTable.bwt(-1894357840), response)) Then
+        If (Not Me.SendCommand(StringTable.GetString(-1894357840), response)) Then
             Dim p As Pop3Client.ReportHandler = Me._reportHandler
             If p IsNot Nothing Then
-                p.Invoke(StringTable.bwt(-1894357851), response, StringTable.bwt(-1894357872))
+                p.Invoke(StringTable.GetString(-1894357851), response, StringTable.GetString(-1894357872))
             End If
             Return False
         End If
@@ -620,12 +620,12 @@ Public NotInheritable Class Pop3Client
             Else
                 Dim p As Pop3Client.ReportHandler = Me._reportHandler
                 If p IsNot Nothing Then
-                    p.Invoke(StringTable.bwt(-1894357851), response, StringTable.bwt(-1894357791))
+                    p.Invoke(StringTable.GetString(-1894357851), response, StringTable.GetString(-1894357791))
                 End If
             End If
         End While
 
-        Me.LogMessage(StringTable.bwt(-1894357966), idList.Count)
+        Me.LogMessage(StringTable.GetString(-1894357966), idList.Count)
         Return True
     End Function
 
@@ -638,14 +638,14 @@ Public NotInheritable Class Pop3Client
             Me.ReportStateMismatch(ConnectionState2.Connected)
 
             Dim response = String.Empty
-            SendCommand(StringTable.bwt(-1894357999) + msgNr.ToString(), response)
+            SendCommand(StringTable.GetString(-1894357999) + msgNr.ToString(), response)
 
             Dim value = 0
             Dim parts = response.Split(" "c)
             If (parts.Length < 3) OrElse (Not Integer.TryParse(parts(2), value)) Then
                 Dim p As Pop3Client.ReportHandler = Me._reportHandler
                 If p IsNot Nothing Then
-                    p.Invoke(StringTable.bwt(-1894358011), response, StringTable.bwt(-1894357898))
+                    p.Invoke(StringTable.GetString(-1894358011), response, StringTable.GetString(-1894357898))
                 End If
             End If
 
@@ -664,10 +664,10 @@ Public NotInheritable Class Pop3Client
         idList = New List(Of MessageEntry)()
 
         Dim response = String.Empty
-        If (Not Me.SendCommand(StringTable.bwt(-1894357575), response)) Then
+        If (Not Me.SendCommand(StringTable.GetString(-1894357575), response)) Then
             Dim p As Pop3Client.ReportHandler = Me._reportHandler
             If p IsNot Nothing Then
-                p.Invoke(StringTable.bwt(-1894357587), response, StringTable.bwt(-1894357872))
+                p.Invoke(StringTable.GetString(-1894357587), response, StringTable.GetString(-1894357872))
             End If
             Return False
         End If
@@ -680,19 +680,19 @@ Public NotInheritable Class Pop3Client
             If parts.Length < 2 Then
                 Dim p As Pop3Client.ReportHandler = Me._reportHandler
                 If p IsNot Nothing Then
-                    p.Invoke(StringTable.bwt(-1894357587), response, StringTable.bwt(-1894357610))
+                    p.Invoke(StringTable.GetString(-1894357587), response, StringTable.GetString(-1894357610))
                 End If
             ElseIf Not Integer.TryParse(parts(0), value) Then
                 Dim p As Pop3Client.ReportHandler = Me._reportHandler
                 If p IsNot Nothing Then
-                    p.Invoke(StringTable.bwt(-1894357587), response, StringTable.bwt(-1894357528))
+                    p.Invoke(StringTable.GetString(-1894357587), response, StringTable.GetString(-1894357528))
                 End If
             Else
                 idList.Add(New MessageEntry(value, parts(1)))
             End If
         End While
 
-        Me.LogMessage(StringTable.bwt(-1894357709), idList.Count)
+        Me.LogMessage(StringTable.GetString(-1894357709), idList.Count)
 
         Return True
     End Function
@@ -706,10 +706,10 @@ Public NotInheritable Class Pop3Client
         idList = New SortedList(Of String, Integer)()
 
         Dim response = String.Empty
-        If (Not Me.SendCommand(StringTable.bwt(-1894357745), response)) Then
+        If (Not Me.SendCommand(StringTable.GetString(-1894357745), response)) Then
             Dim p As Pop3Client.ReportHandler = Me._reportHandler
             If p IsNot Nothing Then
-                p.Invoke(StringTable.bwt(-1894357587), response, StringTable.bwt(-1894357872))
+                p.Invoke(StringTable.GetString(-1894357587), response, StringTable.GetString(-1894357872))
             End If
             Return False
         End If
@@ -723,13 +723,13 @@ Public NotInheritable Class Pop3Client
             If parts.Length < 2 Then
                 Dim p As Pop3Client.ReportHandler = Me._reportHandler
                 If p IsNot Nothing Then
-                    p.Invoke(StringTable.bwt(-1894357587), response, StringTable.bwt(-1894357610))
+                    p.Invoke(StringTable.GetString(-1894357587), response, StringTable.GetString(-1894357610))
                 End If
 
             ElseIf Not Integer.TryParse(parts(0), value) Then
                 Dim p As Pop3Client.ReportHandler = Me._reportHandler
                 If p IsNot Nothing Then
-                    p.Invoke(StringTable.bwt(-1894357587), response, StringTable.bwt(-1894357528))
+                    p.Invoke(StringTable.GetString(-1894357587), response, StringTable.GetString(-1894357528))
                 End If
 
             Else
@@ -738,7 +738,7 @@ Public NotInheritable Class Pop3Client
 
         End While
 
-        Me.LogMessage(StringTable.bwt(-1894357709), idList.Count)
+        Me.LogMessage(StringTable.GetString(-1894357709), idList.Count)
 
         Return True
     End Function
@@ -750,14 +750,14 @@ Public NotInheritable Class Pop3Client
         Me.ReportStateMismatch(ConnectionState2.Connected)
 
         Dim response = String.Empty
-        SendCommand(StringTable.bwt(-1894357999) + status.Number.ToString(), response)
+        SendCommand(StringTable.GetString(-1894357999) + status.Number.ToString(), response)
 
         Dim value = 0
         Dim parts = response.Split(" "c)
         If (parts.Length < 3) OrElse (Not Integer.TryParse(parts(2), value)) Then
             Dim p As Pop3Client.ReportHandler = Me._reportHandler
             If p IsNot Nothing Then
-                p.Invoke(StringTable.bwt(-1894358011), response, StringTable.bwt(-1894357898))
+                p.Invoke(StringTable.GetString(-1894358011), response, StringTable.GetString(-1894357898))
             End If
         End If
 
@@ -775,10 +775,10 @@ Public NotInheritable Class Pop3Client
         Me.ReportStateMismatch(ConnectionState2.Connected)
 
         Dim response As String = String.Empty
-        If (Not Me.SendCommand(StringTable.bwt(-1894357760), response)) Then
+        If (Not Me.SendCommand(StringTable.GetString(-1894357760), response)) Then
             Dim p As Pop3Client.ReportHandler = Me._reportHandler
             If p IsNot Nothing Then
-                p.Invoke(StringTable.bwt(-1894357760), response, StringTable.bwt(-1894357643))
+                p.Invoke(StringTable.GetString(-1894357760), response, StringTable.GetString(-1894357643))
             End If
             Return False
         End If
@@ -810,7 +810,7 @@ Public NotInheritable Class Pop3Client
         End While
 
         result = Me._captureBuffer.ToString()
-        Me.LogMessage(StringTable.bwt(-1894357684), msgCnt.ToString(), result.Length)
+        Me.LogMessage(StringTable.GetString(-1894357684), msgCnt.ToString(), result.Length)
         Return True
     End Function
 
@@ -822,7 +822,7 @@ Public NotInheritable Class Pop3Client
         Me.ReportStateMismatch(ConnectionState2.Connected)
 
         Dim response As String = String.Empty
-        Return Me.SendCommand(StringTable.bwt(-1894357348), response)
+        Return Me.SendCommand(StringTable.GetString(-1894357348), response)
 
     End Function
 #End Region
@@ -836,10 +836,10 @@ Public NotInheritable Class Pop3Client
         sent = 0
         received = 0
 
-        If (Me.SendCommand(StringTable.bwt(-1894357359), response)) Then
+        If (Me.SendCommand(StringTable.GetString(-1894357359), response)) Then
             Dim parts = response.Split(" "c)
             If parts.Length < 3 Then
-                Me.SetError(StringTable.bwt(-1894356987) + Me._host + StringTable.bwt(-1894357366) + response)
+                Me.SetError(StringTable.GetString(-1894356987) + Me._host + StringTable.GetString(-1894357366) + response)
                 Return False
             End If
 
@@ -854,10 +854,10 @@ Public NotInheritable Class Pop3Client
         Me.ReportStateMismatch(ConnectionState2.Connected)
 
         Dim response As String = String.Empty
-        If (Not Me.SendCommand(StringTable.bwt(-1894357458) + msgNr.ToString(), response)) Then
+        If (Not Me.SendCommand(StringTable.GetString(-1894357458) + msgNr.ToString(), response)) Then
             Dim p As Pop3Client.ReportHandler = Me._reportHandler
             If p IsNot Nothing Then
-                p.Invoke(StringTable.bwt(-1894357470), response, StringTable.bwt(-1894357492) + CStr(msgNr))
+                p.Invoke(StringTable.GetString(-1894357470), response, StringTable.GetString(-1894357492) + CStr(msgNr))
             End If
             Return False
         Else
@@ -877,7 +877,7 @@ Public NotInheritable Class Pop3Client
             ' Translate the passed message into ASCII and store it as a byte array.
             Dim sendBytes As Byte() = Encoding.ASCII.GetBytes((cmd + Me._newLine).ToCharArray())
             Dim reenabled As Boolean = False
-            Me.LogTimestamped(StringTable.bwt(-1894357413), MaskPassword(cmd))
+            Me.LogTimestamped(StringTable.GetString(-1894357413), MaskPassword(cmd))
 
             ' Send the message to the connected server. 
             Dim retry As Boolean = False
@@ -885,7 +885,7 @@ Public NotInheritable Class Pop3Client
                 _stream.Write(sendBytes, 0, sendBytes.Length)
                 If Me._forceDisconnect Then
                     Me._forceDisconnect = False
-                    Throw New IOException(StringTable.bwt(-1894303189), New System.Net.Sockets.SocketException(10053))
+                    Throw New IOException(StringTable.GetString(-1894303189), New System.Net.Sockets.SocketException(10053))
                 End If
             Catch ex As System.IO.IOException
                 retry = Me.RetryAfterDisconnect(ex, cmd, sendBytes)
@@ -905,9 +905,9 @@ Public NotInheritable Class Pop3Client
                     Throw
                 End If
             End Try
-            If (response Is Nothing) Then Me.SetError(StringTable.bwt(-1894356987) + Me._host + StringTable.bwt(-1894357432))
+            If (response Is Nothing) Then Me.SetError(StringTable.GetString(-1894356987) + Me._host + StringTable.GetString(-1894357432))
 
-            Me.LogTimestamped(StringTable.bwt(-1894357095), response)
+            Me.LogTimestamped(StringTable.GetString(-1894357095), response)
             resultCode = If((response.Length > 0) AndAlso (response(0) = "+"c), 1, 0)
         Catch ex As Exception
             ' There was a problem sending message 
@@ -922,15 +922,15 @@ Public NotInheritable Class Pop3Client
             If se.ErrorCode = 10053 Then
                 Dim p As Pop3Client.ReportHandler = Me._reportHandler
                 If p IsNot Nothing Then
-                    p.Invoke(StringTable.bwt(-1894357106), String.Empty, StringTable.bwt(-1894357003))
+                    p.Invoke(StringTable.GetString(-1894357106), String.Empty, StringTable.GetString(-1894357003))
                 End If
                 If Me._autoReconnect Then
                     Me._isReconnecting = True
                     Try
-                        Me.LogTimestamped(StringTable.bwt(-1894357030))
+                        Me.LogTimestamped(StringTable.GetString(-1894357030))
                         Me.Connect()
-                        Me.LogTimestamped(StringTable.bwt(-1894357189))
-                        Me.LogTimestamped(StringTable.bwt(-1894357413), MaskPassword(m))
+                        Me.LogTimestamped(StringTable.GetString(-1894357189))
+                        Me.LogTimestamped(StringTable.GetString(-1894357413), MaskPassword(m))
                         Me._stream.Write(sendBytes, 0, sendBytes.Length)
                         _stream.Flush()
                         Return True
@@ -953,11 +953,11 @@ Public NotInheritable Class Pop3Client
         End Try
 
         If (response Is Nothing) Then
-            Me.SetError(StringTable.bwt(-1894356987) + Me._host + StringTable.bwt(-1894357242))
+            Me.SetError(StringTable.GetString(-1894356987) + Me._host + StringTable.GetString(-1894357242))
             Return False
         End If
 
-        Me.LogTimestamped(StringTable.bwt(-1894357095), response)
+        Me.LogTimestamped(StringTable.GetString(-1894357095), response)
         Return (response.Length > 0) AndAlso (response(0) = "+"c)
     End Function
 
@@ -966,7 +966,7 @@ Public NotInheritable Class Pop3Client
         response = Me._reader.ReadLine()
 
         If (response Is Nothing) Then
-            Me.SetError(StringTable.bwt(-1894356987) + Me._host + StringTable.bwt(-1894357162))
+            Me.SetError(StringTable.GetString(-1894356987) + Me._host + StringTable.GetString(-1894357162))
             Return False
         End If
 
@@ -975,7 +975,7 @@ Public NotInheritable Class Pop3Client
         End If
 
         If (response.Length > 0) AndAlso (response(0) = "."c) Then
-            If (response = StringTable.bwt(-1894293728)) Then Return False
+            If (response = StringTable.GetString(-1894293728)) Then Return False
             response = response.Substring(1, response.Length - 1)
         End If
 

@@ -47,20 +47,20 @@ Partial Class MessageBar
         'lbl_msg
         '
         Me.lbl_msg.BackColor = System.Drawing.Color.Transparent
-        Me.lbl_msg.Font = New System.Drawing.Font(StringTable.bwt(-1894314774), 9.0!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
+        Me.lbl_msg.Font = New System.Drawing.Font(StringTable.GetString(-1894314774), 9.0!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
         Me.lbl_msg.ForeColor = System.Drawing.Color.Black
         Me.lbl_msg.Location = New System.Drawing.Point(15, 52)
-        Me.lbl_msg.Name = StringTable.bwt(-1894301945)
+        Me.lbl_msg.Name = StringTable.GetString(-1894301945)
         Me.lbl_msg.Size = New System.Drawing.Size(384, 56)
         Me.lbl_msg.TabIndex = 82
-        Me.lbl_msg.Text = StringTable.bwt(-1894301835)
+        Me.lbl_msg.Text = StringTable.GetString(-1894301835)
         '
         'cmd3
         '
         Me.cmd3.BackColor = System.Drawing.Color.Transparent
         Me.cmd3.vd(ImageResources.GetBitmapResource108())
         Me.cmd3.Location = New System.Drawing.Point(153, 129)
-        Me.cmd3.Name = StringTable.bwt(-1894301848)
+        Me.cmd3.Name = StringTable.GetString(-1894301848)
         Me.cmd3.Size = New System.Drawing.Size(70, 28)
         Me.cmd3.TabIndex = 0
         '
@@ -69,7 +69,7 @@ Partial Class MessageBar
         Me.cmd2.BackColor = System.Drawing.Color.Transparent
         Me.cmd2.vd(ImageResources.GetBitmapResource106())
         Me.cmd2.Location = New System.Drawing.Point(243, 129)
-        Me.cmd2.Name = StringTable.bwt(-1894301859)
+        Me.cmd2.Name = StringTable.GetString(-1894301859)
         Me.cmd2.Size = New System.Drawing.Size(70, 28)
         Me.cmd2.TabIndex = 1
         '
@@ -78,7 +78,7 @@ Partial Class MessageBar
         Me.cmd1.BackColor = System.Drawing.Color.Transparent
         Me.cmd1.vd(ImageResources.GetBitmapResource105())
         Me.cmd1.Location = New System.Drawing.Point(337, 129)
-        Me.cmd1.Name = StringTable.bwt(-1894301866)
+        Me.cmd1.Name = StringTable.GetString(-1894301866)
         Me.cmd1.Size = New System.Drawing.Size(70, 28)
         Me.cmd1.TabIndex = 2
         '
@@ -87,7 +87,7 @@ Partial Class MessageBar
         Me.ctl_Sep_Top_Top.lk(System.Drawing.Color.Transparent)
         Me.ctl_Sep_Top_Top.ll(System.Drawing.Color.Black)
         Me.ctl_Sep_Top_Top.Location = New System.Drawing.Point(8, 30)
-        Me.ctl_Sep_Top_Top.Name = StringTable.bwt(-1894316985)
+        Me.ctl_Sep_Top_Top.Name = StringTable.GetString(-1894316985)
         Me.ctl_Sep_Top_Top.Size = New System.Drawing.Size(399, 2)
         Me.ctl_Sep_Top_Top.TabIndex = 96
         '
@@ -96,7 +96,7 @@ Partial Class MessageBar
         Me.Ctl__Sep_Left.lk(System.Drawing.Color.Transparent)
         Me.Ctl__Sep_Left.ll(System.Drawing.Color.Transparent)
         Me.Ctl__Sep_Left.Location = New System.Drawing.Point(405, 43)
-        Me.Ctl__Sep_Left.Name = StringTable.bwt(-1894309683)
+        Me.Ctl__Sep_Left.Name = StringTable.GetString(-1894309683)
         Me.Ctl__Sep_Left.lk(DividerLine.SeparatorStyle.Vertical)
         Me.Ctl__Sep_Left.Size = New System.Drawing.Size(2, 70)
         Me.Ctl__Sep_Left.TabIndex = 95
@@ -106,7 +106,7 @@ Partial Class MessageBar
         Me.ctl_sep_Bottom.lk(System.Drawing.Color.Transparent)
         Me.ctl_sep_Bottom.ll(System.Drawing.Color.Black)
         Me.ctl_sep_Bottom.Location = New System.Drawing.Point(8, 111)
-        Me.ctl_sep_Bottom.Name = StringTable.bwt(-1894301877)
+        Me.ctl_sep_Bottom.Name = StringTable.GetString(-1894301877)
         Me.ctl_sep_Bottom.Size = New System.Drawing.Size(399, 2)
         Me.ctl_sep_Bottom.TabIndex = 94
         '
@@ -115,7 +115,7 @@ Partial Class MessageBar
         Me.ctl_Sep_right.lk(System.Drawing.Color.Transparent)
         Me.ctl_Sep_right.ll(System.Drawing.Color.Transparent)
         Me.ctl_Sep_right.Location = New System.Drawing.Point(7, 43)
-        Me.ctl_Sep_right.Name = StringTable.bwt(-1894303562)
+        Me.ctl_Sep_right.Name = StringTable.GetString(-1894303562)
         Me.ctl_Sep_right.lk(DividerLine.SeparatorStyle.Vertical)
         Me.ctl_Sep_right.Size = New System.Drawing.Size(2, 70)
         Me.ctl_Sep_right.TabIndex = 92
@@ -125,7 +125,7 @@ Partial Class MessageBar
         Me.ctl__Sep_Middle.lk(System.Drawing.Color.Transparent)
         Me.ctl__Sep_Middle.ll(System.Drawing.Color.Transparent)
         Me.ctl__Sep_Middle.Location = New System.Drawing.Point(8, 43)
-        Me.ctl__Sep_Middle.Name = StringTable.bwt(-1894309831)
+        Me.ctl__Sep_Middle.Name = StringTable.GetString(-1894309831)
         Me.ctl__Sep_Middle.Size = New System.Drawing.Size(399, 2)
         Me.ctl__Sep_Middle.TabIndex = 91
         '
@@ -143,7 +143,7 @@ Partial Class MessageBar
         Me.Pan_Msg.Controls.Add(Me.lbl_msg)
         Me.Pan_Msg.Dock = System.Windows.Forms.DockStyle.Fill
         Me.Pan_Msg.Location = New System.Drawing.Point(0, 0)
-        Me.Pan_Msg.Name = StringTable.bwt(-1894303582)
+        Me.Pan_Msg.Name = StringTable.GetString(-1894303582)
         Me.Pan_Msg.Padding = New System.Windows.Forms.Padding(0, 0, 6, 6)
         Me.Pan_Msg.BorderColor = System.Drawing.Color.FromArgb(CType(CType(37, Byte), Integer), CType(CType(60, Byte), Integer), CType(CType(88, Byte), Integer))
         Me.Pan_Msg.GradientEnd = System.Drawing.Color.Silver
@@ -161,7 +161,7 @@ Partial Class MessageBar
         Me.AutoScaleMode = System.Windows.Forms.AutoScaleMode.Font
         Me.BackColor = System.Drawing.Color.Transparent
         Me.Controls.Add(Me.Pan_Msg)
-        Me.Name = StringTable.bwt(-1894303600)
+        Me.Name = StringTable.GetString(-1894303600)
         Me.Size = New System.Drawing.Size(421, 169)
         Me.Pan_Msg.ResumeLayout(False)
         Me.ResumeLayout(False)

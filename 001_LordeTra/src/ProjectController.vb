@@ -1151,7 +1151,7 @@ Friend NotInheritable Class ProjectController
             ' Both checks use the size measured before the trim, so the warning can appear even
             ' right after a trim.
             If workingSetKb > 1000000 Then
-                mainForm.Archive().ShowMessageCore(StringTable.bwt(-1894267927), StringTable.bwt(-1894267942), MessageBar.MessageButtons.OK, -1, -1, True)
+                mainForm.Archive().ShowMessageCore(StringTable.GetString(-1894267927), StringTable.GetString(-1894267942), MessageBar.MessageButtons.OK, -1, -1, True)
 
             End If
 
@@ -1256,7 +1256,7 @@ Friend NotInheritable Class ProjectController
             Try
                 Dim folderInfo As System.IO.DirectoryInfo
                 folderInfo = New System.IO.DirectoryInfo(folderPath)
-                files = folderInfo.GetFiles(StringTable.bwt(-1894268070))
+                files = folderInfo.GetFiles(StringTable.GetString(-1894268070))
             Catch ex As Exception
                 ' If the folder cannot be listed, the import stops here, after a new folder has
                 ' already been recorded.
@@ -1305,7 +1305,7 @@ Friend NotInheritable Class ProjectController
                         ' Only the first ten characters of the formatted write time are kept, the
                         ' same prefix that goes into LogEntries column 7 below. Substring throws
                         ' if the formatted text is shorter than ten characters.
-                        LastWriteDate = fileEntry.LastWriteTime.ToString(StringTable.bwt(-1894268084)).Substring(0, 10)
+                        LastWriteDate = fileEntry.LastWriteTime.ToString(StringTable.GetString(-1894268084)).Substring(0, 10)
                     End If
 
                     ' A file is logged only when its extension passes the AlertState check and its
@@ -1316,12 +1316,12 @@ Friend NotInheritable Class ProjectController
                         ' Example: with 10 rows already there, three new files get 10, 11 and 12.
                         mainForm.Session2.LogEntries.SetValue(6, (mainForm.Session2.FileList.GetCursor + addedCount).ToString)
                         addedCount += 1
-                        mainForm.Session2.LogEntries.SetValue(5, fileEntry.LastWriteTime.ToString(StringTable.bwt(-1894268084)))
+                        mainForm.Session2.LogEntries.SetValue(5, fileEntry.LastWriteTime.ToString(StringTable.GetString(-1894268084)))
                         mainForm.Session2.LogEntries.SetValue(2, System.IO.Path.GetFileName(fileEntry.FullName))
                         mainForm.Session2.LogEntries.SetValue(3, System.IO.Path.GetFileName(fileEntry.FullName))
                         mainForm.Session2.LogEntries.SetValue(1, folderId)
                         mainForm.Session2.LogEntries.SetValue(0, folderId)
-                        mainForm.Session2.LogEntries.SetValue(7, fileEntry.LastWriteTime.ToString(StringTable.bwt(-1894268084)).Substring(0, 10))
+                        mainForm.Session2.LogEntries.SetValue(7, fileEntry.LastWriteTime.ToString(StringTable.GetString(-1894268084)).Substring(0, 10))
                         mainForm.Session2.LogEntries.SetValue(8, LogEntries.GetRecordIndex.ToString)
                         mainForm.Session2.LogEntries.SetValue(4, CStr(13))
 
@@ -1370,17 +1370,17 @@ Friend NotInheritable Class ProjectController
     Friend Sub ClearProject()
 
         Try
-            If mainForm.Archive().ShowMessageCore(StringTable.bwt(-1894268092), StringTable.bwt(-1894261603), MessageBar.MessageButtons.YesNo, -1, -1, True) = MsgBoxResult.Yes Then
+            If mainForm.Archive().ShowMessageCore(StringTable.GetString(-1894268092), StringTable.GetString(-1894261603), MessageBar.MessageButtons.YesNo, -1, -1, True) = MsgBoxResult.Yes Then
                 If PromptSaveFile() = False Then
-                    mainForm.Archive().ShowMessageCore(StringTable.bwt(-1894261562), StringTable.bwt(-1894261724), MessageBar.MessageButtons.OK, -1, -1, True)
+                    mainForm.Archive().ShowMessageCore(StringTable.GetString(-1894261562), StringTable.GetString(-1894261724), MessageBar.MessageButtons.OK, -1, -1, True)
                     Exit Sub
                 End If
                 mainForm.Cursor = Cursors.WaitCursor
                 Dim treeFile As New FeedEntry()
                 treeFile.FileInfo.dso(AppSettings.AppDataFolder)
-                treeFile.FileInfo.dsp(StringTable.bwt(-1894261662))
-                If System.IO.File.Exists(treeFile.FileInfo.dss & StringTable.bwt(-1894306900) & treeFile.FileInfo.dst) = True Then
-                    System.IO.File.Delete(treeFile.FileInfo.dss & StringTable.bwt(-1894306900) & treeFile.FileInfo.dst)
+                treeFile.FileInfo.dsp(StringTable.GetString(-1894261662))
+                If System.IO.File.Exists(treeFile.FileInfo.dss & StringTable.GetString(-1894306900) & treeFile.FileInfo.dst) = True Then
+                    System.IO.File.Delete(treeFile.FileInfo.dss & StringTable.GetString(-1894306900) & treeFile.FileInfo.dst)
                 End If
                 ' Stopping the worker is a handshake: PaddingRight is set to 1, and the loop
                 ' waits, pumping messages every 10 ms, until the worker writes it back to 0.
@@ -1406,7 +1406,7 @@ Friend NotInheritable Class ProjectController
 
                 ' Writing the state file and reloading it makes every view pick up the reset
                 ' tables before the worker starts again.
-                mainForm.Session2.SaveProjectFile(False, StringTable.bwt(-1894316815))
+                mainForm.Session2.SaveProjectFile(False, StringTable.GetString(-1894316815))
                 LoadProjectState()
                 mainForm.BookmarkStore.StartWorkerThread()
                 mainForm.RefreshLayout()
@@ -1426,11 +1426,11 @@ Friend NotInheritable Class ProjectController
     ''' </summary>
     Friend Function PromptSaveFile() As Boolean
         Try
-            mainForm.__n8343e3debff7efc4ad703f75().FileName = StringTable.bwt(-1894261682) & Now.ToString(StringTable.bwt(-1894261327)) & ".xml"
+            mainForm.__n8343e3debff7efc4ad703f75().FileName = StringTable.GetString(-1894261682) & Now.ToString(StringTable.GetString(-1894261327)) & ".xml"
             ' The filter is built from hidden strings (no "|" pair), so setting it throws; the dialog then
             ' opens without it.
             Try
-                mainForm.__n8343e3debff7efc4ad703f75().Filter = AppSettings.ConfigFileName & StringTable.bwt(-1894261363)
+                mainForm.__n8343e3debff7efc4ad703f75().Filter = AppSettings.ConfigFileName & StringTable.GetString(-1894261363)
             Catch ex As Exception
 
             End Try
@@ -1459,7 +1459,7 @@ Friend NotInheritable Class ProjectController
         Try
             Dim projectName As String = mainForm.GetLoadHost().__n78fcb87ab9d7395acefb2042().SelectedItems(0).Text
             mainForm.__n8343e3debff7efc4ad703f75().FileName = mainForm.GetLoadHost().__n78fcb87ab9d7395acefb2042().SelectedItems(0).Text & ".xml"
-            mainForm.__n8343e3debff7efc4ad703f75().Filter = AppSettings.ConfigFileName & StringTable.bwt(-1894261282)
+            mainForm.__n8343e3debff7efc4ad703f75().Filter = AppSettings.ConfigFileName & StringTable.GetString(-1894261282)
             If mainForm.__n8343e3debff7efc4ad703f75().ShowDialog = DialogResult.OK Then
                 Dim groups As New GroupSchema()
                 Dim pages As New ArticleSchema()
@@ -1497,7 +1497,7 @@ Friend NotInheritable Class ProjectController
     Friend Sub OpenProjectFile()
 
         Try
-            mainForm.GetOpenDialog().Filter = StringTable.bwt(-1894261460)
+            mainForm.GetOpenDialog().Filter = StringTable.GetString(-1894261460)
             mainForm.GetOpenDialog().FileName = String.Empty
             If mainForm.GetOpenDialog().ShowDialog = DialogResult.OK Then
                 Dim groups As New GroupSchema()
@@ -1511,7 +1511,7 @@ Friend NotInheritable Class ProjectController
                 importFile = Nothing
                 ' A file that yields no group rows is reported, and nothing is added.
                 If groups.GetCursor <= 0 Then
-                    mainForm.Archive().ShowMessageCore(StringTable.bwt(-1894261501), StringTable.bwt(-1894261390), MessageBar.MessageButtons.OK, -1, -1, True)
+                    mainForm.Archive().ShowMessageCore(StringTable.GetString(-1894261501), StringTable.GetString(-1894261390), MessageBar.MessageButtons.OK, -1, -1, True)
                     Return
                 End If
                 groups.SelectRecord(0)
@@ -1557,7 +1557,7 @@ Friend NotInheritable Class ProjectController
                     mainForm.Session2.SessionList.SetValue(0, mainForm.BookmarkStore.ItemCounter.ToString)
                 Next
 
-                mainForm.Archive().ShowMessageNonBlocking(StringTable.bwt(-1894261095), StringTable.bwt(-1894261120), MessageBar.MessageButtons.OK, -1, -1)
+                mainForm.Archive().ShowMessageNonBlocking(StringTable.GetString(-1894261095), StringTable.GetString(-1894261120), MessageBar.MessageButtons.OK, -1, -1)
                 mainForm.Archive().Visible = True
                 mainForm.Archive().BringToFront()
                 mainForm.Archive().Refresh()
@@ -1577,7 +1577,7 @@ Friend NotInheritable Class ProjectController
 
         Try
             Try
-                mainForm.GetOpenDialog().Filter = StringTable.bwt(-1894261045)
+                mainForm.GetOpenDialog().Filter = StringTable.GetString(-1894261045)
             Catch ex As Exception
 
             End Try
@@ -1615,7 +1615,7 @@ Friend NotInheritable Class ProjectController
                     End Try
                 End If
                 Dim merged As Boolean = False
-                mainForm.ImageRecordStore().ckw = StringTable.bwt(-1894261224)
+                mainForm.ImageRecordStore().ckw = StringTable.GetString(-1894261224)
                 mainForm.ImageRecordStore().cky = mainForm.ResultTabs().SelectedTab
                 mainForm.ImageRecordStore().ckz(mainForm.ResultTabs().SelectedTab)
                 mainForm.ImageRecordStore().Refresh()
@@ -1815,7 +1815,7 @@ Friend NotInheritable Class ProjectController
                 SubtopicList.Sorter.ApplyOrKeepOrder()
                 ' Saving the state file and reloading it rebuilds every dependent table and view
                 ' from the merged lists.
-                mainForm.Session2.SaveProjectFile(False, StringTable.bwt(-1894316815))
+                mainForm.Session2.SaveProjectFile(False, StringTable.GetString(-1894316815))
                 LoadProjectState()
                 mainForm.BookmarkStore.StartWorkerThread()
                 mainForm.RefreshLayout()
@@ -1912,7 +1912,7 @@ Friend NotInheritable Class ProjectController
                 mainForm.FindState.beq.FileInfo.dsv(True)
                 mainForm.FindState.beq.FileInfo.dsx(True)
                 mainForm.FindState.beq.FileInfo.dso(AppSettings.AppDataFolder)
-                mainForm.FindState.beq.FileInfo.dsp(StringTable.bwt(-1894261145))
+                mainForm.FindState.beq.FileInfo.dsp(StringTable.GetString(-1894261145))
                 If mainForm.FindState.beq.FileInfo.dsz = True Then
                     mainForm.FindState.beq.CompactFile()
                 End If
@@ -1925,7 +1925,7 @@ Friend NotInheritable Class ProjectController
                 mainForm.Session2.ProjectList.ErrorHandler.dvh(False)
                 mainForm.Session2.ProjectList.FileInfo.dsv(True)
                 mainForm.Session2.ProjectList.FileInfo.dso(AppSettings.AppDataFolder)
-                mainForm.Session2.ProjectList.FileInfo.dsp(StringTable.bwt(-1894261172))
+                mainForm.Session2.ProjectList.FileInfo.dsp(StringTable.GetString(-1894261172))
                 If mainForm.Session2.ProjectList.FileInfo.dsz = True Then
                     mainForm.Session2.ProjectList.CompactFile()
                 Else
@@ -1938,7 +1938,7 @@ Friend NotInheritable Class ProjectController
             Dim stateFile As New ProjectFile()
             stateFile.Schema.egd(True)
             stateFile.FileInfo.dso(AppSettings.AppDataFolder)
-            stateFile.FileInfo.dsp(StringTable.bwt(-1894316815))
+            stateFile.FileInfo.dsp(StringTable.GetString(-1894316815))
             DriveList = New ExcludeSchema()
 
             RecentList = New UndoActionSchema()
@@ -1973,14 +1973,14 @@ Friend NotInheritable Class ProjectController
             ' FolderList, CategoryList, FilterList, ExtensionList. A change on one side needs the
             ' same change on the other.
             If stateFile.FileInfo.dsz = True Then
-                Dim stateFileName As String = StringTable.bwt(-1894316815)
+                Dim stateFileName As String = StringTable.GetString(-1894316815)
                 Dim treeViewFile As String = AppSettings.AppDataFolder & "\LoadTreeView.xml"
                 ' When LoadTreeView.xml exists, a notice is shown and a different state file name
                 ' is read. ResetProjectState deletes LoadTreeView.xml, so later loads use the
                 ' normal file again.
                 If System.IO.File.Exists(treeViewFile) = True Then
-                    MessageDialog.ShowMessage(StringTable.bwt(-1894260826), MessageBoxButtons.OK)
-                    stateFileName = StringTable.bwt(-1894260785)
+                    MessageDialog.ShowMessage(StringTable.GetString(-1894260826), MessageBoxButtons.OK)
+                    stateFileName = StringTable.GetString(-1894260785)
                 End If
 
                 stateFile.ErrorHandler.dvh(False)
@@ -2024,14 +2024,14 @@ Friend NotInheritable Class ProjectController
                     If mainForm.IsSorted = True Then
                         MessageDialog.ShowMessage(AppSettings.ResourceText32, MessageBoxButtons.OK)
                     Else
-                        mainForm.Archive().ShowMessageCore(StringTable.bwt(-1894260933), AppSettings.ResourceText32, MessageBar.MessageButtons.OK, -1, -1, True)
+                        mainForm.Archive().ShowMessageCore(StringTable.GetString(-1894260933), AppSettings.ResourceText32, MessageBar.MessageButtons.OK, -1, -1, True)
                     End If
                 End Try
                 If readFailed = True Then
                     If mainForm.IsSorted = True Then
                         MessageDialog.ShowMessage(AppSettings.ResourceText32, MessageBoxButtons.OK)
                     Else
-                        mainForm.Archive().ShowMessageCore(StringTable.bwt(-1894260933), AppSettings.ResourceText32, MessageBar.MessageButtons.OK, -1, -1, True)
+                        mainForm.Archive().ShowMessageCore(StringTable.GetString(-1894260933), AppSettings.ResourceText32, MessageBar.MessageButtons.OK, -1, -1, True)
                     End If
                 End If
 
@@ -2042,7 +2042,7 @@ Friend NotInheritable Class ProjectController
             ' A fixed first entry is added before the project names, so index 0 of this list means
             ' no project. RefreshItemView relies on this when it tests SelectedIndex > 0.
             mainForm.DepthLimit().__nf22a58806c9ce71b51ea4464().Items.Clear()
-            mainForm.DepthLimit().__nf22a58806c9ce71b51ea4464().Items.Add(StringTable.bwt(-1894260964))
+            mainForm.DepthLimit().__nf22a58806c9ce71b51ea4464().Items.Add(StringTable.GetString(-1894260964))
             For projectIndex As Integer = 0 To mainForm.Session2.ProjectList.GetCursor - 1
                 mainForm.Session2.ProjectList.SelectRecord(projectIndex)
                 mainForm.DepthLimit().__nf22a58806c9ce71b51ea4464().Items.Add(mainForm.Session2.ProjectList.GetValue(0))
@@ -2074,7 +2074,7 @@ Friend NotInheritable Class ProjectController
             ItemList.ErrorHandler.dvh(False)
             ItemList.FileInfo.dsv(True)
             ItemList.FileInfo.dso(AppSettings.AppDataFolder)
-            ItemList.FileInfo.dsp(StringTable.bwt(-1894260983))
+            ItemList.FileInfo.dsp(StringTable.GetString(-1894260983))
             ' When the item file is missing, rows from an older feeds file are copied into
             ' ItemList, and needsSave makes sure the lists are written back.
             If ItemList.FileInfo.dsz = True Then
@@ -2083,7 +2083,7 @@ Friend NotInheritable Class ProjectController
                 Dim legacyFeeds As New NewsFeedRecord()
                 legacyFeeds.FileInfo.dsv(True)
                 legacyFeeds.FileInfo.dso(AppSettings.AppDataFolder)
-                legacyFeeds.FileInfo.dsp(StringTable.bwt(-1894261662))
+                legacyFeeds.FileInfo.dsp(StringTable.GetString(-1894261662))
                 If legacyFeeds.FileInfo.dsz = True Then
                     legacyFeeds.CompactFile()
                     Dim legacyIndex As Integer
@@ -2099,7 +2099,7 @@ Friend NotInheritable Class ProjectController
             PageList.ErrorHandler.dvh(False)
             PageList.FileInfo.dsv(True)
             PageList.FileInfo.dso(AppSettings.AppDataFolder)
-            PageList.FileInfo.dsp(StringTable.bwt(-1894260872))
+            PageList.FileInfo.dsp(StringTable.GetString(-1894260872))
             If PageList.FileInfo.dsz = True Then
                 PageList.CompactFile()
             End If
@@ -2122,7 +2122,7 @@ Friend NotInheritable Class ProjectController
             BookmarkList.FileInfo.dsv(True)
             BookmarkList.Buffers.dzu(mainForm.GetLoadHost().__n78fcb87ab9d7395acefb2042())
             BookmarkList.FileInfo.dso(AppSettings.AppDataFolder)
-            BookmarkList.FileInfo.dsp(StringTable.bwt(-1894260888))
+            BookmarkList.FileInfo.dsp(StringTable.GetString(-1894260888))
             If BookmarkList.FileInfo.dsz = True Then
                 BookmarkList.CompactFile()
             End If
@@ -2130,7 +2130,7 @@ Friend NotInheritable Class ProjectController
             SessionList.ErrorHandler.dvh(False)
             SessionList.FileInfo.dsv(True)
             SessionList.FileInfo.dso(AppSettings.AppDataFolder)
-            SessionList.FileInfo.dsp(StringTable.bwt(-1894260901))
+            SessionList.FileInfo.dsp(StringTable.GetString(-1894260901))
             If SessionList.FileInfo.dsz = True Then
                 SessionList.CompactFile()
             End If
@@ -2142,7 +2142,7 @@ Friend NotInheritable Class ProjectController
             EntryList.ErrorHandler.dvh(False)
             EntryList.FileInfo.dsv(True)
             EntryList.FileInfo.dso(AppSettings.AppDataFolder)
-            EntryList.FileInfo.dsp(StringTable.bwt(-1894260918))
+            EntryList.FileInfo.dsp(StringTable.GetString(-1894260918))
             If EntryList.FileInfo.dsz = True Then
                 EntryList.CompactFile()
             End If
@@ -2163,7 +2163,7 @@ Friend NotInheritable Class ProjectController
             TopicList.ErrorHandler.dvh(False)
             TopicList.FileInfo.dsv(True)
             TopicList.FileInfo.dso(AppSettings.AppDataFolder)
-            TopicList.FileInfo.dsp(StringTable.bwt(-1894262604))
+            TopicList.FileInfo.dsp(StringTable.GetString(-1894262604))
             If TopicList.FileInfo.dsz = True Then
                 TopicList.CompactFile()
             End If
@@ -2172,7 +2172,7 @@ Friend NotInheritable Class ProjectController
             SubtopicList.ErrorHandler.dvh(False)
             SubtopicList.FileInfo.dsv(True)
             SubtopicList.FileInfo.dso(AppSettings.AppDataFolder)
-            SubtopicList.FileInfo.dsp(StringTable.bwt(-1894262617))
+            SubtopicList.FileInfo.dsp(StringTable.GetString(-1894262617))
             If SubtopicList.FileInfo.dsz = True Then
                 SubtopicList.CompactFile()
             End If
@@ -2181,13 +2181,13 @@ Friend NotInheritable Class ProjectController
             If TopicList.GetCursor = 0 Then
                 TopicList.Counters.dut()
                 TopicList.SetValue(0, mainForm.Session2.NextTopicId(TopicList))
-                TopicList.SetValue(1, StringTable.bwt(-1894262639))
+                TopicList.SetValue(1, StringTable.GetString(-1894262639))
                 needsSave = True
             End If
             If SubtopicList.GetCursor = 0 Then
                 SubtopicList.Counters.dut()
                 SubtopicList.SetValue(0, mainForm.Session2.NextTopicId(SubtopicList))
-                SubtopicList.SetValue(1, StringTable.bwt(-1894262639))
+                SubtopicList.SetValue(1, StringTable.GetString(-1894262639))
                 needsSave = True
             End If
 
@@ -2196,14 +2196,14 @@ Friend NotInheritable Class ProjectController
             ' everything".
             For index = 0 To TopicList.GetCursor - 1
                 TopicList.SelectRecord(index)
-                If TopicList.GetValue(1) = StringTable.bwt(-1894262639) Then
+                If TopicList.GetValue(1) = StringTable.GetString(-1894262639) Then
                     TopicList.SetValue(3, "None")
                 End If
             Next
 
             For index = 0 To SubtopicList.GetCursor - 1
                 SubtopicList.SelectRecord(index)
-                If SubtopicList.GetValue(1) = StringTable.bwt(-1894262639) Then
+                If SubtopicList.GetValue(1) = StringTable.GetString(-1894262639) Then
                     SubtopicList.SetValue(3, "None")
                 End If
             Next
@@ -2218,18 +2218,18 @@ Friend NotInheritable Class ProjectController
                 Dim entryIndex As Integer
                 For entryIndex = 0 To EntryList.GetCursor - 1
                     EntryList.SelectRecord(entryIndex)
-                    If EntryList.GetValue(13) = StringTable.bwt(-1894297346) And EntryList.GetValue(9) = SubtopicList.GetValue(0) Then
+                    If EntryList.GetValue(13) = StringTable.GetString(-1894297346) And EntryList.GetValue(9) = SubtopicList.GetValue(0) Then
                         entryFound = True
                         Exit For
                     End If
                 Next
                 If entryFound = False Then
                     mainForm.Session2.EntryList.Counters.dut()
-                    mainForm.Session2.EntryList.SetValue(2, StringTable.bwt(-1894289804))
+                    mainForm.Session2.EntryList.SetValue(2, StringTable.GetString(-1894289804))
                     mainForm.Session2.EntryList.SetValue(0, mainForm.Session2.NextItemId(mainForm.Session2.EntryList))
                     mainForm.Session2.EntryList.SetValue(9, SubtopicList.GetValue(0))
                     mainForm.Session2.EntryList.SetValue(11, "None")
-                    mainForm.Session2.EntryList.SetValue(13, StringTable.bwt(-1894297346))
+                    mainForm.Session2.EntryList.SetValue(13, StringTable.GetString(-1894297346))
 
                 End If
             Next
@@ -2240,18 +2240,18 @@ Friend NotInheritable Class ProjectController
                 Dim entryIndex As Integer
                 For entryIndex = 0 To EntryList.GetCursor - 1
                     EntryList.SelectRecord(entryIndex)
-                    If EntryList.GetValue(13) = StringTable.bwt(-1894297354) And EntryList.GetValue(9) = SubtopicList.GetValue(0) Then
+                    If EntryList.GetValue(13) = StringTable.GetString(-1894297354) And EntryList.GetValue(9) = SubtopicList.GetValue(0) Then
                         entryFound = True
                         Exit For
                     End If
                 Next
                 If entryFound = False Then
                     mainForm.Session2.EntryList.Counters.dut()
-                    mainForm.Session2.EntryList.SetValue(2, StringTable.bwt(-1894289817))
+                    mainForm.Session2.EntryList.SetValue(2, StringTable.GetString(-1894289817))
                     mainForm.Session2.EntryList.SetValue(0, mainForm.Session2.NextItemId(mainForm.Session2.EntryList))
                     mainForm.Session2.EntryList.SetValue(9, SubtopicList.GetValue(0))
                     mainForm.Session2.EntryList.SetValue(11, "None")
-                    mainForm.Session2.EntryList.SetValue(13, StringTable.bwt(-1894297354))
+                    mainForm.Session2.EntryList.SetValue(13, StringTable.GetString(-1894297354))
                 End If
             Next
             For index = 0 To SubtopicList.GetCursor - 1
@@ -2260,18 +2260,18 @@ Friend NotInheritable Class ProjectController
                 Dim entryIndex As Integer
                 For entryIndex = 0 To EntryList.GetCursor - 1
                     EntryList.SelectRecord(entryIndex)
-                    If EntryList.GetValue(13) = StringTable.bwt(-1894289836) And EntryList.GetValue(9) = SubtopicList.GetValue(0) Then
+                    If EntryList.GetValue(13) = StringTable.GetString(-1894289836) And EntryList.GetValue(9) = SubtopicList.GetValue(0) Then
                         entryFound = True
                         Exit For
                     End If
                 Next
                 If entryFound = False Then
                     mainForm.Session2.EntryList.Counters.dut()
-                    mainForm.Session2.EntryList.SetValue(2, StringTable.bwt(-1894289844))
+                    mainForm.Session2.EntryList.SetValue(2, StringTable.GetString(-1894289844))
                     mainForm.Session2.EntryList.SetValue(0, mainForm.Session2.NextItemId(mainForm.Session2.EntryList))
                     mainForm.Session2.EntryList.SetValue(9, SubtopicList.GetValue(0))
                     mainForm.Session2.EntryList.SetValue(11, "None")
-                    mainForm.Session2.EntryList.SetValue(13, StringTable.bwt(-1894289836))
+                    mainForm.Session2.EntryList.SetValue(13, StringTable.GetString(-1894289836))
                 End If
             Next
             TopicList.Sorter.ehd()
@@ -2332,7 +2332,7 @@ Friend NotInheritable Class ProjectController
 
             ActiveList.FileInfo.dsv(True)
             ActiveList.FileInfo.dso(AppSettings.AppDataFolder)
-            ActiveList.FileInfo.dsp(StringTable.bwt(-1894262654))
+            ActiveList.FileInfo.dsp(StringTable.GetString(-1894262654))
             If ActiveList.FileInfo.dsz = True Then
                 ActiveList.CompactFile()
             End If
@@ -2347,7 +2347,7 @@ Friend NotInheritable Class ProjectController
             BackupList.ErrorHandler.dvh(False)
             BackupList.FileInfo.dsv(True)
             BackupList.FileInfo.dso(AppSettings.AppDataFolder)
-            BackupList.FileInfo.dsp(StringTable.bwt(-1894262548))
+            BackupList.FileInfo.dsp(StringTable.GetString(-1894262548))
             If BackupList.FileInfo.dsz = True Then
                 BackupList.CompactFile()
             End If
@@ -2366,7 +2366,7 @@ Friend NotInheritable Class ProjectController
             LoadAllViews()
             Dim scheduleFile As New ProjectFile()
             scheduleFile.FileInfo.dso(AppSettings.AppDataFolder)
-            scheduleFile.FileInfo.dsp(StringTable.bwt(-1894262567))
+            scheduleFile.FileInfo.dsp(StringTable.GetString(-1894262567))
             If scheduleFile.FileInfo.dsz = True Then
                 Dim scheduleFailed As Boolean = False
                 Try
@@ -2377,14 +2377,14 @@ Friend NotInheritable Class ProjectController
                     If mainForm.IsSorted = True Then
                         MessageDialog.ShowMessage(AppSettings.ResourceText32, MessageBoxButtons.OK)
                     Else
-                        mainForm.Archive().ShowMessageCore(StringTable.bwt(-1894262583), AppSettings.ResourceText32, MessageBar.MessageButtons.OK, -1, -1, True)
+                        mainForm.Archive().ShowMessageCore(StringTable.GetString(-1894262583), AppSettings.ResourceText32, MessageBar.MessageButtons.OK, -1, -1, True)
                     End If
                 End Try
                 If scheduleFailed = True Then
                     If mainForm.IsSorted = True Then
                         MessageDialog.ShowMessage(AppSettings.ResourceText32, MessageBoxButtons.OK)
                     Else
-                        mainForm.Archive().ShowMessageCore(StringTable.bwt(-1894262583), AppSettings.ResourceText32, MessageBar.MessageButtons.OK, -1, -1, True)
+                        mainForm.Archive().ShowMessageCore(StringTable.GetString(-1894262583), AppSettings.ResourceText32, MessageBar.MessageButtons.OK, -1, -1, True)
                     End If
                 End If
                 scheduleFile.CloseFile()
@@ -2428,12 +2428,12 @@ Friend NotInheritable Class ProjectController
             ' If BackupList cannot be sorted, a message is shown, duu(False) is called on it, and
             ' loading goes on.
             If sortFailed = True Then
-                MessageDialog.ShowMessage(StringTable.bwt(-1894262775), MessageBoxButtons.OK)
+                MessageDialog.ShowMessage(StringTable.GetString(-1894262775), MessageBoxButtons.OK)
                 BackupList.Counters.duu(False)
             End If
 
             If mainForm.Session2.ProjectList.GetCursor = 0 Then
-                mainForm.ThreadPool().ckw = StringTable.bwt(-1894262351)
+                mainForm.ThreadPool().ckw = StringTable.GetString(-1894262351)
                 mainForm.ThreadPool().BringToFront()
                 mainForm.ThreadPool().Visible = True
             Else
@@ -2449,43 +2449,43 @@ Friend NotInheritable Class ProjectController
             If mainForm.Session2.FilterList.GetCursor < 4 Then
                 mainForm.Session2.FilterList.Counters.duu(False)
                 mainForm.Session2.FilterList.Counters.dut()
-                mainForm.Session2.FilterList.SetValue(1, StringTable.bwt(-1894262374))
+                mainForm.Session2.FilterList.SetValue(1, StringTable.GetString(-1894262374))
                 mainForm.Session2.FilterList.SetValue(5, "None")
                 mainForm.Session2.FilterList.SetValue(4, "None")
                 Dim extraValue, resultValue As String
                 extraValue = String.Empty
-                resultValue = mainForm.ViewState.bkv(StringTable.bwt(-1894262374), extraValue)
+                resultValue = mainForm.ViewState.bkv(StringTable.GetString(-1894262374), extraValue)
                 mainForm.Session2.FilterList.SetValue(3, resultValue)
                 mainForm.Session2.FilterList.SetValue(2, extraValue)
 
                 mainForm.Session2.FilterList.Counters.dut()
-                mainForm.Session2.FilterList.SetValue(1, StringTable.bwt(-1894262388))
+                mainForm.Session2.FilterList.SetValue(1, StringTable.GetString(-1894262388))
                 mainForm.Session2.FilterList.SetValue(5, "None")
                 mainForm.Session2.FilterList.SetValue(4, "None")
                 extraValue = String.Empty
-                resultValue = mainForm.ViewState.bkv(StringTable.bwt(-1894262388), extraValue)
-                If resultValue = String.Empty Then resultValue = mainForm.ViewState.bkv(StringTable.bwt(-1894305215), extraValue)
-
-                mainForm.Session2.FilterList.SetValue(3, resultValue)
-                mainForm.Session2.FilterList.SetValue(2, extraValue)
-
-                mainForm.Session2.FilterList.Counters.dut()
-                mainForm.Session2.FilterList.SetValue(1, StringTable.bwt(-1894262394))
-                mainForm.Session2.FilterList.SetValue(5, "None")
-                mainForm.Session2.FilterList.SetValue(4, "None")
-                extraValue = String.Empty
-                resultValue = mainForm.ViewState.bkv(StringTable.bwt(-1894262394), extraValue)
-                If resultValue = String.Empty Then resultValue = mainForm.ViewState.bkv(StringTable.bwt(-1894305215), extraValue)
+                resultValue = mainForm.ViewState.bkv(StringTable.GetString(-1894262388), extraValue)
+                If resultValue = String.Empty Then resultValue = mainForm.ViewState.bkv(StringTable.GetString(-1894305215), extraValue)
 
                 mainForm.Session2.FilterList.SetValue(3, resultValue)
                 mainForm.Session2.FilterList.SetValue(2, extraValue)
 
                 mainForm.Session2.FilterList.Counters.dut()
-                mainForm.Session2.FilterList.SetValue(1, StringTable.bwt(-1894305215))
+                mainForm.Session2.FilterList.SetValue(1, StringTable.GetString(-1894262394))
                 mainForm.Session2.FilterList.SetValue(5, "None")
                 mainForm.Session2.FilterList.SetValue(4, "None")
                 extraValue = String.Empty
-                resultValue = mainForm.ViewState.bkv(StringTable.bwt(-1894305215), extraValue)
+                resultValue = mainForm.ViewState.bkv(StringTable.GetString(-1894262394), extraValue)
+                If resultValue = String.Empty Then resultValue = mainForm.ViewState.bkv(StringTable.GetString(-1894305215), extraValue)
+
+                mainForm.Session2.FilterList.SetValue(3, resultValue)
+                mainForm.Session2.FilterList.SetValue(2, extraValue)
+
+                mainForm.Session2.FilterList.Counters.dut()
+                mainForm.Session2.FilterList.SetValue(1, StringTable.GetString(-1894305215))
+                mainForm.Session2.FilterList.SetValue(5, "None")
+                mainForm.Session2.FilterList.SetValue(4, "None")
+                extraValue = String.Empty
+                resultValue = mainForm.ViewState.bkv(StringTable.GetString(-1894305215), extraValue)
                 mainForm.Session2.FilterList.SetValue(3, resultValue)
                 mainForm.Session2.FilterList.SetValue(2, extraValue)
 
@@ -2537,8 +2537,8 @@ Friend NotInheritable Class ProjectController
 
             MatchList.Schema.egd(1, Table.FieldType.DateTime)
             RefreshItemView(True)
-            mainForm.Grabber().__nb4e367da33c3968be04c7043().Columns.Item(0).Text = StringTable.bwt(-1894268440)
-            mainForm.Navigator().__nb4e367da33c3968be04c7043().Columns.Item(0).Text = StringTable.bwt(-1894268440)
+            mainForm.Grabber().__nb4e367da33c3968be04c7043().Columns.Item(0).Text = StringTable.GetString(-1894268440)
+            mainForm.Navigator().__nb4e367da33c3968be04c7043().Columns.Item(0).Text = StringTable.GetString(-1894268440)
 
             If RecentList.GetCursor > 0 Then
 
@@ -2644,7 +2644,7 @@ Friend NotInheritable Class ProjectController
             Dim archiveIndex As Integer
             Dim archiveScan As Integer
             Dim keepArchiveRow As Boolean
-            mainForm.Archive().ShowMessageNonBlocking(StringTable.bwt(-1894262277), StringTable.bwt(-1894262312) & AppSettings.ConfigFileName & StringTable.bwt(-1894262333), MessageBar.MessageButtons.OK, -1, -1)
+            mainForm.Archive().ShowMessageNonBlocking(StringTable.GetString(-1894262277), StringTable.GetString(-1894262312) & AppSettings.ConfigFileName & StringTable.GetString(-1894262333), MessageBar.MessageButtons.OK, -1, -1)
             mainForm.__nefa94f63486d4ed30b03bb43().Enabled = False
             mainForm.CertificateList().Enabled = False
             mainForm.RedirectBox().Enabled = False
@@ -2842,7 +2842,7 @@ Friend NotInheritable Class ProjectController
                 Dim isRecent As Boolean
                 Dim lastChecked As DateTime
                 isRecent = False
-                lastChecked = CDate(StringTable.bwt(-1894262520))
+                lastChecked = CDate(StringTable.GetString(-1894262520))
 
                 If items.Cursors.eau(source.GetValue(0)) = True Then
                     If items.GetValue(6) <> String.Empty Then lastChecked = CDate(items.GetValue(6))
@@ -3186,7 +3186,7 @@ Friend NotInheritable Class ProjectController
             mainForm.FindState.beq.ErrorHandler.dvh(False)
             mainForm.FindState.beq.FileInfo.dsv(True)
             mainForm.FindState.beq.FileInfo.dso(AppSettings.AppDataFolder)
-            mainForm.FindState.beq.FileInfo.dsp(StringTable.bwt(-1894261145))
+            mainForm.FindState.beq.FileInfo.dsp(StringTable.GetString(-1894261145))
             mainForm.FindState.beq.FileInfo.dsx(True)
             mainForm.FindState.beq.Repair()
         Catch ex As Exception
@@ -3236,7 +3236,7 @@ Friend NotInheritable Class ProjectController
                 mainForm.Session2.ProjectList.ErrorHandler.dvh(False)
                 mainForm.Session2.ProjectList.FileInfo.dsv(True)
                 mainForm.Session2.ProjectList.FileInfo.dso(AppSettings.AppDataFolder)
-                mainForm.Session2.ProjectList.FileInfo.dsp(StringTable.bwt(-1894261172))
+                mainForm.Session2.ProjectList.FileInfo.dsp(StringTable.GetString(-1894261172))
                 mainForm.Session2.ProjectList.Repair()
             Catch ex As Exception
 
@@ -3283,7 +3283,7 @@ Friend NotInheritable Class ProjectController
         Catch ex As Exception
             ' Only exceptions outside the inner Try blocks reach this point. The message shown has
             ' the exception text appended.
-            mainForm.Archive().ShowMessageCore(StringTable.bwt(-1894262427), StringTable.bwt(-1894262448) & ex.Message, MessageBar.MessageButtons.OK, -1, -1, True)
+            mainForm.Archive().ShowMessageCore(StringTable.GetString(-1894262427), StringTable.GetString(-1894262448) & ex.Message, MessageBar.MessageButtons.OK, -1, -1, True)
 
 
         Finally
@@ -3303,12 +3303,12 @@ Friend NotInheritable Class ProjectController
 
             scheduleFile.Schema.egd(True)
             scheduleFile.FileInfo.dso(AppSettings.AppDataFolder)
-            scheduleFile.FileInfo.dsp(StringTable.bwt(-1894262567))
+            scheduleFile.FileInfo.dsp(StringTable.GetString(-1894262567))
             scheduleFile.AttachAndRefresh(mainForm.Session2.ScheduleEntries)
             scheduleFile.DetachParent()
 
         Catch ex As Exception
-            mainForm.Archive().ShowMessageCore(StringTable.bwt(-1894262427), StringTable.bwt(-1894262122) & ex.Message, MessageBar.MessageButtons.OK, -1, -1, True)
+            mainForm.Archive().ShowMessageCore(StringTable.GetString(-1894262427), StringTable.GetString(-1894262122) & ex.Message, MessageBar.MessageButtons.OK, -1, -1, True)
 
         Finally
             System.Threading.Thread.VolatileWrite(mainForm.DisplayMode, 0)
@@ -3529,7 +3529,7 @@ Friend NotInheritable Class ProjectController
                         Try
 
                             Select Case driveName
-                                Case StringTable.bwt(-1894262060)
+                                Case StringTable.GetString(-1894262060)
                                     DriveList.Counters.dut()
                                     DriveList.SetValue(1, String.Empty)
                                     DriveList.SetValue(0, driveName)
@@ -3550,7 +3550,7 @@ Friend NotInheritable Class ProjectController
 
             Else
 
-                mainForm.Archive().ShowMessageCore(StringTable.bwt(-1894262066), AppSettings.ResourceText31, MessageBar.MessageButtons.OK, -1, -1, True)
+                mainForm.Archive().ShowMessageCore(StringTable.GetString(-1894262066), AppSettings.ResourceText31, MessageBar.MessageButtons.OK, -1, -1, True)
 
             End If
 
@@ -3701,7 +3701,7 @@ Friend NotInheritable Class ProjectController
                 TopicList.Records = keptTopics.Records
                 TopicList.Counters.dux()
                 If mainForm.IsBusy = False Then
-                    mainForm.Session2.SaveProjectFile(False, StringTable.bwt(-1894316815))
+                    mainForm.Session2.SaveProjectFile(False, StringTable.GetString(-1894316815))
                     mainForm.Session2.SaveBookmarks()
                 End If
             End If
@@ -3868,13 +3868,13 @@ Friend NotInheritable Class ProjectController
         Try
             Dim projectChoice As Object = mainForm.DepthLimit().__nf22a58806c9ce71b51ea4464()
             projectChoice.Items.Clear()
-            projectChoice.Items.Add(StringTable.bwt(-1894260964))
+            projectChoice.Items.Add(StringTable.GetString(-1894260964))
             For projectIndex As Integer = 0 To ProjectList.GetCursor - 1
                 ProjectList.SelectRecord(projectIndex)
                 projectChoice.Items.Add(ProjectList.GetValue(0))
             Next
             If ProjectList.GetCursor = 0 Then
-                mainForm.ThreadPool().ckw = StringTable.bwt(-1894262351)
+                mainForm.ThreadPool().ckw = StringTable.GetString(-1894262351)
                 mainForm.ThreadPool().BringToFront()
                 mainForm.ThreadPool().Visible = True
             Else
@@ -3959,7 +3959,7 @@ Friend NotInheritable Class ProjectController
     ' Before the alert worker checks a due topic, the topic's LastChecked column is stamped, so a
     ' page that shows no update is not checked again before its interval has passed.
     Friend Sub BeginCheck()
-        Topics.SetAltField(FeedEntry.eField.LastChecked, Now.ToString(StringTable.bwt(-1894268084)))
+        Topics.SetAltField(FeedEntry.eField.LastChecked, Now.ToString(StringTable.GetString(-1894268084)))
     End Sub
 
 #End Region

@@ -44,20 +44,20 @@ Partial Class SaveOptionsPanel
         Me.PathLabel.BackColor = System.Drawing.Color.FromArgb(86, 97, 116)
         Me.PathLabel.ForeColor = System.Drawing.Color.WhiteSmoke
         Me.PathLabel.Location = New System.Drawing.Point(21, 65)
-        Me.PathLabel.Name = StringTable.bwt(-1894308414)
+        Me.PathLabel.Name = StringTable.GetString(-1894308414)
         Me.PathLabel.Size = New System.Drawing.Size(387, 50)
         Me.PathLabel.TabIndex = 72
         '
         'FileSaveLabel
         '
         Me.FileSaveLabel.BackColor = System.Drawing.Color.FromArgb(81, 92, 111)
-        Me.FileSaveLabel.Font = New System.Drawing.Font(StringTable.bwt(-1894314774), 9.0!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
+        Me.FileSaveLabel.Font = New System.Drawing.Font(StringTable.GetString(-1894314774), 9.0!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
         Me.FileSaveLabel.ForeColor = System.Drawing.Color.FromArgb(237, 240, 247)
         Me.FileSaveLabel.Location = New System.Drawing.Point(21, 38)
-        Me.FileSaveLabel.Name = StringTable.bwt(-1894308557)
+        Me.FileSaveLabel.Name = StringTable.GetString(-1894308557)
         Me.FileSaveLabel.Size = New System.Drawing.Size(120, 17)
         Me.FileSaveLabel.TabIndex = 77
-        Me.FileSaveLabel.Text = StringTable.bwt(-1894308579)
+        Me.FileSaveLabel.Text = StringTable.GetString(-1894308579)
         '
         'UseSuffixCheck
         '
@@ -65,10 +65,10 @@ Partial Class SaveOptionsPanel
         Me.UseSuffixCheck.BackColor = System.Drawing.Color.FromArgb(101, 112, 131)
         Me.UseSuffixCheck.ForeColor = System.Drawing.Color.WhiteSmoke
         Me.UseSuffixCheck.Location = New System.Drawing.Point(323, 126)
-        Me.UseSuffixCheck.Name = StringTable.bwt(-1894308601)
+        Me.UseSuffixCheck.Name = StringTable.GetString(-1894308601)
         Me.UseSuffixCheck.Size = New System.Drawing.Size(148, 17)
         Me.UseSuffixCheck.TabIndex = 4
-        Me.UseSuffixCheck.Text = StringTable.bwt(-1894308493)
+        Me.UseSuffixCheck.Text = StringTable.GetString(-1894308493)
         Me.UseSuffixCheck.UseVisualStyleBackColor = False
         '
         'AlwaysAskCheck
@@ -77,35 +77,35 @@ Partial Class SaveOptionsPanel
         Me.AlwaysAskCheck.BackColor = System.Drawing.Color.FromArgb(101, 112, 131)
         Me.AlwaysAskCheck.ForeColor = System.Drawing.Color.WhiteSmoke
         Me.AlwaysAskCheck.Location = New System.Drawing.Point(24, 126)
-        Me.AlwaysAskCheck.Name = StringTable.bwt(-1894308525)
+        Me.AlwaysAskCheck.Name = StringTable.GetString(-1894308525)
         Me.AlwaysAskCheck.Size = New System.Drawing.Size(130, 17)
         Me.AlwaysAskCheck.TabIndex = 2
-        Me.AlwaysAskCheck.Text = StringTable.bwt(-1894308161)
+        Me.AlwaysAskCheck.Text = StringTable.GetString(-1894308161)
         Me.AlwaysAskCheck.UseVisualStyleBackColor = False
         '
         'NumFilesLabel
         '
         Me.NumFilesLabel.BackColor = System.Drawing.Color.FromArgb(106, 117, 136)
-        Me.NumFilesLabel.Font = New System.Drawing.Font(StringTable.bwt(-1894314774), 10.0!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
+        Me.NumFilesLabel.Font = New System.Drawing.Font(StringTable.GetString(-1894314774), 10.0!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
         Me.NumFilesLabel.ForeColor = System.Drawing.Color.FromArgb(237, 240, 247)
         Me.NumFilesLabel.Location = New System.Drawing.Point(124, 163)
-        Me.NumFilesLabel.Name = StringTable.bwt(-1894308189)
+        Me.NumFilesLabel.Name = StringTable.GetString(-1894308189)
         Me.NumFilesLabel.Size = New System.Drawing.Size(235, 16)
         Me.NumFilesLabel.TabIndex = 89
-        Me.NumFilesLabel.Text = StringTable.bwt(-1894308212)
+        Me.NumFilesLabel.Text = StringTable.GetString(-1894308212)
         Me.NumFilesLabel.TextAlign = System.Drawing.ContentAlignment.TopCenter
         '
         'PreviousFolderCheck
         '
         Me.PreviousFolderCheck.BackColor = System.Drawing.Color.FromArgb(81, 92, 111)
-        Me.PreviousFolderCheck.Font = New System.Drawing.Font(StringTable.bwt(-1894314774), 9.0!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
+        Me.PreviousFolderCheck.Font = New System.Drawing.Font(StringTable.GetString(-1894314774), 9.0!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
         Me.PreviousFolderCheck.ForeColor = System.Drawing.Color.FromArgb(237, 240, 247)
         Me.PreviousFolderCheck.Location = New System.Drawing.Point(335, 38)
-        Me.PreviousFolderCheck.Name = StringTable.bwt(-1894308106)
+        Me.PreviousFolderCheck.Name = StringTable.GetString(-1894308106)
         Me.PreviousFolderCheck.RightToLeft = System.Windows.Forms.RightToLeft.Yes
         Me.PreviousFolderCheck.Size = New System.Drawing.Size(136, 24)
         Me.PreviousFolderCheck.TabIndex = 0
-        Me.PreviousFolderCheck.Text = StringTable.bwt(-1894308135)
+        Me.PreviousFolderCheck.Text = StringTable.GetString(-1894308135)
         Me.PreviousFolderCheck.UseVisualStyleBackColor = False
         '
         'SkipDuplicatesCheck
@@ -114,10 +114,10 @@ Partial Class SaveOptionsPanel
         Me.SkipDuplicatesCheck.BackColor = System.Drawing.Color.FromArgb(101, 112, 131)
         Me.SkipDuplicatesCheck.ForeColor = System.Drawing.Color.WhiteSmoke
         Me.SkipDuplicatesCheck.Location = New System.Drawing.Point(178, 126)
-        Me.SkipDuplicatesCheck.Name = StringTable.bwt(-1894308157)
+        Me.SkipDuplicatesCheck.Name = StringTable.GetString(-1894308157)
         Me.SkipDuplicatesCheck.Size = New System.Drawing.Size(130, 17)
         Me.SkipDuplicatesCheck.TabIndex = 3
-        Me.SkipDuplicatesCheck.Text = StringTable.bwt(-1894308310)
+        Me.SkipDuplicatesCheck.Text = StringTable.GetString(-1894308310)
         Me.SkipDuplicatesCheck.UseVisualStyleBackColor = False
         '
         'BottomSeparator
@@ -125,7 +125,7 @@ Partial Class SaveOptionsPanel
         Me.BottomSeparator.lk(System.Drawing.SystemColors.ControlLight)
         Me.BottomSeparator.ll(System.Drawing.SystemColors.ControlDark)
         Me.BottomSeparator.Location = New System.Drawing.Point(13, 183)
-        Me.BottomSeparator.Name = StringTable.bwt(-1894308344)
+        Me.BottomSeparator.Name = StringTable.GetString(-1894308344)
         Me.BottomSeparator.Size = New System.Drawing.Size(476, 2)
         Me.BottomSeparator.TabIndex = 80
         '
@@ -134,7 +134,7 @@ Partial Class SaveOptionsPanel
         Me.RightSeparator.lk(System.Drawing.SystemColors.ControlLight)
         Me.RightSeparator.ll(System.Drawing.SystemColors.ControlDark)
         Me.RightSeparator.Location = New System.Drawing.Point(487, 29)
-        Me.RightSeparator.Name = StringTable.bwt(-1894308240)
+        Me.RightSeparator.Name = StringTable.GetString(-1894308240)
         Me.RightSeparator.lk(DividerLine.SeparatorStyle.Vertical)
         Me.RightSeparator.Size = New System.Drawing.Size(2, 156)
         Me.RightSeparator.TabIndex = 76
@@ -144,7 +144,7 @@ Partial Class SaveOptionsPanel
         Me.MiddleSeparator.lk(System.Drawing.SystemColors.ControlLight)
         Me.MiddleSeparator.ll(System.Drawing.SystemColors.ControlDark)
         Me.MiddleSeparator.Location = New System.Drawing.Point(13, 118)
-        Me.MiddleSeparator.Name = StringTable.bwt(-1894308780)
+        Me.MiddleSeparator.Name = StringTable.GetString(-1894308780)
         Me.MiddleSeparator.Size = New System.Drawing.Size(476, 2)
         Me.MiddleSeparator.TabIndex = 75
         '
@@ -153,7 +153,7 @@ Partial Class SaveOptionsPanel
         Me.LeftSeparator.lk(System.Drawing.SystemColors.ControlDarkDark)
         Me.LeftSeparator.ll(System.Drawing.SystemColors.ControlDark)
         Me.LeftSeparator.Location = New System.Drawing.Point(13, 29)
-        Me.LeftSeparator.Name = StringTable.bwt(-1894308263)
+        Me.LeftSeparator.Name = StringTable.GetString(-1894308263)
         Me.LeftSeparator.lk(DividerLine.SeparatorStyle.Vertical)
         Me.LeftSeparator.Size = New System.Drawing.Size(2, 156)
         Me.LeftSeparator.TabIndex = 74
@@ -163,7 +163,7 @@ Partial Class SaveOptionsPanel
         Me.TopSeparator.lk(System.Drawing.SystemColors.ControlDarkDark)
         Me.TopSeparator.ll(System.Drawing.SystemColors.ControlDark)
         Me.TopSeparator.Location = New System.Drawing.Point(13, 29)
-        Me.TopSeparator.Name = StringTable.bwt(-1894308763)
+        Me.TopSeparator.Name = StringTable.GetString(-1894308763)
         Me.TopSeparator.Size = New System.Drawing.Size(476, 2)
         Me.TopSeparator.TabIndex = 73
         '
@@ -172,7 +172,7 @@ Partial Class SaveOptionsPanel
         Me.DropShadow.BackColor = System.Drawing.SystemColors.ControlDark
         Me.DropShadow.Dock = System.Windows.Forms.DockStyle.Fill
         Me.DropShadow.Location = New System.Drawing.Point(0, 0)
-        Me.DropShadow.Name = StringTable.bwt(-1894308476)
+        Me.DropShadow.Name = StringTable.GetString(-1894308476)
         Me.DropShadow.Size = New System.Drawing.Size(501, 226)
         Me.DropShadow.TabIndex = 6
         '
@@ -181,7 +181,7 @@ Partial Class SaveOptionsPanel
         Me.SaveButton.BackColor = System.Drawing.Color.FromArgb(113, 125, 143)
         Me.SaveButton.vd(ImageResources.GetBitmapResource48())
         Me.SaveButton.Location = New System.Drawing.Point(115, 190)
-        Me.SaveButton.Name = StringTable.bwt(-1894317701)
+        Me.SaveButton.Name = StringTable.GetString(-1894317701)
         Me.SaveButton.Size = New System.Drawing.Size(80, 31)
         Me.SaveButton.TabIndex = 6
         '
@@ -190,7 +190,7 @@ Partial Class SaveOptionsPanel
         Me.CancelButton.BackColor = System.Drawing.Color.FromArgb(113, 125, 143)
         Me.CancelButton.vd(ImageResources.GetBitmapResource46())
         Me.CancelButton.Location = New System.Drawing.Point(278, 190)
-        Me.CancelButton.Name = StringTable.bwt(-1894317810)
+        Me.CancelButton.Name = StringTable.GetString(-1894317810)
         Me.CancelButton.Size = New System.Drawing.Size(80, 31)
         Me.CancelButton.TabIndex = 7
         '
@@ -198,7 +198,7 @@ Partial Class SaveOptionsPanel
         '
         Me.PathButton.Image = ImageResources.GetBitmapResource120()
         Me.PathButton.Location = New System.Drawing.Point(448, 76)
-        Me.PathButton.Name = StringTable.bwt(-1894308282)
+        Me.PathButton.Name = StringTable.GetString(-1894308282)
         Me.PathButton.Size = New System.Drawing.Size(33, 32)
         Me.PathButton.TabIndex = 1
         Me.PathButton.UseVisualStyleBackColor = True
@@ -224,7 +224,7 @@ Partial Class SaveOptionsPanel
         Me.Controls.Add(Me.PathLabel)
         Me.Controls.Add(Me.PathButton)
         Me.Controls.Add(Me.DropShadow)
-        Me.Name = StringTable.bwt(-1894307913)
+        Me.Name = StringTable.GetString(-1894307913)
         Me.Size = New System.Drawing.Size(501, 226)
         Me.ResumeLayout(False)
         Me.PerformLayout()

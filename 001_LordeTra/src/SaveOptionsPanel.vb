@@ -167,7 +167,7 @@ Friend NotInheritable Class SaveOptionsPanel
         Try
 
             _mainForm.Cursor = Cursors.WaitCursor
-            _mainForm.FolderPicker.Description = StringTable.bwt(-1894307952)
+            _mainForm.FolderPicker.Description = StringTable.GetString(-1894307952)
 
             _mainForm.FolderPicker.ShowNewFolderButton = True
             _mainForm.FolderPicker.SelectedPath = _mainForm.SaveOptionsPanel1.PathLabel.Text

@@ -29,7 +29,7 @@ Public NotInheritable Class SortKeyBuilder
         Try
             Success = True
             ' When egd returns False nothing is cleared and the method returns False.
-            If Not Owner.Schema.egd(StringTable.bwt(-1894266139), False) Then Success = False : GoTo EndProcessingNow
+            If Not Owner.Schema.egd(StringTable.GetString(-1894266139), False) Then Success = False : GoTo EndProcessingNow
 
             WideMode = 0
             If Me.ColumnIndexes IsNot Nothing Then
@@ -63,7 +63,7 @@ Public NotInheritable Class SortKeyBuilder
             ' discards SortKeys and GroupKeys.
             IsBuilt = False : AppendRowNumbers = False : IsReset = True
         Catch ex As Exception
-            ErrorLogger.cvj(ex, String.Empty)
+            ErrorLogger.LogError(ex, String.Empty)
             Success = False
         End Try
 EndProcessingNow:
@@ -288,7 +288,7 @@ EndProcessingNow:
         Try
             Return IsActive
         Catch ex As Exception
-            ErrorLogger.cvj(ex, String.Empty)
+            ErrorLogger.LogError(ex, String.Empty)
         End Try
     End Function
 
@@ -296,7 +296,7 @@ EndProcessingNow:
         Try
             IsActive = NewValue
         Catch ex As Exception
-            ErrorLogger.cvj(ex, String.Empty)
+            ErrorLogger.LogError(ex, String.Empty)
         End Try
     End Sub
 #End Region
@@ -321,7 +321,7 @@ EndProcessingNow:
 
         Try
             Success = True
-            If Not Owner.Schema.egd(StringTable.bwt(-1894266168), False) Then Success = False : GoTo EndProcessingNow
+            If Not Owner.Schema.egd(StringTable.GetString(-1894266168), False) Then Success = False : GoTo EndProcessingNow
 
             totalWidth = 0
             For KeyColOn As Integer = 0 To ColumnWidths.Count - 1
@@ -332,12 +332,12 @@ EndProcessingNow:
             ' A failed build always surfaces as an exception. For one message text the process is
             ' ended after a message box.
             If Not BuildSortedRows() Then
-                Throw New InvalidOperationException(StringTable.bwt(-1894266319))
+                Throw New InvalidOperationException(StringTable.GetString(-1894266319))
             End If
             IsReset = False
         Catch ex As Exception
-            If ex.Message.Contains(StringTable.bwt(-1894266334)) Then
-                MsgBox(StringTable.bwt(-1894266351), MsgBoxStyle.OkOnly)
+            If ex.Message.Contains(StringTable.GetString(-1894266334)) Then
+                MsgBox(StringTable.GetString(-1894266351), MsgBoxStyle.OkOnly)
                 Process.GetCurrentProcess.Kill()
             End If
             Owner.ErrorHandler.dvh(ex)
@@ -354,14 +354,14 @@ EndProcessingNow:
         Dim Success As Boolean = True
 
         Try
-            If Not Owner.Schema.egd(StringTable.bwt(-1894265934), False) Then Success = False : GoTo EndProcessingNow
+            If Not Owner.Schema.egd(StringTable.GetString(-1894265934), False) Then Success = False : GoTo EndProcessingNow
             If NextWidth = 0 Then NextWidth = 20
             ' Reset must run first. A completed build clears IsReset, so adding columns again
             ' needs another Reset.
-            If IsReset = False Then Throw New InvalidOperationException(StringTable.bwt(-1894265960))
+            If IsReset = False Then Throw New InvalidOperationException(StringTable.GetString(-1894265960))
             ' Only the upper bound is checked against the schema column count.
             If Position > Owner.Schema.efv.dvj.Count - 1 Then
-                Throw New InvalidOperationException(StringTable.bwt(-1894266058) & Position.ToString & Defaults.DefaultText)
+                Throw New InvalidOperationException(StringTable.GetString(-1894266058) & Position.ToString & Defaults.DefaultText)
             End If
 
             ' cgk, when not -1, overrides the stored type. The width choice below still uses the
@@ -384,7 +384,7 @@ EndProcessingNow:
             NextWidth = 0
 
         Catch ex As Exception
-            ErrorLogger.cvj(ex, String.Empty)
+            ErrorLogger.LogError(ex, String.Empty)
             Success = False
         End Try
 EndProcessingNow:
@@ -401,7 +401,7 @@ EndProcessingNow:
             If Width = 0 Then Me.NextWidth = 20 Else NextWidth = Width
             If Not RegisterColumn(Position) Then Success = False
         Catch ex As Exception
-            ErrorLogger.cvj(ex, String.Empty)
+            ErrorLogger.LogError(ex, String.Empty)
             Success = False
         End Try
         Return Success
@@ -436,7 +436,7 @@ EndProcessingNow:
         countText = recordCount - iter.ToString
         SortMatch = String.Empty
         For i As Integer = 0 To countText.Length - 1
-            SortMatch &= StringTable.bwt(-1894297362)
+            SortMatch &= StringTable.GetString(-1894297362)
         Next i
         Success = True
         Try
@@ -486,7 +486,7 @@ EndProcessingNow:
             For oOnPosition = 0 To ColumnWidths.Count - 1
                 If CInt(ColumnWidths(oOnPosition)) > columnWidth Then columnWidth = CInt(ColumnWidths(oOnPosition))
             Next oOnPosition
-            padding = StrDup(columnWidth, StringTable.bwt(-1894310039))
+            padding = StrDup(columnWidth, StringTable.GetString(-1894310039))
             GroupKeys = Nothing
             If Owner.Buffers Is Nothing = False Then
                 If Owner.Buffers.dzv() Is Nothing = False Then
@@ -513,38 +513,38 @@ EndProcessingNow:
                             Select Case Me.ColumnTypes(CtlOrder)
                                 Case Table.FieldType.Currency, Table.FieldType.Decimal_, Table.FieldType.Double_, Table.FieldType.Single_
                                     If Double.TryParse(cellText, parsedNumber) Then
-                                        cellText = parsedNumber.ToString(StringTable.bwt(-1894288591))
+                                        cellText = parsedNumber.ToString(StringTable.GetString(-1894288591))
                                     Else
-                                        cellText = StringTable.bwt(-1894297362)
+                                        cellText = StringTable.GetString(-1894297362)
                                     End If
                                 Case Table.FieldType.Numeric
                                     ' An empty value becomes the format string itself. CLng throws
                                     ' on non-numeric text, which goes to the inner Catch.
                                     If cellText = String.Empty = False Then
-                                        cellText = CLng(cellText).ToString(StringTable.bwt(-1894288622))
+                                        cellText = CLng(cellText).ToString(StringTable.GetString(-1894288622))
                                     Else
-                                        cellText = StringTable.bwt(-1894288622)
+                                        cellText = StringTable.GetString(-1894288622)
                                     End If
                                 Case Table.FieldType.SmallInt
                                     If cellText = String.Empty = False Then
                                         iter = CInt(cellText)
-                                        cellText = iter.ToString(StringTable.bwt(-1894288521))
+                                        cellText = iter.ToString(StringTable.GetString(-1894288521))
                                     Else
-                                        cellText = StringTable.bwt(-1894288521)
+                                        cellText = StringTable.GetString(-1894288521)
                                     End If
                                 Case Table.FieldType.Tiny
                                     If cellText = String.Empty = False Then
                                         iter = CInt(cellText)
-                                        cellText = iter.ToString(StringTable.bwt(-1894287452))
+                                        cellText = iter.ToString(StringTable.GetString(-1894287452))
                                     Else
-                                        cellText = StringTable.bwt(-1894287452)
+                                        cellText = StringTable.GetString(-1894287452)
                                     End If
                                 Case Table.FieldType.DateTime, Table.FieldType.DateOnly, Table.FieldType.TimeOnly
                                     ' Unparsable dates become empty and are then padded to full
                                     ' width.
                                     If Date.TryParse(cellText, parsedDate) Then
                                         cellText = Format(CDate(cellText),  _
-                                            StringTable.bwt(-1894288538))
+                                            StringTable.GetString(-1894288538))
                                     Else
                                         cellText = String.Empty
                                     End If
@@ -626,12 +626,12 @@ EndProcessingNow:
                             iter = SortRowE.Count - 1
                             Me.SortKeys.Item(onPosition) =  _
                                 Me.SortKeys.Item(onPosition).ToString.Substring(0, Producer) &  _
-                                (iter.ToString(StringTable.bwt(-1894282067)))
+                                (iter.ToString(StringTable.GetString(-1894282067)))
                         End If
                     Else
                         ' A key whose suffix gives no record position fails the build before
                         ' Records is replaced, so no record is lost.
-                        Throw New InvalidOperationException(StringTable.bwt(-1894282077))
+                        Throw New InvalidOperationException(StringTable.GetString(-1894282077))
                     End If
                 Next onPosition
 
@@ -684,7 +684,7 @@ EndProcessingNow:
                                 End If
                                 Me.GroupKeys.Add(groupKey)
 
-                                groupKey &= (rowPosition.ToString(StringTable.bwt(-1894282067)))
+                                groupKey &= (rowPosition.ToString(StringTable.GetString(-1894282067)))
                                 Me.SortKeys.Add(groupKey)
 
                             Next rowPosition
@@ -712,7 +712,7 @@ EndProcessingNow:
                             duplicateCount = 0
                         End If
                         GroupKeys.Item(cntr) =  _
-                            GroupKeys.Item(cntr).ToString & duplicateCount.ToString((StringTable.bwt(-1894282067)))
+                            GroupKeys.Item(cntr).ToString & duplicateCount.ToString((StringTable.GetString(-1894282067)))
                     Next cntr
                 End If
                 ' A forced collection runs only for more than 10000 rows.
@@ -737,7 +737,7 @@ EndProcessingNow:
                     Throw New InvalidOperationException(ex.Message)
                 End If
                 Success = False
-                ErrorLogger.cvj(ex, String.Empty)
+                ErrorLogger.LogError(ex, String.Empty)
                 GoTo EndProcessingNow
             End Try
 
@@ -761,13 +761,13 @@ EndProcessingNow:
 
         Try
             Success = True
-            If Not Owner.Schema.egd(StringTable.bwt(-1894265998), False) Then Success = False : GoTo EndProcessingNow
+            If Not Owner.Schema.egd(StringTable.GetString(-1894265998), False) Then Success = False : GoTo EndProcessingNow
 
             ' IsBuilt is cleared only by Reset, so export must come before the build.
-            If IsBuilt = True Then Throw New InvalidOperationException(StringTable.bwt(-1894266026))
+            If IsBuilt = True Then Throw New InvalidOperationException(StringTable.GetString(-1894266026))
             AppendRowNumbers = True
             If Owner.Cursors.ear Is Nothing And Owner.Sorter.ColumnIndexes Is Nothing Then
-                Throw New InvalidOperationException(StringTable.bwt(-1894267754))
+                Throw New InvalidOperationException(StringTable.GetString(-1894267754))
             End If
             ' Earlier cursor lists are replaced with copies of the sorter's column indexes and
             ' types, in the same order.
@@ -779,7 +779,7 @@ EndProcessingNow:
                 Owner.Cursors.eas.Add(columnType)
             Next columnPosition
         Catch ex As Exception
-            ErrorLogger.cvj(ex, String.Empty)
+            ErrorLogger.LogError(ex, String.Empty)
             Success = False
         End Try
 EndProcessingNow:

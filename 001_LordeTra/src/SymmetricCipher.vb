@@ -34,7 +34,7 @@ Public NotInheritable Class SymmetricCipher
         SetKey(CreateRandomKey())
 
         If pGenAndSetKeyIV Then
-            SetIv(New CryptoBytes(StringTable.bwt(-1894358882)))
+            SetIv(New CryptoBytes(StringTable.GetString(-1894358882)))
         Else
             ' Generate an IV
             SetIv(CreateRandomIv())
@@ -117,14 +117,14 @@ Public NotInheritable Class SymmetricCipher
             If pUseRandomKey Then
                 _key = CreateRandomKey()
             Else
-                Throw New CryptographicException(StringTable.bwt(-1894358898))
+                Throw New CryptographicException(StringTable.GetString(-1894358898))
             End If
         End If
         If _iv.bvp() Then
             If pUseRandomKey Then
                 _iv = CreateRandomIv()
             Else
-                Throw New CryptographicException(StringTable.bwt(-1894358826))
+                Throw New CryptographicException(StringTable.GetString(-1894358826))
             End If
         End If
         _algorithm.Key = _key.bvw()
@@ -350,7 +350,7 @@ Public NotInheritable Class SymmetricCipher
             End While
             ReDim Preserve lDataOut(lTotal - 1)
         Catch ex As CryptographicException
-            Throw New CryptographicException(StringTable.bwt(-1894359032), ex)
+            Throw New CryptographicException(StringTable.GetString(-1894359032), ex)
         Finally
             lCryptStream.Close()
         End Try

@@ -48,7 +48,7 @@ Public NotInheritable Class TextFormatHelper
 			value = Nothing
 
 		Catch loEx As Exception
-			ErrorLogger.cvj(loEx, String.Empty)
+			ErrorLogger.LogError(loEx, String.Empty)
 
 		End Try
 
@@ -71,30 +71,30 @@ Public NotInheritable Class TextFormatHelper
 					And Not Asc(currentChar) = 222 _
 					Then
 
-					Mid(value, i, 1) = StringTable.bwt(-1894293728)
+					Mid(value, i, 1) = StringTable.GetString(-1894293728)
 				End If
 			Next i
 
-			If value.Contains(StringTable.bwt(-1894271468)) Then
+			If value.Contains(StringTable.GetString(-1894271468)) Then
 
 				original = value
 				value = String.Empty
 
 				For i As Integer = 0 To original.Length - 1
-					If original.Substring(i, 1) <> StringTable.bwt(-1894271468) Then
+					If original.Substring(i, 1) <> StringTable.GetString(-1894271468) Then
 
 						value += original.Substring(i, 1)
 					Else
-						value += StringTable.bwt(-1894289256)
+						value += StringTable.GetString(-1894289256)
 					End If
 				Next
 			End If
 
 
-			theValue = StringTable.bwt(-1894271468) & value & StringTable.bwt(-1894271468)
+			theValue = StringTable.GetString(-1894271468) & value & StringTable.GetString(-1894271468)
 
 		Catch loEx As Exception
-			ErrorLogger.cvj(loEx, String.Empty)
+			ErrorLogger.LogError(loEx, String.Empty)
 
 		End Try
 
@@ -110,13 +110,13 @@ Public NotInheritable Class TextFormatHelper
 
 		Try
 			If valueToTrim.Length > 0 Then
-				If (valueToTrim.Substring(0, 1) = StringTable.bwt(-1894271468) _
-					Or valueToTrim.Substring(0, 1) = StringTable.bwt(-1894308724)) Then
+				If (valueToTrim.Substring(0, 1) = StringTable.GetString(-1894271468) _
+					Or valueToTrim.Substring(0, 1) = StringTable.GetString(-1894308724)) Then
 
 					valueToTrim = valueToTrim.Substring(1, valueToTrim.Length - 1)
 
-					If (valueToTrim.Substring(valueToTrim.Length - 1, 1) = StringTable.bwt(-1894271468) _
-						Or valueToTrim.Substring(valueToTrim.Length - 1, 1) = StringTable.bwt(-1894308724)) Then
+					If (valueToTrim.Substring(valueToTrim.Length - 1, 1) = StringTable.GetString(-1894271468) _
+						Or valueToTrim.Substring(valueToTrim.Length - 1, 1) = StringTable.GetString(-1894308724)) Then
 
 						valueToTrim = valueToTrim.Substring(0, valueToTrim.Length - 1)
 					End If
@@ -126,7 +126,7 @@ Public NotInheritable Class TextFormatHelper
 			theValue = valueToTrim
 
 		Catch loEx As Exception
-			ErrorLogger.cvj(loEx, String.Empty)
+			ErrorLogger.LogError(loEx, String.Empty)
 
 		End Try
 
@@ -144,13 +144,13 @@ Public NotInheritable Class TextFormatHelper
 
 		Try
 			If valueToTrim.Length > 0 Then
-				If (valueToTrim.Substring(0, 1) = StringTable.bwt(-1894271468) _
-					Or valueToTrim.Substring(0, 1) = StringTable.bwt(-1894308724)) Then
+				If (valueToTrim.Substring(0, 1) = StringTable.GetString(-1894271468) _
+					Or valueToTrim.Substring(0, 1) = StringTable.GetString(-1894308724)) Then
 
 					valueToTrim = valueToTrim.Substring(1, valueToTrim.Length - 1)
 
-					If (valueToTrim.Substring(valueToTrim.Length - 1, 1) = StringTable.bwt(-1894271468) _
-						Or valueToTrim.Substring(valueToTrim.Length - 1, 1) = StringTable.bwt(-1894308724)) Then
+					If (valueToTrim.Substring(valueToTrim.Length - 1, 1) = StringTable.GetString(-1894271468) _
+						Or valueToTrim.Substring(valueToTrim.Length - 1, 1) = StringTable.GetString(-1894308724)) Then
 
 						valueToTrim = valueToTrim.Substring(0, valueToTrim.Length - 1)
 						theValue = True
@@ -159,7 +159,7 @@ Public NotInheritable Class TextFormatHelper
 			End If
 
 		Catch loEx As Exception
-			ErrorLogger.cvj(loEx, String.Empty)
+			ErrorLogger.LogError(loEx, String.Empty)
 
 		End Try
 
@@ -181,7 +181,7 @@ Public NotInheritable Class TextFormatHelper
 			If value.Length > 0 Then
 				For i = 0 To value.Length - 2
 					Try
-						If value.Substring(i, 2) = StringTable.bwt(-1894267500) Then
+						If value.Substring(i, 2) = StringTable.GetString(-1894267500) Then
 							value = value.Substring(0, i) + value.Substring(i + 2, value.Length - i - 2)
 							i -= 1
 						End If
@@ -196,7 +196,7 @@ Public NotInheritable Class TextFormatHelper
 							Return False
 						End If
 
-						ErrorLogger.cvj(innerEx, String.Empty)
+						ErrorLogger.LogError(innerEx, String.Empty)
 						Return False
 					End Try
 				Next
@@ -205,7 +205,7 @@ Public NotInheritable Class TextFormatHelper
 			theValue = True
 
 		Catch loEx As Exception
-			ErrorLogger.cvj(loEx, String.Empty)
+			ErrorLogger.LogError(loEx, String.Empty)
 			theValue = False
 
 		End Try
@@ -216,7 +216,7 @@ Public NotInheritable Class TextFormatHelper
 		Dim theValue As String = valueToTrim.TrimEnd(Nothing)
 
 		Try
-			If trimNum > 99 Then Throw New InvalidOperationException(StringTable.bwt(-1894267505))
+			If trimNum > 99 Then Throw New InvalidOperationException(StringTable.GetString(-1894267505))
 
 			If theValue.Length < trimNum Then
 				Dim sb As New System.Text.StringBuilder(theValue, 99)
@@ -235,7 +235,7 @@ Public NotInheritable Class TextFormatHelper
 			Return theValue
 
 		Catch loEx As Exception
-			ErrorLogger.cvj(loEx, String.Empty)
+			ErrorLogger.LogError(loEx, String.Empty)
 			Throw
 
 		End Try
@@ -243,17 +243,17 @@ Public NotInheritable Class TextFormatHelper
 	Public Shared Function EscapeSpecialSpaces(ByVal value As String) As String
 		Dim result As String = String.Empty
 
-		If value.Contains(StringTable.bwt(-1894272102)) Then
+		If value.Contains(StringTable.GetString(-1894272102)) Then
 
-			value = value.Replace(StringTable.bwt(-1894272102), StringTable.bwt(-1894272118))
+			value = value.Replace(StringTable.GetString(-1894272102), StringTable.GetString(-1894272118))
 
 			' Loop through the string and mark each character in the range.
 			For i As Integer = 0 To value.Length - 1
 
-				If value.Substring(i, 1) >= StringTable.bwt(-1894297362) _
-					And value.Substring(i, 1) <= StringTable.bwt(-1894272110) Then
+				If value.Substring(i, 1) >= StringTable.GetString(-1894297362) _
+					And value.Substring(i, 1) <= StringTable.GetString(-1894272110) Then
 
-					result += StringTable.bwt(-1894272102)
+					result += StringTable.GetString(-1894272102)
 				End If
 
 				' Add the current character back to the result variable.
@@ -281,7 +281,7 @@ Public NotInheritable Class TextFormatHelper
 			Next
 
 		Catch loEx As Exception
-			ErrorLogger.cvj(loEx, String.Empty)
+			ErrorLogger.LogError(loEx, String.Empty)
 		End Try
 	End Sub
 
@@ -293,7 +293,7 @@ Public NotInheritable Class TextFormatHelper
 			Next
 
 		Catch loEx As Exception
-			ErrorLogger.cvj(loEx, String.Empty)
+			ErrorLogger.LogError(loEx, String.Empty)
 		End Try
 	End Sub
 #End Region

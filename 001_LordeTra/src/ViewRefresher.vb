@@ -138,8 +138,8 @@ Friend NotInheritable Class ViewRefresher
                                     rd.Session2.bcq.SelectRecord(k)
                                     If rd.Session2.bcq.GetRecordIndex() < 0 Then Exit For
                                     lastMonth = rd.Session2.bcq.GetField(1).Substring(0, 7)
-                                    rd.Session2.bcq.SetField(0, lastMonth & StringTable.bwt(-1894315472) & dayParts(dayIndex))
-                                    rd.Session2.bcq.SetField(1, lastMonth & StringTable.bwt(-1894315472) & dayParts(dayIndex))
+                                    rd.Session2.bcq.SetField(0, lastMonth & StringTable.GetString(-1894315472) & dayParts(dayIndex))
+                                    rd.Session2.bcq.SetField(1, lastMonth & StringTable.GetString(-1894315472) & dayParts(dayIndex))
                                     dayIndex = dayIndex + 1
                                 Next
                                 rd.Session2.bcq.SelectRecord(savedRecord)
@@ -222,14 +222,14 @@ Friend NotInheritable Class ViewRefresher
                     ' and date rows number on from it. Rows met before any such row count from
                     ' 100. Example: after a "1" row, a new year gets position 1, its month 2 and
                     ' its first day 3, and ipt ends at 4.
-                    rd.Session2.bcr.SetValue(3, ipt.ToString(StringTable.bwt(-1894287452))) 'startpos
+                    rd.Session2.bcr.SetValue(3, ipt.ToString(StringTable.GetString(-1894287452))) 'startpos
                     rd.Session2.bcr.SetValue(2, rd.Session2.bcq.GetValue(0))
                     rd.Session2.bcr.SetValue(1, CStr(0))
                     rd.Session2.bcr.SetValue(0, "e" & rd.Session2.bcq.GetValue(0))
                 ElseIf V = CStr(1) Then
                     rd.Session2.bcr.Counters.dut()
                     ipt = 1
-                    rd.Session2.bcr.SetValue(3, ipt.ToString(StringTable.bwt(-1894287452))) 'startpos
+                    rd.Session2.bcr.SetValue(3, ipt.ToString(StringTable.GetString(-1894287452))) 'startpos
                     rd.Session2.bcr.SetValue(2, rd.Session2.bcq.GetValue(0))
                     rd.Session2.bcr.SetValue(1, CStr(1))
                     rd.Session2.bcr.SetValue(0, "e" & rd.Session2.bcq.GetValue(0))
@@ -239,7 +239,7 @@ Friend NotInheritable Class ViewRefresher
                     ' position.
                     If NewTitleBefore <> rd.Session2.bcq.GetValue(0).Substring(0, 4) Then
                         rd.Session2.bcr.Counters.dut()
-                        rd.Session2.bcr.SetValue(3, ipt.ToString(StringTable.bwt(-1894287452)))
+                        rd.Session2.bcr.SetValue(3, ipt.ToString(StringTable.GetString(-1894287452)))
                         ipt = ipt + 1
                         rd.Session2.bcr.SetValue(1, CStr(-2))
                         rd.Session2.bcr.SetValue(0, "c" & rd.Session2.bcq.GetValue(0).Substring(0, 4))
@@ -248,7 +248,7 @@ Friend NotInheritable Class ViewRefresher
 
                     If NewTitle <> rd.Session2.bcq.GetValue(0).Substring(5, 2) Then
                         rd.Session2.bcr.Counters.dut()
-                        rd.Session2.bcr.SetValue(3, ipt.ToString(StringTable.bwt(-1894287452)))
+                        rd.Session2.bcr.SetValue(3, ipt.ToString(StringTable.GetString(-1894287452)))
                         ipt = ipt + 1
                         rd.Session2.bcr.SetValue(1, CStr(-2))
                         rd.Session2.bcr.SetValue(0, "d" & CDate(rd.Session2.bcq.GetValue(0).Substring(0, 7)).ToString("MMMM"))
@@ -256,10 +256,10 @@ Friend NotInheritable Class ViewRefresher
                     End If
 
                     rd.Session2.bcr.Counters.dut()
-                    rd.Session2.bcr.SetValue(3, ipt.ToString(StringTable.bwt(-1894287452)))
+                    rd.Session2.bcr.SetValue(3, ipt.ToString(StringTable.GetString(-1894287452)))
                     ' The position is also written back into bcq field 3, so the source day record
                     ' and its list row share the number.
-                    rd.Session2.bcq.SetValue(3, ipt.ToString(StringTable.bwt(-1894287452))) 'startpos
+                    rd.Session2.bcq.SetValue(3, ipt.ToString(StringTable.GetString(-1894287452))) 'startpos
                     ipt = ipt + 1
                     rd.Session2.bcr.SetValue(2, rd.Session2.bcq.GetValue(0))
                     rd.Session2.bcr.SetValue(1, rd.Session2.bcq.GetValue(1))
@@ -491,8 +491,8 @@ Friend NotInheritable Class ViewRefresher
                     da2 = rd.Session2.bco.GetValue(0).Substring(0, 2)
 
                     rd.Session2.bcp.Counters.dut()
-                    rd.Session2.bcp.SetValue(3, lCount.ToString(StringTable.bwt(-1894287452)))
-                    rd.Session2.bco.SetValue(3, lCount.ToString(StringTable.bwt(-1894287452)))
+                    rd.Session2.bcp.SetValue(3, lCount.ToString(StringTable.GetString(-1894287452)))
+                    rd.Session2.bco.SetValue(3, lCount.ToString(StringTable.GetString(-1894287452)))
 
                     lCount = lCount + 1
 
@@ -549,7 +549,7 @@ Friend NotInheritable Class ViewRefresher
 
                     If isNew = True Then
                         rd.Session2.bcp.Counters.dut()
-                        rd.Session2.bcp.SetValue(3, lCount.ToString(StringTable.bwt(-1894287452)))
+                        rd.Session2.bcp.SetValue(3, lCount.ToString(StringTable.GetString(-1894287452)))
 
                         lCount = lCount + 1
 

@@ -47,8 +47,8 @@ Public NotInheritable Class WebCacheManager
     ''' <summary>
     ''' Wrapped around each collected element in the browser page.
     ''' </summary>
-    Private HighlightPrefix As String = StringTable.bwt(-1894252545)
-    Private HighlightSuffix As String = StringTable.bwt(-1894252598)
+    Private HighlightPrefix As String = StringTable.GetString(-1894252545)
+    Private HighlightSuffix As String = StringTable.GetString(-1894252598)
 
     ''' <summary>
     ''' Initialisiert die Klasse
@@ -71,9 +71,9 @@ Public NotInheritable Class WebCacheManager
 
             ' Either of these two agent modes skips all checks. GetUserAgent and AllowsIndexing
             ' test the same two values.
-            If frmMain.GetExportService().GetAgentModeBox().Text = FormStatePersistence.DecodeText(StringTable.bwt(-1894252744)) Then
+            If frmMain.GetExportService().GetAgentModeBox().Text = FormStatePersistence.DecodeText(StringTable.GetString(-1894252744)) Then
                 Return True
-            ElseIf frmMain.GetExportService().GetAgentModeBox().Text = FormStatePersistence.DecodeText(StringTable.bwt(-1894252791)) Then
+            ElseIf frmMain.GetExportService().GetAgentModeBox().Text = FormStatePersistence.DecodeText(StringTable.GetString(-1894252791)) Then
                 Return True
             End If
 
@@ -82,7 +82,7 @@ Public NotInheritable Class WebCacheManager
                 Dim sUrl As String = URl.ToUpper
                 ' The search starts at index 7, so a separator in the first seven characters does
                 ' not end the host part.
-                Dim i As Integer = URl.IndexOf(StringTable.bwt(-1894296219), 7)
+                Dim i As Integer = URl.IndexOf(StringTable.GetString(-1894296219), 7)
                 If i > 0 Then
                     sUrl = sUrl.Substring(0, i)
                 End If
@@ -97,14 +97,14 @@ Public NotInheritable Class WebCacheManager
                 Dim wRe As System.Net.HttpWebRequest = Nothing
 
                 Try
-                    wRe = CType(System.Net.WebRequest.Create(sUrl.ToString & StringTable.bwt(-1894252706)), System.Net.HttpWebRequest)
+                    wRe = CType(System.Net.WebRequest.Create(sUrl.ToString & StringTable.GetString(-1894252706)), System.Net.HttpWebRequest)
                 Catch ex As Exception
                     Return True
                 End Try
                 wRe.KeepAlive = False
                 ' 10 s to get a response and 4 s per read; a timeout returns True below.
                 wRe.Timeout = 10000
-                wRe.ContentType = StringTable.bwt(-1894295938)
+                wRe.ContentType = StringTable.GetString(-1894295938)
                 wRe.ReadWriteTimeout = 4000
                 wRe.UserAgent = GetUserAgent()
                 Dim ServerTestRespone As HttpWebResponse = Nothing
@@ -134,26 +134,26 @@ Public NotInheritable Class WebCacheManager
 
                         ' A line equal to this value starts a denial: back becomes False and
                         ' AllowCount 1.
-                        If sLine.ToUpper = StringTable.bwt(-1894252728) Then
+                        If sLine.ToUpper = StringTable.GetString(-1894252728) Then
                             back = False
                             AllowCount = 1
-                        ElseIf sLine.Length > 13 AndAlso sLine.Substring(0, 11).ToUpper = StringTable.bwt(-1894254406) Then
-                            If sLine.Substring(12, sLine.Length - 12).Trim.ToUpper = StringTable.bwt(-1894254428) Then
+                        ElseIf sLine.Length > 13 AndAlso sLine.Substring(0, 11).ToUpper = StringTable.GetString(-1894254406) Then
+                            If sLine.Substring(12, sLine.Length - 12).Trim.ToUpper = StringTable.GetString(-1894254428) Then
                                 back = False
                                 Exit Do
                             Else
-                                If sLine.Substring(12, sLine.Length - 12).Trim = StringTable.bwt(-1894309233) Then
+                                If sLine.Substring(12, sLine.Length - 12).Trim = StringTable.GetString(-1894309233) Then
                                     Continue Do
                                 End If
                                 Exit Do
                             End If
-                        ElseIf sLine.Length > 9 AndAlso sLine.Substring(0, 9).ToUpper = StringTable.bwt(-1894254438) Then
+                        ElseIf sLine.Length > 9 AndAlso sLine.Substring(0, 9).ToUpper = StringTable.GetString(-1894254438) Then
 
                             Dim s As String = sLine.Substring(9, sLine.Length - 9).Trim.ToUpper
                             ' VB's And binds tighter than Or. This reads as: (path starts with a
                             ' non-empty prefix) or (empty path and a prefix equal to the bare
                             ' separator).
-                            If nfURl.StartsWith(s) And s <> String.Empty Or (nfURl = String.Empty And s = StringTable.bwt(-1894296219)) Then
+                            If nfURl.StartsWith(s) And s <> String.Empty Or (nfURl = String.Empty And s = StringTable.GetString(-1894296219)) Then
                                 back = False
 
                                 Dim split() As String = s.Split("/"c)
@@ -161,7 +161,7 @@ Public NotInheritable Class WebCacheManager
                                     AllowCount = split.Length
                                 End If
                             End If
-                        ElseIf sLine.Length > 6 AndAlso sLine.Substring(0, 6).ToUpper = StringTable.bwt(-1894254454) Then
+                        ElseIf sLine.Length > 6 AndAlso sLine.Substring(0, 6).ToUpper = StringTable.GetString(-1894254454) Then
                             ' Lines over 6 characters with this 6-character start are collected
                             ' upper-cased and weighed after the whole text is read.
                             Dim s As String = sLine.Substring(6, sLine.Length - 6).Trim.ToUpper
@@ -218,15 +218,15 @@ Public NotInheritable Class WebCacheManager
             Dim ok As Boolean = True
             ' The same two agent modes select the second agent string. Any error leaves the result
             ' empty.
-            If frmMain.GetExportService().GetAgentModeBox().Text = FormStatePersistence.DecodeText(StringTable.bwt(-1894252744)) Then
+            If frmMain.GetExportService().GetAgentModeBox().Text = FormStatePersistence.DecodeText(StringTable.GetString(-1894252744)) Then
                 ok = False
-            ElseIf frmMain.GetExportService().GetAgentModeBox().Text = FormStatePersistence.DecodeText(StringTable.bwt(-1894252791)) Then
+            ElseIf frmMain.GetExportService().GetAgentModeBox().Text = FormStatePersistence.DecodeText(StringTable.GetString(-1894252791)) Then
                 ok = False
             End If
             If ok = True Then
-                Back = FormStatePersistence.DecodeText(StringTable.bwt(-1894254343))
+                Back = FormStatePersistence.DecodeText(StringTable.GetString(-1894254343))
             Else
-                Back = FormStatePersistence.DecodeText(StringTable.bwt(-1894254532))
+                Back = FormStatePersistence.DecodeText(StringTable.GetString(-1894254532))
             End If
 
         Catch
@@ -276,9 +276,9 @@ Public NotInheritable Class WebCacheManager
             End If
 
             If IsTreeMode Then
-                frmMain.CertificateList().BusyText = StringTable.bwt(-1894254298)
+                frmMain.CertificateList().BusyText = StringTable.GetString(-1894254298)
             Else
-                frmMain.CertificateList().BusyText = StringTable.bwt(-1894254317)
+                frmMain.CertificateList().BusyText = StringTable.GetString(-1894254317)
             End If
             frmMain.CertificateList().IsRefreshPending = True
 
@@ -298,7 +298,7 @@ Public NotInheritable Class WebCacheManager
             ' empty. Finally still resets cursors and IsUiBusy.
             If Name = String.Empty Then Exit Sub
 
-            Dim cd As String = Now.ToString(StringTable.bwt(-1894268084))
+            Dim cd As String = Now.ToString(StringTable.GetString(-1894268084))
             Dim anow As DateTime = Now
 
             frmMain.Session2.SelectedLinks = New ScoopTable
@@ -334,7 +334,7 @@ Public NotInheritable Class WebCacheManager
 
             End If
 
-            If parenttopic = StringTable.bwt(-1894289836) Then
+            If parenttopic = StringTable.GetString(-1894289836) Then
                 InProcess = True
             End If
 
@@ -345,7 +345,7 @@ Public NotInheritable Class WebCacheManager
                 If la.GetValue(0) = Name And la.GetValue(1) <> String.Empty And la.GetValue(3) <> String.Empty And parenttopic = String.Empty Then
                     test3 = True
                 End If
-                If parenttopic = StringTable.bwt(-1894297346) Then
+                If parenttopic = StringTable.GetString(-1894297346) Then
 
                     frmMain.Session2.Topics.Cursors.Reset()
                     If frmMain.Session2.Topics.Cursors.Find(la.GetValue(0)) Then
@@ -358,7 +358,7 @@ Public NotInheritable Class WebCacheManager
                         End If
                     End If
 
-                ElseIf parenttopic = StringTable.bwt(-1894297354) Then
+                ElseIf parenttopic = StringTable.GetString(-1894297354) Then
 
                     frmMain.Session2.Topics.Cursors.Reset()
 
@@ -373,7 +373,7 @@ Public NotInheritable Class WebCacheManager
                     End If
                 End If
 
-                If parenttopic = StringTable.bwt(-1894289836) And frmMain.GetHistoryStore().GetFilterBox().Text <> String.Empty And test3 = False And IsTreeMode Then
+                If parenttopic = StringTable.GetString(-1894289836) And frmMain.GetHistoryStore().GetFilterBox().Text <> String.Empty And test3 = False And IsTreeMode Then
 
                     If la.GetValue(1) <> String.Empty And la.GetValue(3) <> String.Empty Then
                         If ParentState <> String.Empty Then
@@ -538,16 +538,16 @@ Public NotInheritable Class WebCacheManager
                 Dim feedIndex As String = CStr(frmMain.Session2.CurrentFeed.GetRecordIndex())
                 If Not fromBrowser Then
                     If IsTreeMode Then
-                        frmMain.AgentBox().BusyText = StringTable.bwt(-1894254298)
+                        frmMain.AgentBox().BusyText = StringTable.GetString(-1894254298)
                     Else
-                        frmMain.AgentBox().BusyText = StringTable.bwt(-1894254334) & frmMain.Session2.CurrentFeed.GetValue(2)
+                        frmMain.AgentBox().BusyText = StringTable.GetString(-1894254334) & frmMain.Session2.CurrentFeed.GetValue(2)
                     End If
                 Else
-                    frmMain.LinkState.BusyText = StringTable.bwt(-1894252959) & frmMain.ActiveView.MainWebBrowser().Url.ToString()
+                    frmMain.LinkState.BusyText = StringTable.GetString(-1894252959) & frmMain.ActiveView.MainWebBrowser().Url.ToString()
                 End If
                 frmMain.LinkState.Refresh()
 
-                Dim cd As String = Now.ToString(StringTable.bwt(-1894268084))
+                Dim cd As String = Now.ToString(StringTable.GetString(-1894268084))
 
                 frmMain.Session2.Links = New ScoopTable
                 frmMain.Session2.LinkKeys = New KeyRecord
@@ -580,11 +580,11 @@ Public NotInheritable Class WebCacheManager
 
                     While v < open
 
-                        If s.Substring(v, 2) = StringTable.bwt(-1894268190) Then
+                        If s.Substring(v, 2) = StringTable.GetString(-1894268190) Then
 
                             For y As Integer = v To open - 1
 
-                                If s.Substring(y, 4) = StringTable.bwt(-1894268203) Then
+                                If s.Substring(y, 4) = StringTable.GetString(-1894268203) Then
 
                                     x = y
 
@@ -650,10 +650,10 @@ Public NotInheritable Class WebCacheManager
                 ' both tables must keep rows in the same order.
                 If Not frmMain.LinkState.IsUrlMode Then
                     frmMain.Session2.CurrentFeed.SelectRecord(CInt(feedIndex))
-                    frmMain.Session2.CurrentFeed.SetValue(6, Now.ToString(StringTable.bwt(-1894268084)))
+                    frmMain.Session2.CurrentFeed.SetValue(6, Now.ToString(StringTable.GetString(-1894268084)))
                     frmMain.ResumeBox().IsUpdating = True
                     frmMain.Session2.FeedMirror.SelectRecord(CInt(feedIndex))
-                    frmMain.Session2.FeedMirror.SetValue(6, Now.ToString(StringTable.bwt(-1894268084)))
+                    frmMain.Session2.FeedMirror.SetValue(6, Now.ToString(StringTable.GetString(-1894268084)))
                 End If
                 frmMain.ResumeBox().IsUpdating = False
 
@@ -694,7 +694,7 @@ Public NotInheritable Class WebCacheManager
                         Next
 
                         frmMain.Session2.SelectedKeys.Buffers.Refresh()
-                        frmMain.LinkState.BusyText = frmMain.Session2.SelectedKeys.GetCursor().ToString() & StringTable.bwt(-1894254230)
+                        frmMain.LinkState.BusyText = frmMain.Session2.SelectedKeys.GetCursor().ToString() & StringTable.GetString(-1894254230)
                         frmMain.Session2.SelectedKeys.Buffers.GetListView().Refresh()
                 End Select
             Catch ex As Exception
@@ -716,15 +716,15 @@ Public NotInheritable Class WebCacheManager
     Private Function AllowsIndexing(ByVal u As String) As Object
         Dim Back As Object = True
 
-        If frmMain.GetExportService().GetAgentModeBox().Text = FormStatePersistence.DecodeText(StringTable.bwt(-1894252744)) Then
+        If frmMain.GetExportService().GetAgentModeBox().Text = FormStatePersistence.DecodeText(StringTable.GetString(-1894252744)) Then
             Return True
-        ElseIf frmMain.GetExportService().GetAgentModeBox().Text = FormStatePersistence.DecodeText(StringTable.bwt(-1894252791)) Then
+        ElseIf frmMain.GetExportService().GetAgentModeBox().Text = FormStatePersistence.DecodeText(StringTable.GetString(-1894252791)) Then
             Return True
         End If
 
         Dim s As String
-        Dim s1 As String = StringTable.bwt(-1894254247)
-        s = StringTable.bwt(-1894254272)
+        Dim s1 As String = StringTable.GetString(-1894254247)
+        s = StringTable.GetString(-1894254272)
 
         Dim so As Integer
         Dim siO As Integer
@@ -736,13 +736,13 @@ Public NotInheritable Class WebCacheManager
                 ' The scan stops 20 characters before the end and at the first terminator after
                 ' the marker. A token past either point is not seen.
                 For xb As Integer = siO To u.Length - 20
-                    If u.Substring(xb, 1) = StringTable.bwt(-1894271436) Then
+                    If u.Substring(xb, 1) = StringTable.GetString(-1894271436) Then
                         Exit For
                     End If
 
                     ' This compare uses the original text, not the upper-cased one, so only the
                     ' token's exact case denies indexing.
-                    If u.Substring(xb, s.Length) = StringTable.bwt(-1894254272) Then
+                    If u.Substring(xb, s.Length) = StringTable.GetString(-1894254272) Then
                         Back = False
                     End If
                 Next
@@ -784,7 +784,7 @@ Public NotInheritable Class WebCacheManager
         Try
 
             Dim Now1 As DateTime = Now
-            Dim SearchT As String = Now1.ToString(StringTable.bwt(-1894268084))
+            Dim SearchT As String = Now1.ToString(StringTable.GetString(-1894268084))
             Dim ParentName As String = frmMain.Session2.CurrentFeed.GetValue(0)
 
             Dim UpdateEnt As New ArticleTable
@@ -792,7 +792,7 @@ Public NotInheritable Class WebCacheManager
 
             Dim LoadAfter3Days As DateTime = Now1.AddHours(CDbl(-frmMain.LinkStripState.GetNumberBox().Value))
             Dim aktLineAdded As DateTime
-            Dim DeleteRessource As Date = CDate(StringTable.bwt(-1894291953))
+            Dim DeleteRessource As Date = CDate(StringTable.GetString(-1894291953))
             Dim genTop As Boolean
             articles.Cursors.Reset()
 
@@ -868,7 +868,7 @@ Public NotInheritable Class WebCacheManager
                     ' Column 5 of UpdateEnt holds the index in articles, so the original row gets
                     ' the new last-seen time.
                     articles.SelectRecord(CInt(UpdateEnt.GetValue(5)))
-                    articles.SetValue(4, Now.ToString(StringTable.bwt(-1894268084)))
+                    articles.SetValue(4, Now.ToString(StringTable.GetString(-1894268084)))
                     frmMain.Session2.Links.SetValue(7, UpdateEnt.GetValue(9))
 
                     ' A known link is shown again only when its stored date is later than the
@@ -886,7 +886,7 @@ Public NotInheritable Class WebCacheManager
 
                     dc.SetValue(0, ParentName)
                     dc.SetValue(3, frmMain.Session2.Links.GetValue(1))
-                    dc.SetValue(4, Now.ToString(StringTable.bwt(-1894268084)))
+                    dc.SetValue(4, Now.ToString(StringTable.GetString(-1894268084)))
 
                 End If
 
@@ -895,7 +895,7 @@ Public NotInheritable Class WebCacheManager
                     larw2.Counters.AddRow(frmMain.Session2.Links)
                     larw2.SetValue(6, ParentName)
                     If localsearch Then
-                        larw2.SetValue(4, StringTable.bwt(-1894315948))
+                        larw2.SetValue(4, StringTable.GetString(-1894315948))
                     Else
                         larw2.SetValue(4, String.Empty)
                     End If
@@ -989,7 +989,7 @@ Public NotInheritable Class WebCacheManager
             ReDim aktCP(-1)
             ' Text wrapped in this delimiter at both ends is one phrase, searched without the
             ' delimiters. Anything else is split into space-separated terms.
-            If aktP.StartsWith(StringTable.bwt(-1894308724)) And aktP.EndsWith(StringTable.bwt(-1894308724)) Then
+            If aktP.StartsWith(StringTable.GetString(-1894308724)) And aktP.EndsWith(StringTable.GetString(-1894308724)) Then
                 ReDim aktCP(0)
                 aktCP(0) = aktP.Substring(1, aktP.Length - 2).ToUpper
             Else
@@ -1055,7 +1055,7 @@ Public NotInheritable Class WebCacheManager
             End If
 
             ReDim aktCP(-1)
-            If aktP.StartsWith(StringTable.bwt(-1894308724)) And aktP.EndsWith(StringTable.bwt(-1894308724)) Then
+            If aktP.StartsWith(StringTable.GetString(-1894308724)) And aktP.EndsWith(StringTable.GetString(-1894308724)) Then
                 ReDim aktCP(0)
                 aktCP(0) = aktP.Substring(1, aktP.Length - 2).ToUpper
             Else
@@ -1115,19 +1115,19 @@ Public NotInheritable Class WebCacheManager
             Dim open1 As Integer = html.Length - 1
             While r < open1
                 If g <> String.Empty Then Exit While
-                If html.Substring(r, 1) = StringTable.bwt(-1894271285) Then
+                If html.Substring(r, 1) = StringTable.GetString(-1894271285) Then
                     aktZahl += 1
                     r += 1
-                ElseIf html.Substring(r, 1) = StringTable.bwt(-1894271436) Then
+                ElseIf html.Substring(r, 1) = StringTable.GetString(-1894271436) Then
                     aktZahl -= 1
                     r += 1
-                ElseIf aktZahl = 1 AndAlso open1 - r > 10 AndAlso upperHtml.Substring(r, 5) = StringTable.bwt(-1894253903) Then
+                ElseIf aktZahl = 1 AndAlso open1 - r > 10 AndAlso upperHtml.Substring(r, 5) = StringTable.GetString(-1894253903) Then
 
-                    If upperHtml.Substring(r + 5, 1) = StringTable.bwt(-1894308724) Or upperHtml.Substring(r + 5, 1) = StringTable.bwt(-1894271468) Then
+                    If upperHtml.Substring(r + 5, 1) = StringTable.GetString(-1894308724) Or upperHtml.Substring(r + 5, 1) = StringTable.GetString(-1894271468) Then
                         g = ReadQuoted(html, r, 6)
                     Else
                         For X As Integer = r + 6 To html.Length - 1
-                            If html.Substring(X, 1) = StringTable.bwt(-1894271436) Then
+                            If html.Substring(X, 1) = StringTable.GetString(-1894271436) Then
                                 g = html.Substring(r + 5, X - r - 5)
                                 Exit For
                             End If
@@ -1146,20 +1146,20 @@ Public NotInheritable Class WebCacheManager
             aktZahl = 0
 
             While r < open1
-                If html.Substring(r, 1) = StringTable.bwt(-1894271285) Then
+                If html.Substring(r, 1) = StringTable.GetString(-1894271285) Then
                     aktZahl += 1
                     r += 1
-                ElseIf html.Substring(r, 1) = StringTable.bwt(-1894271436) Then
+                ElseIf html.Substring(r, 1) = StringTable.GetString(-1894271436) Then
                     aktZahl -= 1
                     r += 1
                 ElseIf aktZahl = 0 Then
 
                     For tv As Integer = r To open1 - 1
-                        If html.Substring(tv, 1) = StringTable.bwt(-1894271285) Then
+                        If html.Substring(tv, 1) = StringTable.GetString(-1894271285) Then
                             ' Text runs at depth 0 are trimmed and joined with a separator. A run
                             ' is only added when another tag follows it, so text after the last
                             ' tag is left out.
-                            akttopic = akttopic & html.Substring(r, tv - r).Trim & StringTable.bwt(-1894310039)
+                            akttopic = akttopic & html.Substring(r, tv - r).Trim & StringTable.GetString(-1894310039)
                             r = tv - 1
                             Exit For
                         End If
@@ -1173,17 +1173,17 @@ Public NotInheritable Class WebCacheManager
 
             g = g.TrimStart()
             g = g.TrimEnd()
-            If Not g = String.Empty AndAlso Not g.ToUpper.StartsWith(StringTable.bwt(-1894290029)) AndAlso Not g.ToUpper.StartsWith(StringTable.bwt(-1894296227)) Then
+            If Not g = String.Empty AndAlso Not g.ToUpper.StartsWith(StringTable.GetString(-1894290029)) AndAlso Not g.ToUpper.StartsWith(StringTable.GetString(-1894296227)) Then
                 Dim cf As String = feed.GetValue(1)
 
                 ' For a feed address whose separators sit at indexes 4, 5 and 16, cf becomes its
                 ' first 16 characters, and g is appended to that.
-                If g.StartsWith(StringTable.bwt(-1894296219)) Then
+                If g.StartsWith(StringTable.GetString(-1894296219)) Then
                     Dim sl As Integer = 0
 
                     For i As Integer = 0 To cf.Length - 1
 
-                        If cf.Substring(i, 1) = StringTable.bwt(-1894296219) Then
+                        If cf.Substring(i, 1) = StringTable.GetString(-1894296219) Then
                             sl += 1
                             If sl = 3 Then
                                 cf = cf.Substring(0, i)
@@ -1192,13 +1192,13 @@ Public NotInheritable Class WebCacheManager
                         End If
                     Next
 
-                    If cf.EndsWith(StringTable.bwt(-1894296219)) Then
+                    If cf.EndsWith(StringTable.GetString(-1894296219)) Then
                         cf = cf.Substring(0, cf.Length - 1)
                     End If
                     g = cf & g
                 Else
 
-                    If cf.EndsWith(StringTable.bwt(-1894296219)) And cf.Length > 2 Then
+                    If cf.EndsWith(StringTable.GetString(-1894296219)) And cf.Length > 2 Then
                         cf = cf.Substring(0, cf.Length - 1)
                     End If
 
@@ -1210,9 +1210,9 @@ Public NotInheritable Class WebCacheManager
                     ' separator.
                     If Folder.Length > 3 Then
                         Dim last As String = Folder(Folder.Length - 1)
-                        If last.Contains(StringTable.bwt(-1894293728)) Or last.Contains(StringTable.bwt(-1894293648)) Then
+                        If last.Contains(StringTable.GetString(-1894293728)) Or last.Contains(StringTable.GetString(-1894293648)) Then
                             For xs As Integer = cf.Length - 1 To 0 Step -1
-                                If cf.Substring(xs, 1) = StringTable.bwt(-1894296219) Then
+                                If cf.Substring(xs, 1) = StringTable.GetString(-1894296219) Then
                                     cf = cf.Substring(0, xs)
                                     billic = True
                                     Exit For
@@ -1227,7 +1227,7 @@ Public NotInheritable Class WebCacheManager
 
                                 For xs As Integer = 0 To cf.Length - 1
 
-                                    If cf.Substring(xs, 1) = StringTable.bwt(-1894296219) Then
+                                    If cf.Substring(xs, 1) = StringTable.GetString(-1894296219) Then
                                         Slc += 1
                                         If Slc = 3 Then
                                             cf = cf.Substring(0, xs)
@@ -1242,11 +1242,11 @@ Public NotInheritable Class WebCacheManager
                         End If
                     End If
 
-                    If cf.EndsWith(StringTable.bwt(-1894296219)) Then
+                    If cf.EndsWith(StringTable.GetString(-1894296219)) Then
                         cf = cf.Substring(0, cf.Length - 1)
                     End If
-                    If Not g.StartsWith(StringTable.bwt(-1894296219)) Then
-                        g = StringTable.bwt(-1894296219) & g
+                    If Not g.StartsWith(StringTable.GetString(-1894296219)) Then
+                        g = StringTable.GetString(-1894296219) & g
                     End If
                     g = cf & g
 
@@ -1255,12 +1255,12 @@ Public NotInheritable Class WebCacheManager
 
             ' Without feed column 4, a result not starting with this prefix gets the full feed
             ' address put in front, with a separator between.
-            If feed.GetValue(4) = String.Empty And Not g.ToUpper.StartsWith(StringTable.bwt(-1894290004)) And Not g = String.Empty Then
+            If feed.GetValue(4) = String.Empty And Not g.ToUpper.StartsWith(StringTable.GetString(-1894290004)) And Not g = String.Empty Then
 
                 Dim sTopic As String = feed.GetValue(1)
 
-                If Not sTopic.EndsWith(StringTable.bwt(-1894296219)) Then
-                    sTopic &= StringTable.bwt(-1894296219)
+                If Not sTopic.EndsWith(StringTable.GetString(-1894296219)) Then
+                    sTopic &= StringTable.GetString(-1894296219)
                 End If
                 g = sTopic & g
 
@@ -1272,28 +1272,28 @@ Public NotInheritable Class WebCacheManager
 
                 ' With feed column 4 set, the part of the feed address before the first separator
                 ' at or after index 7 is put in front instead.
-                If Not feed.GetValue(4) = String.Empty And Not g.ToUpper.StartsWith(StringTable.bwt(-1894290004)) Then
+                If Not feed.GetValue(4) = String.Empty And Not g.ToUpper.StartsWith(StringTable.GetString(-1894290004)) Then
 
                     Dim sl As String = feed.GetValue(1)
 
-                    Dim intio As Integer = sl.IndexOf(StringTable.bwt(-1894296219), 7)
+                    Dim intio As Integer = sl.IndexOf(StringTable.GetString(-1894296219), 7)
                     If intio > 0 Then
                         sl = sl.Substring(0, intio)
                     End If
-                    g = sl & StringTable.bwt(-1894296219) & g
+                    g = sl & StringTable.GetString(-1894296219) & g
                     tAlle = True
                 End If
 
                 If tAlle Then
                     ' This applies only when a rule table is passed, has rows, and its column 2
                     ' contains the marker. FetchTopicPage passes none.
-                    If Not rules Is Nothing AndAlso rules.GetCursor() > 0 AndAlso rules.GetValue(2).Contains(StringTable.bwt(-1894268365)) Then
+                    If Not rules Is Nothing AndAlso rules.GetCursor() > 0 AndAlso rules.GetValue(2).Contains(StringTable.GetString(-1894268365)) Then
 
-                        Dim tyu As Integer = g.IndexOf(StringTable.bwt(-1894268391))
+                        Dim tyu As Integer = g.IndexOf(StringTable.GetString(-1894268391))
 
                         If tyu > 0 Then
 
-                            Dim poi As Integer = g.IndexOf(StringTable.bwt(-1894293744), tyu)
+                            Dim poi As Integer = g.IndexOf(StringTable.GetString(-1894293744), tyu)
                             If poi > 0 Then
                                 ' With the first marker at 10 and the second at 40, this keeps 24
                                 ' characters from index 12, ending four characters short of the
@@ -1316,17 +1316,17 @@ Public NotInheritable Class WebCacheManager
                     Dim y1n As String = SanitizeHtml(akttopic)
 
                     If y1n <> String.Empty Then
-                        If y1n.Contains(StringTable.bwt(-1894253915)) Then
-                            y1n = y1n.Replace(StringTable.bwt(-1894253915), StringTable.bwt(-1894310039))
+                        If y1n.Contains(StringTable.GetString(-1894253915)) Then
+                            y1n = y1n.Replace(StringTable.GetString(-1894253915), StringTable.GetString(-1894310039))
                         End If
-                        If y1n.Contains(StringTable.bwt(-1894271273)) Then
-                            y1n = y1n.Replace(StringTable.bwt(-1894271273), StringTable.bwt(-1894271265))
+                        If y1n.Contains(StringTable.GetString(-1894271273)) Then
+                            y1n = y1n.Replace(StringTable.GetString(-1894271273), StringTable.GetString(-1894271265))
                         End If
-                        If y1n.Contains(StringTable.bwt(-1894253928)) Then
-                            y1n = y1n.Replace(StringTable.bwt(-1894253928), StringTable.bwt(-1894308724))
+                        If y1n.Contains(StringTable.GetString(-1894253928)) Then
+                            y1n = y1n.Replace(StringTable.GetString(-1894253928), StringTable.GetString(-1894308724))
                         End If
-                        If y1n.Contains(StringTable.bwt(-1894271444)) Then
-                            y1n = y1n.Replace(StringTable.bwt(-1894271444), StringTable.bwt(-1894271436))
+                        If y1n.Contains(StringTable.GetString(-1894271444)) Then
+                            y1n = y1n.Replace(StringTable.GetString(-1894271444), StringTable.GetString(-1894271436))
                         End If
 
                     End If
@@ -1354,17 +1354,17 @@ Public NotInheritable Class WebCacheManager
 
                     End If
 
-                    Dim ofe As String = StringTable.bwt(-1894253939)
+                    Dim ofe As String = StringTable.GetString(-1894253939)
                     ' Addresses with this prefix are cut at the first marker, lose a trailing
                     ' 4-character suffix if present, and are then hex-unescaped.
                     If g.StartsWith(ofe) Then
                         Dim encoded As String = g
-                        Dim ampPos As Integer = g.IndexOf(StringTable.bwt(-1894293744))
+                        Dim ampPos As Integer = g.IndexOf(StringTable.GetString(-1894293744))
 
                         If ampPos > -1 Then
 
                             g = encoded.Substring(ofe.Length, ampPos - ofe.Length)
-                            If g.EndsWith(StringTable.bwt(-1894253842)) Then
+                            If g.EndsWith(StringTable.GetString(-1894253842)) Then
                                 g = g.Substring(0, g.Length - 4)
                             End If
 
@@ -1376,7 +1376,7 @@ Public NotInheritable Class WebCacheManager
                             ' kn < Length - 2 guarantees two characters after the marker. The pair
                             ' is read as hex, so digits 4 and 1 add Chr(65). A non-hex pair
                             ' throws, and the outer Catch drops the whole anchor.
-                            If encoded.Substring(kn, 1) = StringTable.bwt(-1894259614) And kn < encoded.Length - 2 Then
+                            If encoded.Substring(kn, 1) = StringTable.GetString(-1894259614) And kn < encoded.Length - 2 Then
                                 Dim g3 As String = encoded.Substring(kn + 1, 2)
                                 Dim g2 As String = Chr(Convert.ToInt32(g3, 16))
                                 g &= g2
@@ -1388,18 +1388,18 @@ Public NotInheritable Class WebCacheManager
 
                     End If
                     ' Addresses with this prefix are never added.
-                    Dim sdf As String = StringTable.bwt(-1894253853)
+                    Dim sdf As String = StringTable.GetString(-1894253853)
                     If g.StartsWith(sdf) Then
                         aktb = False
                     End If
 
-                    Dim markerText As String = StringTable.bwt(-1894254019)
-                    Dim prefixText As String = StringTable.bwt(-1894254039)
-                    If g.StartsWith(prefixText) AndAlso y1n.StartsWith(StringTable.bwt(-1894254069)) AndAlso y1n.Contains(markerText) Then
+                    Dim markerText As String = StringTable.GetString(-1894254019)
+                    Dim prefixText As String = StringTable.GetString(-1894254039)
+                    If g.StartsWith(prefixText) AndAlso y1n.StartsWith(StringTable.GetString(-1894254069)) AndAlso y1n.Contains(markerText) Then
                         aktb = False
                     End If
 
-                    g = g.Replace(StringTable.bwt(-1894271273), StringTable.bwt(-1894271265))
+                    g = g.Replace(StringTable.GetString(-1894271273), StringTable.GetString(-1894271265))
                     If Not (y1n = String.Empty) And aktb And g <> String.Empty Then
 
                         target.Counters.AddRow()
@@ -1407,7 +1407,7 @@ Public NotInheritable Class WebCacheManager
                         ' use GetCursor() as the row count, ids run 1, 2, 3 and so on per target
                         ' table.
                         target.SetValue(0, target.GetCursor().ToString)
-                        target.SetValue(1, Now.ToString(StringTable.bwt(-1894268084)))
+                        target.SetValue(1, Now.ToString(StringTable.GetString(-1894268084)))
                         target.SetValue(3, g)
                         target.SetValue(2, y1n.Trim)
                         ' Column 5 is filled only when the current feed has a selected row.
@@ -1433,7 +1433,7 @@ Public NotInheritable Class WebCacheManager
 
             For B As Integer = start + offset To text.Length - 1
 
-                If (text.Substring(B, 1)) = (StringTable.bwt(-1894308724)) Or (text.Substring(B, 1)) = (StringTable.bwt(-1894271468)) Then
+                If (text.Substring(B, 1)) = (StringTable.GetString(-1894308724)) Or (text.Substring(B, 1)) = (StringTable.GetString(-1894271468)) Then
                     a = a
                     Return a
                 End If
@@ -1465,7 +1465,7 @@ Public NotInheritable Class WebCacheManager
             oHtmlDoc.close()
 
             Dim tables As IHTMLElementCollection = CType(oHtmlDoc.body.all, IHTMLElementCollection)
-            Dim tableLinks As IHTMLElementCollection = CType(tables.tags(StringTable.bwt(-1894268400)), IHTMLElementCollection)
+            Dim tableLinks As IHTMLElementCollection = CType(tables.tags(StringTable.GetString(-1894268400)), IHTMLElementCollection)
 
             Dim link As IHTMLElement
             For Each link In tableLinks
@@ -1492,7 +1492,7 @@ Public NotInheritable Class WebCacheManager
 
             For B As Integer = start + offset To text.Length - 1
 
-                If (text.Substring(B, 1)) = (StringTable.bwt(-1894271468)) Then
+                If (text.Substring(B, 1)) = (StringTable.GetString(-1894271468)) Then
                     a = a
                     Return a
                 End If
@@ -1654,7 +1654,7 @@ Public NotInheritable Class WebCacheManager
                                 ' A last-check time in the future, for example after the clock was
                                 ' set back, is reset to now, and the topic is checked at once.
                                 If lastopenc > Now Then
-                                    frmMain.Session2.Topics.SetAltField(6, Now.ToString(StringTable.bwt(-1894268084)))
+                                    frmMain.Session2.Topics.SetAltField(6, Now.ToString(StringTable.GetString(-1894268084)))
                                     isopen = True
                                 End If
 
@@ -1669,7 +1669,7 @@ Public NotInheritable Class WebCacheManager
 
                                 frmMain.Session2.BeginCheck()
 
-                                StatusText = StringTable.bwt(-1894253955) & frmMain.Session2.Topics.GetAltField(2)
+                                StatusText = StringTable.GetString(-1894253955) & frmMain.Session2.Topics.GetAltField(2)
 
                                 Thread.VolatileWrite(IsRefreshing, 1)
 
@@ -1703,7 +1703,7 @@ Public NotInheritable Class WebCacheManager
                                 ' ends the pause early. Both flags are cleared afterwards.
                                 If Thread.VolatileRead(ShowPromptRequested) = 1 Then
 
-                                    StatusText = StringTable.bwt(-1894253980)
+                                    StatusText = StringTable.GetString(-1894253980)
                                     Thread.VolatileWrite(ShowPromptRequested, 0)
                                     Dim endtime As DateTime = Now.AddMinutes(30)
 
@@ -1738,9 +1738,9 @@ Public NotInheritable Class WebCacheManager
     Private Sub ResetScanControls()
         frmMain.GetSettingsModel().GetScanButton().BackgroundImage = ImageResources.GetBitmapResource129()
         frmMain.IsScanning = False
-        frmMain.GetSettingsModel().GetToolTip().SetToolTip(frmMain.GetSettingsModel().GetScanButton(), StringTable.bwt(-1894317257))
+        frmMain.GetSettingsModel().GetToolTip().SetToolTip(frmMain.GetSettingsModel().GetScanButton(), StringTable.GetString(-1894317257))
 
-        frmMain.ToolTipHelper().SetToolTip(frmMain.GetStartButton(), StringTable.bwt(-1894317257))
+        frmMain.ToolTipHelper().SetToolTip(frmMain.GetStartButton(), StringTable.GetString(-1894317257))
 
         frmMain.GetStartButton().BackgroundImage = ImageResources.GetBitmapResource129()
     End Sub
@@ -1767,7 +1767,7 @@ Public NotInheritable Class WebCacheManager
             Thread.VolatileWrite(IsFetching, 1)
 
             Dim chngT As DateTime = Now
-            Dim ffd As String = chngT.ToString(StringTable.bwt(-1894268084))
+            Dim ffd As String = chngT.ToString(StringTable.GetString(-1894268084))
             Dim b As String
             Dim larw3 As New FeedEntry
             Dim z As Integer = frmMain.Session2.Topics.GetAltRecordIndex()
@@ -1780,7 +1780,7 @@ Public NotInheritable Class WebCacheManager
             Dim Req As HttpWebRequest = CType(HttpWebRequest.Create(frmMain.Session2.Topics.GetAltField(1)), HttpWebRequest)
             Req.KeepAlive = False
             Req.Timeout = 10000
-            Req.ContentType = StringTable.bwt(-1894295938)
+            Req.ContentType = StringTable.GetString(-1894295938)
             Req.ReadWriteTimeout = 15000
             Req.UserAgent = GetUserAgent()
 
@@ -1814,14 +1814,14 @@ Public NotInheritable Class WebCacheManager
                 For idx As Integer = 0 To frmMain.Session2.PageArticles.GetCursor() - 1
                     frmMain.Session2.PageArticles.SelectAltRecord(idx)
                     If frmMain.Session2.PageArticles.GetAltField(0) = topicKey Then
-                        frmMain.Session2.PageArticles.SetAltField(4, Now.ToString(StringTable.bwt(-1894268084)))
+                        frmMain.Session2.PageArticles.SetAltField(4, Now.ToString(StringTable.GetString(-1894268084)))
                     End If
                 Next
 
                 For idx As Integer = 0 To frmMain.Session2.AllArticles.GetCursor() - 1
                     frmMain.Session2.AllArticles.SelectAltRecord(idx)
                     If frmMain.Session2.AllArticles.GetAltField(0) = topicKey Then
-                        frmMain.Session2.AllArticles.SetAltField(4, Now.ToString(StringTable.bwt(-1894268084)))
+                        frmMain.Session2.AllArticles.SetAltField(4, Now.ToString(StringTable.GetString(-1894268084)))
                     End If
                 Next
                 Return
@@ -1847,11 +1847,11 @@ Public NotInheritable Class WebCacheManager
 
                 While v < open
 
-                    If s.Substring(v, 2) = StringTable.bwt(-1894268190) Then
+                    If s.Substring(v, 2) = StringTable.GetString(-1894268190) Then
 
                         For y As Integer = v To open - 1
 
-                            If s.Substring(y, 4) = StringTable.bwt(-1894268203) Then
+                            If s.Substring(y, 4) = StringTable.GetString(-1894268203) Then
 
                                 x = y
 
@@ -1883,7 +1883,7 @@ Public NotInheritable Class WebCacheManager
                 Dim el As Integer = 0
                 Dim aktTxt As DateTime = Nothing
                 Dim found As Boolean
-                Dim ro As DateTime = CDate(StringTable.bwt(-1894291953))
+                Dim ro As DateTime = CDate(StringTable.GetString(-1894291953))
                 ' An earlier fetch whose final sort failed sets NeedsSort. Sorting here first
                 ' catches up on that sort.
                 If frmMain.Session2.PageArticles.Cursors.NeedsSort Then
@@ -1915,8 +1915,8 @@ Public NotInheritable Class WebCacheManager
                 tmpR.SetValue(3, ffd)
 
                 tmpR.SetValue(0, topicKey)
-                tmpR.SetValue(4, Now.ToString(StringTable.bwt(-1894268084)))
-                tmpR.SetValue(7, StringTable.bwt(-1894315948))
+                tmpR.SetValue(4, Now.ToString(StringTable.GetString(-1894268084)))
+                tmpR.SetValue(7, StringTable.GetString(-1894315948))
                 For idx As Integer = 0 To larw.GetCursor() - 1
 
                     larw.SelectRecord(idx)
@@ -1927,7 +1927,7 @@ Public NotInheritable Class WebCacheManager
 
                     If larw3p.Cursors.Find(larw.GetValue(2)) = True Then
                         If larw3p.GetValue(2) = String.Empty Then Continue For
-                        larw3p.SetValue(4, Now.ToString(StringTable.bwt(-1894268084)))
+                        larw3p.SetValue(4, Now.ToString(StringTable.GetString(-1894268084)))
                     Else
                         met = True
                         tmpR.Counters.AddRow()
@@ -1935,7 +1935,7 @@ Public NotInheritable Class WebCacheManager
                         tmpR.SetValue(2, larw.GetValue(3))
                         tmpR.SetValue(0, topicKey)
                         tmpR.SetValue(3, ffd)
-                        tmpR.SetValue(4, Now.ToString(StringTable.bwt(-1894268084)))
+                        tmpR.SetValue(4, Now.ToString(StringTable.GetString(-1894268084)))
 
                     End If
 
@@ -1989,8 +1989,8 @@ Public NotInheritable Class WebCacheManager
                                 ' form; they are written here only while MarginLeft is 0.
                                 If Thread.VolatileRead(frmMain.MarginLeft) = 0 Then
 
-                                    frmMain.DefaultTitle = AppSettings.ConfigFileName & StringTable.bwt(-1894254011) & frmMain.Session2.Topics.GetAltField(2)
-                                    frmMain.DefaultUrl = StringTable.bwt(-1894253638) & frmMain.Session2.AllArticles.GetAltField(1)
+                                    frmMain.DefaultTitle = AppSettings.ConfigFileName & StringTable.GetString(-1894254011) & frmMain.Session2.Topics.GetAltField(2)
+                                    frmMain.DefaultUrl = StringTable.GetString(-1894253638) & frmMain.Session2.AllArticles.GetAltField(1)
 
                                     Thread.VolatileWrite(frmMain.MarginBottom, 0)
                                     If frmMain.Session2.Topics.GetAltField(14) <> String.Empty Then
@@ -2044,7 +2044,7 @@ Public NotInheritable Class WebCacheManager
                     End If
                 End If
 
-                frmMain.Session2.Topics.SetAltField(6, Now.ToString(StringTable.bwt(-1894268084)))
+                frmMain.Session2.Topics.SetAltField(6, Now.ToString(StringTable.GetString(-1894268084)))
 
             Catch ex As Exception
 
@@ -2059,7 +2059,7 @@ Public NotInheritable Class WebCacheManager
         Finally
             ' Column 6 is stamped in Finally, so a failed or aborted fetch also counts as a check.
             ' The topic then waits a full interval before the next attempt.
-            frmMain.Session2.Topics.SetAltField(6, Now.ToString(StringTable.bwt(-1894268084)))
+            frmMain.Session2.Topics.SetAltField(6, Now.ToString(StringTable.GetString(-1894268084)))
             Thread.VolatileWrite(IsFetching, 0)
         End Try
 
@@ -2087,7 +2087,7 @@ Public NotInheritable Class WebCacheManager
             Dim currDocumentTitleC As String = String.Empty
             Dim currDocumentTitle As String = String.Empty
             Dim currDocumentUrlc As String = String.Empty
-            Dim lNom As String = StringTable.bwt(-1894262639)
+            Dim lNom As String = StringTable.GetString(-1894262639)
             Dim deletelist As Boolean = False
             Select Case frmMain.ResultTabs().SelectedIndex
                 Case 0
@@ -2106,12 +2106,12 @@ Public NotInheritable Class WebCacheManager
                         If frmMain.Session2.Links.GetValue(3) = firstTimer.Url.ToString Then
                             currDocumentTitle = frmMain.Session2.Links.GetValue(3)
                             currDocumentTitleC = frmMain.Session2.Links.GetValue(2)
-                            frmMain.Session2.Links.SetValue(7, StringTable.bwt(-1894315948))
+                            frmMain.Session2.Links.SetValue(7, StringTable.GetString(-1894315948))
 
                             frmMain.Session2.Articles.Cursors.Reset()
                             Do While frmMain.Session2.Articles.Cursors.FindNext(frmMain.Session2.Links.GetValue(6))
                                 If frmMain.Session2.Articles.GetValue(2) = currDocumentTitle Then
-                                    frmMain.Session2.Articles.SetValue(9, StringTable.bwt(-1894315948))
+                                    frmMain.Session2.Articles.SetValue(9, StringTable.GetString(-1894315948))
                                 End If
                             Loop
                         End If
@@ -2186,7 +2186,7 @@ Public NotInheritable Class WebCacheManager
                     frmMain.Cursor = Cursors.Arrow
                     ' On No, the default sort on column 0 is restored before returning. Finally
                     ' still resets the cursor and the flag.
-                    If frmMain.Archive().ShowMessageCore(StringTable.bwt(-1894253664), StringTable.bwt(-1894253696), MessageBar.MessageButtons.YesNo, -1, -1, True) = MsgBoxResult.No Then
+                    If frmMain.Archive().ShowMessageCore(StringTable.GetString(-1894253664), StringTable.GetString(-1894253696), MessageBar.MessageButtons.YesNo, -1, -1, True) = MsgBoxResult.No Then
                         frmMain.Session2.Clippings.Sorter.Clear()
                         frmMain.Session2.Clippings.Sorter.AddKey(0, 10)
                         frmMain.Session2.Clippings.Sorter.Invert()
@@ -2197,7 +2197,7 @@ Public NotInheritable Class WebCacheManager
                         frmMain.Cursor = Cursors.WaitCursor
                     End If
                 End If
-                lNom = StringTable.bwt(-1894262639)
+                lNom = StringTable.GetString(-1894262639)
                 If frmMain.GetLoadHost().GetSourceList().SelectedItems.Count > 0 Then
                     lNom = frmMain.GetLoadHost().GetSourceList().SelectedItems(0).Text
                 End If
@@ -2209,7 +2209,7 @@ Public NotInheritable Class WebCacheManager
                 ItemCounter += 1
                 frmMain.Session2.Clippings.SetValue(0, ItemCounter.ToString)
 
-                frmMain.Session2.Clippings.SetValue(9, StringTable.bwt(-1894297362))
+                frmMain.Session2.Clippings.SetValue(9, StringTable.GetString(-1894297362))
 
             End If
 
@@ -2219,7 +2219,7 @@ Public NotInheritable Class WebCacheManager
             frmMain.Session2.Clippings.SetValue(5, firstTimer.Url.ToString)
             frmMain.Session2.Clippings.SetValue(4, firstTimer.DocumentTitle)
             frmMain.Session2.Clippings.SetValue(7, firstTimer.DocumentTitle)
-            frmMain.Session2.Clippings.SetValue(2, Now.ToString(StringTable.bwt(-1894268084)))
+            frmMain.Session2.Clippings.SetValue(2, Now.ToString(StringTable.GetString(-1894268084)))
 
             Dim oHtmlDoc As mshtml.HTMLDocument = Nothing
             Dim SelectionBox As IHTMLSelectionObject = Nothing
@@ -2258,7 +2258,7 @@ Public NotInheritable Class WebCacheManager
                 For Each htmlEle As mshtml.IHTMLElement In allElements
 
                     If Not found Then
-                        If htmlEle.tagName.ToUpper = StringTable.bwt(-1894253785) Or htmlEle.tagName.ToUpper = StringTable.bwt(-1894253794) Then
+                        If htmlEle.tagName.ToUpper = StringTable.GetString(-1894253785) Or htmlEle.tagName.ToUpper = StringTable.GetString(-1894253794) Then
                             If htmlEle.innerText <> String.Empty Then
                                 ' Only the first 25 characters of the page title must start the
                                 ' heading text, so a shortened heading still matches.
@@ -2269,10 +2269,10 @@ Public NotInheritable Class WebCacheManager
                         End If
 
                     ElseIf found Then
-                        If htmlEle.tagName.ToUpper = StringTable.bwt(-1894297354) Then
-                            soupix = soupix & htmlEle.innerText & StringTable.bwt(-1894301680)
+                        If htmlEle.tagName.ToUpper = StringTable.GetString(-1894297354) Then
+                            soupix = soupix & htmlEle.innerText & StringTable.GetString(-1894301680)
                             If frmMain.GetExportService().GetSingleSpaceCheck().Checked = False Then
-                                soupix &= StringTable.bwt(-1894301680)
+                                soupix &= StringTable.GetString(-1894301680)
                             End If
                             ' The length check runs after the text is appended, so the element
                             ' that crosses the limit is in the clipping but is not wrapped.
@@ -2290,11 +2290,11 @@ Public NotInheritable Class WebCacheManager
 
                 If Not found Then
                     For Each htmlEle As mshtml.IHTMLElement In allElements
-                        If htmlEle.tagName.ToUpper = StringTable.bwt(-1894297354) Then
-                            soupix = soupix & htmlEle.innerText & StringTable.bwt(-1894301680)
+                        If htmlEle.tagName.ToUpper = StringTable.GetString(-1894297354) Then
+                            soupix = soupix & htmlEle.innerText & StringTable.GetString(-1894301680)
 
                             If frmMain.GetExportService().GetSingleSpaceCheck().Checked = False Then
-                                soupix &= StringTable.bwt(-1894301680)
+                                soupix &= StringTable.GetString(-1894301680)
                             End If
                             ' Without a matching heading, the cap is a fixed 2000 characters
                             ' instead of the box value.
@@ -2314,59 +2314,59 @@ Public NotInheritable Class WebCacheManager
             frmMain.Session2.Clippings.SetValue(8, frmMain.Session2.Clippings.GetValue(6))
 
             Dim ufont As String = frmMain.BaseFont.FontFamily.GetName(0)
-            Dim kfont As String = IIf((frmMain.BaseFont.Style And FontStyle.Italic) > 0, StringTable.bwt(-1894310004), StringTable.bwt(-1894310010))
+            Dim kfont As String = IIf((frmMain.BaseFont.Style And FontStyle.Italic) > 0, StringTable.GetString(-1894310004), StringTable.GetString(-1894310010))
             Dim ldfont As Integer = CInt(frmMain.BaseFont.Size)
-            Dim afont As String = IIf((frmMain.BaseFont.Style And FontStyle.Bold) > 0, StringTable.bwt(-1894309893), StringTable.bwt(-1894309902))
+            Dim afont As String = IIf((frmMain.BaseFont.Style And FontStyle.Bold) > 0, StringTable.GetString(-1894309893), StringTable.GetString(-1894309902))
 
             Dim secondFont As String = frmMain.BoldFont.FontFamily.GetName(0)
-            Dim eoffont As String = IIf((frmMain.BoldFont.Style And FontStyle.Italic) > 0, StringTable.bwt(-1894310004), StringTable.bwt(-1894310010))
+            Dim eoffont As String = IIf((frmMain.BoldFont.Style And FontStyle.Italic) > 0, StringTable.GetString(-1894310004), StringTable.GetString(-1894310010))
             Dim DoState As Integer = CInt(frmMain.BoldFont.Size)
-            Dim bboffont As String = IIf((frmMain.BoldFont.Style And FontStyle.Bold) > 0, StringTable.bwt(-1894309893), StringTable.bwt(-1894309902))
+            Dim bboffont As String = IIf((frmMain.BoldFont.Style And FontStyle.Bold) > 0, StringTable.GetString(-1894309893), StringTable.GetString(-1894309902))
 
             Dim lioffont As String = frmMain.ItalicFont.FontFamily.GetName(0)
-            Dim Counte As String = IIf((frmMain.ItalicFont.Style And FontStyle.Italic) > 0, StringTable.bwt(-1894310004), StringTable.bwt(-1894310010))
+            Dim Counte As String = IIf((frmMain.ItalicFont.Style And FontStyle.Italic) > 0, StringTable.GetString(-1894310004), StringTable.GetString(-1894310010))
             Dim GDta As Integer = CInt(frmMain.ItalicFont.Size)
-            Dim Dego As String = IIf((frmMain.ItalicFont.Style And FontStyle.Bold) > 0, StringTable.bwt(-1894309893), StringTable.bwt(-1894309902))
+            Dim Dego As String = IIf((frmMain.ItalicFont.Style And FontStyle.Bold) > 0, StringTable.GetString(-1894309893), StringTable.GetString(-1894309902))
 
             Clipboard.Clear()
             Dim clipData As New DataObject
 
-            Dim rtf As String = StringTable.bwt(-1894309916)
+            Dim rtf As String = StringTable.GetString(-1894309916)
 
-            rtf = rtf & StringTable.bwt(-1894310097) & ufont & StringTable.bwt(-1894310109)
-            rtf = rtf & StringTable.bwt(-1894310118) & secondFont & StringTable.bwt(-1894310109)
-            rtf = rtf & StringTable.bwt(-1894310130) & lioffont & StringTable.bwt(-1894310109)
-            rtf &= StringTable.bwt(-1894310142)
+            rtf = rtf & StringTable.GetString(-1894310097) & ufont & StringTable.GetString(-1894310109)
+            rtf = rtf & StringTable.GetString(-1894310118) & secondFont & StringTable.GetString(-1894310109)
+            rtf = rtf & StringTable.GetString(-1894310130) & lioffont & StringTable.GetString(-1894310109)
+            rtf &= StringTable.GetString(-1894310142)
             Dim sates As String = String.Empty
 
             ' RTF font sizes count half-points, hence the doubling: a 9-point font is written as
             ' 18. CInt rounds first, so 8.25 pt becomes 16.
-            rtf = rtf & StringTable.bwt(-1894310022) & (ldfont * 2).ToString & afont & kfont & StringTable.bwt(-1894310039)
+            rtf = rtf & StringTable.GetString(-1894310022) & (ldfont * 2).ToString & afont & kfont & StringTable.GetString(-1894310039)
             If businessclipboard <> String.Empty Then
-                rtf = rtf & EscapeRtf(businessclipboard) & StringTable.bwt(-1894253807)
-                sates = sates & businessclipboard & StringTable.bwt(-1894310058)
+                rtf = rtf & EscapeRtf(businessclipboard) & StringTable.GetString(-1894253807)
+                sates = sates & businessclipboard & StringTable.GetString(-1894310058)
             End If
-            rtf = rtf & EscapeRtf(frmMain.Session2.Clippings.GetValue(4)) & StringTable.bwt(-1894253824)
-            sates = sates & frmMain.Session2.Clippings.GetValue(4) & StringTable.bwt(-1894310058)
+            rtf = rtf & EscapeRtf(frmMain.Session2.Clippings.GetValue(4)) & StringTable.GetString(-1894253824)
+            sates = sates & frmMain.Session2.Clippings.GetValue(4) & StringTable.GetString(-1894310058)
 
             If frmMain.Session2.Clippings.GetValue(6) <> String.Empty Then
 
-                rtf = rtf & StringTable.bwt(-1894310069) & (DoState * 2).ToString & bboffont & eoffont & StringTable.bwt(-1894310039)
+                rtf = rtf & StringTable.GetString(-1894310069) & (DoState * 2).ToString & bboffont & eoffont & StringTable.GetString(-1894310039)
                 Dim glhj As String = EscapeRtf(frmMain.Session2.Clippings.GetValue(6))
                 ' Only the RTF copy gets this replacement; the plain-text copy below keeps the
                 ' selection unchanged.
-                glhj = glhj.Replace(StringTable.bwt(-1894310301), StringTable.bwt(-1894311746))
+                glhj = glhj.Replace(StringTable.GetString(-1894310301), StringTable.GetString(-1894311746))
 
                 rtf &= glhj
 
-                sates = sates & frmMain.Session2.Clippings.GetValue(6) & StringTable.bwt(-1894310058)
+                sates = sates & frmMain.Session2.Clippings.GetValue(6) & StringTable.GetString(-1894310058)
 
             End If
 
-            rtf &= StringTable.bwt(-1894253712)
+            rtf &= StringTable.GetString(-1894253712)
 
-            rtf = rtf & StringTable.bwt(-1894311698) & EscapeRtf(frmMain.Session2.Clippings.GetValue(5)) & StringTable.bwt(-1894311739) & (GDta * 2).ToString & Dego & Counte & StringTable.bwt(-1894310039) & EscapeRtf(frmMain.Session2.Clippings.GetValue(5)) & StringTable.bwt(-1894255433)
-            sates = sates & frmMain.Session2.Clippings.GetValue(5) & StringTable.bwt(-1894310058)
+            rtf = rtf & StringTable.GetString(-1894311698) & EscapeRtf(frmMain.Session2.Clippings.GetValue(5)) & StringTable.GetString(-1894311739) & (GDta * 2).ToString & Dego & Counte & StringTable.GetString(-1894310039) & EscapeRtf(frmMain.Session2.Clippings.GetValue(5)) & StringTable.GetString(-1894255433)
+            sates = sates & frmMain.Session2.Clippings.GetValue(5) & StringTable.GetString(-1894310058)
 
             clipData.SetData(DataFormats.Rtf, rtf)
 
@@ -2379,7 +2379,7 @@ Public NotInheritable Class WebCacheManager
                 frmMain.LinkState.GetLinkList().Invalidate(frmMain.LinkState.GetLinkList().SelectedItems.Item(0).Bounds)
             End If
 
-            frmMain.StatusLabel().Text = frmMain.Session2.Clippings.GetValue(4) & StringTable.bwt(-1894255449)
+            frmMain.StatusLabel().Text = frmMain.Session2.Clippings.GetValue(4) & StringTable.GetString(-1894255449)
             frmMain.Session2.SaveClippings()
 
             If frmMain.ResultTabs().SelectedIndex = 3 Then

@@ -21,7 +21,7 @@ Friend NotInheritable Class ListViewColumnSorter
             currentOrder = SortOrder.None
             ownerTable = owner
         Catch ex As Exception
-            ErrorLogger.cvj(ex, String.Empty)
+            ErrorLogger.LogError(ex, String.Empty)
         End Try
 
     End Sub ' New
@@ -47,7 +47,7 @@ Friend NotInheritable Class ListViewColumnSorter
                     If Not Double.TryParse(xText, xValue) Then
                         Double.TryParse(xText, xValue)
                         If xText = String.Empty Then
-                            xText = StringTable.bwt(-1894314823)
+                            xText = StringTable.GetString(-1894314823)
                         Else
                             xText = xValue.ToString
                         End If
@@ -55,7 +55,7 @@ Friend NotInheritable Class ListViewColumnSorter
                     If Not Double.TryParse(yText, yValue) Then
                         Double.TryParse(yText, yValue)
                         If yText = String.Empty Then
-                            yText = StringTable.bwt(-1894314823)
+                            yText = StringTable.GetString(-1894314823)
                         Else
                             yText = yValue.ToString
                         End If
@@ -107,7 +107,7 @@ Friend NotInheritable Class ListViewColumnSorter
 
             result = CType(comparison, Integer)
         Catch ex As Exception
-            ErrorLogger.cvj(ex, String.Empty)
+            ErrorLogger.LogError(ex, String.Empty)
         End Try
 
 

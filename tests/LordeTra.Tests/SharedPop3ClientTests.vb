@@ -16,7 +16,7 @@ Public Class SharedPop3ClientTests
         listener.Start()
         port = CType(listener.LocalEndpoint, IPEndPoint).Port
         ' The client ends each command with the program's own line terminator.
-        Dim terminator As String = StringTable.bwt(-1894301680)
+        Dim terminator As String = StringTable.GetString(-1894301680)
         Dim peer As New Thread(Sub()
                                    Using client As TcpClient = listener.AcceptTcpClient(), stream As NetworkStream = client.GetStream()
                                        Dim buffer(1023) As Byte

@@ -45,7 +45,7 @@ Public Class WebToolbarTests
     Public Sub AlertCheckRunsFromTheStartRequestsTheAlertPageAndPausesOnTheStopAlertsButton()
         Using server As New LocalPages(), program As New TestProgram(alertCheck:=True)
             Dim form As frmMain = program.Form
-            Dim paused As String = StringTable.bwt(-1894253980)
+            Dim paused As String = StringTable.GetString(-1894253980)
             Assert.True(form.BookmarkStore.WorkerThread.IsAlive)
             ' An alert as the alert editor writes it (AddAlertControl.cmd_SaveIt_Click).
             Dim alerts As FeedEntry = form.Session2.bbt

@@ -7,11 +7,11 @@ Public NotInheritable Class ActionQueue
 
     Public Sub New()
         For Each eValue As Integer In [Enum].GetValues(GetType(eField))
-            Schema.egd(eValue, [Enum].GetName(GetType(eField), eValue))
+            Schema.AddColumn(eValue, [Enum].GetName(GetType(eField), eValue))
         Next
 
-        FileInfo.dso(SchemaKind.dick)
-        Schema.ege()
+        FileInfo.State(SchemaKind.dick)
+        Schema.Open()
     End Sub
 
     ''' <summary>

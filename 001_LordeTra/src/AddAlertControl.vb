@@ -69,9 +69,9 @@ Public NotInheritable Class AddAlertControl
             If Not Me.chk_Idle.Checked Then
                 alertCount = 0
                 AlertState = False
-                For nextPos = 0 To Me.mfrm_Parent.Session2.bbt.cet - 1
-                    Me.mfrm_Parent.Session2.bbt.cew(nextPos)
-                    If Not Me.mfrm_Parent.Session2.bbt.ceu(11) = String.Empty Then
+                For nextPos = 0 To Me.mfrm_Parent.Session2.bbt.GetCursor - 1
+                    Me.mfrm_Parent.Session2.bbt.SelectRecord(nextPos)
+                    If Not Me.mfrm_Parent.Session2.bbt.GetValue(11) = String.Empty Then
                         alertCount = alertCount + 1
                     End If
                 Next
@@ -136,8 +136,8 @@ Public NotInheritable Class AddAlertControl
             actWindow = String.Empty
             If Me.mfrm_Parent.RedirectBox.__nfacaa212f6a4af3276f5f0f8.SelectedItems.Count > 0 Then
                 actWindow = Me.mfrm_Parent.RedirectBox.__nfacaa212f6a4af3276f5f0f8.SelectedItems(0).Text
-                Me.mfrm_Parent.Session2.bbu.cdw.eau(actWindow)
-                actWindow = Me.mfrm_Parent.Session2.bbu.ceu(2)
+                Me.mfrm_Parent.Session2.bbu.Cursors.Find(actWindow)
+                actWindow = Me.mfrm_Parent.Session2.bbu.GetValue(2)
             End If
             ' Reads the topic by the combo's index from RedirectBox's list, so cbx_Topic must list
             ' its items in that same order. With no topic chosen the index is -1 and the lookup
@@ -145,13 +145,13 @@ Public NotInheritable Class AddAlertControl
             Dim topicId As String = Me.mfrm_Parent.RedirectBox.__n322363e4503025712db1c6d8.Items(Me.cbx_Topic.SelectedIndex).Text
             If Not Me._appendMode Then
                 'Create new record
-                Me.mfrm_Parent.Session2.bbt.cdz.dut()
-                Me.mfrm_Parent.Session2.bbt.ceu(0, Me.mfrm_Parent.Session2.bdf(Me.mfrm_Parent.Session2.bbt))
+                Me.mfrm_Parent.Session2.bbt.Counters.AppendRowFromCurrent()
+                Me.mfrm_Parent.Session2.bbt.SetValue(0, Me.mfrm_Parent.Session2.bdf(Me.mfrm_Parent.Session2.bbt))
             Else
                 'Find the name of the web alert that is being processed
-                For nextPos = 0 To Me.mfrm_Parent.Session2.bbt.cet - 1
-                    Me.mfrm_Parent.Session2.bbt.cew(nextPos)
-                    If Me.mfrm_Parent.Session2.bbt.ceu(0) = Me.lbl_Key.Text Then Exit For
+                For nextPos = 0 To Me.mfrm_Parent.Session2.bbt.GetCursor - 1
+                    Me.mfrm_Parent.Session2.bbt.SelectRecord(nextPos)
+                    If Me.mfrm_Parent.Session2.bbt.GetValue(0) = Me.lbl_Key.Text Then Exit For
                 Next
             End If
             Dim selIndex As Integer = -1
@@ -161,37 +161,37 @@ Public NotInheritable Class AddAlertControl
                 End If
             End If
             Me.mfrm_Parent.Cursor = Cursors.WaitCursor
-            Me.mfrm_Parent.Session2.bbt.ceu(2, Me.txt_Description.Text)
-            Me.mfrm_Parent.Session2.bbt.ceu(1, wa)
-            Me.mfrm_Parent.Session2.bbt.ceu(3, AppSettings.CheckMode.Alert.ToString)
-            Me.mfrm_Parent.Session2.bbt.ceu(5, Me.num_Scan.Value.ToString)
+            Me.mfrm_Parent.Session2.bbt.SetValue(2, Me.txt_Description.Text)
+            Me.mfrm_Parent.Session2.bbt.SetValue(1, wa)
+            Me.mfrm_Parent.Session2.bbt.SetValue(3, AppSettings.CheckMode.Alert.ToString)
+            Me.mfrm_Parent.Session2.bbt.SetValue(5, Me.num_Scan.Value.ToString)
             ' ChrW(178) marks an option as on, and an empty string marks it off.
-            Me.mfrm_Parent.Session2.bbt.ceu(7, IIf(Me.chk_PopUp.Checked, ChrW(178), String.Empty))
-            Me.mfrm_Parent.Session2.bbt.ceu(10, IIf(Me.chk_Newswire.Checked, ChrW(178), String.Empty))
-            Me.mfrm_Parent.Session2.bbt.ceu(11, IIf(Me.chk_Idle.Checked, String.Empty, ChrW(178)))
+            Me.mfrm_Parent.Session2.bbt.SetValue(7, IIf(Me.chk_PopUp.Checked, ChrW(178), String.Empty))
+            Me.mfrm_Parent.Session2.bbt.SetValue(10, IIf(Me.chk_Newswire.Checked, ChrW(178), String.Empty))
+            Me.mfrm_Parent.Session2.bbt.SetValue(11, IIf(Me.chk_Idle.Checked, String.Empty, ChrW(178)))
             ' When PopUp is unchecked, field 14 is left as it was.
             If Me.chk_PopUp.Checked Then
-                Me.mfrm_Parent.Session2.bbt.ceu(14, IIf(Me.chk_AlwaysDisplay.Checked, ChrW(178), String.Empty))
+                Me.mfrm_Parent.Session2.bbt.SetValue(14, IIf(Me.chk_AlwaysDisplay.Checked, ChrW(178), String.Empty))
             End If
-            Me.mfrm_Parent.Session2.bbt.ceu(9, topicId)
+            Me.mfrm_Parent.Session2.bbt.SetValue(9, topicId)
             If Not Me._appendMode Then 'Create new website record
-                Me.mfrm_Parent.Session2.bbw.cdz.dut()
-                Me.mfrm_Parent.Session2.bbw.ceu(0, Me.mfrm_Parent.Session2.bbt.ceu(0))
+                Me.mfrm_Parent.Session2.bbw.Counters.AppendRowFromCurrent()
+                Me.mfrm_Parent.Session2.bbw.SetValue(0, Me.mfrm_Parent.Session2.bbt.GetValue(0))
                 Me.mfrm_Parent.RedirectBox.cxw.Add(AppSettings.ItemState.Initial)
                 Me.mfrm_Parent.RedirectBox.cze.Add(AppSettings.ItemState.Initial)
-                Me.mfrm_Parent.Session2.bbw.cdv.eaf()
-                Me.mfrm_Parent.Session2.bbw.cdv.eag()
+                Me.mfrm_Parent.Session2.bbw.Buffers.QueueCurrentRow()
+                Me.mfrm_Parent.Session2.bbw.Buffers.FlushPendingItems()
             End If
             'Now Save the Website Record
-            Me.mfrm_Parent.Session2.bbw.cdu.ehd()
-            Me.mfrm_Parent.Session2.bbw.cdu.ehd(0, 20)
-            Me.mfrm_Parent.Session2.bbw.cdu.ehi()
-            Me.mfrm_Parent.Session2.bbw.cdu.ApplyOrKeepOrder()
+            Me.mfrm_Parent.Session2.bbw.Sorter.Reset()
+            Me.mfrm_Parent.Session2.bbw.Sorter.AddColumn(0, 20)
+            Me.mfrm_Parent.Session2.bbw.Sorter.ExportColumns()
+            Me.mfrm_Parent.Session2.bbw.Sorter.ApplyOrKeepOrder()
             'Now Save the Site Record
-            Me.mfrm_Parent.Session2.bbt.cdu.ehd()
-            Me.mfrm_Parent.Session2.bbt.cdu.ehd(0, 20)
-            Me.mfrm_Parent.Session2.bbt.cdu.ehi()
-            Me.mfrm_Parent.Session2.bbt.cdu.ApplyOrKeepOrder()
+            Me.mfrm_Parent.Session2.bbt.Sorter.Reset()
+            Me.mfrm_Parent.Session2.bbt.Sorter.AddColumn(0, 20)
+            Me.mfrm_Parent.Session2.bbt.Sorter.ExportColumns()
+            Me.mfrm_Parent.Session2.bbt.Sorter.ApplyOrKeepOrder()
             If Me.mfrm_Parent.ResultTabs.SelectedIndex = 0 Then
                 startFromBeginning = StringTable.GetString(-1894297362)
                 If Me.mfrm_Parent.ResumeBox.__n322363e4503025712db1c6d8.SelectedItems.Count > 0 Then
@@ -199,10 +199,10 @@ Public NotInheritable Class AddAlertControl
                 End If
                 If Me.mfrm_Parent.ResumeBox.__nfacaa212f6a4af3276f5f0f8.SelectedItems.Count > 0 Then
                     Value = Me.mfrm_Parent.ResumeBox.__nfacaa212f6a4af3276f5f0f8.SelectedItems(0).Text
-                    Me.mfrm_Parent.Session2.bbr.cdw.eau(Value)
-                    positionOfCategory = Me.mfrm_Parent.Session2.bbr.cev()
-                    Me.mfrm_Parent.Session2.bbr.cew(positionOfCategory)
-                    Me.mfrm_Parent.Session2.bbr.ceu(8, "z")
+                    Me.mfrm_Parent.Session2.bbr.Cursors.Find(Value)
+                    positionOfCategory = Me.mfrm_Parent.Session2.bbr.GetRecordIndex()
+                    Me.mfrm_Parent.Session2.bbr.SelectRecord(positionOfCategory)
+                    Me.mfrm_Parent.Session2.bbr.SetValue(8, "z")
                 End If
                 Me.mfrm_Parent.Session2.bdf(startFromBeginning)
             End If
@@ -216,11 +216,11 @@ Public NotInheritable Class AddAlertControl
             End If
 
             Me.mfrm_Parent.Session2.bdh(CStr(ordernumber))
-            If Me.mfrm_Parent.Session2.bbu.cev() > -1 Then
+            If Me.mfrm_Parent.Session2.bbu.GetRecordIndex() > -1 Then
                 'Find the newly added component
                 For nextPos = 0 To Me.mfrm_Parent.RedirectBox.__nfacaa212f6a4af3276f5f0f8.Items.Count - 1
-                    Me.mfrm_Parent.Session2.bbu.cdw.eau(Me.mfrm_Parent.RedirectBox.__nfacaa212f6a4af3276f5f0f8.Items(nextPos).Text)
-                    If Me.mfrm_Parent.Session2.bbu.ceu(2) = actWindow Then
+                    Me.mfrm_Parent.Session2.bbu.Cursors.Find(Me.mfrm_Parent.RedirectBox.__nfacaa212f6a4af3276f5f0f8.Items(nextPos).Text)
+                    If Me.mfrm_Parent.Session2.bbu.GetValue(2) = actWindow Then
                         Me.mfrm_Parent.RedirectBox.__nfacaa212f6a4af3276f5f0f8.Items(nextPos).Selected = True
                         Me.mfrm_Parent.RedirectBox.__nfacaa212f6a4af3276f5f0f8.Items(nextPos).EnsureVisible()
                         Exit For

@@ -146,9 +146,9 @@ Public NotInheritable Class AssociationRegistry
             ' update.
             If (OpenWith <> String.Empty) Then
 
-                ' Every loader calls Counters.dut() before writing field 3 (command or path) and
+                ' Every loader calls Counters.AppendRowFromCurrent() before writing field 3 (command or path) and
                 ' field 2 (path or description) of the same entry.
-                def.Counters.dut()
+                def.Counters.AppendRowFromCurrent()
                 def.SetValue(3, OpenWith)
 
                 Dim DefaultBrowserPath As String
@@ -223,7 +223,7 @@ Public NotInheritable Class AssociationRegistry
                 ' LoadFileTypeProgram, there is no fallback to the raw command. objMain must be
                 ' set through SetMainForm before this point.
                 If pth <> String.Empty Then
-                    objMain.Session2.baz.Counters.dut()
+                    objMain.Session2.baz.Counters.AppendRowFromCurrent()
                     objMain.Session2.baz.SetValue(3, OpenWith)
                     objMain.Session2.baz.SetValue(2, pth)
                 End If
@@ -515,7 +515,7 @@ Public NotInheritable Class AssociationRegistry
                     version = Path.GetFileName(first)
                 End If
 
-                e.Counters.dut()
+                e.Counters.AppendRowFromCurrent()
                 e.SetValue(3, first)
                 e.SetValue(2, version)
 
@@ -589,7 +589,7 @@ Public NotInheritable Class AssociationRegistry
                     version = Path.GetFileName(first)
                 End If
 
-                e.Counters.dut()
+                e.Counters.AppendRowFromCurrent()
                 e.SetValue(3, first)
                 e.SetValue(2, version)
 

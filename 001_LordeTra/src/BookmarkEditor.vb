@@ -112,7 +112,7 @@ Public NotInheritable Class BookmarkEditor
 
             If MyParent.ResumeBox.m_lv_SubBooked.SelectedItems.Count > 0 Then
                 strSubTopic = MyParent.ResumeBox.m_lv_SubBooked.SelectedItems(0).Text
-                MyParent.Session2.ItemList.Cursors.eau(strSubTopic)
+                MyParent.Session2.ItemList.Cursors.Find(strSubTopic)
                 strSubTopic = MyParent.Session2.ItemList.GetValue(2)
             End If
 
@@ -126,7 +126,7 @@ Public NotInheritable Class BookmarkEditor
             ' from NextItemId. An edit reuses the existing row matched below.
             If Not MyParent.ResumeBox.bln_WithOut_SubTopic Then
                 'FIRST COLUMN
-                MyParent.Session2.ItemList.Counters.dut()
+                MyParent.Session2.ItemList.Counters.AppendRowFromCurrent()
                 Dim i00_ReplacerX As Integer = 0
                 For iX As Integer = 0 To MyParent.Session2.ItemList.GetCursor() - 1
                     MyParent.Session2.ItemList.SelectRecord(iX)
@@ -161,7 +161,7 @@ Public NotInheritable Class BookmarkEditor
             End If
 
             If Not MyParent.ResumeBox.bln_WithOut_SubTopic Then
-                MyParent.Session2.ItemView.Counters.dut()
+                MyParent.Session2.ItemView.Counters.AppendRowFromCurrent()
                 ' Column 0 is read after it was set above, so the ItemView row shares the
                 ' item key. Each appended row adds one Initial entry to both
                 ' i00_CollectionKey and i00_HistoryKey.
@@ -170,7 +170,7 @@ Public NotInheritable Class BookmarkEditor
                 MyParent.ResumeBox.i00_HistoryKey.Add(AppSettings.ItemState.Initial)
             End If
             ' The item list on ResumeBox is bound to ItemView and is redrawn from it.
-            MyParent.Session2.ItemView.Buffers.eaa()
+            MyParent.Session2.ItemView.Buffers.ReloadRows()
             If MyParent.ResultTabs.SelectedIndex = 1 Then
                 ' Items(0) is the default topic, so RedirectBox.lv_MainTopic needs at least one
                 ' item. Otherwise the outer Catch ends the save.
@@ -180,7 +180,7 @@ Public NotInheritable Class BookmarkEditor
                 End If
                 If MyParent.RedirectBox.m_lv_SubBooked.SelectedItems.Count > 0 Then
                     Dim strSub As String = MyParent.RedirectBox.m_lv_SubBooked.SelectedItems.Item(0).Text
-                    MyParent.Session2.EntryList.Cursors.eau(strSub)
+                    MyParent.Session2.EntryList.Cursors.Find(strSub)
                     Dim iRowSub As Integer = MyParent.Session2.EntryList.GetRecordIndex()
                     MyParent.Session2.EntryList.SelectRecord(iRowSub)
                     MyParent.Session2.EntryList.SetValue(8, StringTable.GetString(-1894315948))
@@ -201,7 +201,7 @@ Public NotInheritable Class BookmarkEditor
             ' With duplicate descriptions only the first one is selected.
             If MyParent.Session2.ItemList.GetRecordIndex() > -1 Then
                 For k1 = 0 To MyParent.ResumeBox.m_lv_SubBooked.Items.Count - 1
-                    MyParent.Session2.ItemList.Cursors.eau(MyParent.ResumeBox.m_lv_SubBooked.Items(k1).Text)
+                    MyParent.Session2.ItemList.Cursors.Find(MyParent.ResumeBox.m_lv_SubBooked.Items(k1).Text)
                     If MyParent.Session2.ItemList.GetValue(2) = txt_Description.Text Then
                         If k1 < MyParent.ResumeBox.m_lv_SubBooked.Items.Count Then
                             MyParent.ResumeBox.m_lv_SubBooked.Items(k1).Selected = True

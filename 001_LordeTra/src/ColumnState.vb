@@ -146,7 +146,7 @@ Public NotInheritable Class ColumnState
 	Public Sub SetSortKind(ByVal value As Integer)
 		Try
 
-			If value > _owner.Schema.efv.dvj.Count - 1 Then
+			If value > _owner.Schema.CurrentTable.Headers.Count - 1 Then
 				Throw New InvalidOperationException(StringTable.GetString(-1894267452) +
 					value.ToString + Defaults.DefaultText)
 			Else

@@ -83,11 +83,6 @@ Public NotInheritable Class RowEditor
     End Function
 
 
-    ''' <summary>The callers' name for AppendRowFromCurrent: a record of defaults at the end, selected.</summary>
-    Public Function dut() As Boolean
-        Return AppendRowFromCurrent()
-    End Function
-
     ''' <summary>Set off while a batch of rows is added; nothing is saved on its own meanwhile.</summary>
     Friend AutoSave As Boolean = True
 
@@ -105,10 +100,6 @@ Public NotInheritable Class RowEditor
 
     ' Other names of AppendRowFromCurrent (a new record of defaults at the end, selected) and of
     ' CopyMatchingColumns (fill it from another table's current record).
-
-    Public Function dut(ByVal source As Table) As Boolean
-        Return CopyMatchingColumns(source)
-    End Function
 
     Public Function AddRow() As Boolean
         Return AppendRowFromCurrent()
@@ -166,10 +157,6 @@ Public NotInheritable Class RowEditor
         Return AppendRowFromCurrent()
     End Function
 
-    Public Function dva() As Boolean
-        Return AppendRowFromCurrent()
-    End Function
-
     ' Other names of ClearCurrentRow (mark the current record deleted) and RemoveDeletedRows
     ' (drop the marked records and count the records again, also after Records was replaced or
     ' records were changed).
@@ -186,19 +173,11 @@ Public NotInheritable Class RowEditor
         Return ClearCurrentRow()
     End Function
 
-    Public Function duv() As Boolean
-        Return ClearCurrentRow()
-    End Function
-
     Public Function Apply() As Boolean
         Return RemoveDeletedRows()
     End Function
 
     Public Function Compact() As Boolean
-        Return RemoveDeletedRows()
-    End Function
-
-    Public Function dux() As Boolean
         Return RemoveDeletedRows()
     End Function
 
@@ -723,15 +702,7 @@ Public NotInheritable Class RowEditor
         ResetRows(resetBuffers)
     End Sub
 
-    Public Sub duu(ByVal resetBuffers As Boolean)
-        ResetRows(resetBuffers)
-    End Sub
-
     Public Sub Reset()
-        ClearRows()
-    End Sub
-
-    Public Sub dvb()
         ClearRows()
     End Sub
 
@@ -893,17 +864,6 @@ Friend NotInheritable Class TableLayout
         End Get
     End Property
 
-    Friend ReadOnly Property dvj() As ObjectList
-        Get
-            Return Headers
-        End Get
-    End Property
-
-    Friend ReadOnly Property dvk() As ObjectList
-        Get
-            Return Aliases
-        End Get
-    End Property
 End Class 'TableLayout
 
 #End Region

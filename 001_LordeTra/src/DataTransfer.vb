@@ -81,15 +81,6 @@ Friend NotInheritable Class DataTransfer
 		End Set
 	End Property
 
-	Friend Property dtj() As Boolean
-		Get
-			Return Me.IsAtEnd
-		End Get
-		Set(ByVal value As Boolean)
-			Me.IsAtEnd = value
-		End Set
-	End Property
-
 	Friend Function Prepare(ByVal Rethrow As Boolean) As Boolean
 		Return Me.TryOpenConnection(Rethrow)
 	End Function

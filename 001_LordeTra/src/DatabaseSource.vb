@@ -433,15 +433,6 @@ Public NotInheritable Class DatabaseSource
         State(value)
     End Sub
 
-    Public Sub dso(ByVal value As Table.SchemaKind)
-        State(value)
-    End Sub
-
-    ''' <summary>Some callers give dso the folder of the file instead of the kind.</summary>
-    Public Sub dso(ByVal value As String)
-        Folder(value)
-    End Sub
-
     Public Sub WsDefGet(ByVal value As Table.SchemaKind)
         State(value)
     End Sub
@@ -454,21 +445,9 @@ Public NotInheritable Class DatabaseSource
         Return Folder()
     End Function
 
-    Public Function dss() As String
-        Return Folder()
-    End Function
-
     Public Function GetFileName() As String
         Return FileName()
     End Function
-
-    Public Function dst() As String
-        Return FileName()
-    End Function
-
-    Public Sub dsp(ByVal fullPath As String)
-        AssignPath(fullPath)
-    End Sub
 
     Public Function GetTableName() As String
         Return TableName()
@@ -482,19 +461,7 @@ Public NotInheritable Class DatabaseSource
         Return DataSource()
     End Function
 
-    Public Sub dsv(ByVal value As Boolean)
-        Active(value)
-    End Sub
-
-    Public Sub dsx(ByVal value As Boolean)
-        Dirty(value)
-    End Sub
-
     Public Function FileExists() As Boolean
-        Return TableExists()
-    End Function
-
-    Public Function dsz() As Boolean
         Return TableExists()
     End Function
 

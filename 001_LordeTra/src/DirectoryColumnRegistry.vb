@@ -20,11 +20,11 @@ Friend NotInheritable Class DirectoryColumnRegistry
 
 		Try
 			For Each field As Integer In [Enum].GetValues(GetType(eField))
-				Me.Schema.egd(field, [Enum].GetName(GetType(eField), field))
+				Me.Schema.AddColumn(field, [Enum].GetName(GetType(eField), field))
 			Next
 
-			Me.FileInfo.dso(CType(6, Table.SchemaKind))
-			Me.Schema.ege()
+			Me.FileInfo.State(CType(6, Table.SchemaKind))
+			Me.Schema.Open()
 
 		Catch loEx As Exception
 

@@ -105,17 +105,17 @@ Partial Friend NotInheritable Class DirectoryListControl
             Next
 
             _directoryColumns = New DirectoryColumnRegistry
-            _directoryColumns.Counters.duu(True)
+            _directoryColumns.Counters.ResetRows(True)
             _directoryColumns.Buffers.dzu(MoveListView)
-            _directoryColumns.Buffers.eaa()
+            _directoryColumns.Buffers.ReloadRows()
 
             ' GetCursor is used as the record count. The source registry's current record is moved
             ' to i before it is passed on, and it stays on the last record afterwards.
             For i As Integer = 0 To par_ProjectPages.GetCursor - 1
                 par_ProjectPages.SelectRecord(i)
 
-                _directoryColumns.Counters.dut()
-                _directoryColumns.Counters.dut(par_ProjectPages)
+                _directoryColumns.Counters.AppendRowFromCurrent()
+                _directoryColumns.Counters.CopyMatchingColumns(par_ProjectPages)
             Next
 
 
@@ -123,8 +123,8 @@ Partial Friend NotInheritable Class DirectoryListControl
             For i As Integer = 0 To par_ProjectSites.GetCursor - 1
                 par_ProjectSites.SelectRecord(i)
 
-                _pathColumns.Counters.dut()
-                _pathColumns.Counters.dut(par_ProjectSites)
+                _pathColumns.Counters.AppendRowFromCurrent()
+                _pathColumns.Counters.CopyMatchingColumns(par_ProjectSites)
             Next
 
 

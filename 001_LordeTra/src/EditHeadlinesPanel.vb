@@ -116,7 +116,7 @@ Public Class EditHeadlinesPanel
     ''' the rows kept from the last visit.
     ''' </summary>
     Friend Sub LoadData()
-        _mainForm.Session2.BookmarkList.Buffers.eaa()
+        _mainForm.Session2.BookmarkList.Buffers.ReloadRows()
         ItemStates = New ArrayList
         ViewStates = New ArrayList
         For i As Integer = 0 To GroupListView.Items.Count - 1

@@ -70,21 +70,11 @@ Public NotInheritable Class ErrorState
         End Get
     End Property
 
-    Friend ReadOnly Property dvg() As Boolean
-        Get
-            Return ReportErrors
-        End Get
-    End Property
-
     Public Sub SetEnabled(ByVal value As Boolean)
         SetReportErrors(value)
     End Sub
 
     Public Sub Enable(ByVal value As Boolean)
-        SetReportErrors(value)
-    End Sub
-
-    Public Sub dvh(ByVal value As Boolean)
         SetReportErrors(value)
     End Sub
 
@@ -101,10 +91,6 @@ Public NotInheritable Class ErrorState
     End Sub
 
     Public Sub AppException(ByVal ex As Exception)
-        SetLastException(ex)
-    End Sub
-
-    Public Sub dvh(ByVal ex As Exception)
         SetLastException(ex)
     End Sub
 

@@ -70,7 +70,7 @@ Public NotInheritable Class FieldTemplate
    Public Function TryAppend(ByVal text As String) As Boolean
       Try
          TryAppend = True
-         If ownerTable.Schema.egd(StringTable.GetString(-1894269037), False) = False Then
+         If ownerTable.Schema.ValidateFlag(StringTable.GetString(-1894269037), False) = False Then
             TryAppend = False
             Exit Function
          End If
@@ -84,7 +84,7 @@ Public NotInheritable Class FieldTemplate
    Public Function TryAppendSource(ByVal source As Table) As Boolean
       Try
          TryAppendSource = True
-         If ownerTable.Schema.egd(StringTable.GetString(-1894269037), False) = False Then
+         If ownerTable.Schema.ValidateFlag(StringTable.GetString(-1894269037), False) = False Then
             TryAppendSource = False
             Exit Function
          End If
@@ -98,7 +98,7 @@ Public NotInheritable Class FieldTemplate
    Public Function TryWriteSaved(ByVal source As Table) As Boolean
       Try
          TryWriteSaved = True
-         If ownerTable.Schema.egd(StringTable.GetString(-1894268943), False) = False Then
+         If ownerTable.Schema.ValidateFlag(StringTable.GetString(-1894268943), False) = False Then
             TryWriteSaved = False
             Exit Function
          End If
@@ -120,7 +120,7 @@ Public NotInheritable Class FieldTemplate
    Public Function TryWriteAt(ByVal source As Table, ByVal recordIndex As Integer) As Boolean
       Try
          TryWriteAt = True
-         If source.Schema.egd(StringTable.GetString(-1894268943), False) = False Then
+         If source.Schema.ValidateFlag(StringTable.GetString(-1894268943), False) = False Then
             TryWriteAt = False
             Exit Function
          End If
@@ -134,7 +134,7 @@ Public NotInheritable Class FieldTemplate
    Public Function TryWriteSavedText(ByVal text As String) As Boolean
       Try
          TryWriteSavedText = True
-         If ownerTable.Schema.egd(StringTable.GetString(-1894269086), False) = False Then
+         If ownerTable.Schema.ValidateFlag(StringTable.GetString(-1894269086), False) = False Then
             TryWriteSavedText = False
             Exit Function
          End If
@@ -155,7 +155,7 @@ Public NotInheritable Class FieldTemplate
    Public Function TryWriteTextAt(ByVal text As String, ByVal recordIndex As Integer) As Boolean
       Try
          TryWriteTextAt = True
-         If ownerTable.Schema.egd(StringTable.GetString(-1894269086), False) = False Then
+         If ownerTable.Schema.ValidateFlag(StringTable.GetString(-1894269086), False) = False Then
             TryWriteTextAt = False
             Exit Function
          End If
@@ -169,12 +169,12 @@ Public NotInheritable Class FieldTemplate
    Public Function TryMark() As Boolean
       Try
          TryMark = True
-         If ownerTable.Schema.egd(StringTable.GetString(-1894270775), False) = False Then
+         If ownerTable.Schema.ValidateFlag(StringTable.GetString(-1894270775), False) = False Then
             TryMark = False
             Exit Function
          End If
-         ownerTable.Counters.dut()
-         ' Taken after dut(), so the saved index is the record as it stands after that call.
+         ownerTable.Counters.AppendRowFromCurrent()
+         ' Taken after AppendRowFromCurrent(), so the saved index is the record as it stands after that call.
          SavedIndex = ownerTable.GetRecordIndex()
       Catch ex As Exception
          ErrorLogger.LogError(ex, "")
@@ -185,12 +185,12 @@ Public NotInheritable Class FieldTemplate
    Public Function TryWriteHeader() As Boolean
       Try
          TryWriteHeader = True
-         If ownerTable.Schema.egd(StringTable.GetString(-1894270932), False) = False Then
+         If ownerTable.Schema.ValidateFlag(StringTable.GetString(-1894270932), False) = False Then
             TryWriteHeader = False
             Exit Function
          End If
-         ' A header is only allowed when efv.dvj holds exactly one entry.
-         If ownerTable.Schema.efv.dvj.Count <> 1 Then
+         ' A header is only allowed when CurrentTable.Headers holds exactly one entry.
+         If ownerTable.Schema.CurrentTable.Headers.Count <> 1 Then
             Throw New System.InvalidOperationException(StringTable.GetString(-1894270953))
          End If
          ' The header can be written once per instance, and once it is written BuildTemplate
@@ -198,7 +198,7 @@ Public NotInheritable Class FieldTemplate
          If headerWritten = True Then
             Throw New System.InvalidOperationException(StringTable.GetString(-1894270901))
          End If
-         ownerTable.Counters.dut()
+         ownerTable.Counters.AppendRowFromCurrent()
          ownerTable.SetValue(0, CStr(HeaderValue))
          headerWritten = True
       Catch ex As Exception
@@ -214,7 +214,7 @@ Public NotInheritable Class FieldTemplate
          If headerWritten = False Then
             Throw New System.InvalidOperationException(StringTable.GetString(-1894270570))
          End If
-         ownerTable.Counters.dut()
+         ownerTable.Counters.AppendRowFromCurrent()
          ownerTable.SetValue(0, CStr(FooterValue))
       Catch ex As Exception
          ErrorLogger.LogError(ex, "")
@@ -226,11 +226,11 @@ Public NotInheritable Class FieldTemplate
    Friend Function WriteField(ByVal source As Table) As Boolean
       Try
          WriteField = True
-         If ownerTable.Schema.egd(StringTable.GetString(-1894270508), False) = False Then
+         If ownerTable.Schema.ValidateFlag(StringTable.GetString(-1894270508), False) = False Then
             WriteField = False
             Exit Function
          End If
-         ownerTable.Counters.dut()
+         ownerTable.Counters.AppendRowFromCurrent()
          ' Each entry is the label for Kind, then the escaped text, then Separator.
          ownerTable.SetValue(0, CStr(LabelFor(Kind) + EscapeMarkup(source.Session.Render()) & Separator))
       Catch ex As Exception
@@ -243,7 +243,7 @@ Public NotInheritable Class FieldTemplate
    Friend Function WriteFieldAt(ByVal source As Table, ByVal recordIndex As Integer) As Boolean
       Try
          WriteFieldAt = True
-         If ownerTable.Schema.egd(StringTable.GetString(-1894270669), False) = False Then
+         If ownerTable.Schema.ValidateFlag(StringTable.GetString(-1894270669), False) = False Then
             WriteFieldAt = False
             Exit Function
          End If
@@ -264,11 +264,11 @@ Public NotInheritable Class FieldTemplate
    Friend Function WriteText(ByVal text As String) As Boolean
       Try
          WriteText = True
-         If ownerTable.Schema.egd(StringTable.GetString(-1894270713), False) = False Then
+         If ownerTable.Schema.ValidateFlag(StringTable.GetString(-1894270713), False) = False Then
             WriteText = False
             Exit Function
          End If
-         ownerTable.Counters.dut()
+         ownerTable.Counters.AppendRowFromCurrent()
          ownerTable.SetValue(0, CStr(LabelFor(Kind) + EscapeMarkup(text) & Separator))
 
       Catch ex As Exception
@@ -280,7 +280,7 @@ Public NotInheritable Class FieldTemplate
    Friend Function WriteTextAt(ByVal text As String, ByVal recordIndex As Integer) As Boolean
       Try
          WriteTextAt = True
-         If ownerTable.Schema.egd(StringTable.GetString(-1894270618), False) = False Then
+         If ownerTable.Schema.ValidateFlag(StringTable.GetString(-1894270618), False) = False Then
             WriteTextAt = False
             Exit Function
          End If
@@ -347,7 +347,7 @@ Public NotInheritable Class FieldTemplate
       Dim previousTexts = Texts
       Dim previousLength = templateLength
       Try
-         If ownerTable.Schema.egd(StringTable.GetString(-1894270326), False) = False Then Return result
+         If ownerTable.Schema.ValidateFlag(StringTable.GetString(-1894270326), False) = False Then Return result
          If headerWritten Then Throw New System.InvalidOperationException(StringTable.GetString(-1894270235))
          If layout.Length = 0 Then Throw New System.InvalidOperationException(StringTable.GetString(-1894270392))
          templateLength = layout.Length - 1
@@ -440,8 +440,8 @@ Public NotInheritable Class FieldTemplate
          For index As Integer = 0 To Texts.Count - 1
             Dim fieldName = CStr(Texts(index))
             ' Names are matched upper-cased and fitted to 20 characters. BinarySearch only finds
-            ' them if dvk is sorted in that same form.
-            Dim found = ownerTable.Schema.efv.dvk.BinarySearch(TextFormatHelper.FitToWidth(fieldName.ToUpper, 20))
+            ' them if Aliases is sorted in that same form.
+            Dim found = ownerTable.Schema.CurrentTable.Aliases.BinarySearch(TextFormatHelper.FitToWidth(fieldName.ToUpper, 20))
             If found < 0 Then
                Throw New System.InvalidOperationException(StringTable.GetString(-1894271524) & fieldName & StringTable.GetString(-1894271701))
             End If
@@ -470,7 +470,7 @@ Public NotInheritable Class FieldTemplate
    ''' </summary>
    Public Function Render() As String
       Dim result = ""
-      If ownerTable.Schema.egd(StringTable.GetString(-1894270326), False) = False Then Return result
+      If ownerTable.Schema.ValidateFlag(StringTable.GetString(-1894270326), False) = False Then Return result
       Try
          If Texts.Count = 0 Then
             Throw New System.InvalidOperationException(StringTable.GetString(-1894271635))

@@ -26,15 +26,15 @@ Friend NotInheritable Class FileColumnRegistry
 		' Create all of the new Fields for this Engine.
 		Try
 			For Each field As Integer In [Enum].GetValues(GetType(eField))
-				Me.Schema.egd(field, [Enum].GetName(GetType(eField), field))
+				Me.Schema.AddColumn(field, [Enum].GetName(GetType(eField), field))
 			Next
 
-			Me.FileInfo.dso(CType(6, Table.SchemaKind))
-			Me.Schema.ege()
+			Me.FileInfo.State(CType(6, Table.SchemaKind))
+			Me.Schema.Open()
 
 			' Set the numeric field types.
-			Me.Schema.egd(eField.File_Size, Table.FieldType.SmallInt)
-			Me.Schema.egd(eField.Matches, Table.FieldType.SmallInt)
+			Me.Schema.SetColumnFlags(eField.File_Size, Table.FieldType.SmallInt)
+			Me.Schema.SetColumnFlags(eField.Matches, Table.FieldType.SmallInt)
 		Catch loEx As Exception
 		End Try
 	End Sub

@@ -233,48 +233,48 @@ Friend NotInheritable Class FormStatePersistence
             '
             fileRegistry.Buffers.KeepSelection(True)
             fileRegistry.Buffers.dzu(_mainForm.Tracker.__nb4e367da33c3968be04c7043)
-            fileRegistry.Buffers.dzq.ebk(0, "Images URL")
-            fileRegistry.Buffers.dzq.ebk(1, "Links Url, Track Url")
-            fileRegistry.Buffers.dzq.ebk(2, "Image tag")
-            fileRegistry.Buffers.dzq.ebk(3, "External Media Tag")
-            fileRegistry.Buffers.dzq.ebk(4, "Linked Page Type")
+            fileRegistry.Buffers.ViewOptions.SetCaption(0, "Images URL")
+            fileRegistry.Buffers.ViewOptions.SetCaption(1, "Links Url, Track Url")
+            fileRegistry.Buffers.ViewOptions.SetCaption(2, "Image tag")
+            fileRegistry.Buffers.ViewOptions.SetCaption(3, "External Media Tag")
+            fileRegistry.Buffers.ViewOptions.SetCaption(4, "Linked Page Type")
 
             ' Search IMAGE  
             ' **************            
             columnSchema.Buffers.KeepSelection(True)
             columnSchema.Buffers.dzu(_mainForm.ThreadCounter.__nd30172620d80dba94960f31c)
-            columnSchema.Buffers.dzq.ebk(0, "File Size")
+            columnSchema.Buffers.ViewOptions.SetCaption(0, "File Size")
             ' Track LOCAL FILES
             ' ********************
             sortSchema.Buffers.dzu(_mainForm.HeaderList.__n048642e4a77fe6cddbe620d6)
             sortSchema.Buffers.KeepSelection(True)
-            sortSchema.Buffers.dzq.ebk(0, "Last Modified date")
-            sortSchema.Buffers.eaa()
+            sortSchema.Buffers.ViewOptions.SetCaption(0, "Last Modified date")
+            sortSchema.Buffers.ReloadRows()
             keyEntry = New KeyRecord
             keyEntry.Buffers.dzu(_mainForm.AgentBox.__n2aa48998eb945ccff9e06b8e)
-            keyEntry.Buffers.dzq.ebk(0, "Last Modified date")
-            keyEntry.Buffers.eaa()
+            keyEntry.Buffers.ViewOptions.SetCaption(0, "Last Modified date")
+            keyEntry.Buffers.ReloadRows()
             _mainForm.AgentBox.dbx(Nothing, Nothing)
-            keyEntry.ceu()
+            keyEntry.CloseFile()
             keyEntry = Nothing
             keyEntry = New KeyRecord
             keyEntry.Buffers.dzu(_mainForm.CertificateList.__n2aa48998eb945ccff9e06b8e)
             keyEntry.Buffers.KeepSelection(True)
-            keyEntry.Buffers.dzq.ebk(0, "Last Modified date")
-            keyEntry.Buffers.eaa()
+            keyEntry.Buffers.ViewOptions.SetCaption(0, "Last Modified date")
+            keyEntry.Buffers.ReloadRows()
             _mainForm.CertificateList.dbx(Nothing, Nothing)
-            keyEntry.ceu()
+            keyEntry.CloseFile()
             keyEntry = Nothing
             indexRecord = New KeyIndex
             indexRecord.Buffers.dzu(_mainForm.ResumeBox.__nfacaa212f6a4af3276f5f0f8)
             indexRecord.Buffers.KeepSelection(True)
-            indexRecord.Buffers.dzq.ebk(0, "Tcp Info")
-            indexRecord.Buffers.eaa()
+            indexRecord.Buffers.ViewOptions.SetCaption(0, "Tcp Info")
+            indexRecord.Buffers.ReloadRows()
             indexRecord = New KeyIndex
             indexRecord.Buffers.dzu(_mainForm.RedirectBox.__nfacaa212f6a4af3276f5f0f8)
             indexRecord.Buffers.KeepSelection(True)
-            indexRecord.Buffers.dzq.ebk(0, "Tcp Info")
-            indexRecord.Buffers.eaa()
+            indexRecord.Buffers.ViewOptions.SetCaption(0, "Tcp Info")
+            indexRecord.Buffers.ReloadRows()
             ' Display Column Header to Icons instead of clomn header for Resources Tab
             ' Track Results
             _mainForm.ResumeBox.czg(Nothing, Nothing)
@@ -311,43 +311,43 @@ Friend NotInheritable Class FormStatePersistence
             extensionIcons.ImageSize = New Size(32, 32)
             _mainForm.Tracker.__nb4e367da33c3968be04c7043.SmallImageList = extensionIcons
 
-            columnSchema.Buffers.eaa()
-            columnSchema.ceu()
+            columnSchema.Buffers.ReloadRows()
+            columnSchema.CloseFile()
             columnSchema = Nothing
 
             extensionIcons.Dispose()
 
-            indexRecord.ceu()
+            indexRecord.CloseFile()
             indexRecord = Nothing
 
-            fileRegistry.Buffers.eaa()
-            fileRegistry.ceu()
+            fileRegistry.Buffers.ReloadRows()
+            fileRegistry.CloseFile()
             fileRegistry = Nothing
 
             fileRegistry = New FileColumnRegistry
             fileRegistry.Buffers.KeepSelection(True)
             fileRegistry.Buffers.dzu(_mainForm.Grabber.__nb4e367da33c3968be04c7043)
-            fileRegistry.Buffers.eaa()
-            fileRegistry.ceu()
+            fileRegistry.Buffers.ReloadRows()
+            fileRegistry.CloseFile()
             fileRegistry = Nothing
 
             fileRegistry = New FileColumnRegistry
             fileRegistry.Buffers.KeepSelection(True)
             fileRegistry.Buffers.dzu(_mainForm.Navigator.__nb4e367da33c3968be04c7043)
-            fileRegistry.Buffers.eaa()
-            fileRegistry.ceu()
+            fileRegistry.Buffers.ReloadRows()
+            fileRegistry.CloseFile()
             fileRegistry = Nothing
 
             pathRegistry = New PathColumnRegistry
             pathRegistry.Buffers.dzu(_mainForm.Queue.__n9d0e5532a2b8c6f3b833c6b2)
-            pathRegistry.Buffers.eaa()
-            pathRegistry.ceu()
+            pathRegistry.Buffers.ReloadRows()
+            pathRegistry.CloseFile()
             pathRegistry = Nothing
 
             pathRegistry = New PathColumnRegistry
             pathRegistry.Buffers.dzu(_mainForm.PreviewProgress.__n9d0e5532a2b8c6f3b833c6b2)
-            pathRegistry.Buffers.eaa()
-            pathRegistry.ceu()
+            pathRegistry.Buffers.ReloadRows()
+            pathRegistry.CloseFile()
             pathRegistry = Nothing
 
 
@@ -372,13 +372,13 @@ Friend NotInheritable Class FormStatePersistence
             Dim formWindow As IntPtr = form.Handle
             Dim tabsWindow As IntPtr = _mainForm.ResultTabs.Handle
             CurrentSettings = New LayoutSchema()
-            CurrentSettings.ErrorHandler.dvh(False)
-            _mainForm.FindState.CurrentSettings.FileInfo.dsv(True)
+            CurrentSettings.ErrorHandler.SetReportErrors(False)
+            _mainForm.FindState.CurrentSettings.FileInfo.Active(True)
             '
             ' Load given file from file system
             Dim settingsFile As String = AppSettings.AppDataFolder & "SpecifiesParameters.vdb"
             If LayoutFileExists(settingsFile) Then
-                CurrentSettings.FileInfo.dsp(settingsFile)
+                CurrentSettings.FileInfo.AssignPath(settingsFile)
                 '
                 ' Load layout for given control
                 '
@@ -466,15 +466,15 @@ Friend NotInheritable Class FormStatePersistence
             If IsLayoutLocked = False Then
 
                 CurrentSettings = New LayoutSchema()
-                CurrentSettings.FileInfo.dsv(True)
-                CurrentSettings.FileInfo.dsv(False)
-                CurrentSettings.ErrorHandler.dvh(False)
+                CurrentSettings.FileInfo.Active(True)
+                CurrentSettings.FileInfo.Active(False)
+                CurrentSettings.ErrorHandler.SetReportErrors(False)
                 '
                 ' Save Specifies parameters
                 '
                 Dim settingsFile As String = AppSettings.AppDataFolder & "SpecifiesParameters.vdb"
-                CurrentSettings.FileInfo.dsp(settingsFile)
-                CurrentSettings.Counters.dut()
+                CurrentSettings.FileInfo.AssignPath(settingsFile)
+                CurrentSettings.Counters.AppendRowFromCurrent()
                 ' The form record is written first so that it becomes record 0. LoadWindowBounds
                 ' selects that record, and ApplySplitterSettings starts after it.
                 CurrentSettings.SetValue(0, form.Name)
@@ -508,7 +508,7 @@ Friend NotInheritable Class FormStatePersistence
                 If current.Name <> String.Empty Then
 
                     ' Save Control general properties
-                    settings.Counters.dut()
+                    settings.Counters.AppendRowFromCurrent()
                     ' Field map used across this class: 0 key, 1 running record number, 2 Top, 3
                     ' Left, 4 Bottom, 5 Height, 6 Width, 7 Location.X, 8 Location.Y, 9 splitter
                     ' distance, 10 window state, 11 column width. Readers fetch fields by these
@@ -533,7 +533,7 @@ Friend NotInheritable Class FormStatePersistence
                         '
                         ' Save Panel1
                         '
-                        settings.Counters.dut()
+                        settings.Counters.AppendRowFromCurrent()
                         ' _recordCounter is set to zero only in the constructor, so numbering
                         ' keeps rising across saves for the life of this object. The "000" format
                         ' pads but never truncates: 7 gives "007" and 1234 gives "1234".
@@ -550,7 +550,7 @@ Friend NotInheritable Class FormStatePersistence
                         settings.SetValue(7, splitter.Panel1.Location.X.ToString)
                         settings.SetValue(8, splitter.Panel1.Location.Y.ToString)
                         ' Save Panel2
-                        settings.Counters.dut()
+                        settings.Counters.AppendRowFromCurrent()
                         settings.SetValue(0, current.Parent.Name & "Panel2")
                         settings.SetValue(1, _recordCounter.ToString("000"))
                         _recordCounter = _recordCounter + 1
@@ -571,7 +571,7 @@ Friend NotInheritable Class FormStatePersistence
                         '
                         settings.SetValue(0, current.Parent.Name & current.Name & ownerName)
                         For column As Integer = 0 To list.Columns.Count - 1
-                            settings.Counters.dva()
+                            settings.Counters.AppendRowFromCurrent()
                             ' Column keys append a five-digit column index, so column 3 gives the
                             ' list key followed by "00003".
                             settings.SetValue(0, current.Parent.Name & current.Name & ownerName & column.ToString("00000"))
@@ -622,7 +622,7 @@ Friend NotInheritable Class FormStatePersistence
                     If TypeOf current Is ListView Then key = key & ownerName
 
                     ' When the key matches, the GetValue calls that follow read that record.
-                    If key <> String.Empty And settings.Cursors.eau(key) Then
+                    If key <> String.Empty And settings.Cursors.Find(key) Then
                         current.Top = Val(settings.GetValue(2))
                         current.Left = Val(settings.GetValue(3))
                         current.Width = Val(settings.GetValue(6))
@@ -683,14 +683,14 @@ Friend NotInheritable Class FormStatePersistence
             ' Load configuration File
             '
             Dim settings As LayoutSchema = New LayoutSchema()
-            settings.FileInfo.dsv(True)
-            settings.ErrorHandler.dvh(False)
+            settings.FileInfo.Active(True)
+            settings.ErrorHandler.SetReportErrors(False)
             '
             ' Load given file from file system
             '
             Dim settingsFile As String = AppSettings.AppDataFolder & "SpecifiesParameters.vdb"
             If LayoutFileExists(settingsFile) Then
-                settings.FileInfo.dsp(settingsFile)
+                settings.FileInfo.AssignPath(settingsFile)
                 '
                 ' Load layout for given control
                 '
@@ -749,7 +749,7 @@ Friend NotInheritable Class FormStatePersistence
                 form.Refresh()
 
             End If
-            settings.ceu()
+            settings.CloseFile()
             settings = Nothing
         Catch ex As Exception
 
@@ -764,8 +764,8 @@ Friend NotInheritable Class FormStatePersistence
         Try
 
             CurrentSettings = New LayoutSchema()
-            CurrentSettings.FileInfo.dsv(True)
-            CurrentSettings.ErrorHandler.dvh(False)
+            CurrentSettings.FileInfo.Active(True)
+            CurrentSettings.ErrorHandler.SetReportErrors(False)
             '
             ' Load given file from file system
             '
@@ -774,7 +774,7 @@ Friend NotInheritable Class FormStatePersistence
             ' Either case falls through to the first-run layout below.
             Dim hasRecords As Boolean = False
             If LayoutFileExists(settingsFile) Then
-                CurrentSettings.FileInfo.dsp(settingsFile)
+                CurrentSettings.FileInfo.AssignPath(settingsFile)
                 '
                 ' Load layout for given control
                 '
@@ -786,17 +786,17 @@ Friend NotInheritable Class FormStatePersistence
 
                     hasRecords = True
 
-                    CurrentSettings.Sorter.ehd()
+                    CurrentSettings.Sorter.Reset()
                     '
                     ' Init Forms Columns for history
                     '
-                    CurrentSettings.Sorter.ehd(0, AppSettings.ResourceLimit05)
-                    CurrentSettings.Sorter.ehi()
+                    CurrentSettings.Sorter.AddColumn(0, AppSettings.ResourceLimit05)
+                    CurrentSettings.Sorter.ExportColumns()
                     Try
                         ' If this sort throws, the saved control layout is not applied; the
                         ' sort keys' row format is a hidden string (StringTable), so here it
                         ' always throws.
-                        CurrentSettings.Sorter.ehg()
+                        CurrentSettings.Sorter.BuildFromWidths()
                     Catch ex As Exception
                         ErrorLogger.Log(ex, "FormStatePersistence.LoadLayoutOrDefaults: sort")
                         Return
@@ -889,11 +889,11 @@ Friend NotInheritable Class FormStatePersistence
             ' run on sorted entries. The sort keys' row format is a hidden string (StringTable),
             ' so the sort fails once values are stored: then the lookups find nothing and the
             ' options keep their defaults, but ApplyOptions still runs.
-            _pendingValues.Sorter.ehd()
-            _pendingValues.Sorter.ehd(0, 100)
-            _pendingValues.Sorter.ehi()
+            _pendingValues.Sorter.Reset()
+            _pendingValues.Sorter.AddColumn(0, 100)
+            _pendingValues.Sorter.ExportColumns()
             Try
-                _pendingValues.Sorter.ehg()
+                _pendingValues.Sorter.BuildFromWidths()
             Catch ex As Exception
                 ErrorLogger.Log(ex, "FormStatePersistence.RestoreSavedState: sort")
             End Try
@@ -1338,7 +1338,7 @@ Friend NotInheritable Class FormStatePersistence
             '
             ' Entringing search term search
             '
-            If _pendingValues.Cursors.eau(_mainForm.GetExportService.__n59431977e9a79fd966ca12d6.Name) Then
+            If _pendingValues.Cursors.Find(_mainForm.GetExportService.__n59431977e9a79fd966ca12d6.Name) Then
                 If _pendingValues.GetValue(1) = "Yes" Then
                     _mainForm.GetExportService.__n59431977e9a79fd966ca12d6.Checked = True
                 Else
@@ -1397,7 +1397,7 @@ Friend NotInheritable Class FormStatePersistence
 
             ' Only the exact text "Yes" is true. A missing key, empty text or any other text is
             ' false. SaveOptions writes "Yes" or an empty string.
-            If _pendingValues.Cursors.eau(key) Then
+            If _pendingValues.Cursors.Find(key) Then
                 If _pendingValues.GetValue(1) = "Yes" Then result = True
             End If
         Catch ex As Exception
@@ -1416,7 +1416,7 @@ Friend NotInheritable Class FormStatePersistence
             ' assignment, so result keeps its initial 0: text "abc" reads as 0 and an absent key
             ' as -1. Callers test either for -1 or for values below 1, depending on which case
             ' they need.
-            If _pendingValues.Cursors.eau(key) Then
+            If _pendingValues.Cursors.Find(key) Then
                 result = _pendingValues.GetValue(1)
             Else
                 result = -1
@@ -1436,7 +1436,7 @@ Friend NotInheritable Class FormStatePersistence
 
             ' A missing key gives an empty string, the same as a stored empty value, so callers
             ' cannot tell the two apart.
-            If _pendingValues.Cursors.eau(key) Then result = _pendingValues.GetValue(1)
+            If _pendingValues.Cursors.Find(key) Then result = _pendingValues.GetValue(1)
         Catch ex As Exception
 
         End Try
@@ -1449,7 +1449,7 @@ Friend NotInheritable Class FormStatePersistence
         Try
 
             ' A missing key, empty text and text that does not convert all give 0.
-            If _pendingValues.Cursors.eau(key) Then
+            If _pendingValues.Cursors.Find(key) Then
                 Dim text As String = _pendingValues.GetValue(1)
                 If text = String.Empty Then Return 0
                 Return CInt(text)
@@ -1473,14 +1473,14 @@ Friend NotInheritable Class FormStatePersistence
                 ' The key is the parent name plus the control name, matching SaveControlValues.
                 Dim key As String = current.Parent.Name & current.Name
                 If TypeOf current Is CheckBox Then
-                    If _pendingValues.Cursors.eau(key) Then
+                    If _pendingValues.Cursors.Find(key) Then
                         ' Only a stored "Yes" changes a box. An empty value leaves the state the
                         ' designer set, so this walk never unchecks anything.
                         If _pendingValues.GetValue(1) = "Yes" Then DirectCast(current, CheckBox).Checked = True
 
                     End If
                 ElseIf TypeOf current Is RadioButton Then
-                    If _pendingValues.Cursors.eau(key) Then
+                    If _pendingValues.Cursors.Find(key) Then
 
                         ' With AutoCheck on, checking one radio button unchecks its siblings in
                         ' the same container, so the last "Yes" in a group wins.
@@ -1492,7 +1492,7 @@ Friend NotInheritable Class FormStatePersistence
                     ' Val gives 0 for unreadable text. A value outside Minimum to Maximum throws,
                     ' and the Catch ends the walk of this collection only, because each nested
                     ' call has its own Try.
-                    If _pendingValues.Cursors.eau(key) Then numeric.Value = Val(_pendingValues.GetValue(1))
+                    If _pendingValues.Cursors.Find(key) Then numeric.Value = Val(_pendingValues.GetValue(1))
                 End If
 
                 If current.Controls.Count > 0 Then RestoreControlValues(current.Controls)
@@ -1901,7 +1901,7 @@ Friend NotInheritable Class FormStatePersistence
         Try
 
             ' Field 0 holds the key and field 1 the value, which is where the Read functions look.
-            _pendingValues.Counters.dut()
+            _pendingValues.Counters.AppendRowFromCurrent()
             _pendingValues.SetValue(0, key)
             _pendingValues.SetValue(1, value.ToString)
         Catch ex As Exception
@@ -1915,7 +1915,7 @@ Friend NotInheritable Class FormStatePersistence
     Private Sub WriteValue(ByVal key As String, ByVal value As String)
         Try
 
-            _pendingValues.Counters.dut()
+            _pendingValues.Counters.AppendRowFromCurrent()
             _pendingValues.SetValue(0, key)
             _pendingValues.SetValue(1, value)
         Catch ex As Exception
@@ -1935,17 +1935,17 @@ Friend NotInheritable Class FormStatePersistence
                 Dim key As String = current.Parent.Name & current.Name
                 If TypeOf current Is CheckBox Then
                     Dim check As CheckBox = CType(current, CheckBox)
-                    entries.Counters.dut()
+                    entries.Counters.AppendRowFromCurrent()
                     entries.SetValue(0, key)
                     entries.SetValue(1, IIf(check.Checked, "Yes", String.Empty))
                 ElseIf TypeOf current Is RadioButton Then
                     Dim radio As RadioButton = CType(current, RadioButton)
-                    entries.Counters.dut()
+                    entries.Counters.AppendRowFromCurrent()
                     entries.SetValue(0, key)
                     entries.SetValue(1, IIf(radio.Checked, "Yes", String.Empty))
                 ElseIf TypeOf current Is NumericUpDown Then
                     Dim numeric As NumericUpDown = CType(current, NumericUpDown)
-                    entries.Counters.dut()
+                    entries.Counters.AppendRowFromCurrent()
                     entries.SetValue(0, key)
                     ' NumericUpDown values are stored as numeric text through Val and read back
                     ' through Val.
@@ -2151,7 +2151,7 @@ Friend NotInheritable Class FormStatePersistence
     ''' </summary>
     Private Shared Function LayoutFileExists(ByVal settingsFile As String) As Boolean
         Dim settings As New LayoutSchema()
-        settings.FileInfo.dsp(settingsFile)
+        settings.FileInfo.AssignPath(settingsFile)
         Return settings.FileInfo.FileExists()
     End Function
 

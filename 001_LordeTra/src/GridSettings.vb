@@ -1,5 +1,5 @@
 ''' <summary>
-''' How a table shows in its list (ListViewBinder.ViewOptions, also reached as dzq, Main and
+''' How a table shows in its list (ListViewBinder.ViewOptions, also reached as Main and
 ''' Formatter): the column widths a table sets for itself, which then stay fixed, how many records
 ''' a load may show, the field whose empty value hides a record, and whether a load is held back.
 ''' </summary>
@@ -43,10 +43,6 @@ Public NotInheritable Class GridSettings
     ''' <summary>Sets the header text a column shows in place of its field name.</summary>
     Public Sub SetCaption(ByVal column As Integer, ByVal caption As String)
         _owner.Schema.ColumnData.Captions(column) = caption
-    End Sub
-
-    Public Sub ebk(ByVal column As Integer, ByVal caption As String)
-        SetCaption(column, caption)
     End Sub
 
     Public Function GetDirty() As Boolean

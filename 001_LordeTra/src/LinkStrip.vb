@@ -134,7 +134,7 @@ Public Class LinkStrip
                     s2.bcb.SelectRecord(idx)
                     s2.bcg.SelectRecord(CInt(s2.bcb.GetValue(0)))
                     If s2.bcg.GetValue(8) = String.Empty Then
-                        If s2.bbu.Cursors.eau(s2.bcg.GetValue(0)) AndAlso s2.bbu.GetValue(12) <> String.Empty AndAlso CInt(s2.bbu.GetValue(12)) > 0 Then
+                        If s2.bbu.Cursors.Find(s2.bcg.GetValue(0)) AndAlso s2.bbu.GetValue(12) <> String.Empty AndAlso CInt(s2.bbu.GetValue(12)) > 0 Then
                             s2.bbu.SetValue(12, (CInt(s2.bbu.GetValue(12)) - 1).ToString())
                         End If
                         s2.bcg.SetValue(8, "Y")

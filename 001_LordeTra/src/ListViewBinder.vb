@@ -125,11 +125,6 @@ Public NotInheritable Class ListViewBinder
         dzu(targetList)
     End Sub
 
-    ''' <summary>The bound lists' set-up marks them read-only under this name.</summary>
-    Public Sub dzu(ByVal value As Boolean)
-        IsReadOnly(value)
-    End Sub
-
     Public Function Fill() As Integer
         Return ReloadRows()
     End Function
@@ -142,35 +137,15 @@ Public NotInheritable Class ListViewBinder
         Return ReloadRows()
     End Function
 
-    Public Function eaf() As Boolean
-        Return QueueCurrentRow()
-    End Function
-
     ''' <summary>The program editor's save shows the saved association: the list is loaded again.</summary>
     Public Function Flush() As Integer
         Return ReloadRows()
-    End Function
-
-    Public Function eag() As Boolean
-        Return FlushPendingItems()
-    End Function
-
-    Public Function ean() As Integer
-        Return GetItemCount()
     End Function
 
     ''' <summary>SetRedraw(False) marks the list as being updated, SetRedraw(True) ends that.</summary>
     Public Sub SetRedraw(ByVal value As Boolean)
         IsUpdating(Not value)
     End Sub
-
-    Public Function eaa() As Integer
-        Return ReloadRows()
-    End Function
-
-    Public Function dzv() As ListView
-        Return GetListView()
-    End Function
 
     Public Function GetActiveBuffer() As ListView
         Return GetListView()
@@ -180,15 +155,9 @@ Public NotInheritable Class ListViewBinder
         ClearRows(clearColumns)
     End Sub
 
-    Friend ReadOnly Property dzr() As ObjectList
+    Friend ReadOnly Property RowIndexMap() As ObjectList
         Get
             Return Me._rowIndexMap
-        End Get
-    End Property
-
-    Public ReadOnly Property dzq() As GridSettings
-        Get
-            Return Me.ViewOptions
         End Get
     End Property
 

@@ -1054,9 +1054,9 @@ Friend NotInheritable Class ProjectController
 
         Try
             SearchIndex = New WordLookupTable()
-            SearchIndex.FileInfo.dsp(AppSettings.AppDataFolder & "\MissingRefererLinks.ini")
-            SearchIndex.FileInfo.dsv(True)
-            SearchIndex.FileInfo.dso(Table.SchemaKind.Ini)
+            SearchIndex.FileInfo.AssignPath(AppSettings.AppDataFolder & "\MissingRefererLinks.ini")
+            SearchIndex.FileInfo.Active(True)
+            SearchIndex.FileInfo.State(Table.SchemaKind.Ini)
             ' The existing file is read only when the caller asks for it and the file exists;
             ' otherwise the index starts empty.
             If loadExisting = True Then
@@ -1065,10 +1065,10 @@ Friend NotInheritable Class ProjectController
                 End If
             End If
 
-            SearchIndex.Sorter.ehd()
-            SearchIndex.Sorter.ehd(1, 20)
-            SearchIndex.Sorter.ehi()
-            SearchIndex.Sorter.ehg()
+            SearchIndex.Sorter.Reset()
+            SearchIndex.Sorter.AddColumn(1, 20)
+            SearchIndex.Sorter.ExportColumns()
+            SearchIndex.Sorter.BuildFromWidths()
         Catch
 
         End Try
@@ -1084,11 +1084,11 @@ Friend NotInheritable Class ProjectController
         Try
             Dim index As Integer
             If Documents IsNot Nothing = True Then
-                ' When Documents exists, it must hold at least SlotCounts.Length tables. ceu is
+                ' When Documents exists, it must hold at least SlotCounts.Length tables. CloseFile is
                 ' called on each one before the list is replaced.
                 For index = 0 To SlotCounts.Length - 1
                     Dim document As SearchIndexTable = Documents.Item(index)
-                    document.ceu()
+                    document.CloseFile()
                     document = Nothing
                     Application.DoEvents()
                 Next
@@ -1108,22 +1108,22 @@ Friend NotInheritable Class ProjectController
 
             For index = 0 To SlotCounts.Length - 1
                 Dim imageTable As New SearchIndexTable()
-                imageTable.FileInfo.dsp(AppSettings.AppDataFolder & "\ImageUrls\" & index.ToString & "_ImageUrls.ini")
-                imageTable.FileInfo.dso(Table.SchemaKind.Ini)
-                imageTable.FileInfo.dsv(True)
+                imageTable.FileInfo.AssignPath(AppSettings.AppDataFolder & "\ImageUrls\" & index.ToString & "_ImageUrls.ini")
+                imageTable.FileInfo.State(Table.SchemaKind.Ini)
+                imageTable.FileInfo.Active(True)
                 Documents.Add(imageTable)
 
                 ' The same paths are also given to the matching Session2 tables, which must
                 ' already hold 55 entries.
-                mainForm.Session2.Documents.Item(index).FileInfo.dsp(AppSettings.AppDataFolder & "\ImageUrls\" & index.ToString & "_ImageUrls.ini")
+                mainForm.Session2.Documents.Item(index).FileInfo.AssignPath(AppSettings.AppDataFolder & "\ImageUrls\" & index.ToString & "_ImageUrls.ini")
 
                 Dim problemTable As New SearchIndexTable()
-                problemTable.FileInfo.dsp(AppSettings.AppDataFolder & "\NoImageFoundUrls\" & index.ToString & "_ProblemUrls.ini")
-                problemTable.FileInfo.dso(Table.SchemaKind.Ini)
-                problemTable.FileInfo.dsv(True)
+                problemTable.FileInfo.AssignPath(AppSettings.AppDataFolder & "\NoImageFoundUrls\" & index.ToString & "_ProblemUrls.ini")
+                problemTable.FileInfo.State(Table.SchemaKind.Ini)
+                problemTable.FileInfo.Active(True)
                 Thumbnails.Add(problemTable)
 
-                mainForm.Session2.Thumbnails.Item(index).FileInfo.dsp(AppSettings.AppDataFolder & "\NoImageFoundUrls\" & index.ToString & "_ProblemUrls.ini")
+                mainForm.Session2.Thumbnails.Item(index).FileInfo.AssignPath(AppSettings.AppDataFolder & "\NoImageFoundUrls\" & index.ToString & "_ProblemUrls.ini")
             Next
         Catch ex As Exception
 
@@ -1172,9 +1172,9 @@ Friend NotInheritable Class ProjectController
             Updater = New FileColumnRegistry()
             Updater.Buffers.KeepSelection(True)
             Updater.Buffers.dzu(mainForm.Grabber().__nb4e367da33c3968be04c7043())
-            Updater.Buffers.dzq.ebh(5)
-            Updater.ErrorHandler.dvh(False)
-            Updater.Buffers.eaa()
+            Updater.Buffers.ViewOptions.ebh(5)
+            Updater.ErrorHandler.SetReportErrors(False)
+            Updater.Buffers.ReloadRows()
             LoadProjectState()
             LoadDriveList()
 
@@ -1229,13 +1229,13 @@ Friend NotInheritable Class ProjectController
                     End If
                 Next
 
-                mainForm.Session2.FolderList.Counters.dut()
+                mainForm.Session2.FolderList.Counters.AppendRowFromCurrent()
                 mainForm.Session2.FolderList.SetValue(1, folderPath)
                 mainForm.Session2.FolderList.SetValue(0, folderPath)
                 mainForm.Session2.FolderList.SetValue(2, (highestId + 1).ToString())
                 folderIndex = mainForm.Session2.FolderList.GetRecordIndex
 
-                mainForm.Session2.LogList.Counters.dut()
+                mainForm.Session2.LogList.Counters.AppendRowFromCurrent()
                 mainForm.Session2.LogList.SetValue(0, CStr(5))
                 mainForm.Session2.LogList.SetValue(3, mainForm.Session2.FolderList.GetValue(2))
                 Dim folderName As String = mainForm.Session2.FolderList.GetValue(0)
@@ -1264,10 +1264,10 @@ Friend NotInheritable Class ProjectController
             End Try
 
             If files IsNot Nothing Then
-                mainForm.Session2.FileList.Sorter.ehd()
-                mainForm.Session2.FileList.Sorter.ehd(0, AppSettings.ResourceLimit02)
-                mainForm.Session2.FileList.Sorter.ehi()
-                mainForm.Session2.FileList.Sorter.ehg()
+                mainForm.Session2.FileList.Sorter.Reset()
+                mainForm.Session2.FileList.Sorter.AddColumn(0, AppSettings.ResourceLimit02)
+                mainForm.Session2.FileList.Sorter.ExportColumns()
+                mainForm.Session2.FileList.Sorter.BuildFromWidths()
 
                 ' Holds the upper-case names of the files already listed for this folder, so the
                 ' check below ignores case.
@@ -1275,8 +1275,8 @@ Friend NotInheritable Class ProjectController
 
                 mainForm.Session2.FolderList.SelectRecord(folderIndex)
                 Dim folderId As String = mainForm.Session2.FolderList.GetValue(2)
-                mainForm.Session2.FileList.Cursors.eav()
-                Do While mainForm.Session2.FileList.Cursors.eaw(folderId) = True
+                mainForm.Session2.FileList.Cursors.Reset()
+                Do While mainForm.Session2.FileList.Cursors.FindNext(folderId) = True
                     Try
                         ' Hashtable.Add throws on a repeated key. The empty Catch lets a file name
                         ' that appears twice be counted once.
@@ -1287,10 +1287,10 @@ Friend NotInheritable Class ProjectController
 
                 Loop
 
-                mainForm.Session2.FileList.Sorter.ehd()
-                mainForm.Session2.FileList.Sorter.ehd(2, AppSettings.ResourceLimit04)
-                mainForm.Session2.FileList.Sorter.ehi()
-                mainForm.Session2.FileList.Sorter.ehg()
+                mainForm.Session2.FileList.Sorter.Reset()
+                mainForm.Session2.FileList.Sorter.AddColumn(2, AppSettings.ResourceLimit04)
+                mainForm.Session2.FileList.Sorter.ExportColumns()
+                mainForm.Session2.FileList.Sorter.BuildFromWidths()
 
                 Dim addedCount As Integer = 0
                 Dim fileEntry As FileInfo
@@ -1311,7 +1311,7 @@ Friend NotInheritable Class ProjectController
                     ' A file is logged only when its extension passes the AlertState check and its
                     ' name is not in knownFiles.
                     If isTrackedType = True And knownFiles.ContainsKey(System.IO.Path.GetFileName(fileEntry.FullName).ToUpper) = False Then
-                        mainForm.Session2.LogEntries.Counters.dut()
+                        mainForm.Session2.LogEntries.Counters.AppendRowFromCurrent()
                         ' Column 6 continues the numbering after FileList's current row count.
                         ' Example: with 10 rows already there, three new files get 10, 11 and 12.
                         mainForm.Session2.LogEntries.SetValue(6, (mainForm.Session2.FileList.GetCursor + addedCount).ToString)
@@ -1325,7 +1325,7 @@ Friend NotInheritable Class ProjectController
                         mainForm.Session2.LogEntries.SetValue(8, LogEntries.GetRecordIndex.ToString)
                         mainForm.Session2.LogEntries.SetValue(4, CStr(13))
 
-                        mainForm.Session2.LogList.Counters.dut()
+                        mainForm.Session2.LogList.Counters.AppendRowFromCurrent()
 
                         mainForm.Session2.LogList.SetValue(0, CStr(13))
 
@@ -1333,10 +1333,10 @@ Friend NotInheritable Class ProjectController
                 Next
                 ' FileList goes back to the column-0 sort that was in place for the known-file
                 ' lookup.
-                mainForm.Session2.FileList.Sorter.ehd()
-                mainForm.Session2.FileList.Sorter.ehd(0, AppSettings.ResourceLimit02)
-                mainForm.Session2.FileList.Sorter.ehi()
-                mainForm.Session2.FileList.Sorter.ehg()
+                mainForm.Session2.FileList.Sorter.Reset()
+                mainForm.Session2.FileList.Sorter.AddColumn(0, AppSettings.ResourceLimit02)
+                mainForm.Session2.FileList.Sorter.ExportColumns()
+                mainForm.Session2.FileList.Sorter.BuildFromWidths()
 
             End If
 
@@ -1377,10 +1377,10 @@ Friend NotInheritable Class ProjectController
                 End If
                 mainForm.Cursor = Cursors.WaitCursor
                 Dim treeFile As New FeedEntry()
-                treeFile.FileInfo.dso(AppSettings.AppDataFolder)
-                treeFile.FileInfo.dsp(StringTable.GetString(-1894261662))
-                If System.IO.File.Exists(treeFile.FileInfo.dss & StringTable.GetString(-1894306900) & treeFile.FileInfo.dst) = True Then
-                    System.IO.File.Delete(treeFile.FileInfo.dss & StringTable.GetString(-1894306900) & treeFile.FileInfo.dst)
+                treeFile.FileInfo.Folder(AppSettings.AppDataFolder)
+                treeFile.FileInfo.AssignPath(StringTable.GetString(-1894261662))
+                If System.IO.File.Exists(treeFile.FileInfo.Folder & StringTable.GetString(-1894306900) & treeFile.FileInfo.FileName) = True Then
+                    System.IO.File.Delete(treeFile.FileInfo.Folder & StringTable.GetString(-1894306900) & treeFile.FileInfo.FileName)
                 End If
                 ' Stopping the worker is a handshake: PaddingRight is set to 1, and the loop
                 ' waits, pumping messages every 10 ms, until the worker writes it back to 0.
@@ -1397,12 +1397,12 @@ Friend NotInheritable Class ProjectController
                 Catch ex As Exception
 
                 End Try
-                TopicList.Counters.duu(False)
-                SubtopicList.Counters.duu(False)
-                ItemList.Counters.duu(False)
-                EntryList.Counters.duu(False)
-                ActiveList.Counters.duu(False)
-                BackupList.Counters.duu(False)
+                TopicList.Counters.ResetRows(False)
+                SubtopicList.Counters.ResetRows(False)
+                ItemList.Counters.ResetRows(False)
+                EntryList.Counters.ResetRows(False)
+                ActiveList.Counters.ResetRows(False)
+                BackupList.Counters.ResetRows(False)
 
                 ' Writing the state file and reloading it makes every view pick up the reset
                 ' tables before the worker starts again.
@@ -1436,8 +1436,8 @@ Friend NotInheritable Class ProjectController
             End Try
             If mainForm.__n8343e3debff7efc4ad703f75().ShowDialog = DialogResult.OK Then
                 Dim exportFile As New ProjectFile()
-                exportFile.Schema.egd(True)
-                exportFile.FileInfo.dsp(mainForm.__n8343e3debff7efc4ad703f75().FileName)
+                exportFile.Schema.SetEnabled(True)
+                exportFile.FileInfo.AssignPath(mainForm.__n8343e3debff7efc4ad703f75().FileName)
                 exportFile.AttachAndRefresh(mainForm.Session2.TopicList)
                 exportFile.AttachAndRefresh(mainForm.Session2.SubtopicList)
                 exportFile.AttachAndRefresh(mainForm.Session2.ItemList)
@@ -1468,20 +1468,20 @@ Friend NotInheritable Class ProjectController
                     ' Every SessionList row that names the project is copied, together with the
                     ' PageList row whose key is in column 0 of the copied row.
                     If SessionList.GetValue(1) = projectName Then
-                        groups.Counters.dut()
-                        groups.Counters.dut(SessionList)
+                        groups.Counters.AppendRowFromCurrent()
+                        groups.Counters.CopyMatchingColumns(SessionList)
                         Dim pageKey As String = groups.GetValue(0)
 
-                        mainForm.Session2.PageList.Cursors.eau(pageKey)
-                        pages.Counters.dut()
-                        pages.Counters.dut(mainForm.Session2.PageList)
+                        mainForm.Session2.PageList.Cursors.Find(pageKey)
+                        pages.Counters.AppendRowFromCurrent()
+                        pages.Counters.CopyMatchingColumns(mainForm.Session2.PageList)
                     End If
                 Next
 
                 Dim exportFile As New ProjectFile()
-                exportFile.Schema.egd(True)
+                exportFile.Schema.SetEnabled(True)
 
-                exportFile.FileInfo.dsp(mainForm.__n8343e3debff7efc4ad703f75().FileName)
+                exportFile.FileInfo.AssignPath(mainForm.__n8343e3debff7efc4ad703f75().FileName)
                 exportFile.AttachAndRefresh(groups)
                 exportFile.AttachAndRefresh(pages)
                 exportFile.DetachParent()
@@ -1503,11 +1503,11 @@ Friend NotInheritable Class ProjectController
                 Dim groups As New GroupSchema()
                 Dim pages As New ArticleSchema()
                 Dim importFile As New ProjectFile()
-                importFile.FileInfo.dsp(mainForm.GetOpenDialog().FileName)
-                importFile.ErrorHandler.dvh(False)
+                importFile.FileInfo.AssignPath(mainForm.GetOpenDialog().FileName)
+                importFile.ErrorHandler.SetReportErrors(False)
                 importFile.AttachParent(groups)
                 importFile.AttachParent(pages)
-                importFile.ceu()
+                importFile.CloseFile()
                 importFile = Nothing
                 ' A file that yields no group rows is reported, and nothing is added.
                 If groups.GetCursor <= 0 Then
@@ -1534,9 +1534,9 @@ Friend NotInheritable Class ProjectController
                     Next
                 Loop
 
-                mainForm.Session2.BookmarkList.Counters.dut()
+                mainForm.Session2.BookmarkList.Counters.AppendRowFromCurrent()
                 mainForm.Session2.BookmarkList.SetValue(0, bookmarkName)
-                mainForm.Session2.PageListSource.Counters.dut()
+                mainForm.Session2.PageListSource.Counters.AppendRowFromCurrent()
                 mainForm.Session2.PageListSource.SetValue(0, bookmarkName)
                 mainForm.GetLoadHost().aqc.Add(AppSettings.ItemState.Initial)
                 mainForm.GetLoadHost().aqb.Add(AppSettings.ItemState.Initial)
@@ -1544,15 +1544,15 @@ Friend NotInheritable Class ProjectController
                 Dim pageIndex As Integer
                 For pageIndex = 0 To pages.GetCursor - 1
                     pages.SelectRecord(pageIndex)
-                    mainForm.Session2.PageList.Counters.dut()
-                    mainForm.Session2.PageList.Counters.dut(pages)
+                    mainForm.Session2.PageList.Counters.AppendRowFromCurrent()
+                    mainForm.Session2.PageList.Counters.CopyMatchingColumns(pages)
                     ' ItemCounter starts at the largest page id found by LoadProjectState, so each
                     ' imported page gets a new id above all existing ones. The SessionList row
                     ' ties that id to the bookmark name.
                     mainForm.BookmarkStore.ItemCounter += 1
                     mainForm.Session2.PageList.SetValue(0, mainForm.BookmarkStore.ItemCounter.ToString)
                     mainForm.Session2.PageList.SetValue(9, "TopLevel")
-                    mainForm.Session2.SessionList.Counters.dut()
+                    mainForm.Session2.SessionList.Counters.AppendRowFromCurrent()
                     mainForm.Session2.SessionList.SetValue(1, bookmarkName)
                     mainForm.Session2.SessionList.SetValue(0, mainForm.BookmarkStore.ItemCounter.ToString)
                 Next
@@ -1585,8 +1585,8 @@ Friend NotInheritable Class ProjectController
             If mainForm.GetOpenDialog().ShowDialog = DialogResult.OK Then
                 mainForm.Cursor = Cursors.WaitCursor
                 Dim importFile As New ProjectFile()
-                importFile.FileInfo.dsp(mainForm.GetOpenDialog().FileName)
-                importFile.ErrorHandler.dvh(False)
+                importFile.FileInfo.AssignPath(mainForm.GetOpenDialog().FileName)
+                importFile.ErrorHandler.SetReportErrors(False)
                 Dim importedTopics As New TopicSubscription()
                 Dim importedSubtopics As New TopicSubscription()
                 Dim importedItems As New FeedEntry()
@@ -1595,7 +1595,7 @@ Friend NotInheritable Class ProjectController
                 importFile.AttachParent(importedSubtopics)
                 importFile.AttachParent(importedItems)
                 importFile.AttachParent(importedEntries)
-                importFile.ceu()
+                importFile.CloseFile()
                 importFile = Nothing
                 mainForm.ResumeBox().__nfacaa212f6a4af3276f5f0f8().Items.Clear()
                 mainForm.RedirectBox().__nfacaa212f6a4af3276f5f0f8().Items.Clear()
@@ -1674,8 +1674,8 @@ Friend NotInheritable Class ProjectController
                                 Next
 
                                 If isDuplicate = False Then
-                                    ItemList.Counters.dut()
-                                    ItemList.Counters.dut(importedItems)
+                                    ItemList.Counters.AppendRowFromCurrent()
+                                    ItemList.Counters.CopyMatchingColumns(importedItems)
                                     ' Copied items are moved under the existing topic's id and get
                                     ' a fresh id from the live table, so they cannot collide with
                                     ' ids already there.
@@ -1696,8 +1696,8 @@ Friend NotInheritable Class ProjectController
                     importedTopics.SelectRecord(newTopicIndex)
                     If importedTopics.GetValue(2) <> String.Empty Then Continue For
                     If importedTopics.GetValue(0) <> String.Empty Then
-                        TopicList.Counters.dut()
-                        TopicList.Counters.dut(importedTopics)
+                        TopicList.Counters.AppendRowFromCurrent()
+                        TopicList.Counters.CopyMatchingColumns(importedTopics)
                         TopicList.SetValue(0, NextTopicId(TopicList))
                         Dim newTopicId As String = TopicList.GetValue(0)
                         Dim newItemIndex As Integer
@@ -1708,8 +1708,8 @@ Friend NotInheritable Class ProjectController
                             ' still intact for topics that were not matched.
                             If importedItems.GetValue(9) = importedTopics.GetValue(0) Then
 
-                                ItemList.Counters.dut()
-                                ItemList.Counters.dut(importedItems)
+                                ItemList.Counters.AppendRowFromCurrent()
+                                ItemList.Counters.CopyMatchingColumns(importedItems)
                                 ItemList.SetValue(9, newTopicId)
                                 ItemList.SetValue(0, NextItemId(ItemList))
                             End If
@@ -1769,8 +1769,8 @@ Friend NotInheritable Class ProjectController
                                 Next
 
                                 If isDuplicateEntry = False Then
-                                    EntryList.Counters.dut()
-                                    EntryList.Counters.dut(importedEntries)
+                                    EntryList.Counters.AppendRowFromCurrent()
+                                    EntryList.Counters.CopyMatchingColumns(importedEntries)
                                     EntryList.SetValue(9, existingSubtopicId)
                                     EntryList.SetValue(0, mainForm.Session2.NextItemId(mainForm.Session2.EntryList))
                                 End If
@@ -1784,8 +1784,8 @@ Friend NotInheritable Class ProjectController
                     importedSubtopics.SelectRecord(newSubtopicIndex)
                     If importedSubtopics.GetValue(2) <> String.Empty Then Continue For
                     If importedSubtopics.GetValue(0) <> String.Empty Then
-                        SubtopicList.Counters.dut()
-                        SubtopicList.Counters.dut(importedSubtopics)
+                        SubtopicList.Counters.AppendRowFromCurrent()
+                        SubtopicList.Counters.CopyMatchingColumns(importedSubtopics)
                         SubtopicList.SetValue(0, NextTopicId(SubtopicList))
                         Dim newSubtopicId As String = SubtopicList.GetValue(0)
                         Dim newEntryIndex As Integer
@@ -1795,8 +1795,8 @@ Friend NotInheritable Class ProjectController
                             ' This repeats the column 8 check made on the line above, so only
                             ' entries with an empty column 8 get here.
                             If importedEntries.GetValue(9) = importedSubtopics.GetValue(0) And importedEntries.GetValue(8) = String.Empty Then
-                                EntryList.Counters.dut()
-                                EntryList.Counters.dut(importedEntries)
+                                EntryList.Counters.AppendRowFromCurrent()
+                                EntryList.Counters.CopyMatchingColumns(importedEntries)
                                 EntryList.SetValue(9, newSubtopicId)
                                 EntryList.SetValue(0, NextItemId(EntryList))
                             End If
@@ -1805,13 +1805,13 @@ Friend NotInheritable Class ProjectController
                 Next
                 merged = False
 
-                TopicList.Sorter.ehd()
-                TopicList.Sorter.ehd(0, 10)
-                TopicList.Sorter.ehi()
+                TopicList.Sorter.Reset()
+                TopicList.Sorter.AddColumn(0, 10)
+                TopicList.Sorter.ExportColumns()
                 TopicList.Sorter.ApplyOrKeepOrder()
-                SubtopicList.Sorter.ehd()
-                SubtopicList.Sorter.ehd(0, 10)
-                SubtopicList.Sorter.ehi()
+                SubtopicList.Sorter.Reset()
+                SubtopicList.Sorter.AddColumn(0, 10)
+                SubtopicList.Sorter.ExportColumns()
                 SubtopicList.Sorter.ApplyOrKeepOrder()
                 ' Saving the state file and reloading it rebuilds every dependent table and view
                 ' from the merged lists.
@@ -1908,12 +1908,12 @@ Friend NotInheritable Class ProjectController
 
             Try
                 mainForm.FindState.beq = New OptionEntry()
-                mainForm.FindState.beq.ErrorHandler.dvh(False)
-                mainForm.FindState.beq.FileInfo.dsv(True)
-                mainForm.FindState.beq.FileInfo.dsx(True)
-                mainForm.FindState.beq.FileInfo.dso(AppSettings.AppDataFolder)
-                mainForm.FindState.beq.FileInfo.dsp(StringTable.GetString(-1894261145))
-                If mainForm.FindState.beq.FileInfo.dsz = True Then
+                mainForm.FindState.beq.ErrorHandler.SetReportErrors(False)
+                mainForm.FindState.beq.FileInfo.Active(True)
+                mainForm.FindState.beq.FileInfo.Dirty(True)
+                mainForm.FindState.beq.FileInfo.Folder(AppSettings.AppDataFolder)
+                mainForm.FindState.beq.FileInfo.AssignPath(StringTable.GetString(-1894261145))
+                If mainForm.FindState.beq.FileInfo.TableExists = True Then
                     mainForm.FindState.beq.CompactFile()
                 End If
             Catch ex As Exception
@@ -1922,11 +1922,11 @@ Friend NotInheritable Class ProjectController
 
             Try
                 mainForm.Session2.ProjectList = New MailAccountSettings()
-                mainForm.Session2.ProjectList.ErrorHandler.dvh(False)
-                mainForm.Session2.ProjectList.FileInfo.dsv(True)
-                mainForm.Session2.ProjectList.FileInfo.dso(AppSettings.AppDataFolder)
-                mainForm.Session2.ProjectList.FileInfo.dsp(StringTable.GetString(-1894261172))
-                If mainForm.Session2.ProjectList.FileInfo.dsz = True Then
+                mainForm.Session2.ProjectList.ErrorHandler.SetReportErrors(False)
+                mainForm.Session2.ProjectList.FileInfo.Active(True)
+                mainForm.Session2.ProjectList.FileInfo.Folder(AppSettings.AppDataFolder)
+                mainForm.Session2.ProjectList.FileInfo.AssignPath(StringTable.GetString(-1894261172))
+                If mainForm.Session2.ProjectList.FileInfo.TableExists = True Then
                     mainForm.Session2.ProjectList.CompactFile()
                 Else
                     projectsMissing = True
@@ -1936,43 +1936,43 @@ Friend NotInheritable Class ProjectController
             End Try
 
             Dim stateFile As New ProjectFile()
-            stateFile.Schema.egd(True)
-            stateFile.FileInfo.dso(AppSettings.AppDataFolder)
-            stateFile.FileInfo.dsp(StringTable.GetString(-1894316815))
+            stateFile.Schema.SetEnabled(True)
+            stateFile.FileInfo.Folder(AppSettings.AppDataFolder)
+            stateFile.FileInfo.AssignPath(StringTable.GetString(-1894316815))
             DriveList = New ExcludeSchema()
 
             RecentList = New UndoActionSchema()
-            RecentList.FileInfo.dsv(True)
-            RecentList.ErrorHandler.dvh(False)
+            RecentList.FileInfo.Active(True)
+            RecentList.ErrorHandler.SetReportErrors(False)
             FolderList = New DirectoryUpdate()
-            FolderList.ErrorHandler.dvh(False)
-            FolderList.FileInfo.dsp(True)
-            FolderList.FileInfo.dsv(True)
+            FolderList.ErrorHandler.SetReportErrors(False)
+            FolderList.FileInfo.AssignPath(True)
+            FolderList.FileInfo.Active(True)
             CategoryList = New FileUndoSchema()
-            CategoryList.ErrorHandler.dvh(False)
-            CategoryList.FileInfo.dsv(True)
+            CategoryList.ErrorHandler.SetReportErrors(False)
+            CategoryList.FileInfo.Active(True)
             FileList = New FileUndoSchema()
-            FileList.FileInfo.dsv(True)
-            FileList.ErrorHandler.dvh(False)
+            FileList.FileInfo.Active(True)
+            FileList.ErrorHandler.SetReportErrors(False)
             ExtensionList = New MailAccountSettings()
-            ExtensionList.ErrorHandler.dvh(False)
-            ExtensionList.FileInfo.dsv(True)
+            ExtensionList.ErrorHandler.SetReportErrors(False)
+            ExtensionList.FileInfo.Active(True)
             FilterList = New FileAssociation()
-            FilterList.ErrorHandler.dvh(False)
-            FilterList.FileInfo.dsv(True)
-            RecentList.ErrorHandler.dvh(False)
-            FileList.ErrorHandler.dvh(False)
-            FolderList.ErrorHandler.dvh(False)
-            DriveList.ErrorHandler.dvh(False)
+            FilterList.ErrorHandler.SetReportErrors(False)
+            FilterList.FileInfo.Active(True)
+            RecentList.ErrorHandler.SetReportErrors(False)
+            FileList.ErrorHandler.SetReportErrors(False)
+            FolderList.ErrorHandler.SetReportErrors(False)
+            DriveList.ErrorHandler.SetReportErrors(False)
 
             mainForm.FindState.ber = New OptionEntry()
-            mainForm.FindState.ber.ErrorHandler.dvh(False)
+            mainForm.FindState.ber.ErrorHandler.SetReportErrors(False)
 
             ' The state file holds eight tables. They must be attached in exactly the order
             ' SaveProjectFile writes them: DriveList, FindState.ber, RecentList, FileList,
             ' FolderList, CategoryList, FilterList, ExtensionList. A change on one side needs the
             ' same change on the other.
-            If stateFile.FileInfo.dsz = True Then
+            If stateFile.FileInfo.TableExists = True Then
                 Dim stateFileName As String = StringTable.GetString(-1894316815)
                 Dim treeViewFile As String = AppSettings.AppDataFolder & "\LoadTreeView.xml"
                 ' When LoadTreeView.xml exists, a notice is shown and a different state file name
@@ -1983,11 +1983,11 @@ Friend NotInheritable Class ProjectController
                     stateFileName = StringTable.GetString(-1894260785)
                 End If
 
-                stateFile.ErrorHandler.dvh(False)
-                stateFile.FileInfo.dsp(True)
-                ' dsp(True) binds to dsp(String) here (the Boolean overload is not in the files) and
+                stateFile.ErrorHandler.SetReportErrors(False)
+                stateFile.FileInfo.AssignPath(True)
+                ' AssignPath(True) binds to AssignPath(String) here (the Boolean overload is not in the files) and
                 ' names the file "True", so the state file's name is given after it.
-                stateFile.FileInfo.dsp(stateFileName)
+                stateFile.FileInfo.AssignPath(stateFileName)
                 Dim readFailed As Boolean = False
                 Try
                     ' A return of -1 from AttachParent marks a failed read, but the remaining
@@ -2052,55 +2052,55 @@ Friend NotInheritable Class ProjectController
             DoneTasks = New UrlSchema()
             TaskQueue = New UrlSchema()
             LogEntries = New FileUndoSchema()
-            LogEntries.ErrorHandler.dvh(False)
+            LogEntries.ErrorHandler.SetReportErrors(False)
             ScheduleEntries = New MailSchema()
-            ScheduleEntries.ErrorHandler.dvh(False)
-            ScheduleEntries.FileInfo.dsv(True)
+            ScheduleEntries.ErrorHandler.SetReportErrors(False)
+            ScheduleEntries.FileInfo.Active(True)
 
             ItemView = New KeyIndex()
             ItemView.Buffers.dzu(mainForm.ResumeBox().__nfacaa212f6a4af3276f5f0f8())
-            ItemView.Buffers.eaa()
+            ItemView.Buffers.ReloadRows()
             mainForm.ResumeBox().czg(Nothing, Nothing)
             EntryView = New KeyIndex()
             EntryView.Buffers.dzu(mainForm.RedirectBox().__nfacaa212f6a4af3276f5f0f8())
-            EntryView.Buffers.eaa()
+            EntryView.Buffers.ReloadRows()
             mainForm.RedirectBox().czg(Nothing, Nothing)
 
             ArchiveList = New ArticleTable()
-            ArchiveList.ErrorHandler.dvh(False)
+            ArchiveList.ErrorHandler.SetReportErrors(False)
             ConfigStore = New FeedItemSchema()
             Dim needsSave As Boolean = False
             ItemList = New FeedEntry()
-            ItemList.ErrorHandler.dvh(False)
-            ItemList.FileInfo.dsv(True)
-            ItemList.FileInfo.dso(AppSettings.AppDataFolder)
-            ItemList.FileInfo.dsp(StringTable.GetString(-1894260983))
+            ItemList.ErrorHandler.SetReportErrors(False)
+            ItemList.FileInfo.Active(True)
+            ItemList.FileInfo.Folder(AppSettings.AppDataFolder)
+            ItemList.FileInfo.AssignPath(StringTable.GetString(-1894260983))
             ' When the item file is missing, rows from an older feeds file are copied into
             ' ItemList, and needsSave makes sure the lists are written back.
-            If ItemList.FileInfo.dsz = True Then
+            If ItemList.FileInfo.TableExists = True Then
                 ItemList.CompactFile()
             Else
                 Dim legacyFeeds As New NewsFeedRecord()
-                legacyFeeds.FileInfo.dsv(True)
-                legacyFeeds.FileInfo.dso(AppSettings.AppDataFolder)
-                legacyFeeds.FileInfo.dsp(StringTable.GetString(-1894261662))
-                If legacyFeeds.FileInfo.dsz = True Then
+                legacyFeeds.FileInfo.Active(True)
+                legacyFeeds.FileInfo.Folder(AppSettings.AppDataFolder)
+                legacyFeeds.FileInfo.AssignPath(StringTable.GetString(-1894261662))
+                If legacyFeeds.FileInfo.TableExists = True Then
                     legacyFeeds.CompactFile()
                     Dim legacyIndex As Integer
                     For legacyIndex = 0 To legacyFeeds.GetCursor - 1
                         legacyFeeds.SelectRecord(legacyIndex)
-                        ItemList.Counters.dut()
-                        ItemList.Counters.dut(legacyFeeds)
+                        ItemList.Counters.AppendRowFromCurrent()
+                        ItemList.Counters.CopyMatchingColumns(legacyFeeds)
                         needsSave = True
                     Next
                 End If
             End If
             PageList = New ArticleSchema()
-            PageList.ErrorHandler.dvh(False)
-            PageList.FileInfo.dsv(True)
-            PageList.FileInfo.dso(AppSettings.AppDataFolder)
-            PageList.FileInfo.dsp(StringTable.GetString(-1894260872))
-            If PageList.FileInfo.dsz = True Then
+            PageList.ErrorHandler.SetReportErrors(False)
+            PageList.FileInfo.Active(True)
+            PageList.FileInfo.Folder(AppSettings.AppDataFolder)
+            PageList.FileInfo.AssignPath(StringTable.GetString(-1894260872))
+            If PageList.FileInfo.TableExists = True Then
                 PageList.CompactFile()
             End If
             Dim highestPageId As Integer = 0
@@ -2113,25 +2113,25 @@ Friend NotInheritable Class ProjectController
             Next
             ' Seeds the page counter, so OpenProjectFile hands out ids above every existing page.
             mainForm.BookmarkStore.ItemCounter = highestPageId
-            PageList.Sorter.ehd()
-            PageList.Sorter.ehd(0, 10)
-            PageList.Sorter.ehi()
+            PageList.Sorter.Reset()
+            PageList.Sorter.AddColumn(0, 10)
+            PageList.Sorter.ExportColumns()
             PageList.Sorter.ApplyOrKeepOrder()
             BookmarkList = New GroupDateSchema()
-            BookmarkList.ErrorHandler.dvh(False)
-            BookmarkList.FileInfo.dsv(True)
+            BookmarkList.ErrorHandler.SetReportErrors(False)
+            BookmarkList.FileInfo.Active(True)
             BookmarkList.Buffers.dzu(mainForm.GetLoadHost().__n78fcb87ab9d7395acefb2042())
-            BookmarkList.FileInfo.dso(AppSettings.AppDataFolder)
-            BookmarkList.FileInfo.dsp(StringTable.GetString(-1894260888))
-            If BookmarkList.FileInfo.dsz = True Then
+            BookmarkList.FileInfo.Folder(AppSettings.AppDataFolder)
+            BookmarkList.FileInfo.AssignPath(StringTable.GetString(-1894260888))
+            If BookmarkList.FileInfo.TableExists = True Then
                 BookmarkList.CompactFile()
             End If
             SessionList = New GroupSchema()
-            SessionList.ErrorHandler.dvh(False)
-            SessionList.FileInfo.dsv(True)
-            SessionList.FileInfo.dso(AppSettings.AppDataFolder)
-            SessionList.FileInfo.dsp(StringTable.GetString(-1894260901))
-            If SessionList.FileInfo.dsz = True Then
+            SessionList.ErrorHandler.SetReportErrors(False)
+            SessionList.FileInfo.Active(True)
+            SessionList.FileInfo.Folder(AppSettings.AppDataFolder)
+            SessionList.FileInfo.AssignPath(StringTable.GetString(-1894260901))
+            If SessionList.FileInfo.TableExists = True Then
                 SessionList.CompactFile()
             End If
 
@@ -2139,11 +2139,11 @@ Friend NotInheritable Class ProjectController
             CollectionView.Buffers.dzu(mainForm.GetSettingsModel().__n7f6aa0c8f2a373c3b62672f7())
 
             EntryList = New FeedEntry()
-            EntryList.ErrorHandler.dvh(False)
-            EntryList.FileInfo.dsv(True)
-            EntryList.FileInfo.dso(AppSettings.AppDataFolder)
-            EntryList.FileInfo.dsp(StringTable.GetString(-1894260918))
-            If EntryList.FileInfo.dsz = True Then
+            EntryList.ErrorHandler.SetReportErrors(False)
+            EntryList.FileInfo.Active(True)
+            EntryList.FileInfo.Folder(AppSettings.AppDataFolder)
+            EntryList.FileInfo.AssignPath(StringTable.GetString(-1894260918))
+            If EntryList.FileInfo.TableExists = True Then
                 EntryList.CompactFile()
             End If
 
@@ -2160,32 +2160,32 @@ Friend NotInheritable Class ProjectController
                 If ItemList.GetValue(3) = AppSettings.CheckMode.Alert.ToString Then ItemList.SetValue(11, String.Empty)
             Next
             TopicList = New TopicSubscription()
-            TopicList.ErrorHandler.dvh(False)
-            TopicList.FileInfo.dsv(True)
-            TopicList.FileInfo.dso(AppSettings.AppDataFolder)
-            TopicList.FileInfo.dsp(StringTable.GetString(-1894262604))
-            If TopicList.FileInfo.dsz = True Then
+            TopicList.ErrorHandler.SetReportErrors(False)
+            TopicList.FileInfo.Active(True)
+            TopicList.FileInfo.Folder(AppSettings.AppDataFolder)
+            TopicList.FileInfo.AssignPath(StringTable.GetString(-1894262604))
+            If TopicList.FileInfo.TableExists = True Then
                 TopicList.CompactFile()
             End If
 
             SubtopicList = New TopicSubscription()
-            SubtopicList.ErrorHandler.dvh(False)
-            SubtopicList.FileInfo.dsv(True)
-            SubtopicList.FileInfo.dso(AppSettings.AppDataFolder)
-            SubtopicList.FileInfo.dsp(StringTable.GetString(-1894262617))
-            If SubtopicList.FileInfo.dsz = True Then
+            SubtopicList.ErrorHandler.SetReportErrors(False)
+            SubtopicList.FileInfo.Active(True)
+            SubtopicList.FileInfo.Folder(AppSettings.AppDataFolder)
+            SubtopicList.FileInfo.AssignPath(StringTable.GetString(-1894262617))
+            If SubtopicList.FileInfo.TableExists = True Then
                 SubtopicList.CompactFile()
             End If
             ' An empty topic or subtopic table gets one default row with a fresh id, and the lists
             ' are then saved.
             If TopicList.GetCursor = 0 Then
-                TopicList.Counters.dut()
+                TopicList.Counters.AppendRowFromCurrent()
                 TopicList.SetValue(0, mainForm.Session2.NextTopicId(TopicList))
                 TopicList.SetValue(1, StringTable.GetString(-1894262639))
                 needsSave = True
             End If
             If SubtopicList.GetCursor = 0 Then
-                SubtopicList.Counters.dut()
+                SubtopicList.Counters.AppendRowFromCurrent()
                 SubtopicList.SetValue(0, mainForm.Session2.NextTopicId(SubtopicList))
                 SubtopicList.SetValue(1, StringTable.GetString(-1894262639))
                 needsSave = True
@@ -2224,7 +2224,7 @@ Friend NotInheritable Class ProjectController
                     End If
                 Next
                 If entryFound = False Then
-                    mainForm.Session2.EntryList.Counters.dut()
+                    mainForm.Session2.EntryList.Counters.AppendRowFromCurrent()
                     mainForm.Session2.EntryList.SetValue(2, StringTable.GetString(-1894289804))
                     mainForm.Session2.EntryList.SetValue(0, mainForm.Session2.NextItemId(mainForm.Session2.EntryList))
                     mainForm.Session2.EntryList.SetValue(9, SubtopicList.GetValue(0))
@@ -2246,7 +2246,7 @@ Friend NotInheritable Class ProjectController
                     End If
                 Next
                 If entryFound = False Then
-                    mainForm.Session2.EntryList.Counters.dut()
+                    mainForm.Session2.EntryList.Counters.AppendRowFromCurrent()
                     mainForm.Session2.EntryList.SetValue(2, StringTable.GetString(-1894289817))
                     mainForm.Session2.EntryList.SetValue(0, mainForm.Session2.NextItemId(mainForm.Session2.EntryList))
                     mainForm.Session2.EntryList.SetValue(9, SubtopicList.GetValue(0))
@@ -2266,7 +2266,7 @@ Friend NotInheritable Class ProjectController
                     End If
                 Next
                 If entryFound = False Then
-                    mainForm.Session2.EntryList.Counters.dut()
+                    mainForm.Session2.EntryList.Counters.AppendRowFromCurrent()
                     mainForm.Session2.EntryList.SetValue(2, StringTable.GetString(-1894289844))
                     mainForm.Session2.EntryList.SetValue(0, mainForm.Session2.NextItemId(mainForm.Session2.EntryList))
                     mainForm.Session2.EntryList.SetValue(9, SubtopicList.GetValue(0))
@@ -2274,9 +2274,9 @@ Friend NotInheritable Class ProjectController
                     mainForm.Session2.EntryList.SetValue(13, StringTable.GetString(-1894289836))
                 End If
             Next
-            TopicList.Sorter.ehd()
-            TopicList.Sorter.ehd(0, 10)
-            TopicList.Sorter.ehi()
+            TopicList.Sorter.Reset()
+            TopicList.Sorter.AddColumn(0, 10)
+            TopicList.Sorter.ExportColumns()
             TopicList.Sorter.ApplyOrKeepOrder()
             ' Ordinary entries, those with an empty column 13, get "All Topics" in column 12.
             ' Marker entries get column 12 cleared.
@@ -2288,9 +2288,9 @@ Friend NotInheritable Class ProjectController
                     mainForm.Session2.EntryList.SetValue(12, String.Empty)
                 End If
             Next
-            SubtopicList.Sorter.ehd()
-            SubtopicList.Sorter.ehd(0, 10)
-            SubtopicList.Sorter.ehi()
+            SubtopicList.Sorter.Reset()
+            SubtopicList.Sorter.AddColumn(0, 10)
+            SubtopicList.Sorter.ExportColumns()
             SubtopicList.Sorter.ApplyOrKeepOrder()
 
             For index = 0 To ItemList.GetCursor - 1
@@ -2299,7 +2299,7 @@ Friend NotInheritable Class ProjectController
                 ' row, is set to AllTopics. An empty check mode becomes Manual. Both fixes request
                 ' a save.
                 If ItemList.GetValue(9) = "All Topics" Or ItemList.GetValue(9) = String.Empty Then
-                    If TopicList.Cursors.eau(ItemList.GetValue(9)) = False Then
+                    If TopicList.Cursors.Find(ItemList.GetValue(9)) = False Then
                         ItemList.SetValue(9, AppSettings.TopicFilter.AllTopics.ToString)
                         needsSave = True
                     End If
@@ -2316,24 +2316,24 @@ Friend NotInheritable Class ProjectController
             ItemSnapshot = New FeedEntry()
             For index = 0 To ItemList.GetCursor - 1
                 ItemList.SelectRecord(index)
-                ItemSnapshot.Counters.dut()
-                ItemSnapshot.Counters.dut(ItemList)
+                ItemSnapshot.Counters.AppendRowFromCurrent()
+                ItemSnapshot.Counters.CopyMatchingColumns(ItemList)
             Next
 
             EntrySnapshot = New FeedEntry()
             For index = 0 To EntryList.GetCursor - 1
                 EntryList.SelectRecord(index)
-                EntrySnapshot.Counters.dut()
-                EntrySnapshot.Counters.dut(EntryList)
+                EntrySnapshot.Counters.AppendRowFromCurrent()
+                EntrySnapshot.Counters.CopyMatchingColumns(EntryList)
             Next
 
             ActiveList = New ArticleTable()
-            ActiveList.ErrorHandler.dvh(False)
+            ActiveList.ErrorHandler.SetReportErrors(False)
 
-            ActiveList.FileInfo.dsv(True)
-            ActiveList.FileInfo.dso(AppSettings.AppDataFolder)
-            ActiveList.FileInfo.dsp(StringTable.GetString(-1894262654))
-            If ActiveList.FileInfo.dsz = True Then
+            ActiveList.FileInfo.Active(True)
+            ActiveList.FileInfo.Folder(AppSettings.AppDataFolder)
+            ActiveList.FileInfo.AssignPath(StringTable.GetString(-1894262654))
+            If ActiveList.FileInfo.TableExists = True Then
                 ActiveList.CompactFile()
             End If
 
@@ -2344,30 +2344,30 @@ Friend NotInheritable Class ProjectController
             End If
 
             BackupList = New ArticleTable()
-            BackupList.ErrorHandler.dvh(False)
-            BackupList.FileInfo.dsv(True)
-            BackupList.FileInfo.dso(AppSettings.AppDataFolder)
-            BackupList.FileInfo.dsp(StringTable.GetString(-1894262548))
-            If BackupList.FileInfo.dsz = True Then
+            BackupList.ErrorHandler.SetReportErrors(False)
+            BackupList.FileInfo.Active(True)
+            BackupList.FileInfo.Folder(AppSettings.AppDataFolder)
+            BackupList.FileInfo.AssignPath(StringTable.GetString(-1894262548))
+            If BackupList.FileInfo.TableExists = True Then
                 BackupList.CompactFile()
             End If
             If needsSave = True Then
                 SaveBackupList()
             End If
 
-            ItemList.Sorter.ehd()
-            ItemList.Sorter.ehd(0, 20)
-            ItemList.Sorter.ehi()
+            ItemList.Sorter.Reset()
+            ItemList.Sorter.AddColumn(0, 20)
+            ItemList.Sorter.ExportColumns()
             ItemList.Sorter.ApplyOrKeepOrder()
-            EntryList.Sorter.ehd()
-            EntryList.Sorter.ehd(0, 20)
-            EntryList.Sorter.ehi()
+            EntryList.Sorter.Reset()
+            EntryList.Sorter.AddColumn(0, 20)
+            EntryList.Sorter.ExportColumns()
             EntryList.Sorter.ApplyOrKeepOrder()
             LoadAllViews()
             Dim scheduleFile As New ProjectFile()
-            scheduleFile.FileInfo.dso(AppSettings.AppDataFolder)
-            scheduleFile.FileInfo.dsp(StringTable.GetString(-1894262567))
-            If scheduleFile.FileInfo.dsz = True Then
+            scheduleFile.FileInfo.Folder(AppSettings.AppDataFolder)
+            scheduleFile.FileInfo.AssignPath(StringTable.GetString(-1894262567))
+            If scheduleFile.FileInfo.TableExists = True Then
                 Dim scheduleFailed As Boolean = False
                 Try
                     If scheduleFile.AttachParent(mainForm.Session2.ScheduleEntries) = -1 Then
@@ -2399,8 +2399,8 @@ Friend NotInheritable Class ProjectController
             If LastCleanupDate <> Now.ToShortDateString Then
                 CollectRecentArticles(recentArticles, ActiveList, ItemList)
                 ActiveList.Records = recentArticles.Records
-                ActiveList.Counters.dux()
-                recentArticles.ceu()
+                ActiveList.Counters.RemoveDeletedRows()
+                recentArticles.CloseFile()
                 recentArticles = Nothing
                 SaveActiveList()
                 LastCleanupDate = Now.ToShortDateString
@@ -2412,24 +2412,24 @@ Friend NotInheritable Class ProjectController
                 SaveBackupList()
                 LastRefreshDate = Now.ToShortDateString
             End If
-            ActiveList.Sorter.ehd()
-            ActiveList.Sorter.ehd(0, 10)
-            ActiveList.Sorter.ehi()
+            ActiveList.Sorter.Reset()
+            ActiveList.Sorter.AddColumn(0, 10)
+            ActiveList.Sorter.ExportColumns()
             ActiveList.Sorter.ApplyOrKeepOrder()
             Dim sortFailed As Boolean = False
             Try
-                BackupList.Sorter.ehd()
-                BackupList.Sorter.ehd(0, 10)
-                BackupList.Sorter.ehi()
-                BackupList.Sorter.ehg()
+                BackupList.Sorter.Reset()
+                BackupList.Sorter.AddColumn(0, 10)
+                BackupList.Sorter.ExportColumns()
+                BackupList.Sorter.BuildFromWidths()
             Catch ex As Exception
                 sortFailed = True
             End Try
-            ' If BackupList cannot be sorted, a message is shown, duu(False) is called on it, and
+            ' If BackupList cannot be sorted, a message is shown, ResetRows(False) is called on it, and
             ' loading goes on.
             If sortFailed = True Then
                 MessageDialog.ShowMessage(StringTable.GetString(-1894262775), MessageBoxButtons.OK)
-                BackupList.Counters.duu(False)
+                BackupList.Counters.ResetRows(False)
             End If
 
             If mainForm.Session2.ProjectList.GetCursor = 0 Then
@@ -2439,16 +2439,16 @@ Friend NotInheritable Class ProjectController
             Else
                 mainForm.ThreadPool().Visible = False
                 mainForm.Session2.ProjectList.Buffers.dzu(mainForm.DomainFilter().__n83b6ad73a0c2b2f8c31266f3())
-                mainForm.Session2.ProjectList.Buffers.eaa()
-                mainForm.Session2.ProjectList.Buffers.dzv.Items(0).Selected = True
+                mainForm.Session2.ProjectList.Buffers.ReloadRows()
+                mainForm.Session2.ProjectList.Buffers.GetListView.Items(0).Selected = True
             End If
 
             ' When FilterList has fewer than four rows, it is rebuilt with four default rows. The
             ' second and third rows fall back to the fourth row's lookup key when their own lookup
             ' returns an empty result. From here on FilterList has at least four rows.
             If mainForm.Session2.FilterList.GetCursor < 4 Then
-                mainForm.Session2.FilterList.Counters.duu(False)
-                mainForm.Session2.FilterList.Counters.dut()
+                mainForm.Session2.FilterList.Counters.ResetRows(False)
+                mainForm.Session2.FilterList.Counters.AppendRowFromCurrent()
                 mainForm.Session2.FilterList.SetValue(1, StringTable.GetString(-1894262374))
                 mainForm.Session2.FilterList.SetValue(5, "None")
                 mainForm.Session2.FilterList.SetValue(4, "None")
@@ -2458,7 +2458,7 @@ Friend NotInheritable Class ProjectController
                 mainForm.Session2.FilterList.SetValue(3, resultValue)
                 mainForm.Session2.FilterList.SetValue(2, extraValue)
 
-                mainForm.Session2.FilterList.Counters.dut()
+                mainForm.Session2.FilterList.Counters.AppendRowFromCurrent()
                 mainForm.Session2.FilterList.SetValue(1, StringTable.GetString(-1894262388))
                 mainForm.Session2.FilterList.SetValue(5, "None")
                 mainForm.Session2.FilterList.SetValue(4, "None")
@@ -2469,7 +2469,7 @@ Friend NotInheritable Class ProjectController
                 mainForm.Session2.FilterList.SetValue(3, resultValue)
                 mainForm.Session2.FilterList.SetValue(2, extraValue)
 
-                mainForm.Session2.FilterList.Counters.dut()
+                mainForm.Session2.FilterList.Counters.AppendRowFromCurrent()
                 mainForm.Session2.FilterList.SetValue(1, StringTable.GetString(-1894262394))
                 mainForm.Session2.FilterList.SetValue(5, "None")
                 mainForm.Session2.FilterList.SetValue(4, "None")
@@ -2480,7 +2480,7 @@ Friend NotInheritable Class ProjectController
                 mainForm.Session2.FilterList.SetValue(3, resultValue)
                 mainForm.Session2.FilterList.SetValue(2, extraValue)
 
-                mainForm.Session2.FilterList.Counters.dut()
+                mainForm.Session2.FilterList.Counters.AppendRowFromCurrent()
                 mainForm.Session2.FilterList.SetValue(1, StringTable.GetString(-1894305215))
                 mainForm.Session2.FilterList.SetValue(5, "None")
                 mainForm.Session2.FilterList.SetValue(4, "None")
@@ -2492,19 +2492,19 @@ Friend NotInheritable Class ProjectController
             End If
 
 
-            mainForm.Session2.FilterList.Sorter.ehd()
-            mainForm.Session2.FilterList.Sorter.ehd(1, 10)
-            mainForm.Session2.FilterList.Sorter.ehi()
+            mainForm.Session2.FilterList.Sorter.Reset()
+            mainForm.Session2.FilterList.Sorter.AddColumn(1, 10)
+            mainForm.Session2.FilterList.Sorter.ExportColumns()
             mainForm.Session2.FilterList.Sorter.ApplyOrKeepOrder()
 
 
-            mainForm.Session2.FilterList.Buffers.dzq.ebh(0, 20)
-            mainForm.Session2.FilterList.Buffers.dzq.ebh(1, 70)
-            mainForm.Session2.FilterList.Buffers.dzq.ebh(2, 180)
-            mainForm.Session2.FilterList.Buffers.dzq.ebh(3, 800)
+            mainForm.Session2.FilterList.Buffers.ViewOptions.ebh(0, 20)
+            mainForm.Session2.FilterList.Buffers.ViewOptions.ebh(1, 70)
+            mainForm.Session2.FilterList.Buffers.ViewOptions.ebh(2, 180)
+            mainForm.Session2.FilterList.Buffers.ViewOptions.ebh(3, 800)
 
             mainForm.Session2.FilterList.Buffers.dzu(mainForm.LogWriter().__nef77440b840383e8c2ce96d3())
-            mainForm.Session2.FilterList.Buffers.eaa()
+            mainForm.Session2.FilterList.Buffers.ReloadRows()
 
             mainForm.LogWriter().__nef77440b840383e8c2ce96d3().Items(0).Selected = True
 
@@ -2520,9 +2520,9 @@ Friend NotInheritable Class ProjectController
 
             LogList = New UndoActionSchema()
 
-            FolderList.Sorter.ehd()
-            FolderList.Sorter.ehd(2, AppSettings.ResourceLimit02)
-            FolderList.Sorter.ehi()
+            FolderList.Sorter.Reset()
+            FolderList.Sorter.AddColumn(2, AppSettings.ResourceLimit02)
+            FolderList.Sorter.ExportColumns()
 
             FolderList.Sorter.ApplyOrKeepOrder()
             mainForm.Session2.DateGroupList = New DirectoryMapping()
@@ -2535,16 +2535,16 @@ Friend NotInheritable Class ProjectController
             MatchList = New ItemColumnSchema()
             MatchList.Buffers.dzu(mainForm.ThreadCounter().__nd30172620d80dba94960f31c())
 
-            MatchList.Schema.egd(1, Table.FieldType.DateTime)
+            MatchList.Schema.SetColumnFlags(1, Table.FieldType.DateTime)
             RefreshItemView(True)
             mainForm.Grabber().__nb4e367da33c3968be04c7043().Columns.Item(0).Text = StringTable.GetString(-1894268440)
             mainForm.Navigator().__nb4e367da33c3968be04c7043().Columns.Item(0).Text = StringTable.GetString(-1894268440)
 
             If RecentList.GetCursor > 0 Then
 
-                RecentList.Sorter.ehd()
-                RecentList.Sorter.ehd(1, AppSettings.ResourceLimit06)
-                RecentList.Sorter.ehd(2, AppSettings.ResourceLimit06)
+                RecentList.Sorter.Reset()
+                RecentList.Sorter.AddColumn(1, AppSettings.ResourceLimit06)
+                RecentList.Sorter.AddColumn(2, AppSettings.ResourceLimit06)
                 RecentList.Sorter.ApplyOrKeepOrder()
 
                 ' After the sort, column 1 of the last row seeds PendingCount, so new LogList
@@ -2554,9 +2554,9 @@ Friend NotInheritable Class ProjectController
                 PendingCount = CInt(RecentList.GetValue(1)) + 1
             End If
 
-            LogEntries.Sorter.ehd()
-            LogEntries.Sorter.ehd(6, AppSettings.ResourceLimit02)
-            LogEntries.Sorter.ehi()
+            LogEntries.Sorter.Reset()
+            LogEntries.Sorter.AddColumn(6, AppSettings.ResourceLimit02)
+            LogEntries.Sorter.ExportColumns()
             LogEntries.Sorter.ApplyOrKeepOrder()
 
             LinkHistory = New DirectoryColumnRegistry()
@@ -2657,10 +2657,10 @@ Friend NotInheritable Class ProjectController
                     mainForm.Session2.BackupList.SetValue(5, backupIndex.ToString)
 
                 Next
-                mainForm.Session2.BackupList.Sorter.ehd()
-                mainForm.Session2.BackupList.Sorter.ehd(0, 10)
-                mainForm.Session2.BackupList.Sorter.ehd(4, 20)
-                mainForm.Session2.BackupList.Sorter.ehg()
+                mainForm.Session2.BackupList.Sorter.Reset()
+                mainForm.Session2.BackupList.Sorter.AddColumn(0, 10)
+                mainForm.Session2.BackupList.Sorter.AddColumn(4, 20)
+                mainForm.Session2.BackupList.Sorter.BuildFromWidths()
                 backupGroups = New ArticleTable()
 
                 rowCount = 0
@@ -2714,8 +2714,8 @@ Friend NotInheritable Class ProjectController
                             ' rowCount is reset to 0 at each key change and raised before this
                             ' test, so at most 5999 rows per key are copied into backupGroups.
                             If keepRow = True And rowCount < 6000 Then
-                                backupGroups.Counters.dut()
-                                backupGroups.Counters.dut(mainForm.Session2.BackupList)
+                                backupGroups.Counters.AppendRowFromCurrent()
+                                backupGroups.Counters.CopyMatchingColumns(mainForm.Session2.BackupList)
                             End If
                         End If
                     End If
@@ -2724,29 +2724,29 @@ Friend NotInheritable Class ProjectController
                 mainForm.Session2.BackupList.Records.Clear()
                 mainForm.Session2.BackupList.Records = Nothing
                 mainForm.Session2.BackupList.Records = backupGroups.Records
-                mainForm.Session2.BackupList.Counters.dux()
-                backupGroups.ceu()
+                mainForm.Session2.BackupList.Counters.RemoveDeletedRows()
+                backupGroups.CloseFile()
                 backupGroups = Nothing
                 GC.Collect()
                 GC.WaitForPendingFinalizers()
-                mainForm.Session2.BackupList.Sorter.ehd()
-                mainForm.Session2.BackupList.Sorter.ehd(5, 10)
-                mainForm.Session2.BackupList.Sorter.ehi()
-                mainForm.Session2.BackupList.Sorter.ehg()
+                mainForm.Session2.BackupList.Sorter.Reset()
+                mainForm.Session2.BackupList.Sorter.AddColumn(5, 10)
+                mainForm.Session2.BackupList.Sorter.ExportColumns()
+                mainForm.Session2.BackupList.Sorter.BuildFromWidths()
 
 
                 For archiveNumber = 0 To mainForm.Session2.ArchiveList.GetCursor - 1
                     mainForm.Session2.ArchiveList.SelectRecord(archiveNumber)
                     mainForm.Session2.ArchiveList.SetValue(5, archiveNumber.ToString)
                 Next
-                mainForm.Session2.BackupList.Sorter.ehd()
-                mainForm.Session2.BackupList.Sorter.ehd(0, 10)
-                mainForm.Session2.BackupList.Sorter.ehi()
-                mainForm.Session2.BackupList.Sorter.ehg()
-                mainForm.Session2.ArchiveList.Sorter.ehd()
-                mainForm.Session2.ArchiveList.Sorter.ehd(0, 10)
-                mainForm.Session2.ArchiveList.Sorter.ehd(4, 20)
-                mainForm.Session2.ArchiveList.Sorter.ehg()
+                mainForm.Session2.BackupList.Sorter.Reset()
+                mainForm.Session2.BackupList.Sorter.AddColumn(0, 10)
+                mainForm.Session2.BackupList.Sorter.ExportColumns()
+                mainForm.Session2.BackupList.Sorter.BuildFromWidths()
+                mainForm.Session2.ArchiveList.Sorter.Reset()
+                mainForm.Session2.ArchiveList.Sorter.AddColumn(0, 10)
+                mainForm.Session2.ArchiveList.Sorter.AddColumn(4, 20)
+                mainForm.Session2.ArchiveList.Sorter.BuildFromWidths()
                 archiveGroups = New ArticleTable()
 
                 currentKey = String.Empty
@@ -2782,8 +2782,8 @@ Friend NotInheritable Class ProjectController
                                 keepArchiveRow = False
                             End If
                             If keepArchiveRow = True Then
-                                archiveGroups.Counters.dut()
-                                archiveGroups.Counters.dut(mainForm.Session2.ArchiveList)
+                                archiveGroups.Counters.AppendRowFromCurrent()
+                                archiveGroups.Counters.CopyMatchingColumns(mainForm.Session2.ArchiveList)
                             End If
                         End If
                     End If
@@ -2792,17 +2792,17 @@ Friend NotInheritable Class ProjectController
                 mainForm.Session2.ArchiveList.Records.Clear()
                 mainForm.Session2.ArchiveList.Records = Nothing
                 mainForm.Session2.ArchiveList.Records = archiveGroups.Records
-                mainForm.Session2.ArchiveList.Counters.dux()
-                archiveGroups.ceu()
+                mainForm.Session2.ArchiveList.Counters.RemoveDeletedRows()
+                archiveGroups.CloseFile()
                 archiveGroups = Nothing
                 GC.Collect()
                 GC.WaitForPendingFinalizers()
-                mainForm.Session2.ArchiveList.Sorter.ehd()
-                mainForm.Session2.ArchiveList.Sorter.ehd(5, 10)
-                mainForm.Session2.ArchiveList.Sorter.ehi()
-                mainForm.Session2.ArchiveList.Sorter.ehg()
+                mainForm.Session2.ArchiveList.Sorter.Reset()
+                mainForm.Session2.ArchiveList.Sorter.AddColumn(5, 10)
+                mainForm.Session2.ArchiveList.Sorter.ExportColumns()
+                mainForm.Session2.ArchiveList.Sorter.BuildFromWidths()
                 If mainForm.RedirectBox().__nfacaa212f6a4af3276f5f0f8().SelectedItems.Count > 0 Then
-                    mainForm.Session2.EntryList.Cursors.eau(mainForm.RedirectBox().__nfacaa212f6a4af3276f5f0f8().SelectedItems(0).Text)
+                    mainForm.Session2.EntryList.Cursors.Find(mainForm.RedirectBox().__nfacaa212f6a4af3276f5f0f8().SelectedItems(0).Text)
                     mainForm.BookmarkStore.RebuildItemList(mainForm.Session2.EntryList.GetValue(0), False)
                 End If
 
@@ -2844,7 +2844,7 @@ Friend NotInheritable Class ProjectController
                 isRecent = False
                 lastChecked = CDate(StringTable.GetString(-1894262520))
 
-                If items.Cursors.eau(source.GetValue(0)) = True Then
+                If items.Cursors.Find(source.GetValue(0)) = True Then
                     If items.GetValue(6) <> String.Empty Then lastChecked = CDate(items.GetValue(6))
 
                     If source.GetValue(4) = String.Empty Then
@@ -2859,8 +2859,8 @@ Friend NotInheritable Class ProjectController
                         If CDate(source.GetValue(3)).AddDays(3) > lastChecked Then isRecent = True
                     End If
                     If isRecent = True Then
-                        target.Counters.dut()
-                        target.Counters.dut(source)
+                        target.Counters.AppendRowFromCurrent()
+                        target.Counters.CopyMatchingColumns(source)
                     End If
                 End If
 
@@ -2883,14 +2883,14 @@ Friend NotInheritable Class ProjectController
         Try
             mainForm.WebCache.ayo = True
             mainForm.ThreadCounter().awm = True
-            ScheduleEntries.Sorter.ehd()
-            ScheduleEntries.Sorter.ehd(4, 40)
-            ScheduleEntries.Sorter.ehi()
-            ScheduleEntries.Sorter.ehg()
-            MatchList.Sorter.ehd()
-            MatchList.Sorter.ehd(2, 20)
-            MatchList.Sorter.ehi()
-            MatchList.Sorter.ehg()
+            ScheduleEntries.Sorter.Reset()
+            ScheduleEntries.Sorter.AddColumn(4, 40)
+            ScheduleEntries.Sorter.ExportColumns()
+            ScheduleEntries.Sorter.BuildFromWidths()
+            MatchList.Sorter.Reset()
+            MatchList.Sorter.AddColumn(2, 20)
+            MatchList.Sorter.ExportColumns()
+            MatchList.Sorter.BuildFromWidths()
             Dim wasEmpty As Boolean = False
             ' The parallel state lists awk, awl and awu are replaced only when MatchList is empty.
             ' Otherwise they are extended, one entry per appended row.
@@ -2907,13 +2907,13 @@ Friend NotInheritable Class ProjectController
             Dim index As Integer
             For index = 0 To MatchList.GetCursor - 1
                 MatchList.SelectRecord(index)
-                knownKeys.Counters.dut()
+                knownKeys.Counters.AppendRowFromCurrent()
                 knownKeys.SetValue(4, MatchList.GetValue(4))
             Next
-            knownKeys.Sorter.ehd()
-            knownKeys.Sorter.ehd(4, 20)
-            knownKeys.Sorter.ehi()
-            knownKeys.Sorter.ehg()
+            knownKeys.Sorter.Reset()
+            knownKeys.Sorter.AddColumn(4, 20)
+            knownKeys.Sorter.ExportColumns()
+            knownKeys.Sorter.BuildFromWidths()
             Dim projectIndex As String = String.Empty
             ' Index 0 is the fixed first entry added by LoadProjectState, so only a higher index
             ' selects a project. projectIndex holds that project's ProjectList row position as
@@ -2941,37 +2941,37 @@ Friend NotInheritable Class ProjectController
                 If include = False And ScheduleEntries.GetValue(0) = projectIndex Then include = True
                 If include = True And ScheduleEntries.GetValue(7) <> String.Empty Then include = False
                 If include = True Then
-                    If knownKeys.Cursors.eau(ScheduleEntries.GetValue(9)) = False Then
-                        MatchList.Counters.dut()
+                    If knownKeys.Cursors.Find(ScheduleEntries.GetValue(9)) = False Then
+                        MatchList.Counters.AppendRowFromCurrent()
                         MatchList.SetValue(1, ScheduleEntries.GetValue(4))
                         Dim title As String = ScheduleEntries.GetValue(1)
                         MatchList.SetValue(0, title)
                         MatchList.SetValue(2, title)
                         MatchList.SetValue(4, ScheduleEntries.GetValue(9))
-                        MatchList.Buffers.eaf()
+                        MatchList.Buffers.QueueCurrentRow()
                         mainForm.ThreadCounter().awk.Add(AppSettings.ItemState.Initial)
                         mainForm.ThreadCounter().awl.Add(AppSettings.ItemState.Initial)
                     End If
                 End If
             Next
-            knownKeys.ceu()
+            knownKeys.CloseFile()
             knownKeys = Nothing
-            MatchList.Buffers.eag()
-            ScheduleEntries.Sorter.ehd()
-            ScheduleEntries.Sorter.ehd(9, 20)
-            ScheduleEntries.Sorter.ehi()
-            ScheduleEntries.Sorter.ehg()
+            MatchList.Buffers.FlushPendingItems()
+            ScheduleEntries.Sorter.Reset()
+            ScheduleEntries.Sorter.AddColumn(9, 20)
+            ScheduleEntries.Sorter.ExportColumns()
+            ScheduleEntries.Sorter.BuildFromWidths()
             ' The saved selection aww is restored only when it lies inside the rebuilt list.
             ' Otherwise the first row is selected, if there is one.
             If restoreSelection = True And (mainForm.ThreadCounter().aww > -1 And mainForm.ThreadCounter().aww < MatchList.GetCursor) Then
-                MatchList.Buffers.dzv.TopItem = MatchList.Buffers.dzv.Items(mainForm.ThreadCounter().awx)
-                MatchList.Buffers.dzv.Items(mainForm.ThreadCounter().aww).Selected = True
-                MatchList.Buffers.dzv.Items(mainForm.ThreadCounter().aww).EnsureVisible()
+                MatchList.Buffers.GetListView.TopItem = MatchList.Buffers.GetListView.Items(mainForm.ThreadCounter().awx)
+                MatchList.Buffers.GetListView.Items(mainForm.ThreadCounter().aww).Selected = True
+                MatchList.Buffers.GetListView.Items(mainForm.ThreadCounter().aww).EnsureVisible()
             Else
                 If mainForm.ThreadCounter().__nd30172620d80dba94960f31c().Items.Count > 0 Then mainForm.ThreadCounter().__nd30172620d80dba94960f31c().Items(0).Selected = True
             End If
 
-            MatchList.Buffers.dzv.Invalidate()
+            MatchList.Buffers.GetListView.Invalidate()
 
 
         Catch ex As Exception
@@ -3003,21 +3003,21 @@ Friend NotInheritable Class ProjectController
             mainForm.RedirectBox().czb = New Hashtable
             ' While the views are filled, the tables are sorted on column 1, so the views list
             ' rows in column-1 order. Afterwards the tables go back to column-0 order.
-            mainForm.Session2.TopicList.Sorter.ehd()
-            mainForm.Session2.TopicList.Sorter.ehd(1, 50)
-            mainForm.Session2.TopicList.Sorter.ehi()
+            mainForm.Session2.TopicList.Sorter.Reset()
+            mainForm.Session2.TopicList.Sorter.AddColumn(1, 50)
+            mainForm.Session2.TopicList.Sorter.ExportColumns()
             mainForm.Session2.TopicList.Sorter.ApplyOrKeepOrder()
-            mainForm.Session2.SubtopicList.Sorter.ehd()
-            mainForm.Session2.SubtopicList.Sorter.ehd(1, 50)
-            mainForm.Session2.SubtopicList.Sorter.ehi()
+            mainForm.Session2.SubtopicList.Sorter.Reset()
+            mainForm.Session2.SubtopicList.Sorter.AddColumn(1, 50)
+            mainForm.Session2.SubtopicList.Sorter.ExportColumns()
             mainForm.Session2.SubtopicList.Sorter.ApplyOrKeepOrder()
-            mainForm.Session2.TopicView.Counters.duu(False)
+            mainForm.Session2.TopicView.Counters.ResetRows(False)
             For topicIndex As Integer = 0 To TopicList.GetCursor - 1
                 TopicList.SelectRecord(topicIndex)
                 ' Rows with column 2 set are not listed. ResetProjectState removes such rows for
                 ' good.
                 If TopicList.GetValue(2) = String.Empty Then
-                    TopicView.Counters.dut()
+                    TopicView.Counters.AppendRowFromCurrent()
                     TopicView.SetValue(0, TopicList.GetValue(0))
                     ' One state entry is added to czd and one to czc for each listed row.
                     mainForm.ResumeBox().czd.Add(AppSettings.ItemState.Initial)
@@ -3025,28 +3025,28 @@ Friend NotInheritable Class ProjectController
                 End If
             Next
 
-            mainForm.Session2.SubtopicView.Counters.duu(False)
+            mainForm.Session2.SubtopicView.Counters.ResetRows(False)
 
             For subtopicIndex As Integer = 0 To SubtopicList.GetCursor - 1
                 SubtopicList.SelectRecord(subtopicIndex)
                 If SubtopicList.GetValue(2) = String.Empty Then
-                    SubtopicView.Counters.dut()
+                    SubtopicView.Counters.AppendRowFromCurrent()
                     SubtopicView.SetValue(0, SubtopicList.GetValue(0))
                     mainForm.RedirectBox().czd.Add(AppSettings.ItemState.Initial)
                     mainForm.RedirectBox().czc.Add(AppSettings.ItemState.Initial)
                 End If
             Next
-            mainForm.Session2.TopicList.Sorter.ehd()
-            mainForm.Session2.TopicList.Sorter.ehd(0, 20)
-            mainForm.Session2.TopicList.Sorter.ehi()
+            mainForm.Session2.TopicList.Sorter.Reset()
+            mainForm.Session2.TopicList.Sorter.AddColumn(0, 20)
+            mainForm.Session2.TopicList.Sorter.ExportColumns()
             mainForm.Session2.TopicList.Sorter.ApplyOrKeepOrder()
-            mainForm.Session2.SubtopicList.Sorter.ehd()
-            mainForm.Session2.SubtopicList.Sorter.ehd(0, 20)
-            mainForm.Session2.SubtopicList.Sorter.ehi()
+            mainForm.Session2.SubtopicList.Sorter.Reset()
+            mainForm.Session2.SubtopicList.Sorter.AddColumn(0, 20)
+            mainForm.Session2.SubtopicList.Sorter.ExportColumns()
             mainForm.Session2.SubtopicList.Sorter.ApplyOrKeepOrder()
 
-            TopicView.Buffers.eaa()
-            SubtopicView.Buffers.eaa()
+            TopicView.Buffers.ReloadRows()
+            SubtopicView.Buffers.ReloadRows()
 
 
             If mainForm.ResumeBox().__n322363e4503025712db1c6d8().Items.Count > 0 Then FilterEntriesByTopic(mainForm.ResumeBox().__n322363e4503025712db1c6d8().Items(0).Text)
@@ -3068,43 +3068,43 @@ Friend NotInheritable Class ProjectController
             mainForm.ResumeBox().cxw = New System.Collections.ArrayList
             mainForm.ResumeBox().cze = New System.Collections.ArrayList
             mainForm.ResumeBox().cyi = New Hashtable
-            mainForm.Session2.ItemList.Sorter.ehd()
-            mainForm.Session2.ItemList.Sorter.ehd(2, 50)
-            mainForm.Session2.ItemList.Sorter.ehi()
+            mainForm.Session2.ItemList.Sorter.Reset()
+            mainForm.Session2.ItemList.Sorter.AddColumn(2, 50)
+            mainForm.Session2.ItemList.Sorter.ExportColumns()
             mainForm.Session2.ItemList.Sorter.ApplyOrKeepOrder()
-            mainForm.Session2.ItemSnapshot.Counters.duu(True)
-            mainForm.Session2.ItemView.Counters.duu(False)
+            mainForm.Session2.ItemSnapshot.Counters.ResetRows(True)
+            mainForm.Session2.ItemView.Counters.ResetRows(False)
             mainForm.ResumeBox().cxw = New System.Collections.ArrayList
             mainForm.ResumeBox().cze = New System.Collections.ArrayList
-            mainForm.Session2.TopicList.Cursors.eau(topicId)
+            mainForm.Session2.TopicList.Cursors.Find(topicId)
             For itemIndex As Integer = 0 To ItemList.GetCursor - 1
                 ItemList.SelectRecord(itemIndex)
-                mainForm.Session2.ItemSnapshot.Counters.dut()
-                mainForm.Session2.ItemSnapshot.Counters.dut(mainForm.Session2.ItemList)
+                mainForm.Session2.ItemSnapshot.Counters.AppendRowFromCurrent()
+                mainForm.Session2.ItemSnapshot.Counters.CopyMatchingColumns(mainForm.Session2.ItemList)
                 If ItemList.GetValue(8) = String.Empty Then
                     Dim include As Boolean = False
                     If ItemList.GetValue(9) = topicId Then include = True
                     ' When the selected topic has column 3 set, as the default topic does after
                     ' LoadProjectState, every item with an empty column 8 is listed. This reads
-                    ' the row made current by the eau lookup on topicId above.
+                    ' the row made current by the Find lookup on topicId above.
                     If mainForm.Session2.TopicList.GetValue(3) <> String.Empty Then include = True
                     If include = True Then
-                        ItemView.Counters.dut()
+                        ItemView.Counters.AppendRowFromCurrent()
                         ItemView.SetValue(0, ItemList.GetValue(0))
                         mainForm.ResumeBox().cxw.Add(AppSettings.ItemState.Initial)
                         mainForm.ResumeBox().cze.Add(AppSettings.ItemState.Initial)
                     End If
                 End If
             Next
-            mainForm.Session2.ItemList.Sorter.ehd()
-            mainForm.Session2.ItemList.Sorter.ehd(0, 20)
-            mainForm.Session2.ItemList.Sorter.ehi()
+            mainForm.Session2.ItemList.Sorter.Reset()
+            mainForm.Session2.ItemList.Sorter.AddColumn(0, 20)
+            mainForm.Session2.ItemList.Sorter.ExportColumns()
             mainForm.Session2.ItemList.Sorter.ApplyOrKeepOrder()
-            mainForm.Session2.ItemSnapshot.Sorter.ehd()
-            mainForm.Session2.ItemSnapshot.Sorter.ehd(0, 20)
-            mainForm.Session2.ItemSnapshot.Sorter.ehi()
+            mainForm.Session2.ItemSnapshot.Sorter.Reset()
+            mainForm.Session2.ItemSnapshot.Sorter.AddColumn(0, 20)
+            mainForm.Session2.ItemSnapshot.Sorter.ExportColumns()
             mainForm.Session2.ItemSnapshot.Sorter.ApplyOrKeepOrder()
-            ItemView.Buffers.eaa()
+            ItemView.Buffers.ReloadRows()
         Catch ex As Exception
 
         End Try
@@ -3117,28 +3117,28 @@ Friend NotInheritable Class ProjectController
             mainForm.RedirectBox().cxw = New System.Collections.ArrayList
             mainForm.RedirectBox().cze = New System.Collections.ArrayList
             mainForm.RedirectBox().cyi = New Hashtable
-            mainForm.Session2.EntryList.Sorter.ehd()
-            mainForm.Session2.EntryList.Sorter.ehd(2, 50)
-            mainForm.Session2.EntryList.Sorter.ehi()
+            mainForm.Session2.EntryList.Sorter.Reset()
+            mainForm.Session2.EntryList.Sorter.AddColumn(2, 50)
+            mainForm.Session2.EntryList.Sorter.ExportColumns()
             mainForm.Session2.EntryList.Sorter.ApplyOrKeepOrder()
-            mainForm.Session2.EntrySnapshot.Sorter.ehd()
-            mainForm.Session2.EntrySnapshot.Sorter.ehd(0, 20)
-            mainForm.Session2.EntrySnapshot.Sorter.ehi()
+            mainForm.Session2.EntrySnapshot.Sorter.Reset()
+            mainForm.Session2.EntrySnapshot.Sorter.AddColumn(0, 20)
+            mainForm.Session2.EntrySnapshot.Sorter.ExportColumns()
             mainForm.Session2.EntrySnapshot.Sorter.ApplyOrKeepOrder()
             ' Before EntrySnapshot is cleared, column 12 is copied from it back to each EntryList
             ' row with the same id, so values held only in the snapshot are kept.
             For entryIndex As Integer = 0 To mainForm.Session2.EntryList.GetCursor - 1
                 mainForm.Session2.EntryList.SelectRecord(entryIndex)
-                If mainForm.Session2.EntrySnapshot.Cursors.eau(mainForm.Session2.EntryList.GetValue(0)) = True Then
+                If mainForm.Session2.EntrySnapshot.Cursors.Find(mainForm.Session2.EntryList.GetValue(0)) = True Then
                     mainForm.Session2.EntryList.SetValue(12, mainForm.Session2.EntrySnapshot.GetValue(12))
                 End If
             Next
 
-            mainForm.Session2.EntrySnapshot.Counters.duu(True)
-            mainForm.Session2.EntryView.Counters.duu(False)
+            mainForm.Session2.EntrySnapshot.Counters.ResetRows(True)
+            mainForm.Session2.EntryView.Counters.ResetRows(False)
             mainForm.RedirectBox().cxw = New System.Collections.ArrayList
             mainForm.RedirectBox().cze = New System.Collections.ArrayList
-            mainForm.Session2.SubtopicList.Cursors.eau(subtopicId)
+            mainForm.Session2.SubtopicList.Cursors.Find(subtopicId)
             For entryIndex As Integer = 0 To EntryList.GetCursor - 1
                 EntryList.SelectRecord(entryIndex)
                 If EntryList.GetValue(8) = String.Empty Then
@@ -3153,9 +3153,9 @@ Friend NotInheritable Class ProjectController
                     If include = True Then
                         ' Unlike ItemSnapshot, EntrySnapshot ends up holding only the listed
                         ' entries.
-                        mainForm.Session2.EntrySnapshot.Counters.dut()
-                        mainForm.Session2.EntrySnapshot.Counters.dut(mainForm.Session2.EntryList)
-                        EntryView.Counters.dut()
+                        mainForm.Session2.EntrySnapshot.Counters.AppendRowFromCurrent()
+                        mainForm.Session2.EntrySnapshot.Counters.CopyMatchingColumns(mainForm.Session2.EntryList)
+                        EntryView.Counters.AppendRowFromCurrent()
                         EntryView.SetValue(0, EntryList.GetValue(0))
                         mainForm.RedirectBox().cxw.Add(AppSettings.ItemState.Initial)
                         mainForm.RedirectBox().cze.Add(AppSettings.ItemState.Initial)
@@ -3163,16 +3163,16 @@ Friend NotInheritable Class ProjectController
                 End If
             Next
 
-            mainForm.Session2.EntryList.Sorter.ehd()
-            mainForm.Session2.EntryList.Sorter.ehd(0, 20)
-            mainForm.Session2.EntryList.Sorter.ehi()
+            mainForm.Session2.EntryList.Sorter.Reset()
+            mainForm.Session2.EntryList.Sorter.AddColumn(0, 20)
+            mainForm.Session2.EntryList.Sorter.ExportColumns()
             mainForm.Session2.EntryList.Sorter.ApplyOrKeepOrder()
-            mainForm.Session2.EntrySnapshot.Sorter.ehd()
-            mainForm.Session2.EntrySnapshot.Sorter.ehd(0, 20)
-            mainForm.Session2.EntrySnapshot.Sorter.ehi()
+            mainForm.Session2.EntrySnapshot.Sorter.Reset()
+            mainForm.Session2.EntrySnapshot.Sorter.AddColumn(0, 20)
+            mainForm.Session2.EntrySnapshot.Sorter.ExportColumns()
             mainForm.Session2.EntrySnapshot.Sorter.ApplyOrKeepOrder()
             If mainForm.LinkState IsNot Nothing Then mainForm.LinkState.__n2aa48998eb945ccff9e06b8e().Items.Clear()
-            EntryView.Buffers.eaa()
+            EntryView.Buffers.ReloadRows()
 
         Catch ex As Exception
 
@@ -3183,11 +3183,11 @@ Friend NotInheritable Class ProjectController
 
     Friend Sub SaveUpdaterConfig()
         Try
-            mainForm.FindState.beq.ErrorHandler.dvh(False)
-            mainForm.FindState.beq.FileInfo.dsv(True)
-            mainForm.FindState.beq.FileInfo.dso(AppSettings.AppDataFolder)
-            mainForm.FindState.beq.FileInfo.dsp(StringTable.GetString(-1894261145))
-            mainForm.FindState.beq.FileInfo.dsx(True)
+            mainForm.FindState.beq.ErrorHandler.SetReportErrors(False)
+            mainForm.FindState.beq.FileInfo.Active(True)
+            mainForm.FindState.beq.FileInfo.Folder(AppSettings.AppDataFolder)
+            mainForm.FindState.beq.FileInfo.AssignPath(StringTable.GetString(-1894261145))
+            mainForm.FindState.beq.FileInfo.Dirty(True)
             mainForm.FindState.beq.Repair()
         Catch ex As Exception
 
@@ -3233,20 +3233,20 @@ Friend NotInheritable Class ProjectController
 
             End Try
             Try
-                mainForm.Session2.ProjectList.ErrorHandler.dvh(False)
-                mainForm.Session2.ProjectList.FileInfo.dsv(True)
-                mainForm.Session2.ProjectList.FileInfo.dso(AppSettings.AppDataFolder)
-                mainForm.Session2.ProjectList.FileInfo.dsp(StringTable.GetString(-1894261172))
+                mainForm.Session2.ProjectList.ErrorHandler.SetReportErrors(False)
+                mainForm.Session2.ProjectList.FileInfo.Active(True)
+                mainForm.Session2.ProjectList.FileInfo.Folder(AppSettings.AppDataFolder)
+                mainForm.Session2.ProjectList.FileInfo.AssignPath(StringTable.GetString(-1894261172))
                 mainForm.Session2.ProjectList.Repair()
             Catch ex As Exception
 
             End Try
-            stateFile.Schema.egd(True)
-            stateFile.FileInfo.dso(AppSettings.AppDataFolder)
-            stateFile.FileInfo.dsp(fileName)
+            stateFile.Schema.SetEnabled(True)
+            stateFile.FileInfo.Folder(AppSettings.AppDataFolder)
+            stateFile.FileInfo.AssignPath(fileName)
             ' This order must match the reads in LoadProjectState.
             stateFile.AttachAndRefresh(mainForm.Session2.DriveList)
-            mainForm.FindState.ber.Counters.duu(False)
+            mainForm.FindState.ber.Counters.ResetRows(False)
             stateFile.AttachAndRefresh(mainForm.FindState.ber)
             stateFile.AttachAndRefresh(mainForm.Session2.RecentList)
             stateFile.AttachAndRefresh(mainForm.Session2.FileList)
@@ -3259,14 +3259,14 @@ Friend NotInheritable Class ProjectController
             ' When beo is False, the current bem is written. When it is True, bem is replaced with
             ' a fresh LayoutSchema, and Favorites.xml is written only if that file already exists.
             If mainForm.FindState.beo = False Then
-                mainForm.FindState.bem.FileInfo.dsv(True)
+                mainForm.FindState.bem.FileInfo.Active(True)
                 mainForm.FindState.bem.Repair()
             Else
                 mainForm.FindState.bem = New LayoutSchema
-                mainForm.FindState.bem.FileInfo.dsv(True)
-                mainForm.FindState.bem.ErrorHandler.dvh(False)
+                mainForm.FindState.bem.FileInfo.Active(True)
+                mainForm.FindState.bem.ErrorHandler.SetReportErrors(False)
                 Dim favoritesFile As String = AppSettings.AppDataFolder & "\Favorites.xml"
-                mainForm.FindState.bem.FileInfo.dsp(favoritesFile)
+                mainForm.FindState.bem.FileInfo.AssignPath(favoritesFile)
                 If MyAccessors.GetComputer().FileSystem.FileExists(favoritesFile) = True Then
                     Try
                         mainForm.FindState.bem.Repair()
@@ -3301,9 +3301,9 @@ Friend NotInheritable Class ProjectController
             If mainForm.IsSaving = True Then Exit Sub
             System.Threading.Thread.VolatileWrite(mainForm.DisplayMode, 1)
 
-            scheduleFile.Schema.egd(True)
-            scheduleFile.FileInfo.dso(AppSettings.AppDataFolder)
-            scheduleFile.FileInfo.dsp(StringTable.GetString(-1894262567))
+            scheduleFile.Schema.SetEnabled(True)
+            scheduleFile.FileInfo.Folder(AppSettings.AppDataFolder)
+            scheduleFile.FileInfo.AssignPath(StringTable.GetString(-1894262567))
             scheduleFile.AttachAndRefresh(mainForm.Session2.ScheduleEntries)
             scheduleFile.DetachParent()
 
@@ -3396,14 +3396,14 @@ Friend NotInheritable Class ProjectController
     Friend Sub ResetDirtyFlags()
         Try
 
-            mainForm.Session2.FolderList.Counters.duu(False)
-            mainForm.Session2.DateGroupList.Counters.duu(False)
-            mainForm.Session2.FileList.Counters.duu(False)
-            mainForm.Session2.DriveList.Counters.duu(False)
-            mainForm.Session2.RecentList.Counters.duu(False)
-            mainForm.Session2.CategoryList.Counters.duu(False)
-            mainForm.Session2.FilterList.Counters.duu(False)
-            mainForm.Session2.ScheduleEntries.Counters.duu(False)
+            mainForm.Session2.FolderList.Counters.ResetRows(False)
+            mainForm.Session2.DateGroupList.Counters.ResetRows(False)
+            mainForm.Session2.FileList.Counters.ResetRows(False)
+            mainForm.Session2.DriveList.Counters.ResetRows(False)
+            mainForm.Session2.RecentList.Counters.ResetRows(False)
+            mainForm.Session2.CategoryList.Counters.ResetRows(False)
+            mainForm.Session2.FilterList.Counters.ResetRows(False)
+            mainForm.Session2.ScheduleEntries.Counters.ResetRows(False)
         Catch ex As Exception
 
         End Try
@@ -3416,13 +3416,13 @@ Friend NotInheritable Class ProjectController
     Public Sub RebuildDateGroups()
         Try
 
-            mainForm.Session2.DateGroupList.Counters.duu(False)
+            mainForm.Session2.DateGroupList.Counters.ResetRows(False)
             Dim lastDate As String = String.Empty
 
-            FileList.Sorter.ehd()
-            FileList.Sorter.ehd(7, AppSettings.ResourceLimit03)
-            FileList.Sorter.ehi()
-            FileList.Sorter.ehg()
+            FileList.Sorter.Reset()
+            FileList.Sorter.AddColumn(7, AppSettings.ResourceLimit03)
+            FileList.Sorter.ExportColumns()
+            FileList.Sorter.BuildFromWidths()
 
             Dim index As Integer
             For index = 0 To mainForm.Session2.FileList.GetCursor - 1
@@ -3432,15 +3432,15 @@ Friend NotInheritable Class ProjectController
                 ' B give the two rows A and B.
                 If lastDate = mainForm.Session2.FileList.GetValue(7) Then Continue For
 
-                mainForm.Session2.DateGroupList.Counters.dut()
+                mainForm.Session2.DateGroupList.Counters.AppendRowFromCurrent()
                 mainForm.Session2.DateGroupList.SetValue(1, mainForm.Session2.FileList.GetValue(7))
                 lastDate = mainForm.Session2.DateGroupList.GetValue(1)
             Next
 
-            FileList.Sorter.ehd()
-            FileList.Sorter.ehd(7, AppSettings.ResourceLimit03)
-            FileList.Sorter.ehi()
-            FileList.Sorter.ehg()
+            FileList.Sorter.Reset()
+            FileList.Sorter.AddColumn(7, AppSettings.ResourceLimit03)
+            FileList.Sorter.ExportColumns()
+            FileList.Sorter.BuildFromWidths()
             GroupIndex = New Hashtable
             Dim groupKey As String = String.Empty
 
@@ -3469,10 +3469,10 @@ Friend NotInheritable Class ProjectController
 
             mainForm.ExportOptionsValue().buw()
 
-            mainForm.Session2.DateGroupList.Sorter.ehd()
-            mainForm.Session2.DateGroupList.Sorter.ehd(1, AppSettings.ResourceLimit03)
-            mainForm.Session2.DateGroupList.Sorter.ehi()
-            mainForm.Session2.DateGroupList.Sorter.ehg()
+            mainForm.Session2.DateGroupList.Sorter.Reset()
+            mainForm.Session2.DateGroupList.Sorter.AddColumn(1, AppSettings.ResourceLimit03)
+            mainForm.Session2.DateGroupList.Sorter.ExportColumns()
+            mainForm.Session2.DateGroupList.Sorter.BuildFromWidths()
 
             For index = 0 To mainForm.Session2.RecentList.GetCursor - 1
                 mainForm.Session2.RecentList.SelectRecord(index)
@@ -3480,26 +3480,26 @@ Friend NotInheritable Class ProjectController
                     ' Only RecentList rows of kind 9 with column 4 set count. Their column 15 must
                     ' be at least ten characters long, and the first ten are used as the date key.
                     If mainForm.Session2.RecentList.GetValue(0) = (9).ToString Then
-                        If mainForm.Session2.DateGroupList.Cursors.eau(mainForm.Session2.RecentList.GetValue(15).Substring(0, 10)) = False Then
+                        If mainForm.Session2.DateGroupList.Cursors.Find(mainForm.Session2.RecentList.GetValue(15).Substring(0, 10)) = False Then
 
-                            mainForm.Session2.DateGroupList.Counters.dut()
+                            mainForm.Session2.DateGroupList.Counters.AppendRowFromCurrent()
                             mainForm.Session2.DateGroupList.SetValue(1, mainForm.Session2.RecentList.GetValue(15).Substring(0, 10))
                             ' The table is sorted again after each insert, before the next lookup
                             ' by date.
-                            mainForm.Session2.DateGroupList.Counters.dux()
-                            mainForm.Session2.DateGroupList.Sorter.ehd()
-                            mainForm.Session2.DateGroupList.Sorter.ehd(1, AppSettings.ResourceLimit03)
-                            mainForm.Session2.DateGroupList.Sorter.ehi()
-                            mainForm.Session2.DateGroupList.Sorter.ehg()
+                            mainForm.Session2.DateGroupList.Counters.RemoveDeletedRows()
+                            mainForm.Session2.DateGroupList.Sorter.Reset()
+                            mainForm.Session2.DateGroupList.Sorter.AddColumn(1, AppSettings.ResourceLimit03)
+                            mainForm.Session2.DateGroupList.Sorter.ExportColumns()
+                            mainForm.Session2.DateGroupList.Sorter.BuildFromWidths()
                         End If
                     End If
                 End If
             Next
 
-            mainForm.Session2.DateGroupList.Sorter.ehd()
-            mainForm.Session2.DateGroupList.Sorter.ehd(1, AppSettings.ResourceLimit03)
-            mainForm.Session2.DateGroupList.Sorter.ehi()
-            mainForm.Session2.DateGroupList.Sorter.ehg()
+            mainForm.Session2.DateGroupList.Sorter.Reset()
+            mainForm.Session2.DateGroupList.Sorter.AddColumn(1, AppSettings.ResourceLimit03)
+            mainForm.Session2.DateGroupList.Sorter.ExportColumns()
+            mainForm.Session2.DateGroupList.Sorter.BuildFromWidths()
         Catch ex As Exception
 
         End Try
@@ -3514,14 +3514,14 @@ Friend NotInheritable Class ProjectController
     Public Sub LoadDriveList()
 
         Try
-            DriveList.ErrorHandler.dvh(False)
+            DriveList.ErrorHandler.SetReportErrors(False)
 
 
-            DriveList.ErrorHandler.dvh(False)
+            DriveList.ErrorHandler.SetReportErrors(False)
 
             If DriveList.GetCursor <= 0 Then
 
-                DriveList.Counters.duu(True)
+                DriveList.Counters.ResetRows(True)
                 For driveIndex As Integer = 0 To MyAccessors.GetComputer().FileSystem.Drives.Count - 1
 
                     If MyAccessors.GetComputer().FileSystem.Drives.Item(driveIndex).IsReady = True Then
@@ -3530,7 +3530,7 @@ Friend NotInheritable Class ProjectController
 
                             Select Case driveName
                                 Case StringTable.GetString(-1894262060)
-                                    DriveList.Counters.dut()
+                                    DriveList.Counters.AppendRowFromCurrent()
                                     DriveList.SetValue(1, String.Empty)
                                     DriveList.SetValue(0, driveName)
 
@@ -3566,9 +3566,9 @@ Friend NotInheritable Class ProjectController
             Dim refresher As New ViewRefresher(mainForm)
 
             mainForm.InitializeFirstSession()
-            FolderList.ErrorHandler.dvh(True)
+            FolderList.ErrorHandler.SetReportErrors(True)
             refresher.RebuildForCurrentView(False)
-            FolderList.ErrorHandler.dvh(True)
+            FolderList.ErrorHandler.SetReportErrors(True)
             mainForm.InitializeThirdSession()
             refresher.RebuildTreeView(False)
 
@@ -3663,43 +3663,43 @@ Friend NotInheritable Class ProjectController
                 For itemIndex As Integer = 0 To ItemList.GetCursor - 1
                     ItemList.SelectRecord(itemIndex)
                     If ItemList.GetValue(8) = String.Empty Then
-                        keptEntries.Counters.dut()
-                        keptEntries.Counters.dut(ItemList)
+                        keptEntries.Counters.AppendRowFromCurrent()
+                        keptEntries.Counters.CopyMatchingColumns(ItemList)
                     End If
                 Next
                 ItemList.Records = keptEntries.Records
-                ItemList.Counters.dux()
+                ItemList.Counters.RemoveDeletedRows()
                 keptEntries = New FeedEntry()
                 For entryIndex As Integer = 0 To EntryList.GetCursor - 1
                     EntryList.SelectRecord(entryIndex)
                     If EntryList.GetValue(8) = String.Empty Then
-                        keptEntries.Counters.dut()
-                        keptEntries.Counters.dut(EntryList)
+                        keptEntries.Counters.AppendRowFromCurrent()
+                        keptEntries.Counters.CopyMatchingColumns(EntryList)
                     End If
                 Next
                 EntryList.Records = keptEntries.Records
-                EntryList.Counters.dux()
+                EntryList.Counters.RemoveDeletedRows()
                 Dim keptTopics As TopicSubscription
                 keptTopics = New TopicSubscription()
                 For subtopicIndex As Integer = 0 To SubtopicList.GetCursor - 1
                     SubtopicList.SelectRecord(subtopicIndex)
                     If SubtopicList.GetValue(2) = String.Empty Then
-                        keptTopics.Counters.dut()
-                        keptTopics.Counters.dut(SubtopicList)
+                        keptTopics.Counters.AppendRowFromCurrent()
+                        keptTopics.Counters.CopyMatchingColumns(SubtopicList)
                     End If
                 Next
                 SubtopicList.Records = keptTopics.Records
-                SubtopicList.Counters.dux()
+                SubtopicList.Counters.RemoveDeletedRows()
                 keptTopics = New TopicSubscription()
                 For topicIndex As Integer = 0 To TopicList.GetCursor - 1
                     TopicList.SelectRecord(topicIndex)
                     If TopicList.GetValue(2) = String.Empty Then
-                        keptTopics.Counters.dut()
-                        keptTopics.Counters.dut(TopicList)
+                        keptTopics.Counters.AppendRowFromCurrent()
+                        keptTopics.Counters.CopyMatchingColumns(TopicList)
                     End If
                 Next
                 TopicList.Records = keptTopics.Records
-                TopicList.Counters.dux()
+                TopicList.Counters.RemoveDeletedRows()
                 If mainForm.IsBusy = False Then
                     mainForm.Session2.SaveProjectFile(False, StringTable.GetString(-1894316815))
                     mainForm.Session2.SaveBookmarks()
@@ -3749,8 +3749,8 @@ Friend NotInheritable Class ProjectController
                 FileList.SelectRecord(CInt(fileIndex))
             End If
 
-            FolderList.Cursors.eav()
-            If FolderList.Cursors.eau(FileList.GetValue(0)) = True Then
+            FolderList.Cursors.Reset()
+            If FolderList.Cursors.Find(FileList.GetValue(0)) = True Then
                 folderName = FolderList.GetValue(1)
             End If
 
@@ -3782,14 +3782,14 @@ Friend NotInheritable Class ProjectController
 
 
     ''' <summary>
-    ''' Returns column 1 of the FolderList row current after Cursors.eav(). The state argument is
+    ''' Returns column 1 of the FolderList row current after Cursors.Reset(). The state argument is
     ''' not used.
     ''' </summary>
     Friend Function GetDefaultFolder(ByVal state As Object) As String
         Try
             Dim folderName As String
 
-            FolderList.Cursors.eav()
+            FolderList.Cursors.Reset()
 
             folderName = FolderList.GetValue(1)
 
@@ -3880,8 +3880,8 @@ Friend NotInheritable Class ProjectController
             Else
                 mainForm.ThreadPool().Visible = False
                 ProjectList.Buffers.dzu(mainForm.DomainFilter().__n83b6ad73a0c2b2f8c31266f3())
-                ProjectList.Buffers.eaa()
-                ProjectList.Buffers.dzv.Items(0).Selected = True
+                ProjectList.Buffers.ReloadRows()
+                ProjectList.Buffers.GetListView.Items(0).Selected = True
             End If
         Catch ex As Exception
 
@@ -3942,7 +3942,7 @@ Friend NotInheritable Class ProjectController
             Dim recentArticles As New ArticleTable()
             CollectRecentArticles(recentArticles, ActiveList, ItemList)
             ActiveList.Records = recentArticles.Records
-            ActiveList.Counters.dux()
+            ActiveList.Counters.RemoveDeletedRows()
             SaveActiveList()
         Catch ex As Exception
 

@@ -9,9 +9,9 @@ Public NotInheritable Class ProjectFile
     Inherits Table
 
     Public Sub New()
-        Schema.egd(0, "Merged")
-        FileInfo.dso(SchemaKind.dick)
-        Schema.ege()
+        Schema.AddColumn(0, "Merged")
+        FileInfo.State(SchemaKind.dick)
+        Schema.Open()
     End Sub
 
 End Class

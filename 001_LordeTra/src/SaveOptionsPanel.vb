@@ -61,8 +61,8 @@ Friend NotInheritable Class SaveOptionsPanel
                     Dim strLinkName As String = _mainForm.RightListView.Items(_mainForm._listState.aep).SubItems(1).Text
                     ' The suggestion changes only when this lookup succeeds; otherwise the
                     ' previous value stays.
-                    If _mainForm.Session2.bat.cdw.eau(strLinkName) Then
-                        _suggestedFolder = _mainForm.Session2.bat.ceu(1)
+                    If _mainForm.Session2.bat.Cursors.Find(strLinkName) Then
+                        _suggestedFolder = _mainForm.Session2.bat.GetValue(1)
                     End If
 
                 Case AppSettings.ViewMode.Grab, AppSettings.ViewMode.Gallery

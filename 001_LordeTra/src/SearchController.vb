@@ -33,15 +33,6 @@ Public NotInheritable Class SearchController
         End Get
     End Property
 
-    Friend Property eat() As Boolean
-        Get
-            Return IndexDirty
-        End Get
-        Set(ByVal value As Boolean)
-            IndexDirty = value
-        End Set
-    End Property
-
     ''' <summary>
     ''' Selects the first record whose key column holds the value; False, with record 0 selected,
     ''' when there is none.
@@ -116,16 +107,8 @@ Public NotInheritable Class SearchController
         Return Find(key)
     End Function
 
-    Public Function eau(ByVal key As String) As Boolean
-        Return Find(key)
-    End Function
-
     Public Function mGetlinkType(ByVal key As String) As Boolean
         Return Find(key)
-    End Function
-
-    Public Function eaw(ByVal key As String) As Boolean
-        Return FindNext(key)
     End Function
 
     ''' <summary>Starts the next look-up at the first record of a key again.</summary>
@@ -143,10 +126,6 @@ Public NotInheritable Class SearchController
     End Sub
 
     Public Sub Current_Index_Reset()
-        Reset()
-    End Sub
-
-    Public Sub eav()
         Reset()
     End Sub
 

@@ -28,8 +28,8 @@ Public NotInheritable Class SortKeyBuilder
 
         Try
             Success = True
-            ' When egd returns False nothing is cleared and the method returns False.
-            If Not Owner.Schema.egd(StringTable.GetString(-1894266139), False) Then Success = False : GoTo EndProcessingNow
+            ' When ValidateFlag returns False nothing is cleared and the method returns False.
+            If Not Owner.Schema.ValidateFlag(StringTable.GetString(-1894266139), False) Then Success = False : GoTo EndProcessingNow
 
             WideMode = 0
             If Me.ColumnIndexes IsNot Nothing Then
@@ -80,14 +80,6 @@ EndProcessingNow:
     ' column and its width), ExportColumns (keep the key columns for look-ups) and
     ' BuildFromWidths (build the keys and put the records in their order).
 
-    Public Function ehd() As Boolean
-        Return Reset()
-    End Function
-
-    Public Function ehd(ByVal Position As Integer, ByVal Width As Integer) As Boolean
-        Return AddColumn(Position, Width)
-    End Function
-
     Public Function Clear() As Boolean
         Return Reset()
     End Function
@@ -128,10 +120,6 @@ EndProcessingNow:
         Return AddColumn(Position, Width)
     End Function
 
-    Public Function ehi() As Boolean
-        Return ExportColumns()
-    End Function
-
     Public Function Build() As Boolean
         Return ExportColumns()
     End Function
@@ -144,16 +132,12 @@ EndProcessingNow:
         Return ExportColumns()
     End Function
 
-    Public Function ehg() As Boolean
-        Return BuildFromWidths()
-    End Function
-
     Public Function Apply() As Boolean
         Return BuildFromWidths()
     End Function
 
     ''' <summary>
-    ''' Builds as ehg and Apply do, for callers whose other work must not stop with the sort. The
+    ''' Builds as BuildFromWidths and Apply do, for callers whose other work must not stop with the sort. The
     ''' row-suffix format is a hidden string (StringTable), so the build of a table with rows
     ''' fails here; the failure is logged, the records keep their order and False is returned.
     ''' </summary>
@@ -321,14 +305,14 @@ EndProcessingNow:
 
         Try
             Success = True
-            If Not Owner.Schema.egd(StringTable.GetString(-1894266168), False) Then Success = False : GoTo EndProcessingNow
+            If Not Owner.Schema.ValidateFlag(StringTable.GetString(-1894266168), False) Then Success = False : GoTo EndProcessingNow
 
             totalWidth = 0
             For KeyColOn As Integer = 0 To ColumnWidths.Count - 1
                 totalWidth += ColumnWidths.Item(KeyColOn)
             Next KeyColOn
 
-            Owner.Storage.dtj = False
+            Owner.Storage.IsAtEnd = False
             ' A failed build always surfaces as an exception. For one message text the process is
             ' ended after a message box.
             If Not BuildSortedRows() Then
@@ -340,7 +324,7 @@ EndProcessingNow:
                 MsgBox(StringTable.GetString(-1894266351), MsgBoxStyle.OkOnly)
                 Process.GetCurrentProcess.Kill()
             End If
-            Owner.ErrorHandler.dvh(ex)
+            Owner.ErrorHandler.SetLastException(ex)
             Throw New InvalidOperationException(ex.Message)
         Finally
         End Try
@@ -354,26 +338,26 @@ EndProcessingNow:
         Dim Success As Boolean = True
 
         Try
-            If Not Owner.Schema.egd(StringTable.GetString(-1894265934), False) Then Success = False : GoTo EndProcessingNow
+            If Not Owner.Schema.ValidateFlag(StringTable.GetString(-1894265934), False) Then Success = False : GoTo EndProcessingNow
             If NextWidth = 0 Then NextWidth = 20
             ' Reset must run first. A completed build clears IsReset, so adding columns again
             ' needs another Reset.
             If IsReset = False Then Throw New InvalidOperationException(StringTable.GetString(-1894265960))
             ' Only the upper bound is checked against the schema column count.
-            If Position > Owner.Schema.efv.dvj.Count - 1 Then
+            If Position > Owner.Schema.CurrentTable.Headers.Count - 1 Then
                 Throw New InvalidOperationException(StringTable.GetString(-1894266058) & Position.ToString & Defaults.DefaultText)
             End If
 
-            ' cgk, when not -1, overrides the stored type. The width choice below still uses the
-            ' cgf type.
-            columnType = Owner.Schema.efu.cgf.Item(Position)
-            If Owner.Schema.efu.cgk.Item(Position) <> -1 Then
-                columnType = Owner.Schema.efu.cgk.Item(Position)
+            ' AlertButtonControl, when not -1, overrides the stored type. The width choice below still uses the
+            ' ToolStripControl type.
+            columnType = Owner.Schema.ColumnData.ToolStripControl.Item(Position)
+            If Owner.Schema.ColumnData.AlertButtonControl.Item(Position) <> -1 Then
+                columnType = Owner.Schema.ColumnData.AlertButtonControl.Item(Position)
             End If
 
             ColumnTypes.Add(columnType)
             ColumnIndexes.Add(Position)
-            Select Case Owner.Schema.efu.cgf.Item(Position)
+            Select Case Owner.Schema.ColumnData.ToolStripControl.Item(Position)
                 Case Table.FieldType.Currency, Table.FieldType.Decimal_, Table.FieldType.Double_, Table.FieldType.Single_
                     ' Floating and currency types always get width 30, even when AddColumn passed
                     ' another width.
@@ -489,7 +473,7 @@ EndProcessingNow:
             padding = StrDup(columnWidth, StringTable.GetString(-1894310039))
             GroupKeys = Nothing
             If Owner.Buffers Is Nothing = False Then
-                If Owner.Buffers.dzv() Is Nothing = False Then
+                If Owner.Buffers.GetListView() Is Nothing = False Then
                     Owner.Buffers.dzm = True
                 End If
             End If
@@ -612,11 +596,11 @@ EndProcessingNow:
                         Owner.Values = Owner.Records.Item(Owner.RecordIndex)
                         SortRowE.Add(Owner.Values)
                         If Owner.Buffers IsNot Nothing Then
-                            If Owner.Buffers.dzr IsNot Nothing Then
-                                ' Buffers.dzr is only overwritten within its current length. It
+                            If Owner.Buffers.RowIndexMap IsNot Nothing Then
+                                ' Buffers.RowIndexMap is only overwritten within its current length. It
                                 ' maps each sorted position to the record's former position.
-                                If SortRowE.Count <= Owner.Buffers.dzr.Count Then
-                                    Owner.Buffers.dzr.Item(SortRowE.Count - 1) = recordPosition
+                                If SortRowE.Count <= Owner.Buffers.RowIndexMap.Count Then
+                                    Owner.Buffers.RowIndexMap.Item(SortRowE.Count - 1) = recordPosition
                                 End If
                             End If
                         End If
@@ -729,10 +713,10 @@ EndProcessingNow:
 
                 IsBuilt = True
             Catch ex As Exception
-                ' When dvg is false the error is reported and rethrown. Otherwise it is only
+                ' When ReportErrors is false the error is reported and rethrown. Otherwise it is only
                 ' logged and the method returns False.
-                If Not Owner.ErrorHandler.dvg Then
-                    Owner.ErrorHandler.dvh(ex)
+                If Not Owner.ErrorHandler.ReportErrors Then
+                    Owner.ErrorHandler.SetLastException(ex)
                     Success = False
                     Throw New InvalidOperationException(ex.Message)
                 End If
@@ -741,11 +725,11 @@ EndProcessingNow:
                 GoTo EndProcessingNow
             End Try
 
-            Owner.Cursors.eat = False
+            Owner.Cursors.IndexDirty = False
         Catch ex As Exception
             ' The outer Catch rethrows only while Success is still True.
             If Success = True Then
-                Owner.ErrorHandler.dvh(ex)
+                Owner.ErrorHandler.SetLastException(ex)
                 Success = False
                 Throw New InvalidOperationException(ex.Message)
             End If
@@ -761,7 +745,7 @@ EndProcessingNow:
 
         Try
             Success = True
-            If Not Owner.Schema.egd(StringTable.GetString(-1894265998), False) Then Success = False : GoTo EndProcessingNow
+            If Not Owner.Schema.ValidateFlag(StringTable.GetString(-1894265998), False) Then Success = False : GoTo EndProcessingNow
 
             ' IsBuilt is cleared only by Reset, so export must come before the build.
             If IsBuilt = True Then Throw New InvalidOperationException(StringTable.GetString(-1894266026))

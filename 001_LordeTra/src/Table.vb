@@ -650,39 +650,15 @@ Partial Public Class Table
     ' The files reach a table's parts and members under words of their own. Each name hands on
     ' to the member that does the work.
 
-    Public ReadOnly Property cdu() As SortKeyBuilder
-        Get
-            Return Sorter
-        End Get
-    End Property
-
-    Public ReadOnly Property cdv() As ListViewBinder
-        Get
-            Return Buffers
-        End Get
-    End Property
-
     Public ReadOnly Property View() As ListViewBinder
         Get
             Return Buffers
         End Get
     End Property
 
-    Public ReadOnly Property cdw() As SearchController
-        Get
-            Return Cursors
-        End Get
-    End Property
-
     Public ReadOnly Property Finder() As SearchController
         Get
             Return Cursors
-        End Get
-    End Property
-
-    Public ReadOnly Property cdz() As RowEditor
-        Get
-            Return Counters
         End Get
     End Property
 
@@ -766,21 +742,9 @@ Partial Public Class Table
         End Get
     End Property
 
-    Public Function cet() As Integer
-        Return GetCursor()
-    End Function
-
-    Public Function cev() As Integer
-        Return GetRecordIndex()
-    End Function
-
     Public Function GetPosition() As Integer
         Return GetRecordIndex()
     End Function
-
-    Public Sub cew(ByVal index As Integer)
-        SelectRecord(index)
-    End Sub
 
     Public Sub MoveTo(ByVal index As Integer)
         SelectRecord(index)
@@ -796,19 +760,6 @@ Partial Public Class Table
 
     Public Sub Field(ByVal index As Integer, ByVal value As String)
         SetField(index, value)
-    End Sub
-
-    Public Function ceu(ByVal index As Integer) As String
-        Return GetValue(index)
-    End Function
-
-    Public Sub ceu(ByVal index As Integer, ByVal value As String)
-        SetValue(index, value)
-    End Sub
-
-    ''' <summary>Called before a table is dropped: closes the file a parent table was read from.</summary>
-    Public Sub ceu()
-        CloseFile()
     End Sub
 
     Public Sub Close()

@@ -191,8 +191,8 @@ Public NotInheritable Class TextFormatHelper
 						End If
 
 					Catch innerEx As Exception
-						If Not _owner.ErrorHandler.dvg Then
-							_owner.ErrorHandler.dvh(innerEx)
+						If Not _owner.ErrorHandler.ReportErrors Then
+							_owner.ErrorHandler.SetLastException(innerEx)
 							Return False
 						End If
 
@@ -276,8 +276,8 @@ Public NotInheritable Class TextFormatHelper
 
 			_items = New ObjectList()
 
-			For i As Integer = 0 To _owner.Schema.efv.dvj.Count - 1
-				_items.Add(_owner.Schema.efv.dvj(i).ToString)
+			For i As Integer = 0 To _owner.Schema.CurrentTable.Headers.Count - 1
+				_items.Add(_owner.Schema.CurrentTable.Headers(i).ToString)
 			Next
 
 		Catch loEx As Exception
@@ -288,8 +288,8 @@ Public NotInheritable Class TextFormatHelper
 	Friend Sub SaveItemsToOwner()
 		Try
 			' Write each stored item back to its corresponding item of the owner.
-			For i As Integer = 0 To _owner.Schema.efv.dvj.Count - 1
-				_owner.Schema.efv.dvj(i) = _items(i).ToString
+			For i As Integer = 0 To _owner.Schema.CurrentTable.Headers.Count - 1
+				_owner.Schema.CurrentTable.Headers(i) = _items(i).ToString
 			Next
 
 		Catch loEx As Exception

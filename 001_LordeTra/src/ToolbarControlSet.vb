@@ -30,12 +30,6 @@ Friend NotInheritable Class ToolbarControlSet
         End Get
     End Property
 
-    Friend ReadOnly Property cgf() As ObjectList
-        Get
-            Return ToolStripControl
-        End Get
-    End Property
-
     ''' <summary>The type a column is defined as (SetColumnFlags); -1 when none was given.</summary>
     Friend ReadOnly Property SourceTypes() As ObjectList
         Get
@@ -44,12 +38,6 @@ Friend NotInheritable Class ToolbarControlSet
     End Property
 
     Friend ReadOnly Property DisplayTypes() As ObjectList
-        Get
-            Return AlertButtonControl
-        End Get
-    End Property
-
-    Friend ReadOnly Property cgk() As ObjectList
         Get
             Return AlertButtonControl
         End Get

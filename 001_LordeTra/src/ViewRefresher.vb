@@ -53,19 +53,19 @@ Friend NotInheritable Class ViewRefresher
         Try
             rd.ScanWorker.abv()
 
-            rd.Session2.baw.Sorter.ehd()
-            rd.Session2.baw.Sorter.ehd(5, AppSettings.ResourceLimit07)
-            rd.Session2.baw.Sorter.ehi()
-            rd.Session2.baw.Sorter.ehg()
+            rd.Session2.baw.Sorter.Reset()
+            rd.Session2.baw.Sorter.AddColumn(5, AppSettings.ResourceLimit07)
+            rd.Session2.baw.Sorter.ExportColumns()
+            rd.Session2.baw.Sorter.BuildFromWidths()
 
             If SaveMatches = False Then
 
                 rd.RightListView.Items.Clear()
 
-                rd.Session2.bau.Sorter.ehd()
-                rd.Session2.bau.Sorter.ehd(1, AppSettings.ResourceLimit03)
-                rd.Session2.bau.Sorter.ehi()
-                rd.Session2.bau.Sorter.ehg()
+                rd.Session2.bau.Sorter.Reset()
+                rd.Session2.bau.Sorter.AddColumn(1, AppSettings.ResourceLimit03)
+                rd.Session2.bau.Sorter.ExportColumns()
+                rd.Session2.bau.Sorter.BuildFromWidths()
 
                 rd.RightListView.SmallImageList = Nothing
 
@@ -87,7 +87,7 @@ Friend NotInheritable Class ViewRefresher
                     End If
                 Next
 
-                rd.Session2.bcq.Counters.duu(False)
+                rd.Session2.bcq.Counters.ResetRows(False)
 
                 For kst As Integer = 0 To rd.Session2.bau.GetCursor() - 1
                     rd.Session2.bau.SelectRecord(kst)
@@ -100,7 +100,7 @@ Friend NotInheritable Class ViewRefresher
                         If Integer.TryParse(cvb2, rd.RowCount) Then
                         Else
                             If htDone_AllImgs.ContainsKey(cvb) = False Then
-                                rd.Session2.bcq.Counters.dut()
+                                rd.Session2.bcq.Counters.AppendRowFromCurrent()
                                 rd.Session2.bcq.SetValue(0, rd.Session2.bau.GetValue(1))
                                 rd.Session2.bcq.SetValue(1, rd.Session2.bau.GetValue(1))
                             End If
@@ -108,10 +108,10 @@ Friend NotInheritable Class ViewRefresher
                     End If
                 Next
 
-                rd.Session2.bcq.Sorter.ehd()
-                rd.Session2.bcq.Sorter.ehd(1, AppSettings.ResourceLimit03)
-                rd.Session2.bcq.Sorter.ehi()
-                rd.Session2.bcq.Sorter.ehg()
+                rd.Session2.bcq.Sorter.Reset()
+                rd.Session2.bcq.Sorter.AddColumn(1, AppSettings.ResourceLimit03)
+                rd.Session2.bcq.Sorter.ExportColumns()
+                rd.Session2.bcq.Sorter.BuildFromWidths()
 
                 lastMonth = String.Empty
                 dayParts = New ArrayList()
@@ -156,25 +156,25 @@ Friend NotInheritable Class ViewRefresher
                 Next
 
                 ' The store is sorted again because the day rewrite changed its fields.
-                rd.Session2.bcq.Sorter.ehd()
-                rd.Session2.bcq.Sorter.ehd(1, AppSettings.ResourceLimit03)
-                rd.Session2.bcq.Sorter.ehi()
-                rd.Session2.bcq.Sorter.ehg()
+                rd.Session2.bcq.Sorter.Reset()
+                rd.Session2.bcq.Sorter.AddColumn(1, AppSettings.ResourceLimit03)
+                rd.Session2.bcq.Sorter.ExportColumns()
+                rd.Session2.bcq.Sorter.BuildFromWidths()
 
                 BuildFolderEntries()
                 ' "-1" asks for a full reload: any negative value clears the list and adds every
                 ' built row.
                 FillItemsFromStore(False, CStr(-1))
 
-                rd.Session2.bcr.Sorter.ehd()
-                rd.Session2.bcr.Sorter.ehd(1, AppSettings.ResourceLimit03)
-                rd.Session2.bcr.Sorter.ehi()
-                rd.Session2.bcr.Sorter.ehg()
+                rd.Session2.bcr.Sorter.Reset()
+                rd.Session2.bcr.Sorter.AddColumn(1, AppSettings.ResourceLimit03)
+                rd.Session2.bcr.Sorter.ExportColumns()
+                rd.Session2.bcr.Sorter.BuildFromWidths()
 
-                rd.Session2.baw.Sorter.ehd()
-                rd.Session2.baw.Sorter.ehd(7, AppSettings.ResourceLimit03)
-                rd.Session2.baw.Sorter.ehi()
-                rd.Session2.baw.Sorter.ehg()
+                rd.Session2.baw.Sorter.Reset()
+                rd.Session2.baw.Sorter.AddColumn(7, AppSettings.ResourceLimit03)
+                rd.Session2.baw.Sorter.ExportColumns()
+                rd.Session2.baw.Sorter.BuildFromWidths()
 
                 ' The fill rebuilt aff with one entry per added row, so item indexes index it
                 ' directly.
@@ -206,7 +206,7 @@ Friend NotInheritable Class ViewRefresher
         Dim ipt As Integer
         Try
             ipt = 100
-            rd.Session2.bcr.Counters.duu(False)
+            rd.Session2.bcr.Counters.ResetRows(False)
             NewTitle = String.Empty
             NewTitleBefore = String.Empty
             For i As Integer = rd.Session2.bcq.GetCursor() - 1 To 0 Step -1
@@ -216,7 +216,7 @@ Friend NotInheritable Class ViewRefresher
                 Dim V As String = rd.Session2.bcq.GetValue(1)
 
                 If V = CStr(0) Then
-                    rd.Session2.bcr.Counters.dut()
+                    rd.Session2.bcr.Counters.AppendRowFromCurrent()
                     ipt = 0
                     ' Rows whose field 1 is "0" or "1" restart the position counter at that value,
                     ' and date rows number on from it. Rows met before any such row count from
@@ -227,7 +227,7 @@ Friend NotInheritable Class ViewRefresher
                     rd.Session2.bcr.SetValue(1, CStr(0))
                     rd.Session2.bcr.SetValue(0, "e" & rd.Session2.bcq.GetValue(0))
                 ElseIf V = CStr(1) Then
-                    rd.Session2.bcr.Counters.dut()
+                    rd.Session2.bcr.Counters.AppendRowFromCurrent()
                     ipt = 1
                     rd.Session2.bcr.SetValue(3, ipt.ToString(StringTable.GetString(-1894287452))) 'startpos
                     rd.Session2.bcr.SetValue(2, rd.Session2.bcq.GetValue(0))
@@ -238,7 +238,7 @@ Friend NotInheritable Class ViewRefresher
                     ' month header whenever characters 5 and 6 change. Each header uses up one
                     ' position.
                     If NewTitleBefore <> rd.Session2.bcq.GetValue(0).Substring(0, 4) Then
-                        rd.Session2.bcr.Counters.dut()
+                        rd.Session2.bcr.Counters.AppendRowFromCurrent()
                         rd.Session2.bcr.SetValue(3, ipt.ToString(StringTable.GetString(-1894287452)))
                         ipt = ipt + 1
                         rd.Session2.bcr.SetValue(1, CStr(-2))
@@ -247,7 +247,7 @@ Friend NotInheritable Class ViewRefresher
                     End If
 
                     If NewTitle <> rd.Session2.bcq.GetValue(0).Substring(5, 2) Then
-                        rd.Session2.bcr.Counters.dut()
+                        rd.Session2.bcr.Counters.AppendRowFromCurrent()
                         rd.Session2.bcr.SetValue(3, ipt.ToString(StringTable.GetString(-1894287452)))
                         ipt = ipt + 1
                         rd.Session2.bcr.SetValue(1, CStr(-2))
@@ -255,7 +255,7 @@ Friend NotInheritable Class ViewRefresher
                         NewTitle = rd.Session2.bcq.GetValue(0).Substring(5, 2)
                     End If
 
-                    rd.Session2.bcr.Counters.dut()
+                    rd.Session2.bcr.Counters.AppendRowFromCurrent()
                     rd.Session2.bcr.SetValue(3, ipt.ToString(StringTable.GetString(-1894287452)))
                     ' The position is also written back into bcq field 3, so the source day record
                     ' and its list row share the number.
@@ -293,31 +293,31 @@ Friend NotInheritable Class ViewRefresher
             rd.ScanWorker.abv()
 
             If SaveMatches = False Then
-                rd.Session2.bco.Counters.dvb()
-                rd.Session2.bcp.Counters.dut()
-                rd.Session2.bco.Counters.duu(False)
+                rd.Session2.bco.Counters.ClearRows()
+                rd.Session2.bcp.Counters.AppendRowFromCurrent()
+                rd.Session2.bco.Counters.ResetRows(False)
             End If
             Application.DoEvents()
 
-            rd.Session2.bat.Sorter.ehd()
-            rd.Session2.bat.Sorter.ehd(2, AppSettings.ResourceLimit02)
-            rd.Session2.bat.Sorter.ehi()
-            rd.Session2.bat.Sorter.ehg()
+            rd.Session2.bat.Sorter.Reset()
+            rd.Session2.bat.Sorter.AddColumn(2, AppSettings.ResourceLimit02)
+            rd.Session2.bat.Sorter.ExportColumns()
+            rd.Session2.bat.Sorter.BuildFromWidths()
 
             rd.RightListView.Visible = True
 
             If SaveMatches = False Then
                 rd.Session2.bco.Buffers.dzu(rd.RightListView)
                 rd.RightListView.SmallImageList = Nothing
-                rd.Session2.bco.Counters.duu(False)
+                rd.Session2.bco.Counters.ResetRows(False)
 
                 For i As Integer = 0 To rd.Session2.bat.GetCursor() - 1
                     rd.Session2.bat.SelectRecord(i)
                     ' Records whose field 3 is "-1" are left out. Field 0 wins over field 1 when
                     ' it is not empty, and the result always passes through ConvertLinkPrefix.
                     If rd.Session2.bat.GetValue(3) <> (-1).ToString Then
-                        rd.Session2.bco.Counters.dut()
-                        rd.Session2.bco.Counters.dut(rd.Session2.bat)
+                        rd.Session2.bco.Counters.AppendRowFromCurrent()
+                        rd.Session2.bco.Counters.CopyMatchingColumns(rd.Session2.bat)
                         rd.Session2.bco.SetValue(0, rd.Session2.bat.GetValue(1))
                         If rd.Session2.bat.GetValue(0) <> String.Empty Then
                             rd.Session2.bco.SetValue(0, rd.Session2.bat.GetValue(0))
@@ -334,8 +334,8 @@ Friend NotInheritable Class ViewRefresher
                 NormalizeItemStates()
                 FillItemsForView(False, CStr(-1))
 
-                ' States are reset only when ean reports a count above zero.
-                If rd.Session2.bco.Buffers.ean() > 0 Then
+                ' States are reset only when GetItemCount reports a count above zero.
+                If rd.Session2.bco.Buffers.GetItemCount() > 0 Then
                     For j As Integer = 0 To rd.RightListView.Items.Count - 1
                         rd.RightListView.Items(j).SubItems(2).Text = CStr(1)
                         rd._listState.aff(rd.RightListView.Items(j).Index) = AppSettings.ItemState.Initial
@@ -466,12 +466,12 @@ Friend NotInheritable Class ViewRefresher
             MatchesInLib = New ArrayList()
             lCount = 0
 
-            rd.Session2.bcp.Counters.dvb()
+            rd.Session2.bcp.Counters.ClearRows()
 
-            rd.Session2.bco.Sorter.ehd()
-            rd.Session2.bco.Sorter.ehd(0, AppSettings.ResourceLimit05)
-            rd.Session2.bco.Sorter.ehi()
-            rd.Session2.bco.Sorter.ehg()
+            rd.Session2.bco.Sorter.Reset()
+            rd.Session2.bco.Sorter.AddColumn(0, AppSettings.ResourceLimit05)
+            rd.Session2.bco.Sorter.ExportColumns()
+            rd.Session2.bco.Sorter.BuildFromWidths()
 
             ' MatchesInLib holds the segments of the previous path. Each row only emits the
             ' segments past the prefix it shares with that path, so related paths must be adjacent
@@ -490,7 +490,7 @@ Friend NotInheritable Class ViewRefresher
                     usrct = CStr(-3)
                     da2 = rd.Session2.bco.GetValue(0).Substring(0, 2)
 
-                    rd.Session2.bcp.Counters.dut()
+                    rd.Session2.bcp.Counters.AppendRowFromCurrent()
                     rd.Session2.bcp.SetValue(3, lCount.ToString(StringTable.GetString(-1894287452)))
                     rd.Session2.bco.SetValue(3, lCount.ToString(StringTable.GetString(-1894287452)))
 
@@ -548,7 +548,7 @@ Friend NotInheritable Class ViewRefresher
                     End If
 
                     If isNew = True Then
-                        rd.Session2.bcp.Counters.dut()
+                        rd.Session2.bcp.Counters.AppendRowFromCurrent()
                         rd.Session2.bcp.SetValue(3, lCount.ToString(StringTable.GetString(-1894287452)))
 
                         lCount = lCount + 1

@@ -82,7 +82,7 @@ Public NotInheritable Class WebLinksControl
                         objCurWeb = myMainForm.Session2.bbt
                         objCurWebGrp = myMainForm.RedirectBox
                         If objCurWebGrp.lvw.SelectedItems.Count > 0 Then
-                            objCurWeb.Cursors.eau(objCurWebGrp.lvw.SelectedItems(0).Text)
+                            objCurWeb.Cursors.Find(objCurWebGrp.lvw.SelectedItems(0).Text)
                         End If
                 End Select
 
@@ -185,7 +185,7 @@ Public NotInheritable Class WebLinksControl
                 Case 0  ' All Link
                     objCurLink = myMainForm.Session2.bca
                     If Not objCurLink Is Nothing Then
-                        If objCurLink.Cursors.eau(strText) Then blnExcelCheck = True
+                        If objCurLink.Cursors.Find(strText) Then blnExcelCheck = True
                     End If
 
                 Case 1  ' Specific Group Link
@@ -480,7 +480,7 @@ Public NotInheritable Class WebLinksControl
                                     lvw.Invalidate(HoveredItem.GetBounds(ItemBoundsPortion.ItemOnly), False)
 
                                     If myMainForm.ResultTabs.SelectedIndex = 0 Then
-                                        If myMainForm.Session2.bca.Cursors.eau(HoveredItem.Text) Then
+                                        If myMainForm.Session2.bca.Cursors.Find(HoveredItem.Text) Then
                                             myMainForm.Session2.bca.SetValue(4, "Y")
                                         End If
                                     ElseIf myMainForm.ResultTabs.SelectedIndex = 1 AndAlso Not IsCompact AndAlso myMainForm.SecureBox.__n144e27f6c2c20a2c8de39d63.Value = 0 Then
@@ -488,7 +488,7 @@ Public NotInheritable Class WebLinksControl
                                         myMainForm.Session2.bcg.SelectRecord(CInt(myMainForm.Session2.bcb.GetValue(0)))
                                         If myMainForm.Session2.bcg.GetValue(8) = String.Empty Then
 
-                                            If myMainForm.Session2.bbu.Cursors.eau(myMainForm.Session2.bcg.GetValue(0)) AndAlso myMainForm.Session2.bbu.GetValue(12) <> String.Empty Then
+                                            If myMainForm.Session2.bbu.Cursors.Find(myMainForm.Session2.bcg.GetValue(0)) AndAlso myMainForm.Session2.bbu.GetValue(12) <> String.Empty Then
                                                 Dim intHit As Integer = CInt(myMainForm.Session2.bbu.GetValue(12))
                                                 If intHit > 0 Then
 
@@ -523,7 +523,7 @@ Public NotInheritable Class WebLinksControl
                                 Select Case myMainForm.ResultTabs.SelectedIndex
                                     Case 0 'All lINK
 
-                                        If myMainForm.Session2.bca.Cursors.eau(cLinkItem.Text) Then
+                                        If myMainForm.Session2.bca.Cursors.Find(cLinkItem.Text) Then
 
                                             _strURL = myMainForm.Session2.bca.GetValue(1)
                                             _strPoint = myMainForm.Session2.bca.GetValue(3)
@@ -541,7 +541,7 @@ Public NotInheritable Class WebLinksControl
                                         _strPoint = myMainForm.Session2.bcb.GetValue(3)
                                         _strStatus = myMainForm.Session2.bcb.GetValue(6)
 
-                                        myMainForm.Session2.bbt.Cursors.eau(_strStatus)
+                                        myMainForm.Session2.bbt.Cursors.Find(_strStatus)
                                         _strStatus = myMainForm.Session2.bbt.GetValue(2)
                                         strLink = "Cycle"
                                 End Select
@@ -679,7 +679,7 @@ Public NotInheritable Class WebLinksControl
                                     myMainForm.CtrlPressed = False
                                     myMainForm.ActiveView.AddTab(Nothing, Nothing)
                                 End If
-                                objCurWeb.Cursors.eau(strPreviousTitle)
+                                objCurWeb.Cursors.Find(strPreviousTitle)
                                 myMainForm.BookmarkStore.ayi()
                                 myMainForm.ActiveView.SetCurrentUrl(objCurWeb.GetValue(1))
 
@@ -828,7 +828,7 @@ Public NotInheritable Class WebLinksControl
                         Case 0
 
                             objCurLink = myMainForm.Session2.bca
-                            If objCurLink.Cursors.eau(e.Item.Text) Then
+                            If objCurLink.Cursors.Find(e.Item.Text) Then
                                 blnSearchFound = True
                             End If
 
@@ -874,7 +874,7 @@ Public NotInheritable Class WebLinksControl
                                     ' Writes field 2 of the opened entry into field 16 of the
                                     ' group selected in BookmarkState. This happens only in the
                                     ' group tab and only when UseFixedUrl is off.
-                                    myMainForm.Session2.bbt.Cursors.eau(myMainForm.BookmarkState.lvw.SelectedItems(0).Text)
+                                    myMainForm.Session2.bbt.Cursors.Find(myMainForm.BookmarkState.lvw.SelectedItems(0).Text)
                                     myMainForm.Session2.bbt.SetValue(16, objCurLink.GetValue(2))
 
                                 End If

@@ -6,11 +6,11 @@ Friend NotInheritable Class FileLocationSettings
             ' Each eField member is registered under its ordinal and its name, so the enum's
             ' declaration order fixes the field numbers.
             For Each eValue As Integer In [Enum].GetValues(GetType(eField))
-                Schema.egd(eValue, [Enum].GetName(GetType(eField), eValue))
+                Schema.AddColumn(eValue, [Enum].GetName(GetType(eField), eValue))
             Next
 
-            FileInfo.dso(SchemaKind.dick)
-            Schema.ege()
+            FileInfo.State(SchemaKind.dick)
+            Schema.Open()
         Catch ex As Exception
         End Try
 
@@ -36,22 +36,22 @@ Friend NotInheritable Class MailAccountSettings
         ' the remaining steps skipped.
         Try
             For Each eValue As Integer In [Enum].GetValues(GetType(eField))
-                Schema.egd(eValue, [Enum].GetName(GetType(eField), eValue))
+                Schema.AddColumn(eValue, [Enum].GetName(GetType(eField), eValue))
             Next
 
-            FileInfo.dso(SchemaKind.dick)
-            Schema.ege()
+            FileInfo.State(SchemaKind.dick)
+            Schema.Open()
 
 
             ' The first argument follows eField ordinals: 0 is eMailAddress, which gets 200, and 1
             ' to 5 are POPServer through idx, which get 0.
-            Buffers.dzq.ebh(0, 200)
+            Buffers.ViewOptions.ebh(0, 200)
 
-            Buffers.dzq.ebh(1, 0)
-            Buffers.dzq.ebh(2, 0)
-            Buffers.dzq.ebh(3, 0)
-            Buffers.dzq.ebh(4, 0)
-            Buffers.dzq.ebh(5, 0)
+            Buffers.ViewOptions.ebh(1, 0)
+            Buffers.ViewOptions.ebh(2, 0)
+            Buffers.ViewOptions.ebh(3, 0)
+            Buffers.ViewOptions.ebh(4, 0)
+            Buffers.ViewOptions.ebh(5, 0)
         Catch ex As Exception
         End Try
     End Sub
@@ -75,11 +75,11 @@ Public NotInheritable Class KeyRecord
         ' There is no Try here, so a failure during registration reaches the caller instead of
         ' being dropped.
         For Each eValue As Integer In [Enum].GetValues(GetType(eField))
-            Schema.egd(eValue, [Enum].GetName(GetType(eField), eValue))
+            Schema.AddColumn(eValue, [Enum].GetName(GetType(eField), eValue))
         Next
 
-        FileInfo.dso(SchemaKind.dick)
-        Schema.ege()
+        FileInfo.State(SchemaKind.dick)
+        Schema.Open()
 
     End Sub
 
@@ -92,13 +92,13 @@ Public NotInheritable Class FeedEntry
 
     Public Sub New()
         For Each eValue As Integer In [Enum].GetValues(GetType(eField))
-            Schema.egd(eValue, [Enum].GetName(GetType(eField), eValue))
+            Schema.AddColumn(eValue, [Enum].GetName(GetType(eField), eValue))
         Next
 
-        FileInfo.dso(SchemaKind.dick)
-        Schema.ege()
+        FileInfo.State(SchemaKind.dick)
+        Schema.Open()
 
-        FileInfo.dsp(True) 'Just in case people want to move it to different folders or something.
+        FileInfo.AssignPath(True) 'Just in case people want to move it to different folders or something.
 
     End Sub
     ''' <summary>
@@ -130,11 +130,11 @@ Public NotInheritable Class KeyIndex
 
     Public Sub New()
         For Each eValue As Integer In [Enum].GetValues(GetType(eField))
-            Schema.egd(eValue, [Enum].GetName(GetType(eField), eValue))
+            Schema.AddColumn(eValue, [Enum].GetName(GetType(eField), eValue))
         Next
 
-        FileInfo.dso(SchemaKind.dick)
-        Schema.ege()
+        FileInfo.State(SchemaKind.dick)
+        Schema.Open()
 
     End Sub
 
@@ -150,16 +150,16 @@ Friend NotInheritable Class UndoLogEntry
     Public Sub New()
         Try
             For Each eValue As Integer In [Enum].GetValues(GetType(eField))
-                Schema.egd(eValue, [Enum].GetName(GetType(eField), eValue))
+                Schema.AddColumn(eValue, [Enum].GetName(GetType(eField), eValue))
             Next
 
-            FileInfo.dso(SchemaKind.dick)
-            Schema.ege()
+            FileInfo.State(SchemaKind.dick)
+            Schema.Open()
 
             ' 4 and 5 are the ordinals of Undo_Key and Undo_Unique_Key, so these literals must
             ' change if eField is reordered.
-            Schema.egd(4, FieldType.Numeric)
-            Schema.egd(5, FieldType.Numeric)
+            Schema.SetColumnFlags(4, FieldType.Numeric)
+            Schema.SetColumnFlags(5, FieldType.Numeric)
         Catch ex As Exception
         End Try
 
@@ -189,13 +189,13 @@ Public NotInheritable Class NewsFeedRecord
 
     Public Sub New()
         For Each eValue As Integer In [Enum].GetValues(GetType(eField))
-            Schema.egd(eValue, [Enum].GetName(GetType(eField), eValue))
+            Schema.AddColumn(eValue, [Enum].GetName(GetType(eField), eValue))
         Next
 
-        FileInfo.dso(SchemaKind.dick)
-        Schema.ege()
+        FileInfo.State(SchemaKind.dick)
+        Schema.Open()
 
-        FileInfo.dsp(True) 'Just in case people want to move it to different folders or something.
+        FileInfo.AssignPath(True) 'Just in case people want to move it to different folders or something.
 
     End Sub
 
@@ -220,14 +220,14 @@ Public NotInheritable Class TopicSubscription
 
     Public Sub New()
         For Each eValue As Integer In [Enum].GetValues(GetType(eField))
-            Schema.egd(eValue, [Enum].GetName(GetType(eField), eValue))
+            Schema.AddColumn(eValue, [Enum].GetName(GetType(eField), eValue))
         Next
 
-        FileInfo.dso(SchemaKind.dick)
-        ' FileInfo.dsp(True) runs before Schema.ege() here, while the other layouts call it
+        FileInfo.State(SchemaKind.dick)
+        ' FileInfo.AssignPath(True) runs before Schema.Open() here, while the other layouts call it
         ' afterwards.
-        FileInfo.dsp(True)
-        Schema.ege()
+        FileInfo.AssignPath(True)
+        Schema.Open()
 
 
     End Sub
@@ -277,13 +277,13 @@ Public NotInheritable Class AlarmFeedRecord
 
     Public Sub New()
         For Each eValue As Integer In [Enum].GetValues(GetType(eField))
-            Schema.egd(eValue, [Enum].GetName(GetType(eField), eValue))
+            Schema.AddColumn(eValue, [Enum].GetName(GetType(eField), eValue))
         Next
 
-        FileInfo.dso(SchemaKind.dick)
-        Schema.ege()
+        FileInfo.State(SchemaKind.dick)
+        Schema.Open()
 
-        FileInfo.dsp(True) 'Just in case people want to move it to different folders or something.
+        FileInfo.AssignPath(True) 'Just in case people want to move it to different folders or something.
 
     End Sub
 
@@ -306,16 +306,16 @@ Friend NotInheritable Class FileIndexRecord
     Public Sub New()
         Try
             For Each eValue As Integer In [Enum].GetValues(GetType(eField))
-                Schema.egd(eValue, [Enum].GetName(GetType(eField), eValue))
+                Schema.AddColumn(eValue, [Enum].GetName(GetType(eField), eValue))
             Next
 
-            FileInfo.dso(SchemaKind.dick)
-            Schema.ege()
+            FileInfo.State(SchemaKind.dick)
+            Schema.Open()
 
             ' FIle_Index is ordinal 3, so 4 and 5 are Undo_Key and Undo_Unique_Key; these literals
             ' must track any reordering of eField.
-            Schema.egd(4, FieldType.Numeric)
-            Schema.egd(5, FieldType.Numeric)
+            Schema.SetColumnFlags(4, FieldType.Numeric)
+            Schema.SetColumnFlags(5, FieldType.Numeric)
         Catch ex As Exception
         End Try
 
@@ -339,11 +339,11 @@ Friend NotInheritable Class FileAssociation
     Public Sub New()
         Try
             For Each eValue As Integer In [Enum].GetValues(GetType(eField))
-                Schema.egd(eValue, [Enum].GetName(GetType(eField), eValue))
+                Schema.AddColumn(eValue, [Enum].GetName(GetType(eField), eValue))
             Next
 
-            FileInfo.dso(SchemaKind.dick)
-            Schema.ege()
+            FileInfo.State(SchemaKind.dick)
+            Schema.Open()
         Catch ex As Exception
         End Try
 
@@ -366,13 +366,13 @@ Friend NotInheritable Class DirectoryUpdate
     Public Sub New()
         Try
             For Each eValue As Integer In [Enum].GetValues(GetType(eField))
-                Schema.egd(eValue, [Enum].GetName(GetType(eField), eValue))
+                Schema.AddColumn(eValue, [Enum].GetName(GetType(eField), eValue))
             Next
 
-            FileInfo.dso(SchemaKind.dick)
-            Schema.ege()
+            FileInfo.State(SchemaKind.dick)
+            Schema.Open()
 
-            FileInfo.dsp(True)
+            FileInfo.AssignPath(True)
         Catch ex As Exception
         End Try
 
@@ -394,11 +394,11 @@ Friend NotInheritable Class DirectoryMapping
     Public Sub New()
         Try
             For Each eValue As Integer In [Enum].GetValues(GetType(eField))
-                Schema.egd(eValue, [Enum].GetName(GetType(eField), eValue))
+                Schema.AddColumn(eValue, [Enum].GetName(GetType(eField), eValue))
             Next
 
-            FileInfo.dso(SchemaKind.dick)
-            Schema.ege()
+            FileInfo.State(SchemaKind.dick)
+            Schema.Open()
         Catch ex As Exception
         End Try
 
@@ -420,11 +420,11 @@ Friend NotInheritable Class OptionEntry
     Public Sub New()
         Try
             For Each eValue As Integer In [Enum].GetValues(GetType(eField))
-                Schema.egd(eValue, [Enum].GetName(GetType(eField), eValue))
+                Schema.AddColumn(eValue, [Enum].GetName(GetType(eField), eValue))
             Next
 
-            FileInfo.dso(SchemaKind.dick)
-            Schema.ege()
+            FileInfo.State(SchemaKind.dick)
+            Schema.Open()
         Catch ex As Exception
         End Try
 

@@ -56,22 +56,6 @@ Public NotInheritable Class FieldSchemaEditor
     Friend IsEOF As Boolean = False
     Friend IsBOF As Boolean = False
 
-    Public Sub egd(ByVal row As Integer, ByVal fieldvalue As String)
-        AddColumn(row, fieldvalue)
-    End Sub
-
-    Public Sub egd(ByVal row As Integer, ByVal fieldType As Table.FieldType)
-        SetColumnFlags(row, fieldType)
-    End Sub
-
-    Friend Function egd(ByVal caller As String, ByVal allowExclusive As Boolean) As Boolean
-        Return ValidateFlag(caller, allowExclusive)
-    End Function
-
-    Public Sub egd(ByVal value As Boolean)
-        SetEnabled(value)
-    End Sub
-
     Public Sub DefineField(ByVal row As Integer, ByVal fieldvalue As String)
         AddColumn(row, fieldvalue)
     End Sub
@@ -86,10 +70,6 @@ Public NotInheritable Class FieldSchemaEditor
 
     Public Sub SetupColumn(ByVal row As Integer, ByVal fieldType As Table.FieldType)
         SetColumnFlags(row, fieldType)
-    End Sub
-
-    Public Sub ege()
-        Open()
     End Sub
 
     Public Sub CreateFieldEntries()
@@ -142,12 +122,6 @@ Public NotInheritable Class FieldSchemaEditor
         End Get
     End Property
 
-    Friend ReadOnly Property efu() As ToolbarControlSet
-        Get
-            Return ColumnData
-        End Get
-    End Property
-
     Friend ReadOnly Property Fields() As TableLayout
         Get
             Return CurrentTable
@@ -155,12 +129,6 @@ Public NotInheritable Class FieldSchemaEditor
     End Property
 
     Friend ReadOnly Property FieldSet() As TableLayout
-        Get
-            Return CurrentTable
-        End Get
-    End Property
-
-    Friend ReadOnly Property efv() As TableLayout
         Get
             Return CurrentTable
         End Get

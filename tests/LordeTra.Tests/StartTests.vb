@@ -70,7 +70,7 @@ Public Class StartTests
             XFlush(display)
             Assert.True(program.WaitForExit(60000))
             Dim layout As New LayoutSchema()
-            layout.FileInfo.dsp(Path.Combine(root, ".config", "LordeTra", "SpecifiesParameters.vdb"))
+            layout.FileInfo.AssignPath(Path.Combine(root, ".config", "LordeTra", "SpecifiesParameters.vdb"))
             Assert.True(layout.FileInfo.FileExists())
         Finally
             If Not program.HasExited Then program.Kill()

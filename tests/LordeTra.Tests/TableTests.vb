@@ -27,13 +27,13 @@ Public Class TableTests
     ''' <summary>A table of the given schema class pointed at a file of the temporary folder.</summary>
     Private Function Open(Of T As {Table, New})(ByVal name As String) As T
         Dim table = Quiet(New T())
-        table.FileInfo.dsp(Path.Combine(_folder, "data", name))
+        table.FileInfo.AssignPath(Path.Combine(_folder, "data", name))
         Return table
     End Function
 
-    ''' <summary>Appends a record the way the program does (Counters.dut, then SetValue).</summary>
+    ''' <summary>Appends a record the way the program does (Counters.AppendRowFromCurrent, then SetValue).</summary>
     Private Shared Sub AddRecord(ByVal table As Table, ParamArray values As String())
-        Assert.True(table.Counters.dut())
+        Assert.True(table.Counters.AppendRowFromCurrent())
         For i As Integer = 0 To values.Length - 1
             table.SetValue(i, values(i))
         Next
@@ -159,10 +159,10 @@ Public Class TableTests
         Dim topics = Open(Of TopicSubscription)("sort.dat")
         AddRecord(topics, "1", "Weather")
         AddRecord(topics, "2", "News")
-        Assert.True(topics.Sorter.ehd())
-        Assert.True(topics.Sorter.ehd(TopicSubscription.eField.Topic, 20))
-        Assert.True(topics.Sorter.ehi())
-        Assert.Throws(Of InvalidOperationException)(Function() topics.Sorter.ehg())
+        Assert.True(topics.Sorter.Reset())
+        Assert.True(topics.Sorter.AddColumn(TopicSubscription.eField.Topic, 20))
+        Assert.True(topics.Sorter.ExportColumns())
+        Assert.Throws(Of InvalidOperationException)(Function() topics.Sorter.BuildFromWidths())
         Assert.Equal({"Weather", "News"}, Rows(topics, TopicSubscription.eField.Topic))
     End Sub
 
@@ -182,7 +182,7 @@ Public Class TableTests
         Using list As New ClickableList()
             list.CreateControl()
             topics.Buffers.dzu(list)
-            topics.Buffers.eaa()
+            topics.Buffers.ReloadRows()
             Dim shown = Function() list.Items.Cast(Of ListViewItem)().Select(Function(item) item.SubItems(1).Text).ToArray()
             Assert.Equal({"Sport", "Weather", "News"}, shown())
             list.ClickHeader(1)

@@ -228,7 +228,7 @@ Public Class WebListsTests
             Dim alert As String = form.Session2.EntryList.GetValue(11)
             Assert.NotEqual(String.Empty, alert)
             For i As Integer = 2 To 120
-                form.Session2.EntryList.Counters.dut()
+                form.Session2.EntryList.Counters.AppendRowFromCurrent()
                 form.Session2.EntryList.SetValue(0, form.Session2.NextItemId(form.Session2.EntryList))
                 form.Session2.EntryList.SetValue(11, alert)
             Next

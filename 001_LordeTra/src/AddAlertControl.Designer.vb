@@ -226,7 +226,7 @@ Partial Class AddAlertControl
         'cmd_TestURL
         '
         Me.cmd_TestURL.BackColor = System.Drawing.Color.Transparent
-        Me.cmd_TestURL.vd(ImageResources.GetBitmapResource51())
+        Me.cmd_TestURL.BackGroundControl(ImageResources.GetBitmapResource51())
         Me.cmd_TestURL.Location = New System.Drawing.Point(149, 178)
         Me.cmd_TestURL.Name = "cmd_TestURL"
         Me.cmd_TestURL.Size = New System.Drawing.Size(65, 27)
@@ -235,7 +235,7 @@ Partial Class AddAlertControl
         'cmd_CancelIt
         '
         Me.cmd_CancelIt.BackColor = System.Drawing.Color.Transparent
-        Me.cmd_CancelIt.vd(ImageResources.GetBitmapResource46())
+        Me.cmd_CancelIt.BackGroundControl(ImageResources.GetBitmapResource46())
         Me.cmd_CancelIt.Location = New System.Drawing.Point(256, 178)
         Me.cmd_CancelIt.Name = "cmd_CancelIt"
         Me.cmd_CancelIt.Size = New System.Drawing.Size(65, 27)
@@ -244,7 +244,7 @@ Partial Class AddAlertControl
         'cmd_SaveIt
         '
         Me.cmd_SaveIt.BackColor = System.Drawing.Color.Transparent
-        Me.cmd_SaveIt.vd(ImageResources.GetBitmapResource48())
+        Me.cmd_SaveIt.BackGroundControl(ImageResources.GetBitmapResource48())
         Me.cmd_SaveIt.Location = New System.Drawing.Point(40, 178)
         Me.cmd_SaveIt.Name = "cmd_SaveIt"
         Me.cmd_SaveIt.Size = New System.Drawing.Size(65, 27)

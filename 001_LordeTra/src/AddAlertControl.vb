@@ -31,7 +31,7 @@ Public NotInheritable Class AddAlertControl
     ''' </summary>
     Private Sub Pan_AddAlert_Paint(ByVal sender As Object, ByVal e As System.Windows.Forms.PaintEventArgs) Handles Pan_AddAlert.Paint
         Try
-            ColorPanel.lf(e, Me._pageText, Me.Width, 12)
+            ColorPanel.DrawCaption(e, Me._pageText, Me.Width, 12)
         Catch ex As Exception
         End Try
     End Sub
@@ -44,11 +44,11 @@ Public NotInheritable Class AddAlertControl
             Me.Visible = False
         Catch ex As Exception
         Finally
-            Me.mfrm_Parent.Browser.ya()
+            Me.mfrm_Parent.Browser.EnableMainUi()
             Application.DoEvents()
-            Me.mfrm_Parent.ResumeBox.__nfacaa212f6a4af3276f5f0f8.Enabled = True
-            Me.mfrm_Parent.RedirectBox.__nfacaa212f6a4af3276f5f0f8.Enabled = True
-            Me.mfrm_Parent.RedirectBox.__nfacaa212f6a4af3276f5f0f8.Invalidate()
+            Me.mfrm_Parent.ResumeBox.lvw_bookmarks.Enabled = True
+            Me.mfrm_Parent.RedirectBox.lvw_bookmarks.Enabled = True
+            Me.mfrm_Parent.RedirectBox.lvw_bookmarks.Invalidate()
             Me.mfrm_Parent.Cursor = Cursors.Arrow
         End Try
     End Sub
@@ -69,9 +69,9 @@ Public NotInheritable Class AddAlertControl
             If Not Me.chk_Idle.Checked Then
                 alertCount = 0
                 AlertState = False
-                For nextPos = 0 To Me.mfrm_Parent.Session2.bbt.GetCursor - 1
-                    Me.mfrm_Parent.Session2.bbt.SelectRecord(nextPos)
-                    If Not Me.mfrm_Parent.Session2.bbt.GetValue(11) = String.Empty Then
+                For nextPos = 0 To Me.mfrm_Parent.Session2.EntryList.GetCursor - 1
+                    Me.mfrm_Parent.Session2.EntryList.SelectRecord(nextPos)
+                    If Not Me.mfrm_Parent.Session2.EntryList.GetValue(11) = String.Empty Then
                         alertCount = alertCount + 1
                     End If
                 Next
@@ -80,10 +80,10 @@ Public NotInheritable Class AddAlertControl
                     response = HttpPostClient.LastResponse
                     If response = StringTable.GetString(-1894297178) Then
                         newsName = AppSettings.ResourceText99 & AppSettings.ResourceObject13
-                        Me.mfrm_Parent.RetryHost.dfp(newsName)
-                        Me.mfrm_Parent.RetryHost.__n98b20ba67a7a6f5178bf47f3.Url = New Uri(newsName)
-                        Me.mfrm_Parent.__nefa94f63486d4ed30b03bb43.dfp(newsName)
-                        Me.mfrm_Parent.__nefa94f63486d4ed30b03bb43.__n98b20ba67a7a6f5178bf47f3.Url = New Uri(newsName)
+                        Me.mfrm_Parent.RetryHost.SetCurrentUrl(newsName)
+                        Me.mfrm_Parent.RetryHost.MainWebBrowser.Url = New Uri(newsName)
+                        Me.mfrm_Parent.web_WebBrowser_Alert.SetCurrentUrl(newsName)
+                        Me.mfrm_Parent.web_WebBrowser_Alert.MainWebBrowser.Url = New Uri(newsName)
                         Application.DoEvents()
                     End If
                     Me.mfrm_Parent.Archive.ShowMessageCore(StringTable.GetString(-1894290264), StringTable.GetString(-1894290289) & Me._alertPrefix & StringTable.GetString(-1894290200), MessageBar.MessageButtons.OK, -1, -1, True)
@@ -117,15 +117,15 @@ Public NotInheritable Class AddAlertControl
                 Exit Sub
             End If
             ' A False here stops the save before any record is created or changed.
-            If Not Me.mfrm_Parent.BookmarkStore.ayg(wa) Then
+            If Not Me.mfrm_Parent.BookmarkStore.CheckPageForUpdate(wa) Then
                 Me.mfrm_Parent.Archive.ShowMessageCore(StringTable.GetString(-1894306723), "Web Address Not Found", MessageBar.MessageButtons.OK, -1, -1, True)
                 Exit Sub
             End If
             Try
                 If Not Me._isRefreshing Then
-                    Me.mfrm_Parent.BookmarkStore.ayi()
-                    Me.mfrm_Parent.ActiveView.dfp(wa)
-                    Me.mfrm_Parent.ActiveView.__n98b20ba67a7a6f5178bf47f3.Url = New Uri(wa)
+                    Me.mfrm_Parent.BookmarkStore.StopBrowserNavigation()
+                    Me.mfrm_Parent.ActiveView.SetCurrentUrl(wa)
+                    Me.mfrm_Parent.ActiveView.MainWebBrowser.Url = New Uri(wa)
                     Application.DoEvents()
                     Application.DoEvents()
                 End If
@@ -134,121 +134,121 @@ Public NotInheritable Class AddAlertControl
                 Exit Sub
             End Try
             actWindow = String.Empty
-            If Me.mfrm_Parent.RedirectBox.__nfacaa212f6a4af3276f5f0f8.SelectedItems.Count > 0 Then
-                actWindow = Me.mfrm_Parent.RedirectBox.__nfacaa212f6a4af3276f5f0f8.SelectedItems(0).Text
-                Me.mfrm_Parent.Session2.bbu.Cursors.Find(actWindow)
-                actWindow = Me.mfrm_Parent.Session2.bbu.GetValue(2)
+            If Me.mfrm_Parent.RedirectBox.lvw_bookmarks.SelectedItems.Count > 0 Then
+                actWindow = Me.mfrm_Parent.RedirectBox.lvw_bookmarks.SelectedItems(0).Text
+                Me.mfrm_Parent.Session2.EntrySnapshot.Cursors.Find(actWindow)
+                actWindow = Me.mfrm_Parent.Session2.EntrySnapshot.GetValue(2)
             End If
             ' Reads the topic by the combo's index from RedirectBox's list, so cbx_Topic must list
             ' its items in that same order. With no topic chosen the index is -1 and the lookup
             ' throws before a record is created.
-            Dim topicId As String = Me.mfrm_Parent.RedirectBox.__n322363e4503025712db1c6d8.Items(Me.cbx_Topic.SelectedIndex).Text
+            Dim topicId As String = Me.mfrm_Parent.RedirectBox.lvwTopic.Items(Me.cbx_Topic.SelectedIndex).Text
             If Not Me._appendMode Then
                 'Create new record
-                Me.mfrm_Parent.Session2.bbt.Counters.AppendRowFromCurrent()
-                Me.mfrm_Parent.Session2.bbt.SetValue(0, Me.mfrm_Parent.Session2.bdf(Me.mfrm_Parent.Session2.bbt))
+                Me.mfrm_Parent.Session2.EntryList.Counters.AppendRowFromCurrent()
+                Me.mfrm_Parent.Session2.EntryList.SetValue(0, Me.mfrm_Parent.Session2.NextItemId(Me.mfrm_Parent.Session2.EntryList))
             Else
                 'Find the name of the web alert that is being processed
-                For nextPos = 0 To Me.mfrm_Parent.Session2.bbt.GetCursor - 1
-                    Me.mfrm_Parent.Session2.bbt.SelectRecord(nextPos)
-                    If Me.mfrm_Parent.Session2.bbt.GetValue(0) = Me.lbl_Key.Text Then Exit For
+                For nextPos = 0 To Me.mfrm_Parent.Session2.EntryList.GetCursor - 1
+                    Me.mfrm_Parent.Session2.EntryList.SelectRecord(nextPos)
+                    If Me.mfrm_Parent.Session2.EntryList.GetValue(0) = Me.lbl_Key.Text Then Exit For
                 Next
             End If
             Dim selIndex As Integer = -1
             If Me._restoreSelection Then
-                If Me.mfrm_Parent.ResumeBox.__n322363e4503025712db1c6d8.SelectedItems.Count > 0 Then
-                    selIndex = Me.mfrm_Parent.ResumeBox.__n322363e4503025712db1c6d8.SelectedItems(0).Index
+                If Me.mfrm_Parent.ResumeBox.lvwTopic.SelectedItems.Count > 0 Then
+                    selIndex = Me.mfrm_Parent.ResumeBox.lvwTopic.SelectedItems(0).Index
                 End If
             End If
             Me.mfrm_Parent.Cursor = Cursors.WaitCursor
-            Me.mfrm_Parent.Session2.bbt.SetValue(2, Me.txt_Description.Text)
-            Me.mfrm_Parent.Session2.bbt.SetValue(1, wa)
-            Me.mfrm_Parent.Session2.bbt.SetValue(3, AppSettings.CheckMode.Alert.ToString)
-            Me.mfrm_Parent.Session2.bbt.SetValue(5, Me.num_Scan.Value.ToString)
+            Me.mfrm_Parent.Session2.EntryList.SetValue(2, Me.txt_Description.Text)
+            Me.mfrm_Parent.Session2.EntryList.SetValue(1, wa)
+            Me.mfrm_Parent.Session2.EntryList.SetValue(3, AppSettings.CheckMode.Alert.ToString)
+            Me.mfrm_Parent.Session2.EntryList.SetValue(5, Me.num_Scan.Value.ToString)
             ' ChrW(178) marks an option as on, and an empty string marks it off.
-            Me.mfrm_Parent.Session2.bbt.SetValue(7, IIf(Me.chk_PopUp.Checked, ChrW(178), String.Empty))
-            Me.mfrm_Parent.Session2.bbt.SetValue(10, IIf(Me.chk_Newswire.Checked, ChrW(178), String.Empty))
-            Me.mfrm_Parent.Session2.bbt.SetValue(11, IIf(Me.chk_Idle.Checked, String.Empty, ChrW(178)))
+            Me.mfrm_Parent.Session2.EntryList.SetValue(7, IIf(Me.chk_PopUp.Checked, ChrW(178), String.Empty))
+            Me.mfrm_Parent.Session2.EntryList.SetValue(10, IIf(Me.chk_Newswire.Checked, ChrW(178), String.Empty))
+            Me.mfrm_Parent.Session2.EntryList.SetValue(11, IIf(Me.chk_Idle.Checked, String.Empty, ChrW(178)))
             ' When PopUp is unchecked, field 14 is left as it was.
             If Me.chk_PopUp.Checked Then
-                Me.mfrm_Parent.Session2.bbt.SetValue(14, IIf(Me.chk_AlwaysDisplay.Checked, ChrW(178), String.Empty))
+                Me.mfrm_Parent.Session2.EntryList.SetValue(14, IIf(Me.chk_AlwaysDisplay.Checked, ChrW(178), String.Empty))
             End If
-            Me.mfrm_Parent.Session2.bbt.SetValue(9, topicId)
+            Me.mfrm_Parent.Session2.EntryList.SetValue(9, topicId)
             If Not Me._appendMode Then 'Create new website record
-                Me.mfrm_Parent.Session2.bbw.Counters.AppendRowFromCurrent()
-                Me.mfrm_Parent.Session2.bbw.SetValue(0, Me.mfrm_Parent.Session2.bbt.GetValue(0))
-                Me.mfrm_Parent.RedirectBox.cxw.Add(AppSettings.ItemState.Initial)
-                Me.mfrm_Parent.RedirectBox.cze.Add(AppSettings.ItemState.Initial)
-                Me.mfrm_Parent.Session2.bbw.Buffers.QueueCurrentRow()
-                Me.mfrm_Parent.Session2.bbw.Buffers.FlushPendingItems()
+                Me.mfrm_Parent.Session2.EntryView.Counters.AppendRowFromCurrent()
+                Me.mfrm_Parent.Session2.EntryView.SetValue(0, Me.mfrm_Parent.Session2.EntryList.GetValue(0))
+                Me.mfrm_Parent.RedirectBox.ItemStates.Add(AppSettings.ItemState.Initial)
+                Me.mfrm_Parent.RedirectBox.ItemHistoryStates.Add(AppSettings.ItemState.Initial)
+                Me.mfrm_Parent.Session2.EntryView.Buffers.QueueCurrentRow()
+                Me.mfrm_Parent.Session2.EntryView.Buffers.FlushPendingItems()
             End If
             'Now Save the Website Record
-            Me.mfrm_Parent.Session2.bbw.Sorter.Reset()
-            Me.mfrm_Parent.Session2.bbw.Sorter.AddColumn(0, 20)
-            Me.mfrm_Parent.Session2.bbw.Sorter.ExportColumns()
-            Me.mfrm_Parent.Session2.bbw.Sorter.ApplyOrKeepOrder()
+            Me.mfrm_Parent.Session2.EntryView.Sorter.Reset()
+            Me.mfrm_Parent.Session2.EntryView.Sorter.AddColumn(0, 20)
+            Me.mfrm_Parent.Session2.EntryView.Sorter.ExportColumns()
+            Me.mfrm_Parent.Session2.EntryView.Sorter.ApplyOrKeepOrder()
             'Now Save the Site Record
-            Me.mfrm_Parent.Session2.bbt.Sorter.Reset()
-            Me.mfrm_Parent.Session2.bbt.Sorter.AddColumn(0, 20)
-            Me.mfrm_Parent.Session2.bbt.Sorter.ExportColumns()
-            Me.mfrm_Parent.Session2.bbt.Sorter.ApplyOrKeepOrder()
+            Me.mfrm_Parent.Session2.EntryList.Sorter.Reset()
+            Me.mfrm_Parent.Session2.EntryList.Sorter.AddColumn(0, 20)
+            Me.mfrm_Parent.Session2.EntryList.Sorter.ExportColumns()
+            Me.mfrm_Parent.Session2.EntryList.Sorter.ApplyOrKeepOrder()
             If Me.mfrm_Parent.ResultTabs.SelectedIndex = 0 Then
                 startFromBeginning = StringTable.GetString(-1894297362)
-                If Me.mfrm_Parent.ResumeBox.__n322363e4503025712db1c6d8.SelectedItems.Count > 0 Then
-                    startFromBeginning = Me.mfrm_Parent.ResumeBox.__n322363e4503025712db1c6d8.SelectedItems(0).Text
+                If Me.mfrm_Parent.ResumeBox.lvwTopic.SelectedItems.Count > 0 Then
+                    startFromBeginning = Me.mfrm_Parent.ResumeBox.lvwTopic.SelectedItems(0).Text
                 End If
-                If Me.mfrm_Parent.ResumeBox.__nfacaa212f6a4af3276f5f0f8.SelectedItems.Count > 0 Then
-                    Value = Me.mfrm_Parent.ResumeBox.__nfacaa212f6a4af3276f5f0f8.SelectedItems(0).Text
-                    Me.mfrm_Parent.Session2.bbr.Cursors.Find(Value)
-                    positionOfCategory = Me.mfrm_Parent.Session2.bbr.GetRecordIndex()
-                    Me.mfrm_Parent.Session2.bbr.SelectRecord(positionOfCategory)
-                    Me.mfrm_Parent.Session2.bbr.SetValue(8, "z")
+                If Me.mfrm_Parent.ResumeBox.lvw_bookmarks.SelectedItems.Count > 0 Then
+                    Value = Me.mfrm_Parent.ResumeBox.lvw_bookmarks.SelectedItems(0).Text
+                    Me.mfrm_Parent.Session2.ItemList.Cursors.Find(Value)
+                    positionOfCategory = Me.mfrm_Parent.Session2.ItemList.GetRecordIndex()
+                    Me.mfrm_Parent.Session2.ItemList.SelectRecord(positionOfCategory)
+                    Me.mfrm_Parent.Session2.ItemList.SetValue(8, "z")
                 End If
-                Me.mfrm_Parent.Session2.bdf(startFromBeginning)
+                Me.mfrm_Parent.Session2.FilterEntriesByTopic(startFromBeginning)
             End If
-            Me.mfrm_Parent.Session2.bdz()
-            Me.mfrm_Parent.Session2.bdy()
+            Me.mfrm_Parent.Session2.SaveItemAndTopicLists()
+            Me.mfrm_Parent.Session2.SaveEntryLists()
             ordernumber = 0
-            If Me.mfrm_Parent.RedirectBox.__n322363e4503025712db1c6d8.SelectedItems.Count > 0 Then
+            If Me.mfrm_Parent.RedirectBox.lvwTopic.SelectedItems.Count > 0 Then
                 ' The selected text must parse as an integer. Otherwise CInt throws, and the save
                 ' ends with the lists rebuilt but nothing reselected.
-                ordernumber = CInt(Me.mfrm_Parent.RedirectBox.__n322363e4503025712db1c6d8.SelectedItems(0).Text)
+                ordernumber = CInt(Me.mfrm_Parent.RedirectBox.lvwTopic.SelectedItems(0).Text)
             End If
 
-            Me.mfrm_Parent.Session2.bdh(CStr(ordernumber))
-            If Me.mfrm_Parent.Session2.bbu.GetRecordIndex() > -1 Then
+            Me.mfrm_Parent.Session2.FilterEntriesByName(CStr(ordernumber))
+            If Me.mfrm_Parent.Session2.EntrySnapshot.GetRecordIndex() > -1 Then
                 'Find the newly added component
-                For nextPos = 0 To Me.mfrm_Parent.RedirectBox.__nfacaa212f6a4af3276f5f0f8.Items.Count - 1
-                    Me.mfrm_Parent.Session2.bbu.Cursors.Find(Me.mfrm_Parent.RedirectBox.__nfacaa212f6a4af3276f5f0f8.Items(nextPos).Text)
-                    If Me.mfrm_Parent.Session2.bbu.GetValue(2) = actWindow Then
-                        Me.mfrm_Parent.RedirectBox.__nfacaa212f6a4af3276f5f0f8.Items(nextPos).Selected = True
-                        Me.mfrm_Parent.RedirectBox.__nfacaa212f6a4af3276f5f0f8.Items(nextPos).EnsureVisible()
+                For nextPos = 0 To Me.mfrm_Parent.RedirectBox.lvw_bookmarks.Items.Count - 1
+                    Me.mfrm_Parent.Session2.EntrySnapshot.Cursors.Find(Me.mfrm_Parent.RedirectBox.lvw_bookmarks.Items(nextPos).Text)
+                    If Me.mfrm_Parent.Session2.EntrySnapshot.GetValue(2) = actWindow Then
+                        Me.mfrm_Parent.RedirectBox.lvw_bookmarks.Items(nextPos).Selected = True
+                        Me.mfrm_Parent.RedirectBox.lvw_bookmarks.Items(nextPos).EnsureVisible()
                         Exit For
                     End If
                 Next
             End If
             If Me._restoreSelection Then
                 If selIndex > -1 Then
-                    Me.mfrm_Parent.ResumeBox.__n322363e4503025712db1c6d8.Items(selIndex).Selected = True
+                    Me.mfrm_Parent.ResumeBox.lvwTopic.Items(selIndex).Selected = True
                 End If
-                If Me.mfrm_Parent.ResumeBox.__nfacaa212f6a4af3276f5f0f8.Items.Count > 0 Then
-                    Me.mfrm_Parent.ResumeBox.__nfacaa212f6a4af3276f5f0f8.Items(0).Selected = True
+                If Me.mfrm_Parent.ResumeBox.lvw_bookmarks.Items.Count > 0 Then
+                    Me.mfrm_Parent.ResumeBox.lvw_bookmarks.Items(0).Selected = True
                 End If
             End If
             ' The panel hides only on success. Validation exits leave it open with the entered
             ' values intact.
             Me.Visible = False
-            Me.mfrm_Parent.Browser.ya()
+            Me.mfrm_Parent.Browser.EnableMainUi()
             If Me._isRefreshing Then
-                Me.mfrm_Parent.GetSessionState.deb()
+                Me.mfrm_Parent.GetSessionState.LoadAlerts()
             End If
             ' The Finally block still runs after this exit.
             Exit Sub
         Catch ex As Exception
         Finally
-            Me.mfrm_Parent.Browser.ya()
-            Me.mfrm_Parent.ResumeBox.__nfacaa212f6a4af3276f5f0f8.Enabled = True
-            Me.mfrm_Parent.RedirectBox.__nfacaa212f6a4af3276f5f0f8.Enabled = True
+            Me.mfrm_Parent.Browser.EnableMainUi()
+            Me.mfrm_Parent.ResumeBox.lvw_bookmarks.Enabled = True
+            Me.mfrm_Parent.RedirectBox.lvw_bookmarks.Enabled = True
             Me.cmd_SaveIt.Enabled = True
             Me.cmd_CancelIt.Enabled = True
             Me.mfrm_Parent.Cursor = Cursors.Arrow
@@ -260,8 +260,8 @@ Public NotInheritable Class AddAlertControl
             If Me.Visible Then
                 ' While the panel is shown, Enter and Esc on the main form go to these buttons'
                 ' inner controls.
-                Me.mfrm_Parent.CancelButton = Me.cmd_CancelIt.__ne1cb18f4b5f79fea40db51e8
-                Me.mfrm_Parent.AcceptButton = Me.cmd_SaveIt.__ne1cb18f4b5f79fea40db51e8
+                Me.mfrm_Parent.CancelButton = Me.cmd_CancelIt.cmd_UserControl
+                Me.mfrm_Parent.AcceptButton = Me.cmd_SaveIt.cmd_UserControl
                 Me.txt_Description.Focus()
                 ' This literal must not be below _minimumScanValue. A Value under Minimum throws,
                 ' the Catch swallows it, and the resize lines below are skipped.
@@ -294,8 +294,8 @@ Public NotInheritable Class AddAlertControl
                     Me.mfrm_Parent.Archive.ShowMessageCore(StringTable.GetString(-1894290044), "Please enter a valid 'Web Address'.", MessageBar.MessageButtons.OK, -1, -1, True)
                     Exit Sub
                 End If
-                Me.mfrm_Parent.ActiveView.dfp(wa)
-                Me.mfrm_Parent.ActiveView.__n98b20ba67a7a6f5178bf47f3.Url = New Uri(wa)
+                Me.mfrm_Parent.ActiveView.SetCurrentUrl(wa)
+                Me.mfrm_Parent.ActiveView.MainWebBrowser.Url = New Uri(wa)
             End If
         Catch ex As Exception
         End Try
@@ -464,12 +464,6 @@ Public NotInheritable Class AddAlertControl
     Friend ReadOnly Property aletNe_Alert_URL() As TextBox
         Get
             Return txt_WebAddress
-        End Get
-    End Property
-
-    Friend ReadOnly Property __n61e426cfe49fe118b1dc97ea() As NumericUpDown
-        Get
-            Return num_Scan
         End Get
     End Property
 

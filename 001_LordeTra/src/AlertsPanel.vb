@@ -596,13 +596,6 @@ Public NotInheritable Class AlertsPanel
 #Region "Other Names"
 
     ''' <summary>
-    ''' The alert editor reloads the list after a save made from this panel.
-    ''' </summary>
-    Friend Sub deb()
-        LoadAlerts()
-    End Sub
-
-    ''' <summary>
     ''' The toolbar's alert button takes the panel off its current host before placing it on the
     ''' alerts tab; the list is filled for the new showing, since closing empties it.
     ''' </summary>

@@ -917,14 +917,10 @@ skip:
         Return HintTooltip
     End Function
 
-    Friend Function __n7f6aa0c8f2a373c3b62672f7() As HitTestFilteredListView
-        Return ScoopDetailList
-    End Function
-
 
     ' The main form shows the body and link panels only when their option paths are set
     ' (FirstOptionPanel, SecondOptionPanel); the options load refreshes the CMS browser tab
-    ' (alf); the CMS tabs leave the active view alone while a post is running
+    ' (RefreshBrowser); the CMS tabs leave the active view alone while a post is running
     ' (CaptureDesign_Enabled); the group panel empties the two spare text boxes.
 
     Friend ReadOnly Property FirstOptionPanel() As RoundedPanel
@@ -937,9 +933,6 @@ skip:
             Return DropShadowPanel2
         End Get
     End Property
-    Friend Sub alf()
-        RefreshBrowser()
-    End Sub
     Friend ReadOnly Property CaptureDesign_Enabled() As Boolean
         Get
             Return isnavigating

@@ -223,9 +223,9 @@ Public NotInheritable Class AssociationRegistry
                 ' LoadFileTypeProgram, there is no fallback to the raw command. objMain must be
                 ' set through SetMainForm before this point.
                 If pth <> String.Empty Then
-                    objMain.Session2.baz.Counters.AppendRowFromCurrent()
-                    objMain.Session2.baz.SetValue(3, OpenWith)
-                    objMain.Session2.baz.SetValue(2, pth)
+                    objMain.Session2.FilterList.Counters.AppendRowFromCurrent()
+                    objMain.Session2.FilterList.SetValue(3, OpenWith)
+                    objMain.Session2.FilterList.SetValue(2, pth)
                 End If
             End If
         Catch ero As Exception
@@ -603,10 +603,6 @@ Public NotInheritable Class AssociationRegistry
 
     Friend Function FindPrograms(ByVal ext As String, ByVal e As FileAssociation) As FileAssociation
         Return LoadProgramList(ext, e)
-    End Function
-
-    Friend Function bkv(ByVal appn As String, ByRef DefaultValueName As String) As String
-        Return ReadDefaultProgram(appn, DefaultValueName)
     End Function
 
 #End Region

@@ -1670,14 +1670,6 @@ Public NotInheritable Class BookmarkBrowser
     ' The main form reaches this panel as ResumeBox and RedirectBox; the loaders and the layout
     ' code name its lists, state lists and saved positions their own way.
 
-    Friend Property cxw() As ArrayList
-        Get
-            Return ItemStates
-        End Get
-        Set(ByVal value As ArrayList)
-            ItemStates = value
-        End Set
-    End Property
     Friend Property i00_CollectionKey() As ArrayList
         Get
             Return ItemStates
@@ -1686,84 +1678,12 @@ Public NotInheritable Class BookmarkBrowser
             ItemStates = value
         End Set
     End Property
-    Friend Property cze() As ArrayList
-        Get
-            Return ItemHistoryStates
-        End Get
-        Set(ByVal value As ArrayList)
-            ItemHistoryStates = value
-        End Set
-    End Property
     Friend Property i00_HistoryKey() As ArrayList
         Get
             Return ItemHistoryStates
         End Get
         Set(ByVal value As ArrayList)
             ItemHistoryStates = value
-        End Set
-    End Property
-    Friend Property cyi() As Hashtable
-        Get
-            Return SelectedIndexTexts
-        End Get
-        Set(ByVal value As Hashtable)
-            SelectedIndexTexts = value
-        End Set
-    End Property
-    Friend Property czd() As ArrayList
-        Get
-            Return TopicItemStates
-        End Get
-        Set(ByVal value As ArrayList)
-            TopicItemStates = value
-        End Set
-    End Property
-    Friend Property czc() As ArrayList
-        Get
-            Return TopicSelectionStates
-        End Get
-        Set(ByVal value As ArrayList)
-            TopicSelectionStates = value
-        End Set
-    End Property
-    Friend Property czb() As Hashtable
-        Get
-            Return TopicSelectionMap
-        End Get
-        Set(ByVal value As Hashtable)
-            TopicSelectionMap = value
-        End Set
-    End Property
-    Friend Property cyt() As Integer
-        Get
-            Return SelectedItemIndex
-        End Get
-        Set(ByVal value As Integer)
-            SelectedItemIndex = value
-        End Set
-    End Property
-    Friend Property cys() As Integer
-        Get
-            Return TopItemIndex
-        End Get
-        Set(ByVal value As Integer)
-            TopItemIndex = value
-        End Set
-    End Property
-    Friend Property cyv() As Integer
-        Get
-            Return PendingSelectIndex
-        End Get
-        Set(ByVal value As Integer)
-            PendingSelectIndex = value
-        End Set
-    End Property
-    Friend Property cyu() As Integer
-        Get
-            Return SavedTopIndex
-        End Get
-        Set(ByVal value As Integer)
-            SavedTopIndex = value
         End Set
     End Property
     Friend Property IsUpdating() As Boolean
@@ -1788,12 +1708,6 @@ Public NotInheritable Class BookmarkBrowser
         End Get
     End Property
 
-    Friend ReadOnly Property __nfacaa212f6a4af3276f5f0f8() As HitTestFilteredListView
-        Get
-            Return lvw_bookmarks
-        End Get
-    End Property
-
     Friend ReadOnly Property BookmarkList() As HitTestFilteredListView
         Get
             Return lvw_bookmarks
@@ -1806,31 +1720,15 @@ Public NotInheritable Class BookmarkBrowser
         End Get
     End Property
 
-    Friend ReadOnly Property __n322363e4503025712db1c6d8() As HitTestFilteredListView
-        Get
-            Return lvwTopic
-        End Get
-    End Property
-
     Friend ReadOnly Property ItemsList() As HitTestFilteredListView
         Get
             Return lvwTopic
         End Get
     End Property
 
-    Friend ReadOnly Property __nab104cd4bfc05370ed0d7b2e() As SplitContainer
-        Get
-            Return sp_Bookmark_WebBook
-        End Get
-    End Property
-
     Friend Function GetGroupList() As HitTestFilteredListView
         Return lvwTopic
     End Function
-
-    Friend Sub czg(ByVal sender As Object, ByVal e As System.EventArgs)
-        ResizeListColumns(sender, e)
-    End Sub
 
 
     ' The editors re-enable the bookmark list under these names when they close; the busy

@@ -21,7 +21,7 @@ Public NotInheritable Class BrowserOptionsPanel
 
     Private Sub Pan_Scoop_Options_Paint(ByVal sender As Object, ByVal e As System.Windows.Forms.PaintEventArgs) Handles Pan_Scoop_Options.Paint
         Try
-            ColorPanel.lf(e, _caption, Me.Width, 12)
+            ColorPanel.DrawCaption(e, _caption, Me.Width, 12)
         Catch : End Try
     End Sub
 
@@ -43,7 +43,7 @@ Public NotInheritable Class BrowserOptionsPanel
             'Boolean
             AppSettings.UpdateAvailable = IIf(chk_Horizontal.Checked = True, True, False)
             frmMain.GetCopyMenuItem().Checked = AppSettings.UpdateAvailable
-            frmMain.FindState.bet(False)
+            frmMain.FindState.SetPanelsCollapsed(False)
         Catch : End Try
     End Sub
 
@@ -81,11 +81,6 @@ Public NotInheritable Class BrowserOptionsPanel
     ' The options file and the side-by-side toggles reach the horizontal-tabs check box, the
     ' stick-tabs check box and the home page box under these names.
 
-    Friend ReadOnly Property __na5cccd520bccc18a71ac874d() As CheckBox
-        Get
-            Return chk_Horizontal
-        End Get
-    End Property
     Friend ReadOnly Property mnu_Side_by_By_View() As CheckBox
         Get
             Return chk_Horizontal
@@ -94,16 +89,6 @@ Public NotInheritable Class BrowserOptionsPanel
     Friend ReadOnly Property OptionCheckBox() As CheckBox
         Get
             Return chk_Horizontal
-        End Get
-    End Property
-    Friend ReadOnly Property __n45c92d325e58a624b154bc98() As CheckBox
-        Get
-            Return chk_StickTabs
-        End Get
-    End Property
-    Friend ReadOnly Property __n732ebc056838f49f4bf0db3e() As TextBox
-        Get
-            Return txt_Homepage
         End Get
     End Property
     Friend ReadOnly Property UrlTextBox() As TextBox

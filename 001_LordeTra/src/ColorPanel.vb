@@ -45,10 +45,6 @@ Partial Friend NotInheritable Class ColorPanel
         End Using
     End Sub
 
-    ' The names the panels call the caption painter by.
-    Friend Shared Sub lf(ByVal e As PaintEventArgs, ByVal text As String, ByVal width As Integer, ByVal size As Integer)
-        DrawCaption(e, text, width, size)
-    End Sub
     Friend Shared Sub DrawShadow(ByVal e As PaintEventArgs, ByVal text As String, ByVal width As Integer, ByVal size As Integer)
         DrawCaption(e, text, width, size)
     End Sub

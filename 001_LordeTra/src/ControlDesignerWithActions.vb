@@ -100,7 +100,7 @@ Friend NotInheritable Class ControlDesignerWithActions
 		Get
 			Dim sr As System.Windows.Forms.Design.SelectionRules = System.Windows.Forms.Design.SelectionRules.Moveable
 
-			If GetDividerLine().ln() = DividerLine.SeparatorStyle.Horizontal Then
+			If GetDividerLine().Orientation = DividerLine.SeparatorStyle.Horizontal Then
 				sr = sr Or System.Windows.Forms.Design.SelectionRules.LeftSizeable
 				sr = sr Or System.Windows.Forms.Design.SelectionRules.RightSizeable
 			Else

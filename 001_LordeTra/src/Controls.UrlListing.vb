@@ -267,9 +267,5 @@ Friend NotInheritable Class StatusOverlay
         RevealOverlay()
     End Sub
 
-    Friend Sub [to](ByVal frmInstance As LordeTra.frmMain)
-        AttachTo(frmInstance)
-    End Sub
-
 #End Region
 End Class

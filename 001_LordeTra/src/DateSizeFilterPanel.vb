@@ -36,7 +36,7 @@ Friend NotInheritable Class DateSizeFilterPanel
 
     Private Sub Section_Paint(ByVal sender As Object, ByVal e As System.Windows.Forms.PaintEventArgs) Handles ctl__DropShadow1.Paint
         Try
-            ColorPanel.lf(e, Me.c_Location, Me.Width, 12)
+            ColorPanel.DrawCaption(e, Me.c_Location, Me.Width, 12)
         Catch ex As Exception
         End Try
     End Sub
@@ -143,26 +143,6 @@ Friend NotInheritable Class DateSizeFilterPanel
     Friend Function MaxSizeMB() As NumericUpDown
         Return num_size
     End Function
-
-    ' The saved layout keeps the same three controls under these names.
-
-    Friend ReadOnly Property __nbfb29148600e9ee7364692bc() As CheckBox
-        Get
-            Return chk_MaxDate
-        End Get
-    End Property
-
-    Friend ReadOnly Property __n77adbd39f20d13edd044d7d0() As DateTimePicker
-        Get
-            Return dt_From
-        End Get
-    End Property
-
-    Friend ReadOnly Property __n65bf6ad225613f75d52f7ec7() As NumericUpDown
-        Get
-            Return num_size
-        End Get
-    End Property
 
 #End Region
 End Class

@@ -370,7 +370,7 @@ Partial Friend NotInheritable Class DirectoryListControl
                     fahritem = MoveListView.GetItemAt(e.X, e.Y)
 
                     If fahritem IsNot Nothing And _hoverItem IsNot Nothing Then
-                        MyAccessors.GetForms.dqu.Hide()
+                        MyAccessors.GetForms.DragHintForm.Hide()
                         If fahritem.Index <> _hoverItem.Index Then
                             If _hoverItem IsNot Nothing Then
                                 If _buttonHighlighted = False Then
@@ -472,7 +472,7 @@ Partial Friend NotInheritable Class DirectoryListControl
             ' This restores the button image once. After that, TrackHover marks trail items
             ' wasSelected instead of Initial.
             If _buttonHighlighted = True Then
-                MainWindowHelper.ApplyButtonImage(_mainForm.__n7a264772dfee0543fbeaa07a.__n1fec25a59871d54863b83779, ImageResources.GetBitmapResource102, AppSettings.ResourceText03)
+                MainWindowHelper.ApplyButtonImage(_mainForm.ts_Dir_HDV.ts_Dir_MouseHover, ImageResources.GetBitmapResource102, AppSettings.ResourceText03)
                 _buttonHighlighted = False
             End If
 
@@ -486,7 +486,7 @@ Partial Friend NotInheritable Class DirectoryListControl
             ' DoEvents lets pending paint and mouse messages run before the state changes, so
             ' other handlers can run in between.
             Application.DoEvents()
-            MyAccessors.GetForms.dqu.Hide()
+            MyAccessors.GetForms.DragHintForm.Hide()
 
             If e.IsSelected = False Then
                 ' Deselecting resets the state to Initial, which clears any wasSelected or
@@ -534,24 +534,24 @@ Partial Friend NotInheritable Class DirectoryListControl
                     tooltipLocation.Y = tooltipLocation.Y + 30
 
                     If MoveListView.SelectedItems.Item(0).Index = _focusedIndex Then
-                        MyAccessors.GetForms.dqu.__n9c510b36331c1b632b235bd1.Text = AppSettings.cpu
+                        MyAccessors.GetForms.DragHintForm.lblTT.Text = AppSettings.cpu
                     Else
-                        MyAccessors.GetForms.dqu.__n9c510b36331c1b632b235bd1.Text = AppSettings.ResourceText27
+                        MyAccessors.GetForms.DragHintForm.lblTT.Text = AppSettings.ResourceText27
 
                     End If
-                    MyAccessors.GetForms.dqu.TopMost = True
-                    MyAccessors.GetForms.dqu.__n9c510b36331c1b632b235bd1.Width = 180
+                    MyAccessors.GetForms.DragHintForm.TopMost = True
+                    MyAccessors.GetForms.DragHintForm.lblTT.Width = 180
 
-                    MyAccessors.GetForms.dqu.Width = 180
-                    MyAccessors.GetForms.dqu.Location = tooltipLocation
-                    MyAccessors.GetForms.dqu.__n9c510b36331c1b632b235bd1.ForeColor = System.Drawing.Color.White
-                    MyAccessors.GetForms.dqu.__n9c510b36331c1b632b235bd1.BackColor = System.Drawing.Color.Red
-                    MyAccessors.GetForms.dqu.Show()
+                    MyAccessors.GetForms.DragHintForm.Width = 180
+                    MyAccessors.GetForms.DragHintForm.Location = tooltipLocation
+                    MyAccessors.GetForms.DragHintForm.lblTT.ForeColor = System.Drawing.Color.White
+                    MyAccessors.GetForms.DragHintForm.lblTT.BackColor = System.Drawing.Color.Red
+                    MyAccessors.GetForms.DragHintForm.Show()
 
                     MoveListView.Focus()
                 Else
                     ShowSelectionWarning = True
-                    MyAccessors.GetForms.dqu.Hide()
+                    MyAccessors.GetForms.DragHintForm.Hide()
 
                 End If
             End If
@@ -566,7 +566,7 @@ Partial Friend NotInheritable Class DirectoryListControl
 
             ' Releasing any key returns painting to the mouse colours.
             _keyboardNavigation = False
-            MyAccessors.GetForms.dqu.Hide()
+            MyAccessors.GetForms.DragHintForm.Hide()
 
             _dialogForm.__n8af4cce47f5262d89f282855.Text = "GoDown"
 

@@ -148,23 +148,7 @@ Partial Friend NotInheritable Class DirectoryPanel
             _selectedIndex = value
         End Set
     End Property
-    Friend Property aeo() As Integer
-        Get
-            Return _selectedIndex
-        End Get
-        Set(ByVal value As Integer)
-            _selectedIndex = value
-        End Set
-    End Property
     Friend Property PreviousIndex() As Integer
-        Get
-            Return _lastSelectedIndex
-        End Get
-        Set(ByVal value As Integer)
-            _lastSelectedIndex = value
-        End Set
-    End Property
-    Friend Property aep() As Integer
         Get
             Return _lastSelectedIndex
         End Get
@@ -228,23 +212,7 @@ Partial Friend NotInheritable Class DirectoryPanel
             _itemStates = value
         End Set
     End Property
-    Friend Property aff() As ArrayList
-        Get
-            Return _itemStates
-        End Get
-        Set(ByVal value As ArrayList)
-            _itemStates = value
-        End Set
-    End Property
     Friend Property ItemIndents() As ArrayList
-        Get
-            Return _itemIndents
-        End Get
-        Set(ByVal value As ArrayList)
-            _itemIndents = value
-        End Set
-    End Property
-    Friend Property afg() As ArrayList
         Get
             Return _itemIndents
         End Get
@@ -260,23 +228,7 @@ Partial Friend NotInheritable Class DirectoryPanel
             _savedSelection = value
         End Set
     End Property
-    Friend Property aes() As Integer
-        Get
-            Return _savedSelection
-        End Get
-        Set(ByVal value As Integer)
-            _savedSelection = value
-        End Set
-    End Property
     Friend Property SavedTopIndex() As Integer
-        Get
-            Return _savedTopIndex
-        End Get
-        Set(ByVal value As Integer)
-            _savedTopIndex = value
-        End Set
-    End Property
-    Friend Property aet() As Integer
         Get
             Return _savedTopIndex
         End Get
@@ -293,14 +245,6 @@ Partial Friend NotInheritable Class DirectoryPanel
         End Set
     End Property
     Friend Property CurrentItem() As ListViewItem
-        Get
-            Return _hoverListItem
-        End Get
-        Set(ByVal value As ListViewItem)
-            _hoverListItem = value
-        End Set
-    End Property
-    Friend Property aeq() As ListViewItem
         Get
             Return _hoverListItem
         End Get
@@ -390,12 +334,6 @@ Partial Friend NotInheritable Class DirectoryPanel
         End Get
     End Property
 
-    Friend ReadOnly Property __n3b6e805cdd312a5e961aa3fe() As ToolStripMenuItem
-        Get
-            Return HoverItem
-        End Get
-    End Property
-
     Friend ReadOnly Property MarkScript() As ToolStripMenuItem
         Get
             Return ExpandTreeItem
@@ -409,12 +347,6 @@ Partial Friend NotInheritable Class DirectoryPanel
     End Property
 
     Friend ReadOnly Property OnlineCheckBox() As ToolStripMenuItem
-        Get
-            Return ExpandTreeItem
-        End Get
-    End Property
-
-    Friend ReadOnly Property __n2c9bb1a28dde778ab09582f0() As ToolStripMenuItem
         Get
             Return ExpandTreeItem
         End Get
@@ -437,24 +369,6 @@ Partial Friend NotInheritable Class DirectoryPanel
     Friend ReadOnly Property RightList() As ListView
         Get
             Return DirListView
-        End Get
-    End Property
-
-    Friend ReadOnly Property __n9d0e5532a2b8c6f3b833c6b2() As ListView
-        Get
-            Return DirListView
-        End Get
-    End Property
-
-    Friend ReadOnly Property __na40a65c325bebb92978e5f2b() As ContextMenuStrip
-        Get
-            Return DirContextMenu
-        End Get
-    End Property
-
-    Friend ReadOnly Property __n0f942213d4579758b9976f6f() As ImageList
-        Get
-            Return DirImageList
         End Get
     End Property
 

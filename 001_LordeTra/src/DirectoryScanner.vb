@@ -1646,9 +1646,5 @@ Friend NotInheritable Class DirectoryScanner
         End Set
     End Property
 
-    Friend Function aau(ByVal extension As String) As Boolean
-        Return IsExtensionListed(extension)
-    End Function
-
 #End Region
 End Class

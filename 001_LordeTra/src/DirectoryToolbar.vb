@@ -192,12 +192,6 @@ Friend Class DirectoryToolbar
         End Get
     End Property
 
-    Friend ReadOnly Property __n1fec25a59871d54863b83779() As ToolStripButton
-        Get
-            Return ts_Dir_MouseHover
-        End Get
-    End Property
-
 #End Region
 
 #Region "Button names"
@@ -220,12 +214,6 @@ Friend Class DirectoryToolbar
     End Property
 
     Friend ReadOnly Property mnu_EnableQuickNavi() As ToolStripButton
-        Get
-            Return ts_Dir_MouseHover
-        End Get
-    End Property
-
-    Friend ReadOnly Property __n3d7d9f806ce1684ee29e707b() As ToolStripButton
         Get
             Return ts_Dir_MouseHover
         End Get
@@ -264,17 +252,6 @@ Friend Class DirectoryToolbar
     Friend ReadOnly Property StopButton() As ToolStripButton
         Get
             Return ts_Dir_Cut
-        End Get
-    End Property
-
-    ''' <summary>
-    ''' The project chooser: ProjectController fills it (a fixed first entry, then each project)
-    ''' and RefreshItemView lists only the chosen project's entries when the index is above 0;
-    ''' the saved layout keeps its index.
-    ''' </summary>
-    Friend ReadOnly Property __nf22a58806c9ce71b51ea4464() As ToolStripComboBox
-        Get
-            Return ts_Dir_Project
         End Get
     End Property
 

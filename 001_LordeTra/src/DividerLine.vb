@@ -233,9 +233,6 @@ Partial Friend NotInheritable Class DividerLine
     Public Sub SetSeparatorStyle(ByVal value As SeparatorStyle)
         Orientation = value
     End Sub
-    Public Function ln() As SeparatorStyle
-        Return Orientation
-    End Function
 
 #Region "OnResize"
 

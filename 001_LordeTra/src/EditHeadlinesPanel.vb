@@ -71,46 +71,6 @@ Public Class EditHeadlinesPanel
         Return QueueList
     End Function
 
-    ' The settings file's names for the stored search-list rows.
-    Friend Property apl() As Integer
-        Get
-            Return FirstIndex
-        End Get
-        Set(ByVal value As Integer)
-            FirstIndex = value
-        End Set
-    End Property
-
-    Friend Property apk() As Integer
-        Get
-            Return SecondIndex
-        End Get
-        Set(ByVal value As Integer)
-            SecondIndex = value
-        End Set
-    End Property
-
-    Friend Property apj() As Integer
-        Get
-            Return ThirdIndex
-        End Get
-        Set(ByVal value As Integer)
-            ThirdIndex = value
-        End Set
-    End Property
-
-    Friend ReadOnly Property aqc() As ArrayList
-        Get
-            Return ItemStates
-        End Get
-    End Property
-
-    Friend ReadOnly Property aqb() As ArrayList
-        Get
-            Return ViewStates
-        End Get
-    End Property
-
     ''' <summary>
     ''' Fills the group list from BookmarkList, each row starting in the Initial state, and selects
     ''' the rows kept from the last visit.
@@ -128,10 +88,6 @@ Public Class EditHeadlinesPanel
 
     Private Shared Sub SelectRow(ByVal list As ListView, ByVal index As Integer)
         If index > -1 And index < list.Items.Count Then list.Items(index).Selected = True
-    End Sub
-
-    Friend Sub aqm()
-        LoadData()
     End Sub
 
     Friend Sub BringUp()
@@ -159,10 +115,6 @@ Public Class EditHeadlinesPanel
                 End If
             Next
         Next
-    End Sub
-
-    Friend Sub aqd(ByVal sender As Object, ByVal e As EventArgs)
-        OnRefresh(sender, e)
     End Sub
 
     Friend Sub RefreshContent(ByVal sender As Object, ByVal e As EventArgs)

@@ -62,7 +62,7 @@ Partial Class EmailAccountsControl
         '
         Me.NewButton.BackColor = System.Drawing.Color.Transparent
         Me.NewButton.BackgroundImageLayout = System.Windows.Forms.ImageLayout.Stretch
-        Me.NewButton.vd(ImageResources.GetBitmapResource113())
+        Me.NewButton.BackGroundControl(ImageResources.GetBitmapResource113())
         Me.NewButton.Location = New System.Drawing.Point(136, 30)
         Me.NewButton.Name = StringTable.GetString(-1894303527)
         Me.NewButton.Size = New System.Drawing.Size(46, 26)
@@ -72,7 +72,7 @@ Partial Class EmailAccountsControl
         '
         Me.ModifyButton.BackColor = System.Drawing.Color.Transparent
         Me.ModifyButton.BackgroundImageLayout = System.Windows.Forms.ImageLayout.Stretch
-        Me.ModifyButton.vd(ImageResources.GetBitmapResource112())
+        Me.ModifyButton.BackGroundControl(ImageResources.GetBitmapResource112())
         Me.ModifyButton.Location = New System.Drawing.Point(136, 60)
         Me.ModifyButton.Name = StringTable.GetString(-1894303537)
         Me.ModifyButton.Size = New System.Drawing.Size(46, 26)
@@ -82,7 +82,7 @@ Partial Class EmailAccountsControl
         '
         Me.DeleteButton.BackColor = System.Drawing.Color.Transparent
         Me.DeleteButton.BackgroundImageLayout = System.Windows.Forms.ImageLayout.Stretch
-        Me.DeleteButton.vd(ImageResources.GetBitmapResource111())
+        Me.DeleteButton.BackGroundControl(ImageResources.GetBitmapResource111())
         Me.DeleteButton.Location = New System.Drawing.Point(136, 92)
         Me.DeleteButton.Name = StringTable.GetString(-1894303682)
         Me.DeleteButton.Size = New System.Drawing.Size(46, 26)

@@ -19,7 +19,7 @@ Public NotInheritable Class EmailAccountsControl
         Handles EmailGroupPanel.Paint
         ' Painting errors are swallowed so a failed title draw does not interrupt the panel.
         Try
-            ColorPanel.lf(e, Title, Me.Width, 12)
+            ColorPanel.DrawCaption(e, Title, Me.Width, 12)
         Catch ex As Exception
 
         End Try
@@ -62,7 +62,7 @@ Public NotInheritable Class EmailAccountsControl
         Handles NewButton.Click
         Try
 
-            mainForm.UrlBox2.bgo()
+            mainForm.UrlBox2.ClearFields()
 
         Catch ex As Exception
 
@@ -76,7 +76,7 @@ Public NotInheritable Class EmailAccountsControl
 
             ' Acts only when both the stored accounts and the list have rows; with either empty,
             ' nothing happens.
-            If mainForm.Session2.bba.GetCursor() > 0 And AccountsList.Items.Count > 0 Then
+            If mainForm.Session2.ProjectList.GetCursor() > 0 And AccountsList.Items.Count > 0 Then
                 If AccountsList.SelectedItems.Count = 0 Then
                     ' Ensures SelectedItems(0) below exists; selecting a row this way also raises
                     ' SelectedIndexChanged, which clears allowToggle.
@@ -85,9 +85,9 @@ Public NotInheritable Class EmailAccountsControl
 
                 Dim bl_Selected As String = AccountsList.SelectedItems(0).Text().ToString()
                 Dim bl_Find As Boolean = False
-                For i As Integer = 0 To mainForm.Session2.bba.GetCursor() - 1
-                    mainForm.Session2.bba.SelectRecord(i)
-                    If mainForm.Session2.bba.GetValue(0) = bl_Selected Then
+                For i As Integer = 0 To mainForm.Session2.ProjectList.GetCursor() - 1
+                    mainForm.Session2.ProjectList.SelectRecord(i)
+                    If mainForm.Session2.ProjectList.GetValue(0) = bl_Selected Then
                         bl_Find = True
                     End If
                 Next
@@ -99,7 +99,7 @@ Public NotInheritable Class EmailAccountsControl
                     Exit Sub
                 End If
 
-                mainForm.UrlBox2.bgn()
+                mainForm.UrlBox2.LoadSettings()
 
             End If
         Catch ex As Exception
@@ -118,24 +118,24 @@ Public NotInheritable Class EmailAccountsControl
 
                 AccountsList.SelectedItems(0).Checked = Not bl_Check
                 Dim bl_EmailAddress As String = AccountsList.SelectedItems(0).SubItems(1).Text()
-                For i As Integer = 0 To mainForm.Session2.baz.GetCursor() - 1
-                    mainForm.Session2.baz.SelectRecord(i)
+                For i As Integer = 0 To mainForm.Session2.FilterList.GetCursor() - 1
+                    mainForm.Session2.FilterList.SelectRecord(i)
                     ' The row is matched on column 1 against the list's second column, the e-mail
                     ' address.
-                    If mainForm.Session2.baz.GetValue(1) = bl_EmailAddress Then
+                    If mainForm.Session2.FilterList.GetValue(1) = bl_EmailAddress Then
                         If AccountsList.SelectedItems(0).Checked Then
                             ' Column 5 holds a marker string when checked and an empty string when
                             ' unchecked.
-                            mainForm.Session2.baz.SetValue(5, StringTable.GetString(-1894315948))
+                            mainForm.Session2.FilterList.SetValue(5, StringTable.GetString(-1894315948))
                         Else
-                            mainForm.Session2.baz.SetValue(5, String.Empty)
+                            mainForm.Session2.FilterList.SetValue(5, String.Empty)
                         End If
                         allowToggle = True
                         Exit For
                     End If
                 Next
 
-                mainForm.Session2.bdf(False, StringTable.GetString(-1894316815))
+                mainForm.Session2.SaveProjectFile(False, StringTable.GetString(-1894316815))
             End If
             ' Runs whether or not a toggle happened.
             ModifyButton_Click(Nothing, Nothing)
@@ -168,16 +168,16 @@ Public NotInheritable Class EmailAccountsControl
 
             Dim bl_Index As Integer = -1
 
-            For i As Integer = mainForm.Session2.bba.GetCursor() - 1 To 0 Step -1
-                mainForm.Session2.bba.SelectRecord(i)
+            For i As Integer = mainForm.Session2.ProjectList.GetCursor() - 1 To 0 Step -1
+                mainForm.Session2.ProjectList.SelectRecord(i)
                 ' Names are compared case-insensitively here, unlike the exact match in
                 ' ModifyButton_Click.
-                If mainForm.Session2.bba.GetValue(0).ToUpper() = bl_Item.Text.ToUpper() Then
+                If mainForm.Session2.ProjectList.GetValue(0).ToUpper() = bl_Item.Text.ToUpper() Then
                     ' Column 5 of the account row holds the key that linked entries store in their
                     ' column 0.
-                    bl_Index = CInt(mainForm.Session2.bba.GetValue(5))
-                    mainForm.Session2.bba.Counters.ClearCurrentRow()
-                    mainForm.Session2.bba.Counters.RemoveDeletedRows()
+                    bl_Index = CInt(mainForm.Session2.ProjectList.GetValue(5))
+                    mainForm.Session2.ProjectList.Counters.ClearCurrentRow()
+                    mainForm.Session2.ProjectList.Counters.RemoveDeletedRows()
 
                     AccountsList.Items.Remove(bl_Item)
                 End If
@@ -187,18 +187,18 @@ Public NotInheritable Class EmailAccountsControl
             If bl_Index > -1 Then
                 ' Walks from the last row down, so removing a linked entry does not shift rows
                 ' that are still to be checked.
-                For i As Integer = mainForm.Session2.bbx.GetCursor() - 1 To 0 Step -1
-                    mainForm.Session2.bbx.SelectRecord(i)
-                    If mainForm.Session2.bbx.GetValue(0) = bl_Index.ToString() Then
+                For i As Integer = mainForm.Session2.ExtensionList.GetCursor() - 1 To 0 Step -1
+                    mainForm.Session2.ExtensionList.SelectRecord(i)
+                    If mainForm.Session2.ExtensionList.GetValue(0) = bl_Index.ToString() Then
 
-                        mainForm.Session2.bbx.Counters.ClearCurrentRow()
-                        mainForm.Session2.bbx.Counters.RemoveDeletedRows()
+                        mainForm.Session2.ExtensionList.Counters.ClearCurrentRow()
+                        mainForm.Session2.ExtensionList.Counters.RemoveDeletedRows()
                     End If
                 Next
             End If
-            mainForm.Session2.bdf(False, StringTable.GetString(-1894316815))
+            mainForm.Session2.SaveProjectFile(False, StringTable.GetString(-1894316815))
 
-            mainForm.Session2.bdq()
+            mainForm.Session2.ReloadAccountLists()
 
         Catch ex As Exception
 
@@ -260,9 +260,6 @@ Public NotInheritable Class EmailAccountsControl
     ' The accounts table binds to the list as __n83b6...(); the main form sets the caption as
     ' FilterHint.
 
-    Friend Function __n83b6ad73a0c2b2f8c31266f3() As ListView
-        Return AccountsList
-    End Function
     Friend Property FilterHint() As String
         Get
             Return Title

@@ -633,19 +633,11 @@ Partial Public Class EmailListPanel
          Return lvw
       End Get
    End Property
-   Friend ReadOnly Property __n048642e4a77fe6cddbe620d6() As ListView
-      Get
-         Return lvw
-      End Get
-   End Property
    Friend ReadOnly Property AttachmentList() As ListView
       Get
          Return lvw
       End Get
    End Property
-   Friend Sub avb(ByVal sender As Object, ByVal e As System.EventArgs)
-      OnResize(sender, e)
-   End Sub
    Friend Property FreshStartLoaded() As Boolean
       Get
          Return _isAwaitingLoad

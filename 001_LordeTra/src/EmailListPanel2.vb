@@ -489,29 +489,12 @@ Public NotInheritable Class EmailListPanel2
 
     ' The mail table, the options file and the list loader reach this panel's list, menu items
     ' and state under these names. awl is a second per-row state list the loader fills
-    ' beside awk.
+    ' beside ItemStates.
 
-    Friend ReadOnly Property __nd30172620d80dba94960f31c() As ListView
-        Get
-            Return EmailListView
-        End Get
-    End Property
     Friend Function SelectedListView() As ListView
         Return EmailListView
     End Function
-    ''' <summary>Hover select; its state picks the select button's image, as OnHoverMenuClick does.</summary>
-    Friend ReadOnly Property __n008767ae810739ce0b5dc70f() As ToolStripMenuItem
-        Get
-            Return HoverMenuItem
-        End Get
-    End Property
-    ''' <summary>While checked, the list loader leaves out read messages (column 8 set).</summary>
-    Friend ReadOnly Property __ned1b42f05967aebb7b3b9ca4() As ToolStripMenuItem
-        Get
-            Return UnreadMenuItem
-        End Get
-    End Property
-    Friend Property awm() As Boolean
+    Friend Property SuppressEvents() As Boolean
         Get
             Return _suppressEvents
         End Get
@@ -519,7 +502,7 @@ Public NotInheritable Class EmailListPanel2
             _suppressEvents = value
         End Set
     End Property
-    Friend Property awk() As System.Collections.ArrayList
+    Friend Property ItemStates() As System.Collections.ArrayList
         Get
             Return _itemStates
         End Get
@@ -528,7 +511,7 @@ Public NotInheritable Class EmailListPanel2
         End Set
     End Property
     Friend awl As System.Collections.ArrayList
-    Friend Property awu() As System.Collections.Hashtable
+    Friend Property SelectedIndexTexts() As System.Collections.Hashtable
         Get
             Return _selectedIndexTexts
         End Get
@@ -537,7 +520,7 @@ Public NotInheritable Class EmailListPanel2
         End Set
     End Property
     ''' <summary>The saved selected row, restored by the list loader.</summary>
-    Friend Property aww() As Integer
+    Friend Property PendingIndex() As Integer
         Get
             Return _pendingIndex
         End Get
@@ -546,7 +529,7 @@ Public NotInheritable Class EmailListPanel2
         End Set
     End Property
     ''' <summary>The saved top row, restored by the list loader.</summary>
-    Friend Property awx() As Integer
+    Friend Property LastIndex() As Integer
         Get
             Return _lastIndex
         End Get

@@ -177,9 +177,5 @@ Friend Class FileConflictDialog
         Return SkipButton
     End Function
 
-    Friend Sub ui(ByVal frm As LordeTra.frmMain)
-        AttachToMain(frm)
-    End Sub
-
 #End Region
 End Class

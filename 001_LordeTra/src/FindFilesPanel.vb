@@ -18,7 +18,7 @@ Public NotInheritable Class FindFilesPanel
     Private Sub FindFilesPanel_Paint(sender As Object, e As PaintEventArgs) Handles Me.Paint
         Try
             ' Paint errors are swallowed so the control keeps drawing.
-            ColorPanel.lf(e, stringRep, Width, 14)
+            ColorPanel.DrawCaption(e, stringRep, Width, 14)
         Catch ex As Exception
 
         End Try

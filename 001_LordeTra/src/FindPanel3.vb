@@ -441,12 +441,6 @@ Friend NotInheritable Class FindPanel3
         End Get
     End Property
 
-    Friend ReadOnly Property __n80425077b2aa4edd36de74d1() As System.Windows.Forms.TextBox
-        Get
-            Return txt_Find_Text
-        End Get
-    End Property
-
     Friend ReadOnly Property SearchBar() As FindPanel3
         Get
             Return Me

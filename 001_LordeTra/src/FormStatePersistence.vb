@@ -72,13 +72,13 @@ Friend NotInheritable Class FormStatePersistence
             _knownControls.Add(StringTable.GetString(-1894293248), String.Empty)
             _knownControls.Add(StringTable.GetString(-1894262940), String.Empty)
             _knownControls.Add(StringTable.GetString(-1894262964), String.Empty)
-            _mainForm.Session.pp(_mainForm)
+            _mainForm.Session.SetParentForm(_mainForm)
             _knownControls.Add(StringTable.GetString(-1894264646), String.Empty)
 
             '
             ' Hide search Bar
             '
-            _mainForm.__n504ef29ec9b9a32dcdadd856.re(_mainForm)
+            _mainForm.grp_File_Save.AttachToForm(_mainForm)
 
             '
             ' Update view to now include the Search default but it's size only
@@ -86,38 +86,38 @@ Friend NotInheritable Class FormStatePersistence
             ' so for the view to be initialized correctly the size is reset to 
             ' what it was
             '
-            _mainForm.__n504ef29ec9b9a32dcdadd856.Height = 226
+            _mainForm.grp_File_Save.Height = 226
             _knownControls.Add(StringTable.GetString(-1894264666), String.Empty)
             '
             ' handle Shortcuts...
             '
-            _mainForm.Scheduler.[to](_mainForm)
+            _mainForm.Scheduler.AttachTo(_mainForm)
             _knownControls.Add(StringTable.GetString(-1894264693), String.Empty)
             '
             ' Hide Next and Previous Method Panel
             '
-            _mainForm.Logger.ui(_mainForm)
+            _mainForm.Logger.AttachToMain(_mainForm)
             _knownControls.Add(StringTable.GetString(-1894264599), String.Empty)
             '
             ' Hide Address Bar
             '
-            _mainForm.Archive.atp(_mainForm)
+            _mainForm.Archive.AttachToHost(_mainForm)
             _knownControls.Add(StringTable.GetString(-1894264616), String.Empty)
 
             '
             ' Hide Down Bar
             '
-            _mainForm.ImageRecordStore.ckz(_mainForm)
+            _mainForm.ImageRecordStore.AttachToForm(_mainForm)
             _knownControls.Add(StringTable.GetString(-1894264637), String.Empty)
 
             '
             ' Hide Monitoring Bar
-            _mainForm.ExportFilterValue.bos(_mainForm)
+            _mainForm.ExportFilterValue.Initialize(_mainForm)
             _knownControls.Add(StringTable.GetString(-1894264791), String.Empty)
             '
             ' Hide Process Bar
             '
-            _mainForm.StartupFormValue.bpi(_mainForm)
+            _mainForm.StartupFormValue.SetParentForm(_mainForm)
             '
             ' Hide these menu from view
             '
@@ -130,7 +130,7 @@ Friend NotInheritable Class FormStatePersistence
             _knownControls.Add(StringTable.GetString(-1894264435), String.Empty)
             _knownControls.Add(StringTable.GetString(-1894264330), String.Empty)
             _knownControls.Add(StringTable.GetString(-1894264354), String.Empty)
-            _mainForm.CookieEditor.cwq(_mainForm)
+            _mainForm.CookieEditor.SetMainForm(_mainForm)
             _knownControls.Add(StringTable.GetString(-1894264378), String.Empty)
             _knownControls.Add(StringTable.GetString(-1894264530), String.Empty)
             _knownControls.Add(StringTable.GetString(-1894264560), String.Empty)
@@ -183,9 +183,9 @@ Friend NotInheritable Class FormStatePersistence
             '
             ' Assign tooltips which will not be serialized in order to avoid potential customization errors
             '
-            _mainForm.AboutForm.__ndad97b27cbcd06d07afe02ad.SetToolTip(_mainForm.AboutForm.__ne1cb18f4b5f79fea40db51e8, StringTable.GetString(-1894263881))
-            _mainForm.PageRecordStore.__n16b3cc724361008e987ed183.__ndad97b27cbcd06d07afe02ad.SetToolTip(_mainForm.PageRecordStore.__n16b3cc724361008e987ed183.__ne1cb18f4b5f79fea40db51e8, StringTable.GetString(-1894263881))
-            _mainForm.PageRecordStore.__ne67f1c94bd84101f0ca876db.__ndad97b27cbcd06d07afe02ad.SetToolTip(_mainForm.PageRecordStore.__ne67f1c94bd84101f0ca876db.__ne1cb18f4b5f79fea40db51e8, "Monitoring Track Files only")
+            _mainForm.AboutForm.ToolTipcmd.SetToolTip(_mainForm.AboutForm.cmd_UserControl, StringTable.GetString(-1894263881))
+            _mainForm.PageRecordStore.__n16b3cc724361008e987ed183.ToolTipcmd.SetToolTip(_mainForm.PageRecordStore.__n16b3cc724361008e987ed183.cmd_UserControl, StringTable.GetString(-1894263881))
+            _mainForm.PageRecordStore.__ne67f1c94bd84101f0ca876db.ToolTipcmd.SetToolTip(_mainForm.PageRecordStore.__ne67f1c94bd84101f0ca876db.cmd_UserControl, "Monitoring Track Files only")
 
             '
             'Detect Enterprise mode
@@ -242,43 +242,43 @@ Friend NotInheritable Class FormStatePersistence
             ' Search IMAGE  
             ' **************            
             columnSchema.Buffers.KeepSelection(True)
-            columnSchema.Buffers.dzu(_mainForm.ThreadCounter.__nd30172620d80dba94960f31c)
+            columnSchema.Buffers.dzu(_mainForm.ThreadCounter.EmailListView)
             columnSchema.Buffers.ViewOptions.SetCaption(0, "File Size")
             ' Track LOCAL FILES
             ' ********************
-            sortSchema.Buffers.dzu(_mainForm.HeaderList.__n048642e4a77fe6cddbe620d6)
+            sortSchema.Buffers.dzu(_mainForm.HeaderList.lvw)
             sortSchema.Buffers.KeepSelection(True)
             sortSchema.Buffers.ViewOptions.SetCaption(0, "Last Modified date")
             sortSchema.Buffers.ReloadRows()
             keyEntry = New KeyRecord
-            keyEntry.Buffers.dzu(_mainForm.AgentBox.__n2aa48998eb945ccff9e06b8e)
+            keyEntry.Buffers.dzu(_mainForm.AgentBox.lvw)
             keyEntry.Buffers.ViewOptions.SetCaption(0, "Last Modified date")
             keyEntry.Buffers.ReloadRows()
-            _mainForm.AgentBox.dbx(Nothing, Nothing)
+            _mainForm.AgentBox.OnResized(Nothing, Nothing)
             keyEntry.CloseFile()
             keyEntry = Nothing
             keyEntry = New KeyRecord
-            keyEntry.Buffers.dzu(_mainForm.CertificateList.__n2aa48998eb945ccff9e06b8e)
+            keyEntry.Buffers.dzu(_mainForm.CertificateList.lvw)
             keyEntry.Buffers.KeepSelection(True)
             keyEntry.Buffers.ViewOptions.SetCaption(0, "Last Modified date")
             keyEntry.Buffers.ReloadRows()
-            _mainForm.CertificateList.dbx(Nothing, Nothing)
+            _mainForm.CertificateList.OnResized(Nothing, Nothing)
             keyEntry.CloseFile()
             keyEntry = Nothing
             indexRecord = New KeyIndex
-            indexRecord.Buffers.dzu(_mainForm.ResumeBox.__nfacaa212f6a4af3276f5f0f8)
+            indexRecord.Buffers.dzu(_mainForm.ResumeBox.lvw_bookmarks)
             indexRecord.Buffers.KeepSelection(True)
             indexRecord.Buffers.ViewOptions.SetCaption(0, "Tcp Info")
             indexRecord.Buffers.ReloadRows()
             indexRecord = New KeyIndex
-            indexRecord.Buffers.dzu(_mainForm.RedirectBox.__nfacaa212f6a4af3276f5f0f8)
+            indexRecord.Buffers.dzu(_mainForm.RedirectBox.lvw_bookmarks)
             indexRecord.Buffers.KeepSelection(True)
             indexRecord.Buffers.ViewOptions.SetCaption(0, "Tcp Info")
             indexRecord.Buffers.ReloadRows()
             ' Display Column Header to Icons instead of clomn header for Resources Tab
             ' Track Results
-            _mainForm.ResumeBox.czg(Nothing, Nothing)
-            _mainForm.RedirectBox.czg(Nothing, Nothing)
+            _mainForm.ResumeBox.ResizeListColumns(Nothing, Nothing)
+            _mainForm.RedirectBox.ResizeListColumns(Nothing, Nothing)
             '
             ' Icons Liste Loading
             ' TabResource / Spider results / Search Image Results
@@ -286,17 +286,17 @@ Friend NotInheritable Class FormStatePersistence
             ' Icon sizes differ per list: 30 for the result lists, 32 for files and extensions,
             ' and 48 for the console list.
             smallIcons.ImageSize = New Size(30, 30)
-            _mainForm.ThreadCounter.__nd30172620d80dba94960f31c.SmallImageList = smallIcons
-            _mainForm.AgentBox.__n2aa48998eb945ccff9e06b8e.SmallImageList = smallIcons
-            _mainForm.CertificateList.__n2aa48998eb945ccff9e06b8e.SmallImageList = smallIcons
+            _mainForm.ThreadCounter.EmailListView.SmallImageList = smallIcons
+            _mainForm.AgentBox.lvw.SmallImageList = smallIcons
+            _mainForm.CertificateList.lvw.SmallImageList = smallIcons
             smallIcons.Dispose()
             '
             ' Local File Icons Liste Loading
             ' 
             fileIcons = New ImageList
             fileIcons.ImageSize = New Size(32, 32)
-            _mainForm.HeaderList.__n048642e4a77fe6cddbe620d6.SmallImageList = fileIcons
-            _mainForm.HeaderList.avb(Nothing, Nothing)
+            _mainForm.HeaderList.lvw.SmallImageList = fileIcons
+            _mainForm.HeaderList.OnResize(Nothing, Nothing)
 
             '
             ' Icon for Resource search console
@@ -339,13 +339,13 @@ Friend NotInheritable Class FormStatePersistence
             fileRegistry = Nothing
 
             pathRegistry = New PathColumnRegistry
-            pathRegistry.Buffers.dzu(_mainForm.Queue.__n9d0e5532a2b8c6f3b833c6b2)
+            pathRegistry.Buffers.dzu(_mainForm.Queue.DirListView)
             pathRegistry.Buffers.ReloadRows()
             pathRegistry.CloseFile()
             pathRegistry = Nothing
 
             pathRegistry = New PathColumnRegistry
-            pathRegistry.Buffers.dzu(_mainForm.PreviewProgress.__n9d0e5532a2b8c6f3b833c6b2)
+            pathRegistry.Buffers.dzu(_mainForm.PreviewProgress.DirListView)
             pathRegistry.Buffers.ReloadRows()
             pathRegistry.CloseFile()
             pathRegistry = Nothing
@@ -815,26 +815,26 @@ Friend NotInheritable Class FormStatePersistence
                 ' SPLITTER INIT - for first-time users
                 _mainForm.StatusSplitter.SplitterDistance = 684
                 ' INIT FORM GUI
-                _mainForm.MainForm.__n234eb930aba31c7f485f2fbf.Width = _mainForm.MainForm.Width - 98
-                _mainForm.MainForm.__n20db1eb009686e951bc9a312.Width = _mainForm.MainForm.Width - 98
-                Dim panelHeight As Integer = _mainForm.MainForm.__nb0870a6ebfe84a952b5276ea.Height
+                _mainForm.MainForm.PathLabel.Width = _mainForm.MainForm.Width - 98
+                _mainForm.MainForm.FileLabel.Width = _mainForm.MainForm.Width - 98
+                Dim panelHeight As Integer = _mainForm.MainForm.TextSplitter.Height
                 ' The distance is set 120 short of the panel height, so a 500-high panel gets 380.
                 ' Nothing is set when the form is 120 or less high.
-                If _mainForm.MainForm.Height > 120 Then _mainForm.MainForm.__nb0870a6ebfe84a952b5276ea.SplitterDistance = panelHeight - 120
-                _mainForm.MainForm.__nb0870a6ebfe84a952b5276ea.Refresh()
+                If _mainForm.MainForm.Height > 120 Then _mainForm.MainForm.TextSplitter.SplitterDistance = panelHeight - 120
+                _mainForm.MainForm.TextSplitter.Refresh()
 
-                _mainForm.DetailForm.__n234eb930aba31c7f485f2fbf.Width = _mainForm.DetailForm.Width - 98
-                _mainForm.DetailForm.__n20db1eb009686e951bc9a312.Width = _mainForm.DetailForm.Width - 98
-                panelHeight = _mainForm.DetailForm.__nb0870a6ebfe84a952b5276ea.Height
-                If _mainForm.DetailForm.Height > 120 Then _mainForm.DetailForm.__nb0870a6ebfe84a952b5276ea.SplitterDistance = panelHeight - 120
-                _mainForm.DetailForm.__nb0870a6ebfe84a952b5276ea.Refresh()
+                _mainForm.DetailForm.PathLabel.Width = _mainForm.DetailForm.Width - 98
+                _mainForm.DetailForm.FileLabel.Width = _mainForm.DetailForm.Width - 98
+                panelHeight = _mainForm.DetailForm.TextSplitter.Height
+                If _mainForm.DetailForm.Height > 120 Then _mainForm.DetailForm.TextSplitter.SplitterDistance = panelHeight - 120
+                _mainForm.DetailForm.TextSplitter.Refresh()
 
-                panelHeight = _mainForm.StartupForm.__nb0870a6ebfe84a952b5276ea.Height
-                If _mainForm.StartupForm.Height > 120 Then _mainForm.StartupForm.__nb0870a6ebfe84a952b5276ea.SplitterDistance = panelHeight - 120
-                _mainForm.StartupForm.__nb0870a6ebfe84a952b5276ea.Refresh()
+                panelHeight = _mainForm.StartupForm.TextSplitter.Height
+                If _mainForm.StartupForm.Height > 120 Then _mainForm.StartupForm.TextSplitter.SplitterDistance = panelHeight - 120
+                _mainForm.StartupForm.TextSplitter.Refresh()
 
-                _mainForm.StartupForm.__n234eb930aba31c7f485f2fbf.Width = _mainForm.StartupForm.Width - 98
-                _mainForm.StartupForm.__n20db1eb009686e951bc9a312.Width = _mainForm.StartupForm.Width - 98
+                _mainForm.StartupForm.PathLabel.Width = _mainForm.StartupForm.Width - 98
+                _mainForm.StartupForm.FileLabel.Width = _mainForm.StartupForm.Width - 98
             End If
 
         Catch ex As Exception
@@ -925,12 +925,12 @@ Friend NotInheritable Class FormStatePersistence
                 '
                 ' Search from lastest engine managment tab
                 '
-                _mainForm.Queue.__n2c9bb1a28dde778ab09582f0.Checked = False
+                _mainForm.Queue.ExpandTreeItem.Checked = False
                 _mainForm.Browser.UpdateCheckedMenuIcon()
-                _mainForm.Queue.__n3b6e805cdd312a5e961aa3fe.Checked = True
-                MainWindowHelper.ApplyButtonImage(_mainForm.__n7a264772dfee0543fbeaa07a.__n1fec25a59871d54863b83779, ImageResources.GetBitmapResource102(), AppSettings.ResourceText03)
-                _mainForm.PreviewProgress.__n3b6e805cdd312a5e961aa3fe.Checked = True
-                MainWindowHelper.ApplyButtonImage(_mainForm.ScanOptionsValue.__n1fec25a59871d54863b83779, ImageResources.GetBitmapResource102(), AppSettings.ResourceText03)
+                _mainForm.Queue.HoverItem.Checked = True
+                MainWindowHelper.ApplyButtonImage(_mainForm.ts_Dir_HDV.ts_Dir_MouseHover, ImageResources.GetBitmapResource102(), AppSettings.ResourceText03)
+                _mainForm.PreviewProgress.HoverItem.Checked = True
+                MainWindowHelper.ApplyButtonImage(_mainForm.ScanOptionsValue.ts_Dir_MouseHover, ImageResources.GetBitmapResource102(), AppSettings.ResourceText03)
                 '
                 ' LOCAL TRACK A EXTENSION
                 '
@@ -944,8 +944,8 @@ Friend NotInheritable Class FormStatePersistence
                 '
                 ' Search Images
                 '
-                _mainForm.ThreadCounter.__n008767ae810739ce0b5dc70f.Checked = True
-                MainWindowHelper.ApplyButtonImage(_mainForm.DepthLimit.__n3d7d9f806ce1684ee29e707b, ImageResources.GetBitmapResource102(), AppSettings.ResourceText03)
+                _mainForm.ThreadCounter.HoverMenuItem.Checked = True
+                MainWindowHelper.ApplyButtonImage(_mainForm.DepthLimit.ts_Dir_MouseHover, ImageResources.GetBitmapResource102(), AppSettings.ResourceText03)
 
                 ' Max wait before aborting request
                 '
@@ -958,18 +958,18 @@ Friend NotInheritable Class FormStatePersistence
                 ' check extra processing
                 '
 
-                _mainForm.__n504ef29ec9b9a32dcdadd856.__nc7ea9fa1cfd4a1a2f776b33f.Checked = True
-                _mainForm.__n504ef29ec9b9a32dcdadd856.__n6b0279d042460cb4e4108ad0.Checked = True
-                _mainForm.__n504ef29ec9b9a32dcdadd856.__nbd0e3d3e0314214b7f433a6f.Checked = True
+                _mainForm.grp_File_Save.PreviousFolderCheck.Checked = True
+                _mainForm.grp_File_Save.AlwaysAskCheck.Checked = True
+                _mainForm.grp_File_Save.SkipDuplicatesCheck.Checked = True
 
-                _mainForm.__nb704a3faaba79f6cf489912d.__nbfb29148600e9ee7364692bc.Checked = False
-                _mainForm.__nb704a3faaba79f6cf489912d.__n65bf6ad225613f75d52f7ec7.Value = 2
+                _mainForm.grp_Options_Scan.chk_MaxDate.Checked = False
+                _mainForm.grp_Options_Scan.num_size.Value = 2
                 ' The date picker starts 180 days before today.
-                _mainForm.__nb704a3faaba79f6cf489912d.__n77adbd39f20d13edd044d7d0.Value = Now.AddDays(-180)
+                _mainForm.grp_Options_Scan.dt_From.Value = Now.AddDays(-180)
                 _mainForm.LastRun = "06/01/2007"
                 _mainForm.ColumnCount = 10
-                _mainForm.ExtensionFilter.__n3a1bf8d39d4a2c824749e3d0.Checked = False
-                _mainForm.ExtensionFilter.bzu(_mainForm.ExtensionFilter.__n3a1bf8d39d4a2c824749e3d0.Checked)
+                _mainForm.ExtensionFilter.chk_Active.Checked = False
+                _mainForm.ExtensionFilter.bzu(_mainForm.ExtensionFilter.chk_Active.Checked)
                 _mainForm.SecureBox.__nf4b5fa0cf321dfef30881c92.Checked = False
                 ' Set local Grid to lookup for in case global variable is not used
                 _mainForm.LinkState = _mainForm.CertificateList
@@ -989,7 +989,7 @@ Friend NotInheritable Class FormStatePersistence
                 _mainForm.GetExportService.__n23a3c109af45faac5a166a49.Checked = False
                 ' Need to reinitialise the grid
                 AppSettings.UpdateAvailable = False
-                _mainForm.GetOptionsModel.__n45c92d325e58a624b154bc98.Checked = True
+                _mainForm.GetOptionsModel.chk_StickTabs.Checked = True
                 Return
             End If
 
@@ -1021,33 +1021,33 @@ Friend NotInheritable Class FormStatePersistence
             End If
             ' Each key read here must equal, suffix included, the key SaveOptions writes. A key
             ' that differs reads as unchecked, and the state is lost on every restart.
-            _mainForm.Queue.__n2c9bb1a28dde778ab09582f0.Checked = ReadBoolean(_mainForm.Queue.__n2c9bb1a28dde778ab09582f0.Name)
+            _mainForm.Queue.ExpandTreeItem.Checked = ReadBoolean(_mainForm.Queue.ExpandTreeItem.Name)
             ' Search from lastest engine managment tab
-            _mainForm.Queue.__n3b6e805cdd312a5e961aa3fe.Checked = ReadBoolean(_mainForm.Queue.__n3b6e805cdd312a5e961aa3fe.Name & StringTable.GetString(-1894257230))
+            _mainForm.Queue.HoverItem.Checked = ReadBoolean(_mainForm.Queue.HoverItem.Name & StringTable.GetString(-1894257230))
             ' Setings / search Images
-            _mainForm.ThreadCounter.__ned1b42f05967aebb7b3b9ca4.Checked = ReadBoolean(_mainForm.ThreadCounter.__ned1b42f05967aebb7b3b9ca4.Name)
+            _mainForm.ThreadCounter.UnreadMenuItem.Checked = ReadBoolean(_mainForm.ThreadCounter.UnreadMenuItem.Name)
             ' The button image follows the restored state: resource 102 with text 03 when checked,
             ' 104 with text 04 when not.
-            If _mainForm.Queue.__n3b6e805cdd312a5e961aa3fe.Checked Then
+            If _mainForm.Queue.HoverItem.Checked Then
                 '
-                MainWindowHelper.ApplyButtonImage(_mainForm.__n7a264772dfee0543fbeaa07a.__n1fec25a59871d54863b83779, ImageResources.GetBitmapResource102(), AppSettings.ResourceText03)
+                MainWindowHelper.ApplyButtonImage(_mainForm.ts_Dir_HDV.ts_Dir_MouseHover, ImageResources.GetBitmapResource102(), AppSettings.ResourceText03)
             Else
-                MainWindowHelper.ApplyButtonImage(_mainForm.__n7a264772dfee0543fbeaa07a.__n1fec25a59871d54863b83779, ImageResources.GetBitmapResource104(), AppSettings.ResourceText04)
+                MainWindowHelper.ApplyButtonImage(_mainForm.ts_Dir_HDV.ts_Dir_MouseHover, ImageResources.GetBitmapResource104(), AppSettings.ResourceText04)
             End If
 
 
-            _mainForm.ThreadCounter.__n008767ae810739ce0b5dc70f.Checked = ReadBoolean(_mainForm.ThreadCounter.__n008767ae810739ce0b5dc70f.Name & StringTable.GetString(-1894257244))
-            If _mainForm.ThreadCounter.__n008767ae810739ce0b5dc70f.Checked Then
-                MainWindowHelper.ApplyButtonImage(_mainForm.DepthLimit.__n3d7d9f806ce1684ee29e707b, ImageResources.GetBitmapResource102(), AppSettings.ResourceText03)
+            _mainForm.ThreadCounter.HoverMenuItem.Checked = ReadBoolean(_mainForm.ThreadCounter.HoverMenuItem.Name & StringTable.GetString(-1894257244))
+            If _mainForm.ThreadCounter.HoverMenuItem.Checked Then
+                MainWindowHelper.ApplyButtonImage(_mainForm.DepthLimit.ts_Dir_MouseHover, ImageResources.GetBitmapResource102(), AppSettings.ResourceText03)
             Else
-                MainWindowHelper.ApplyButtonImage(_mainForm.DepthLimit.__n3d7d9f806ce1684ee29e707b, ImageResources.GetBitmapResource104(), AppSettings.ResourceText04)
+                MainWindowHelper.ApplyButtonImage(_mainForm.DepthLimit.ts_Dir_MouseHover, ImageResources.GetBitmapResource104(), AppSettings.ResourceText04)
             End If
 
-            _mainForm.PreviewProgress.__n3b6e805cdd312a5e961aa3fe.Checked = ReadBoolean(_mainForm.PreviewProgress.__n3b6e805cdd312a5e961aa3fe.Name & StringTable.GetString(-1894257256))
-            If _mainForm.PreviewProgress.__n3b6e805cdd312a5e961aa3fe.Checked Then
-                MainWindowHelper.ApplyButtonImage(_mainForm.ScanOptionsValue.__n1fec25a59871d54863b83779, ImageResources.GetBitmapResource102(), AppSettings.ResourceText03)
+            _mainForm.PreviewProgress.HoverItem.Checked = ReadBoolean(_mainForm.PreviewProgress.HoverItem.Name & StringTable.GetString(-1894257256))
+            If _mainForm.PreviewProgress.HoverItem.Checked Then
+                MainWindowHelper.ApplyButtonImage(_mainForm.ScanOptionsValue.ts_Dir_MouseHover, ImageResources.GetBitmapResource102(), AppSettings.ResourceText03)
             Else
-                MainWindowHelper.ApplyButtonImage(_mainForm.ScanOptionsValue.__n1fec25a59871d54863b83779, ImageResources.GetBitmapResource104(), AppSettings.ResourceText04)
+                MainWindowHelper.ApplyButtonImage(_mainForm.ScanOptionsValue.ts_Dir_MouseHover, ImageResources.GetBitmapResource104(), AppSettings.ResourceText04)
             End If
             '
             ' LOCAL TRACK A EXTENSION
@@ -1076,26 +1076,26 @@ Friend NotInheritable Class FormStatePersistence
             '
             ' Manage Date Range and specifies information for Resources Global
             '
-            _mainForm.Queue.aes = ReadInteger(_mainForm.Queue.__n9d0e5532a2b8c6f3b833c6b2.Name & StringTable.GetString(-1894257230))
-            _mainForm.Queue.aet = ReadInteger(_mainForm.Queue.__na40a65c325bebb92978e5f2b.Name & StringTable.GetString(-1894257230))
+            _mainForm.Queue.SavedSelection = ReadInteger(_mainForm.Queue.DirListView.Name & StringTable.GetString(-1894257230))
+            _mainForm.Queue.SavedTopIndex = ReadInteger(_mainForm.Queue.DirContextMenu.Name & StringTable.GetString(-1894257230))
             '
             ' Manage Date Range and specifies information for Resources Tracker
             '
-            _mainForm.PreviewProgress.aes = ReadInteger(_mainForm.Queue.__n9d0e5532a2b8c6f3b833c6b2.Name & StringTable.GetString(-1894257256))
-            _mainForm.PreviewProgress.aet = ReadInteger(_mainForm.Queue.__na40a65c325bebb92978e5f2b.Name & StringTable.GetString(-1894257256))
+            _mainForm.PreviewProgress.SavedSelection = ReadInteger(_mainForm.Queue.DirListView.Name & StringTable.GetString(-1894257256))
+            _mainForm.PreviewProgress.SavedTopIndex = ReadInteger(_mainForm.Queue.DirContextMenu.Name & StringTable.GetString(-1894257256))
             '
             ' Search from lastest engine managment tab
             '
-            _mainForm.ThreadCounter.aww = ReadInteger("IconView_Result" & "_ShownIndex")
-            _mainForm.ThreadCounter.awx = ReadInteger("IconView_Result" & "_Top")
-            _mainForm.ResumeBox.cyt = ReadInteger(StringTable.GetString(-1894257179))
-            _mainForm.ResumeBox.cys = ReadInteger(StringTable.GetString(-1894257196))
-            _mainForm.ResumeBox.cyv = ReadInteger(StringTable.GetString(-1894257209))
-            _mainForm.ResumeBox.cyu = ReadInteger(StringTable.GetString(-1894257363))
-            _mainForm.RedirectBox.cyt = ReadInteger(StringTable.GetString(-1894257381))
-            _mainForm.RedirectBox.cys = ReadInteger(StringTable.GetString(-1894257404))
-            _mainForm.RedirectBox.cyv = ReadInteger(StringTable.GetString(-1894257295))
-            _mainForm.RedirectBox.cyu = ReadInteger(StringTable.GetString(-1894257319))
+            _mainForm.ThreadCounter.PendingIndex = ReadInteger("IconView_Result" & "_ShownIndex")
+            _mainForm.ThreadCounter.LastIndex = ReadInteger("IconView_Result" & "_Top")
+            _mainForm.ResumeBox.SelectedItemIndex = ReadInteger(StringTable.GetString(-1894257179))
+            _mainForm.ResumeBox.TopItemIndex = ReadInteger(StringTable.GetString(-1894257196))
+            _mainForm.ResumeBox.PendingSelectIndex = ReadInteger(StringTable.GetString(-1894257209))
+            _mainForm.ResumeBox.SavedTopIndex = ReadInteger(StringTable.GetString(-1894257363))
+            _mainForm.RedirectBox.SelectedItemIndex = ReadInteger(StringTable.GetString(-1894257381))
+            _mainForm.RedirectBox.TopItemIndex = ReadInteger(StringTable.GetString(-1894257404))
+            _mainForm.RedirectBox.PendingSelectIndex = ReadInteger(StringTable.GetString(-1894257295))
+            _mainForm.RedirectBox.SavedTopIndex = ReadInteger(StringTable.GetString(-1894257319))
             '
             ' Load Options Tab selected
             '
@@ -1143,31 +1143,31 @@ Friend NotInheritable Class FormStatePersistence
             '
             ' Load CHeck Extra PRocessing
             '
-            _mainForm.__n504ef29ec9b9a32dcdadd856.__n810cb6949fa0fc17332c6121.Checked = ReadBoolean(_mainForm.__n504ef29ec9b9a32dcdadd856.__n810cb6949fa0fc17332c6121.Name)
-            _mainForm.__n504ef29ec9b9a32dcdadd856.__n6b0279d042460cb4e4108ad0.Checked = ReadBoolean(_mainForm.__n504ef29ec9b9a32dcdadd856.__n6b0279d042460cb4e4108ad0.Name)
-            _mainForm.__n504ef29ec9b9a32dcdadd856.__nc7ea9fa1cfd4a1a2f776b33f.Checked = ReadBoolean(_mainForm.__n504ef29ec9b9a32dcdadd856.__nc7ea9fa1cfd4a1a2f776b33f.Name)
-            _mainForm.__n504ef29ec9b9a32dcdadd856.__nbd0e3d3e0314214b7f433a6f.Checked = ReadBoolean(_mainForm.__n504ef29ec9b9a32dcdadd856.__nbd0e3d3e0314214b7f433a6f.Name)
+            _mainForm.grp_File_Save.UseSuffixCheck.Checked = ReadBoolean(_mainForm.grp_File_Save.UseSuffixCheck.Name)
+            _mainForm.grp_File_Save.AlwaysAskCheck.Checked = ReadBoolean(_mainForm.grp_File_Save.AlwaysAskCheck.Name)
+            _mainForm.grp_File_Save.PreviousFolderCheck.Checked = ReadBoolean(_mainForm.grp_File_Save.PreviousFolderCheck.Name)
+            _mainForm.grp_File_Save.SkipDuplicatesCheck.Checked = ReadBoolean(_mainForm.grp_File_Save.SkipDuplicatesCheck.Name)
 
-            _mainForm.__nb704a3faaba79f6cf489912d.__nbfb29148600e9ee7364692bc.Checked = ReadBoolean(_mainForm.__nb704a3faaba79f6cf489912d.__nbfb29148600e9ee7364692bc.Name)
+            _mainForm.grp_Options_Scan.chk_MaxDate.Checked = ReadBoolean(_mainForm.grp_Options_Scan.chk_MaxDate.Name)
             Dim calendarTop As String = ReadString("Option.Setting.CalendarInfo.top")
             If Not calendarTop = String.Empty Then
                 ' An empty value puts today on the calendar. A non-empty value that CDate cannot
                 ' read throws and ends the method through the outer Catch.
-                _mainForm.__nb704a3faaba79f6cf489912d.__n77adbd39f20d13edd044d7d0.Value = CDate(calendarTop)
+                _mainForm.grp_Options_Scan.dt_From.Value = CDate(calendarTop)
             Else
-                _mainForm.__nb704a3faaba79f6cf489912d.__n77adbd39f20d13edd044d7d0.Value = Now
+                _mainForm.grp_Options_Scan.dt_From.Value = Now
             End If
 
             Dim numberText As String = ReadString("Option.Setting.CalendarInfo.DateValue")
             If Not numberText = String.Empty Then
                 ' A missing value gives 2, the same as the first-run default. Text that CInt
                 ' cannot read ends the method.
-                _mainForm.__nb704a3faaba79f6cf489912d.__n65bf6ad225613f75d52f7ec7.Value = CInt(numberText)
+                _mainForm.grp_Options_Scan.num_size.Value = CInt(numberText)
             Else
-                _mainForm.__nb704a3faaba79f6cf489912d.__n65bf6ad225613f75d52f7ec7.Value = 2
+                _mainForm.grp_Options_Scan.num_size.Value = 2
             End If
 
-            _mainForm.__n504ef29ec9b9a32dcdadd856.ra = ReadString("Option.Setting.SearchResultsItemPerPage")
+            _mainForm.grp_File_Save.SaveFolder = ReadString("Option.Setting.SearchResultsItemPerPage")
 
             Dim resultTab As String = ReadString(StringTable.GetString(-1894257111))
             ' resultTabIndex stays 1 when nothing is stored.
@@ -1219,14 +1219,14 @@ Friend NotInheritable Class FormStatePersistence
                 End If
             Next
 
-            _mainForm.PreviewForm.__n80425077b2aa4edd36de74d1.Text = ReadString("Main.Tabs_Resources.Name")
+            _mainForm.PreviewForm.txt_Find_Text.Text = ReadString("Main.Tabs_Resources.Name")
 
             '
             ' Resource search console parameter
             '
-            _mainForm.GetLoadHost.apl = ReadInteger("Resources_Search.Resources_Search_Engine_Type")
-            _mainForm.GetLoadHost.apk = ReadInteger("Resources_Search.Resources_Search_Order")
-            _mainForm.GetLoadHost.apj = ReadInteger("Resources_Search.IndexDescription")
+            _mainForm.GetLoadHost.FirstIndex = ReadInteger("Resources_Search.Resources_Search_Engine_Type")
+            _mainForm.GetLoadHost.SecondIndex = ReadInteger("Resources_Search.Resources_Search_Order")
+            _mainForm.GetLoadHost.ThirdIndex = ReadInteger("Resources_Search.IndexDescription")
             _mainForm.GetLoadHost.apn = ReadInteger("Resources_Search.TradeMarketActivNum")
 
             '
@@ -1238,11 +1238,11 @@ Friend NotInheritable Class FormStatePersistence
             Dim extensionIndex As String = ReadInteger(StringTable.GetString(-1894256655))
             If extensionIndex = String.Empty Then
 
-                _mainForm.DepthLimit.__nf22a58806c9ce71b51ea4464.SelectedIndex = 0
+                _mainForm.DepthLimit.ts_Dir_Project.SelectedIndex = 0
             ElseIf CInt(extensionIndex) > -1 Then
-                _mainForm.DepthLimit.__nf22a58806c9ce71b51ea4464.SelectedIndex = CInt(extensionIndex)
+                _mainForm.DepthLimit.ts_Dir_Project.SelectedIndex = CInt(extensionIndex)
             Else
-                _mainForm.DepthLimit.__nf22a58806c9ce71b51ea4464.SelectedIndex = 0
+                _mainForm.DepthLimit.ts_Dir_Project.SelectedIndex = 0
             End If
 
             ' A missing view index (-1) becomes 6.
@@ -1255,14 +1255,14 @@ Friend NotInheritable Class FormStatePersistence
                 _mainForm.CloseConfirmed = 1
             End If
 
-            _mainForm.GetOptionsModel.__na5cccd520bccc18a71ac874d.Checked = ReadBoolean(_mainForm.GetOptionsModel.__na5cccd520bccc18a71ac874d.Name)
-            _mainForm.GetOptionsModel.__n45c92d325e58a624b154bc98.Checked = ReadBoolean(_mainForm.GetOptionsModel.__n45c92d325e58a624b154bc98.Name)
+            _mainForm.GetOptionsModel.chk_Horizontal.Checked = ReadBoolean(_mainForm.GetOptionsModel.chk_Horizontal.Name)
+            _mainForm.GetOptionsModel.chk_StickTabs.Checked = ReadBoolean(_mainForm.GetOptionsModel.chk_StickTabs.Name)
             '
             ' Clear_Old_Search_Result_before_any_new_search
             '
-            _mainForm.ExtensionFilter.__n3a1bf8d39d4a2c824749e3d0.Checked = ReadBoolean(_mainForm.ExtensionFilter.__n3a1bf8d39d4a2c824749e3d0.Name & StringTable.GetString(-1894257244))
+            _mainForm.ExtensionFilter.chk_Active.Checked = ReadBoolean(_mainForm.ExtensionFilter.chk_Active.Name & StringTable.GetString(-1894257244))
 
-            _mainForm.ExtensionFilter.bzu(_mainForm.ExtensionFilter.__n3a1bf8d39d4a2c824749e3d0.Checked)
+            _mainForm.ExtensionFilter.bzu(_mainForm.ExtensionFilter.chk_Active.Checked)
 
             _mainForm.LinkState = _mainForm.CertificateList
             _mainForm.SecureBox.__nf4b5fa0cf321dfef30881c92.Checked = ReadBoolean(_mainForm.SecureBox.__nf4b5fa0cf321dfef30881c92.Name & StringTable.GetString(-1894256695))
@@ -1359,15 +1359,15 @@ Friend NotInheritable Class FormStatePersistence
 
 
             ' This is set to 30 on every load, and no stored value is read for it.
-            _mainForm.GetPageHost.__n61e426cfe49fe118b1dc97ea.Value = 30
+            _mainForm.GetPageHost.num_Scan.Value = 30
             _mainForm.GetExportService.__n167169c994a1214c08c3ef3e.Text = ReadString("OptionTab.Searchindexed.MaxResultSearchIndexed")
             _mainForm.GetExportService.__n70b0e69f6950ec0f2787314e.Text = ReadString("Maxappendthreeshold.save.Value")
             _mainForm.GetExportService.__nf23c34fa194b8ba466d908a5.Text = ReadString("newbaseThreeshold.save.Value")
-            _mainForm.GetOptionsModel.__n732ebc056838f49f4bf0db3e.Text = ReadString(StringTable.GetString(-1894258673))
+            _mainForm.GetOptionsModel.txt_Homepage.Text = ReadString(StringTable.GetString(-1894258673))
             '
             ' Check Search from File
             '
-            _mainForm.GetSettingsModel.alf()
+            _mainForm.GetSettingsModel.RefreshBrowser()
 
             '
             ' Aplly check all result...
@@ -1377,7 +1377,7 @@ Friend NotInheritable Class FormStatePersistence
                 ' When UpdateAvailable is set, these two options are forced on after the stored
                 ' values, so the stored values do not win.
                 _mainForm.GetCopyMenuItem.Checked = True
-                _mainForm.GetOptionsModel.__na5cccd520bccc18a71ac874d.Checked = True
+                _mainForm.GetOptionsModel.chk_Horizontal.Checked = True
             End If
 
         Catch ex As Exception
@@ -1640,12 +1640,12 @@ Friend NotInheritable Class FormStatePersistence
             '
             ' save search form
             '
-            WriteValue(_mainForm.Queue.__n2c9bb1a28dde778ab09582f0.Name, CStr(IIf(_mainForm.Queue.__n2c9bb1a28dde778ab09582f0.Checked, "Yes", String.Empty)))
+            WriteValue(_mainForm.Queue.ExpandTreeItem.Name, CStr(IIf(_mainForm.Queue.ExpandTreeItem.Checked, "Yes", String.Empty)))
             '
             ' Search from lastest engine managment tab
             '
-            WriteValue(_mainForm.Queue.__n3b6e805cdd312a5e961aa3fe.Name & StringTable.GetString(-1894257230), CStr(IIf(_mainForm.Queue.__n3b6e805cdd312a5e961aa3fe.Checked, "Yes", String.Empty)))
-            WriteValue(_mainForm.PreviewProgress.__n3b6e805cdd312a5e961aa3fe.Name & StringTable.GetString(-1894257256), CStr(IIf(_mainForm.PreviewProgress.__n3b6e805cdd312a5e961aa3fe.Checked, "Yes", String.Empty)))
+            WriteValue(_mainForm.Queue.HoverItem.Name & StringTable.GetString(-1894257230), CStr(IIf(_mainForm.Queue.HoverItem.Checked, "Yes", String.Empty)))
+            WriteValue(_mainForm.PreviewProgress.HoverItem.Name & StringTable.GetString(-1894257256), CStr(IIf(_mainForm.PreviewProgress.HoverItem.Checked, "Yes", String.Empty)))
             '
             ' LOCAL TRACK A EXTENSION
             '
@@ -1656,28 +1656,28 @@ Friend NotInheritable Class FormStatePersistence
             '
             ' search Option for Images
             '
-            WriteValue(_mainForm.ThreadCounter.__n008767ae810739ce0b5dc70f.Name & StringTable.GetString(-1894257244), CStr(IIf(_mainForm.ThreadCounter.__n008767ae810739ce0b5dc70f.Checked, "Yes", String.Empty)))
+            WriteValue(_mainForm.ThreadCounter.HoverMenuItem.Name & StringTable.GetString(-1894257244), CStr(IIf(_mainForm.ThreadCounter.HoverMenuItem.Checked, "Yes", String.Empty)))
             '
             ' Numeric values
             '
             WriteValue(_mainForm.SecureBox.__n144e27f6c2c20a2c8de39d63.Name & StringTable.GetString(-1894256695), _mainForm.SecureBox.__n144e27f6c2c20a2c8de39d63.Value.ToString())
             WriteValue(_mainForm.CookieJar.__n144e27f6c2c20a2c8de39d63.Name & StringTable.GetString(-1894256835), _mainForm.CookieJar.__n144e27f6c2c20a2c8de39d63.Value.ToString())
 
-            WriteValue(_mainForm.ExtensionFilter.__n3a1bf8d39d4a2c824749e3d0.Name & StringTable.GetString(-1894257244), CStr(IIf(_mainForm.ExtensionFilter.__n3a1bf8d39d4a2c824749e3d0.Checked, "Yes", String.Empty)))
+            WriteValue(_mainForm.ExtensionFilter.chk_Active.Name & StringTable.GetString(-1894257244), CStr(IIf(_mainForm.ExtensionFilter.chk_Active.Checked, "Yes", String.Empty)))
             WriteValue(_mainForm.SecureBox.__nf4b5fa0cf321dfef30881c92.Name & StringTable.GetString(-1894256695), CStr(IIf(_mainForm.SecureBox.__nf4b5fa0cf321dfef30881c92.Checked, "Yes", String.Empty)))
             WriteValue(_mainForm.CookieJar.__nf4b5fa0cf321dfef30881c92.Name & StringTable.GetString(-1894256835), CStr(IIf(_mainForm.CookieJar.__nf4b5fa0cf321dfef30881c92.Checked, "Yes", String.Empty)))
-            WriteValue(_mainForm.__n504ef29ec9b9a32dcdadd856.__n810cb6949fa0fc17332c6121.Name, CStr(IIf(_mainForm.__n504ef29ec9b9a32dcdadd856.__n810cb6949fa0fc17332c6121.Checked, "Yes", String.Empty)))
+            WriteValue(_mainForm.grp_File_Save.UseSuffixCheck.Name, CStr(IIf(_mainForm.grp_File_Save.UseSuffixCheck.Checked, "Yes", String.Empty)))
 
             '
             ' search Option 
             '
-            WriteValue(_mainForm.ThreadCounter.__ned1b42f05967aebb7b3b9ca4.Name, CStr(IIf(_mainForm.ThreadCounter.__ned1b42f05967aebb7b3b9ca4.Checked, "Yes", String.Empty)))
+            WriteValue(_mainForm.ThreadCounter.UnreadMenuItem.Name, CStr(IIf(_mainForm.ThreadCounter.UnreadMenuItem.Checked, "Yes", String.Empty)))
 
-            WriteValue(_mainForm.__n504ef29ec9b9a32dcdadd856.__n6b0279d042460cb4e4108ad0.Name, CStr(IIf(_mainForm.__n504ef29ec9b9a32dcdadd856.__n6b0279d042460cb4e4108ad0.Checked, "Yes", String.Empty)))
-            WriteValue(_mainForm.__n504ef29ec9b9a32dcdadd856.__nc7ea9fa1cfd4a1a2f776b33f.Name, CStr(IIf(_mainForm.__n504ef29ec9b9a32dcdadd856.__nc7ea9fa1cfd4a1a2f776b33f.Checked, "Yes", String.Empty)))
-            WriteValue(_mainForm.__n504ef29ec9b9a32dcdadd856.__nbd0e3d3e0314214b7f433a6f.Name, CStr(IIf(_mainForm.__n504ef29ec9b9a32dcdadd856.__nbd0e3d3e0314214b7f433a6f.Checked, "Yes", String.Empty)))
+            WriteValue(_mainForm.grp_File_Save.AlwaysAskCheck.Name, CStr(IIf(_mainForm.grp_File_Save.AlwaysAskCheck.Checked, "Yes", String.Empty)))
+            WriteValue(_mainForm.grp_File_Save.PreviousFolderCheck.Name, CStr(IIf(_mainForm.grp_File_Save.PreviousFolderCheck.Checked, "Yes", String.Empty)))
+            WriteValue(_mainForm.grp_File_Save.SkipDuplicatesCheck.Name, CStr(IIf(_mainForm.grp_File_Save.SkipDuplicatesCheck.Checked, "Yes", String.Empty)))
 
-            WriteValue(_mainForm.__nb704a3faaba79f6cf489912d.__nbfb29148600e9ee7364692bc.Name, CStr(IIf(_mainForm.__nb704a3faaba79f6cf489912d.__nbfb29148600e9ee7364692bc.Checked, "Yes", String.Empty)))
+            WriteValue(_mainForm.grp_Options_Scan.chk_MaxDate.Name, CStr(IIf(_mainForm.grp_Options_Scan.chk_MaxDate.Checked, "Yes", String.Empty)))
             ' save 
             WriteValue("OptionTab.InternetRestriction.Validation.BeginDate", _mainForm.Session2.bdd.ToShortDateString)
             WriteValue("OptionTab.InternetRestriction.Validation.SunsetDate", _mainForm.Session2.bde.ToShortDateString)
@@ -1688,22 +1688,22 @@ Friend NotInheritable Class FormStatePersistence
             Dim topIndex As Integer = -1
             ' -1 is written for both values when nothing is selected, and ApplyOptions treats it
             ' the same as a missing key.
-            If _mainForm.Queue.__n9d0e5532a2b8c6f3b833c6b2.SelectedItems.Count > 0 Then
-                selected = _mainForm.Queue.aep
-                queueTop = _mainForm.Queue.__n9d0e5532a2b8c6f3b833c6b2.TopItem
+            If _mainForm.Queue.DirListView.SelectedItems.Count > 0 Then
+                selected = _mainForm.Queue.PreviousIndex
+                queueTop = _mainForm.Queue.DirListView.TopItem
                 topIndex = queueTop.Index
             End If
-            WriteValue(_mainForm.Queue.__n9d0e5532a2b8c6f3b833c6b2.Name & StringTable.GetString(-1894257230), selected)
-            WriteValue(_mainForm.Queue.__na40a65c325bebb92978e5f2b.Name & StringTable.GetString(-1894257230), topIndex)
+            WriteValue(_mainForm.Queue.DirListView.Name & StringTable.GetString(-1894257230), selected)
+            WriteValue(_mainForm.Queue.DirContextMenu.Name & StringTable.GetString(-1894257230), topIndex)
 
 
             selected = -1
             topIndex = -1
             ' TAB RESOURCE / SEARCH IMAGE  
             ' **************
-            If _mainForm.ThreadCounter.__nd30172620d80dba94960f31c.SelectedItems.Count > 0 Then
-                selected = _mainForm.ThreadCounter.__nd30172620d80dba94960f31c.SelectedItems(0).Index
-                imageTop = _mainForm.ThreadCounter.__nd30172620d80dba94960f31c.TopItem
+            If _mainForm.ThreadCounter.EmailListView.SelectedItems.Count > 0 Then
+                selected = _mainForm.ThreadCounter.EmailListView.SelectedItems(0).Index
+                imageTop = _mainForm.ThreadCounter.EmailListView.TopItem
                 ' When TopItem is Nothing, the selected index is saved as the top instead.
                 If imageTop Is Nothing Then
                     topIndex = selected
@@ -1719,9 +1719,9 @@ Friend NotInheritable Class FormStatePersistence
             topIndex = -1
             ' TAB HISTORY / Track Local resource 
             ' ************************************
-            If _mainForm.ResumeBox.__nfacaa212f6a4af3276f5f0f8.SelectedItems.Count > 0 Then
-                selected = _mainForm.ResumeBox.__nfacaa212f6a4af3276f5f0f8.SelectedItems(0).Index
-                resumeTop = _mainForm.ResumeBox.__nfacaa212f6a4af3276f5f0f8.TopItem
+            If _mainForm.ResumeBox.lvw_bookmarks.SelectedItems.Count > 0 Then
+                selected = _mainForm.ResumeBox.lvw_bookmarks.SelectedItems(0).Index
+                resumeTop = _mainForm.ResumeBox.lvw_bookmarks.TopItem
                 If resumeTop Is Nothing Then
                     topIndex = selected
                 Else
@@ -1736,9 +1736,9 @@ Friend NotInheritable Class FormStatePersistence
             topIndex = -1
             ' TAB Track / TRACK FILES   
             ' *************
-            If _mainForm.ResumeBox.__n322363e4503025712db1c6d8.SelectedItems.Count > 0 Then
-                selected = _mainForm.ResumeBox.__n322363e4503025712db1c6d8.SelectedItems(0).Index
-                resumeFileTop = _mainForm.ResumeBox.__n322363e4503025712db1c6d8.TopItem
+            If _mainForm.ResumeBox.lvwTopic.SelectedItems.Count > 0 Then
+                selected = _mainForm.ResumeBox.lvwTopic.SelectedItems(0).Index
+                resumeFileTop = _mainForm.ResumeBox.lvwTopic.TopItem
                 If resumeFileTop Is Nothing Then
                     topIndex = selected
                 Else
@@ -1754,9 +1754,9 @@ Friend NotInheritable Class FormStatePersistence
             topIndex = -1
             ' TAB Track / ONLINE RESOURCE   
             ' *************
-            If _mainForm.RedirectBox.__nfacaa212f6a4af3276f5f0f8.SelectedItems.Count > 0 Then
-                selected = _mainForm.RedirectBox.__nfacaa212f6a4af3276f5f0f8.SelectedItems(0).Index
-                redirectTop = _mainForm.RedirectBox.__nfacaa212f6a4af3276f5f0f8.TopItem
+            If _mainForm.RedirectBox.lvw_bookmarks.SelectedItems.Count > 0 Then
+                selected = _mainForm.RedirectBox.lvw_bookmarks.SelectedItems(0).Index
+                redirectTop = _mainForm.RedirectBox.lvw_bookmarks.TopItem
                 If redirectTop Is Nothing Then
                     topIndex = selected
                 Else
@@ -1771,9 +1771,9 @@ Friend NotInheritable Class FormStatePersistence
             topIndex = -1
             ' TAB Track / ONLINE RESOURCE   
             ' *************
-            If _mainForm.RedirectBox.__n322363e4503025712db1c6d8.SelectedItems.Count > 0 Then
-                selected = _mainForm.RedirectBox.__n322363e4503025712db1c6d8.SelectedItems(0).Index
-                redirectFileTop = _mainForm.RedirectBox.__n322363e4503025712db1c6d8.TopItem
+            If _mainForm.RedirectBox.lvwTopic.SelectedItems.Count > 0 Then
+                selected = _mainForm.RedirectBox.lvwTopic.SelectedItems(0).Index
+                redirectFileTop = _mainForm.RedirectBox.lvwTopic.TopItem
                 If redirectFileTop Is Nothing Then
                     topIndex = selected
                 Else
@@ -1788,20 +1788,20 @@ Friend NotInheritable Class FormStatePersistence
             '
             ' TAB RESOURCE / TRACK Resource 
             '
-            If _mainForm.PreviewProgress.__n9d0e5532a2b8c6f3b833c6b2.SelectedItems.Count > 0 Then
-                selected = _mainForm.PreviewProgress.aep
-                previewTop = _mainForm.PreviewProgress.__n9d0e5532a2b8c6f3b833c6b2.TopItem
+            If _mainForm.PreviewProgress.DirListView.SelectedItems.Count > 0 Then
+                selected = _mainForm.PreviewProgress.PreviousIndex
+                previewTop = _mainForm.PreviewProgress.DirListView.TopItem
                 topIndex = previewTop.Index
             End If
-            WriteValue(_mainForm.PreviewProgress.__n9d0e5532a2b8c6f3b833c6b2.Name & StringTable.GetString(-1894257256), selected)
-            WriteValue(_mainForm.PreviewProgress.__na40a65c325bebb92978e5f2b.Name & StringTable.GetString(-1894257256), topIndex)
+            WriteValue(_mainForm.PreviewProgress.DirListView.Name & StringTable.GetString(-1894257256), selected)
+            WriteValue(_mainForm.PreviewProgress.DirContextMenu.Name & StringTable.GetString(-1894257256), topIndex)
 
             '
             ' Specifies Numeric Edit
             '
             WriteValue(_mainForm.DownloadQueueValue.__n947166f8c9e72430993bb319.Name, _mainForm.DownloadQueueValue.__n947166f8c9e72430993bb319.Value)
             WriteValue("Option.Setting.Nb_Level", _mainForm.ColumnCount)
-            WriteValue(StringTable.GetString(-1894256655), _mainForm.DepthLimit.__nf22a58806c9ce71b51ea4464.SelectedIndex)
+            WriteValue(StringTable.GetString(-1894256655), _mainForm.DepthLimit.ts_Dir_Project.SelectedIndex)
             '
             ' Adding Image Quality
             '
@@ -1810,7 +1810,7 @@ Friend NotInheritable Class FormStatePersistence
             '
             ' Date range
             '
-            WriteValue("Option.Setting.CalendarInfo.DateValue", _mainForm.__nb704a3faaba79f6cf489912d.__n65bf6ad225613f75d52f7ec7.Value.ToString())
+            WriteValue("Option.Setting.CalendarInfo.DateValue", _mainForm.grp_Options_Scan.num_size.Value.ToString())
             If _mainForm.FindState.IsLayoutLocked Then
                 ' While the layout is locked, every entry of ItemSelections is cleared before
                 ' saving, so the four date-range filters are stored off.
@@ -1831,13 +1831,13 @@ Friend NotInheritable Class FormStatePersistence
             WriteValue("Option.Setting.DayFilter", AppSettings.ItemSelections(6).ToString)
             WriteValue("Option.Setting.Weekselected", AppSettings.ItemSelections(5).ToString)
             WriteValue("Option.Setting.Monthselected", AppSettings.ItemSelections(8).ToString)
-            WriteValue("Option.Setting.SearchResultsItemPerPage", _mainForm.__n504ef29ec9b9a32dcdadd856.ra)
+            WriteValue("Option.Setting.SearchResultsItemPerPage", _mainForm.grp_File_Save.SaveFolder)
 
             WriteValue(StringTable.GetString(-1894257125), _mainForm.ExportOptionsValue.bsp.ToString)
             '
             ' save Calendar date selected  
             '
-            WriteValue("Option.Setting.CalendarInfo.top", _mainForm.__nb704a3faaba79f6cf489912d.__n77adbd39f20d13edd044d7d0.Value.ToString)
+            WriteValue("Option.Setting.CalendarInfo.top", _mainForm.grp_Options_Scan.dt_From.Value.ToString)
             '
             ' Check Font saving
             '
@@ -1869,11 +1869,11 @@ Friend NotInheritable Class FormStatePersistence
             If _mainForm.GetLoadHost.__n69b8b7887a698443c6e29880.SelectedItems.Count > 0 Then WriteValue("Resources_Search.Resources_Search_Engine_Type", _mainForm.GetLoadHost.__n69b8b7887a698443c6e29880.SelectedItems(0).Index)
             If _mainForm.GetLoadHost.__n78fcb87ab9d7395acefb2042.SelectedItems.Count > 0 Then WriteValue("Resources_Search.Resources_Search_Order", _mainForm.GetLoadHost.__n78fcb87ab9d7395acefb2042.SelectedItems(0).Index)
             If _mainForm.GetLoadHost.__nae0e8a3b156a08f3f1f45e8e.SelectedItems.Count > 0 Then WriteValue("Resources_Search.IndexDescription", _mainForm.GetLoadHost.__nae0e8a3b156a08f3f1f45e8e.SelectedItems(0).Index)
-            If _mainForm.GetSettingsModel.__n7f6aa0c8f2a373c3b62672f7.SelectedItems.Count > 0 Then WriteValue("Resources_Search.TradeMarketActivNum", _mainForm.GetSettingsModel.__n7f6aa0c8f2a373c3b62672f7.SelectedItems(0).Index)
+            If _mainForm.GetSettingsModel.ScoopDetailList.SelectedItems.Count > 0 Then WriteValue("Resources_Search.TradeMarketActivNum", _mainForm.GetSettingsModel.ScoopDetailList.SelectedItems(0).Index)
             '
             ' Illustration General information
             '
-            WriteValue("Main.Tabs_Resources.Name", _mainForm.PreviewForm.__n80425077b2aa4edd36de74d1.Text)
+            WriteValue("Main.Tabs_Resources.Name", _mainForm.PreviewForm.txt_Find_Text.Text)
             WriteValue("Option.Setting.IpServerSelected", _mainForm.CloseConfirmed.ToString)
             '
             ' Save SearchIndexed info
@@ -1881,13 +1881,13 @@ Friend NotInheritable Class FormStatePersistence
             WriteValue("OptionTab.Searchindexed.MaxResultSearchIndexed", _mainForm.GetExportService.__n167169c994a1214c08c3ef3e.Text)
             WriteValue("Maxappendthreeshold.save.Value", _mainForm.GetExportService.__n70b0e69f6950ec0f2787314e.Text)
             WriteValue("newbaseThreeshold.save.Value", _mainForm.GetExportService.__nf23c34fa194b8ba466d908a5.Text)
-            WriteValue(StringTable.GetString(-1894258564), _mainForm.GetOptionsModel.__n732ebc056838f49f4bf0db3e.Text)
+            WriteValue(StringTable.GetString(-1894258564), _mainForm.GetOptionsModel.txt_Homepage.Text)
             '
             ' save check all result
             '
-            WriteValue(_mainForm.GetOptionsModel.__na5cccd520bccc18a71ac874d.Name, CStr(IIf(_mainForm.GetOptionsModel.__na5cccd520bccc18a71ac874d.Checked, "Yes", String.Empty)))
+            WriteValue(_mainForm.GetOptionsModel.chk_Horizontal.Name, CStr(IIf(_mainForm.GetOptionsModel.chk_Horizontal.Checked, "Yes", String.Empty)))
             '
-            WriteValue(_mainForm.GetOptionsModel.__n45c92d325e58a624b154bc98.Name, CStr(IIf(_mainForm.GetOptionsModel.__n45c92d325e58a624b154bc98.Checked, "Yes", String.Empty)))
+            WriteValue(_mainForm.GetOptionsModel.chk_StickTabs.Name, CStr(IIf(_mainForm.GetOptionsModel.chk_StickTabs.Checked, "Yes", String.Empty)))
 
         Catch ex As Exception
 
@@ -1996,8 +1996,8 @@ Friend NotInheritable Class FormStatePersistence
                     ' so AgentSplitter now lives in GetLeftSplitter.Panel2.
                     _mainForm.GetLeftSplitter.Panel2.Controls.Add(_mainForm.AgentSplitter)
 
-                    _mainForm.ResumeBox.__nab104cd4bfc05370ed0d7b2e.SplitterDistance = 40
-                    _mainForm.__nabf616f2156cfda50f09a827.SplitterDistance = 485
+                    _mainForm.ResumeBox.sp_Bookmark_WebBook.SplitterDistance = 40
+                    _mainForm.sp_web_web_Manual.SplitterDistance = 485
 
                 End If
                 '
@@ -2018,7 +2018,7 @@ Friend NotInheritable Class FormStatePersistence
                     ' GetContentSplitter moves into GetRightSplitter.Panel2 in the same way.
                     _mainForm.GetRightSplitter.Panel2.Controls.Add(_mainForm.GetContentSplitter)
 
-                    _mainForm.RedirectBox.__nab104cd4bfc05370ed0d7b2e.SplitterDistance = 40
+                    _mainForm.RedirectBox.sp_Bookmark_WebBook.SplitterDistance = 40
                     _mainForm.HeaderSplitterTop.SplitterDistance = 485
 
                 End If
@@ -2027,7 +2027,7 @@ Friend NotInheritable Class FormStatePersistence
                 If LayoutFileExists(AppSettings.AppDataFolder & "SpecifiesParameters.vdb") = False Then
 
                     ' Track Result of the treeview
-                    _mainForm.__nabf616f2156cfda50f09a827.SplitterDistance = 340
+                    _mainForm.sp_web_web_Manual.SplitterDistance = 340
 
                     _mainForm.HeaderSplitterTop.SplitterDistance = 340
 
@@ -2035,7 +2035,7 @@ Friend NotInheritable Class FormStatePersistence
             Else
 
                 ' Duplicate the actual hight in order to retain it after the move
-                resumeDistance = _mainForm.ResumeBox.__nab104cd4bfc05370ed0d7b2e.SplitterDistance
+                resumeDistance = _mainForm.ResumeBox.sp_Bookmark_WebBook.SplitterDistance
 
                 _mainForm.HeaderSplitter2.IsSplitterFixed = False
                 For cpt1 = 0 To _mainForm.GetLeftSplitter.Panel2.Controls.Count - 1
@@ -2058,15 +2058,15 @@ Friend NotInheritable Class FormStatePersistence
                     _mainForm.HeaderSplitter2.SplitterDistance = 350
                 End If
 
-                _mainForm.ResumeBox.__nab104cd4bfc05370ed0d7b2e.SplitterDistance = resumeDistance
+                _mainForm.ResumeBox.sp_Bookmark_WebBook.SplitterDistance = resumeDistance
                 ' AgentSplitter goes back to HeaderSplitter2.Panel1 only after its old panel has
                 ' been shrunk and the saved distance written back.
                 _mainForm.HeaderSplitter2.Panel1.Controls.Add(_mainForm.AgentSplitter)
 
-                _mainForm.__nabf616f2156cfda50f09a827.SplitterDistance = 250
+                _mainForm.sp_web_web_Manual.SplitterDistance = 250
 
                 ' Duplicate the actual hight in order to retain it after the move
-                redirectDistance = _mainForm.RedirectBox.__nab104cd4bfc05370ed0d7b2e.SplitterDistance
+                redirectDistance = _mainForm.RedirectBox.sp_Bookmark_WebBook.SplitterDistance
 
                 _mainForm.AgentSplitterTop.IsSplitterFixed = False
                 For cpt = 0 To _mainForm.GetRightSplitter.Panel2.Controls.Count - 1
@@ -2088,7 +2088,7 @@ Friend NotInheritable Class FormStatePersistence
                     _mainForm.AgentSplitterTop.SplitterDistance = 350
                 End If
 
-                _mainForm.RedirectBox.__nab104cd4bfc05370ed0d7b2e.SplitterDistance = redirectDistance
+                _mainForm.RedirectBox.sp_Bookmark_WebBook.SplitterDistance = redirectDistance
 
                 _mainForm.AgentSplitterTop.Panel1.Controls.Add(_mainForm.GetContentSplitter)
 
@@ -2105,44 +2105,12 @@ Friend NotInheritable Class FormStatePersistence
     ' Other files name this class's tables and steps their own way; each name below is the
     ' member declared in this class.
 
-    Friend Property beq() As OptionEntry
-        Get
-            Return _pendingValues
-        End Get
-        Set(ByVal value As OptionEntry)
-            _pendingValues = value
-        End Set
-    End Property
     Friend Property ResultTable() As OptionEntry
         Get
             Return _pendingValues
         End Get
         Set(ByVal value As OptionEntry)
             _pendingValues = value
-        End Set
-    End Property
-    Friend Property ber() As OptionEntry
-        Get
-            Return BackupValues
-        End Get
-        Set(ByVal value As OptionEntry)
-            BackupValues = value
-        End Set
-    End Property
-    Friend Property bem() As LayoutSchema
-        Get
-            Return CurrentSettings
-        End Get
-        Set(ByVal value As LayoutSchema)
-            CurrentSettings = value
-        End Set
-    End Property
-    Friend Property beo() As Boolean
-        Get
-            Return IsLayoutLocked
-        End Get
-        Set(ByVal value As Boolean)
-            IsLayoutLocked = value
         End Set
     End Property
     ''' <summary>
@@ -2155,27 +2123,11 @@ Friend NotInheritable Class FormStatePersistence
         Return settings.FileInfo.FileExists()
     End Function
 
-    Friend Sub bev()
-        RestoreSavedState()
-    End Sub
-
-    Friend Sub bex()
-        CaptureControlValues()
-    End Sub
-
-    Friend Sub beu(ByVal form As Form)
-        SaveWindowLayout(form)
-    End Sub
-
     Friend Sub SetVisible(ByVal keepLayout As Boolean)
         SetPanelsCollapsed(keepLayout)
     End Sub
 
     Friend Sub UpdateLayout(ByVal keepLayout As Boolean)
-        SetPanelsCollapsed(keepLayout)
-    End Sub
-
-    Friend Sub bet(ByVal keepLayout As Boolean)
         SetPanelsCollapsed(keepLayout)
     End Sub
 

@@ -75,18 +75,12 @@ Friend NotInheritable Class HoverButtonControl
             BackGroundControl(value)
         End Set
     End Property
-    Public Sub vd(ByVal controlImage As System.Drawing.Bitmap)
-        BackGroundControl(controlImage)
-    End Sub
     Public Sub SetImage(ByVal controlImage As System.Drawing.Bitmap)
         BackGroundControl(controlImage)
     End Sub
     Public Sub SetButtonImage(ByVal controlImage As System.Drawing.Bitmap)
         BackGroundControl(controlImage)
     End Sub
-    Public Function __ne1cb18f4b5f79fea40db51e8() As System.Windows.Forms.Button
-        Return cmd_UserControl
-    End Function
     Public Function InnerButton() As System.Windows.Forms.Button
         Return cmd_UserControl
     End Function
@@ -116,9 +110,6 @@ Friend NotInheritable Class HoverButtonControl
     End Function
     Public Function ControlToInterface() As System.Windows.Forms.Button
         Return cmd_UserControl
-    End Function
-    Public Function __ndad97b27cbcd06d07afe02ad() As System.Windows.Forms.ToolTip
-        Return ToolTipcmd
     End Function
     Public Property ToolTip() As System.Windows.Forms.ToolTip
         Get

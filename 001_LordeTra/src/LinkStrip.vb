@@ -125,19 +125,19 @@ Public Class LinkStrip
         Dim s2 As ProjectController = _mainForm.Session2
         Try
             If Me Is _mainForm.CookieJar Then
-                For idx As Integer = 0 To s2.bca.GetCursor() - 1
-                    s2.bca.SelectRecord(idx)
-                    s2.bca.SetValue(4, "Y")
+                For idx As Integer = 0 To s2.ReportList.GetCursor() - 1
+                    s2.ReportList.SelectRecord(idx)
+                    s2.ReportList.SetValue(4, "Y")
                 Next
             ElseIf Not GetLinkControl().IsCompact AndAlso __n144e27f6c2c20a2c8de39d63.Value = 0 Then
-                For idx As Integer = 0 To s2.bcb.GetCursor() - 1
-                    s2.bcb.SelectRecord(idx)
-                    s2.bcg.SelectRecord(CInt(s2.bcb.GetValue(0)))
-                    If s2.bcg.GetValue(8) = String.Empty Then
-                        If s2.bbu.Cursors.Find(s2.bcg.GetValue(0)) AndAlso s2.bbu.GetValue(12) <> String.Empty AndAlso CInt(s2.bbu.GetValue(12)) > 0 Then
-                            s2.bbu.SetValue(12, (CInt(s2.bbu.GetValue(12)) - 1).ToString())
+                For idx As Integer = 0 To s2.ReportCache.GetCursor() - 1
+                    s2.ReportCache.SelectRecord(idx)
+                    s2.BackupList.SelectRecord(CInt(s2.ReportCache.GetValue(0)))
+                    If s2.BackupList.GetValue(8) = String.Empty Then
+                        If s2.EntrySnapshot.Cursors.Find(s2.BackupList.GetValue(0)) AndAlso s2.EntrySnapshot.GetValue(12) <> String.Empty AndAlso CInt(s2.EntrySnapshot.GetValue(12)) > 0 Then
+                            s2.EntrySnapshot.SetValue(12, (CInt(s2.EntrySnapshot.GetValue(12)) - 1).ToString())
                         End If
-                        s2.bcg.SetValue(8, "Y")
+                        s2.BackupList.SetValue(8, "Y")
                     End If
                 Next
                 _mainForm.RedirectBox.lvw.Invalidate()

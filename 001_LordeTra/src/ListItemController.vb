@@ -1882,10 +1882,6 @@ Friend NotInheritable Class ListItemController
         ClearHoverState()
     End Sub
 
-    Friend Sub ade()
-        ClearHoverState()
-    End Sub
-
     Friend Sub FadeNow()
         ClearHoverState()
     End Sub

@@ -48,14 +48,6 @@ Partial Friend Class LoadingOverlay
             _hostTab = value
         End Set
     End Property
-    Friend Property cky() As System.Windows.Forms.TabPage
-        Get
-            Return _hostTab
-        End Get
-        Set(ByVal value As System.Windows.Forms.TabPage)
-            _hostTab = value
-        End Set
-    End Property
     Friend Property ParentTab() As System.Windows.Forms.TabPage
         Get
             Return _hostTab
@@ -73,14 +65,6 @@ Partial Friend Class LoadingOverlay
         End Set
     End Property
     Friend Property Caption() As String
-        Get
-            Return _overlayText
-        End Get
-        Set(ByVal value As String)
-            _overlayText = value
-        End Set
-    End Property
-    Friend Property ckw() As String
         Get
             Return _overlayText
         End Get
@@ -117,14 +101,6 @@ Partial Friend Class LoadingOverlay
     End Sub
 
     Friend Sub Init(ByVal sourcectrl As System.Windows.Forms.Control)
-        AttachToControl(sourcectrl)
-    End Sub
-
-    Friend Sub ckz(ByVal Main As LordeTra.frmMain)
-        AttachToForm(Main)
-    End Sub
-
-    Friend Sub ckz(ByVal sourcectrl As System.Windows.Forms.Control)
         AttachToControl(sourcectrl)
     End Sub
 

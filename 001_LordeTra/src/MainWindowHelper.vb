@@ -1663,20 +1663,8 @@ Friend NotInheritable Class MainWindowHelper
         DisableHighlightMode()
     End Sub
 
-    Friend Sub xn(ByVal e As KeyPressEventArgs, ByVal sender As TextBox)
-        ShowListKeyPressHint(e, sender)
-    End Sub
-
     Friend Sub xn()
         OpenSupportPage()
-    End Sub
-
-    Friend Sub xm(ByVal sender As TextBox)
-        RestoreTypedText(sender)
-    End Sub
-
-    Friend Sub xm(ByVal hndle As IntPtr)
-        InstallMessageFilter(hndle)
     End Sub
 
     ''' <summary>
@@ -1763,14 +1751,6 @@ Friend NotInheritable Class MainWindowHelper
         EnableMainUi()
     End Sub
 
-    Friend Sub xs()
-        DisableHighlightMode()
-    End Sub
-
-    Friend Sub yf()
-        RemoveMessageFilter()
-    End Sub
-
     Friend Sub ClearHighlight()
         DisableHighlightMode()
     End Sub
@@ -1837,12 +1817,6 @@ Friend NotInheritable Class MainWindowHelper
         End Try
     End Function
 
-    ' A panel shown over the lists (save options, a message written to file) keeps the window
-    ' disabled like the editor panels above.
-    Friend Sub xz()
-        DisableMainUi()
-    End Sub
-
     ' A rebuild of the lists after their tables were re-sorted keeps the selection.
     Friend Sub Reload()
         RestoreListSelection()
@@ -1902,17 +1876,6 @@ Friend NotInheritable Class MainWindowHelper
     ' After a group is added or the editor is cancelled, the topic and bookmark views are rebuilt.
     Friend Sub ReloadBookmarks()
         mf.Session2.LoadBookmarks()
-    End Sub
-
-    ' The rename box's blank-Enter warning switches the highlight mode on, as the tree-title
-    ' editor's does (HandleTreeKeyDown); the link list refreshes the count label after a
-    ' selection, as the result list does.
-    Friend Sub xw()
-        EnableHighlightMode()
-    End Sub
-
-    Friend Sub xy()
-        UpdateItemCountLabel()
     End Sub
 
     ' Closing the about box and the preview's find panel hands the focus back.

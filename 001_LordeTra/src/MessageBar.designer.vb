@@ -58,7 +58,7 @@ Partial Class MessageBar
         'cmd3
         '
         Me.cmd3.BackColor = System.Drawing.Color.Transparent
-        Me.cmd3.vd(ImageResources.GetBitmapResource108())
+        Me.cmd3.BackGroundControl(ImageResources.GetBitmapResource108())
         Me.cmd3.Location = New System.Drawing.Point(153, 129)
         Me.cmd3.Name = StringTable.GetString(-1894301848)
         Me.cmd3.Size = New System.Drawing.Size(70, 28)
@@ -67,7 +67,7 @@ Partial Class MessageBar
         'cmd2
         '
         Me.cmd2.BackColor = System.Drawing.Color.Transparent
-        Me.cmd2.vd(ImageResources.GetBitmapResource106())
+        Me.cmd2.BackGroundControl(ImageResources.GetBitmapResource106())
         Me.cmd2.Location = New System.Drawing.Point(243, 129)
         Me.cmd2.Name = StringTable.GetString(-1894301859)
         Me.cmd2.Size = New System.Drawing.Size(70, 28)
@@ -76,7 +76,7 @@ Partial Class MessageBar
         'cmd1
         '
         Me.cmd1.BackColor = System.Drawing.Color.Transparent
-        Me.cmd1.vd(ImageResources.GetBitmapResource105())
+        Me.cmd1.BackGroundControl(ImageResources.GetBitmapResource105())
         Me.cmd1.Location = New System.Drawing.Point(337, 129)
         Me.cmd1.Name = StringTable.GetString(-1894301866)
         Me.cmd1.Size = New System.Drawing.Size(70, 28)

@@ -71,10 +71,6 @@ Friend NotInheritable Class MessageBar
         Me.Parent = host
     End Sub
 
-    Friend Sub atp(ByVal mainForm As LordeTra.frmMain)
-        AttachToHost(mainForm)
-    End Sub
-
     ''' <summary>The first of the three buttons (cmd1).</summary>
     Friend Function GetFirstButton() As HoverButtonControl
         Return cmd1
@@ -84,7 +80,7 @@ Friend NotInheritable Class MessageBar
         Try
             ' Message is painted here as the header text, while Caption goes into lbl_msg. Errors
             ' are swallowed so a failed paint never escapes the paint event.
-            ColorPanel.lf(e, messageText, Me.Width, 14)
+            ColorPanel.DrawCaption(e, messageText, Me.Width, 14)
         Catch ex As Exception
         End Try
     End Sub
@@ -153,53 +149,53 @@ Friend NotInheritable Class MessageBar
             Select Case Message_Type
                 Case MessageButtons.Ok_Cancel
 
-                    cmd1.vd(ImageResources.GetBitmapResource107())
+                    cmd1.BackGroundControl(ImageResources.GetBitmapResource107())
                     cmd1.Visible = True
 
                     ' In Ok_Cancel, Enter and Escape both go to cmd1, so either key returns Ok.
-                    host.AcceptButton = cmd1.__ne1cb18f4b5f79fea40db51e8()
-                    host.CancelButton = cmd1.__ne1cb18f4b5f79fea40db51e8()
+                    host.AcceptButton = cmd1.cmd_UserControl
+                    host.CancelButton = cmd1.cmd_UserControl
                     cmd1.BringToFront()
                     cmd1.Focus()
                     defaultButton = cmd1
                 ' Ok_only also shows cmd1, which returns Cancel.
                 Case MessageButtons.Ok_only
 
-                    cmd2.vd(ImageResources.GetBitmapResource107())
+                    cmd2.BackGroundControl(ImageResources.GetBitmapResource107())
                     cmd2.Visible = True
 
-                    host.AcceptButton = cmd2.__ne1cb18f4b5f79fea40db51e8()
+                    host.AcceptButton = cmd2.cmd_UserControl
                     cmd2.BringToFront()
 
-                    cmd1.vd(ImageResources.GetBitmapResource105())
+                    cmd1.BackGroundControl(ImageResources.GetBitmapResource105())
                     cmd1.Visible = True
-                    host.CancelButton = cmd1.__ne1cb18f4b5f79fea40db51e8()
+                    host.CancelButton = cmd1.cmd_UserControl
                     cmd2.Focus()
                     defaultButton = cmd2
                 Case MessageButtons.Yes_No
 
 
-                    cmd2.vd(ImageResources.GetBitmapResource108())
+                    cmd2.BackGroundControl(ImageResources.GetBitmapResource108())
                     cmd2.Visible = True
-                    host.AcceptButton = cmd2.__ne1cb18f4b5f79fea40db51e8()
+                    host.AcceptButton = cmd2.cmd_UserControl
                     cmd2.BringToFront()
-                    cmd1.vd(ImageResources.GetBitmapResource106())
+                    cmd1.BackGroundControl(ImageResources.GetBitmapResource106())
                     cmd1.Visible = True
-                    host.CancelButton = cmd1.__ne1cb18f4b5f79fea40db51e8()
+                    host.CancelButton = cmd1.cmd_UserControl
                     cmd2.Focus()
                     defaultButton = cmd2
 
                 Case MessageButtons.Yes_no_cancel
 
-                    cmd3.vd(ImageResources.GetBitmapResource108())
+                    cmd3.BackGroundControl(ImageResources.GetBitmapResource108())
                     cmd3.Visible = True
-                    host.AcceptButton = cmd3.__ne1cb18f4b5f79fea40db51e8()
+                    host.AcceptButton = cmd3.cmd_UserControl
                     cmd3.BringToFront()
-                    cmd2.vd(ImageResources.GetBitmapResource106())
+                    cmd2.BackGroundControl(ImageResources.GetBitmapResource106())
                     cmd2.Visible = True
-                    cmd1.vd(ImageResources.GetBitmapResource105())
+                    cmd1.BackGroundControl(ImageResources.GetBitmapResource105())
                     cmd1.Visible = True
-                    host.CancelButton = cmd1.__ne1cb18f4b5f79fea40db51e8()
+                    host.CancelButton = cmd1.cmd_UserControl
                     cmd3.Focus()
                     defaultButton = cmd3
 
@@ -210,7 +206,7 @@ Friend NotInheritable Class MessageBar
             userChoice = -1
             PlaceOnHost()
             Me.Visible = True
-            If WriteToFile = True Then host.Browser.xz()
+            If WriteToFile = True Then host.Browser.DisableMainUi()
             Application.DoEvents()
             While userChoice = -1 AndAlso Not Me.IsDisposed AndAlso Not host.IsDisposed
                 ' Pumping messages here is what lets the click handlers run while the caller stays
@@ -225,7 +221,7 @@ Friend NotInheritable Class MessageBar
             Me.SendToBack()
             host.CancelButton = cancel
             host.AcceptButton = accept
-            host.Browser.ya()
+            host.Browser.EnableMainUi()
             Return userChoice
 
         Catch ex As Exception

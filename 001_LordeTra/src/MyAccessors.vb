@@ -12,7 +12,7 @@ Friend Module MyAccessors
     End Function
 
     ''' <summary>
-    ''' The forms the panels reach through GetForms: the drag hint (dqu and DragHintForm) is the
+    ''' The forms the panels reach through GetForms: the drag hint (DragHintForm) is the
     ''' default instance of TooltipForm.
     ''' </summary>
     Friend NotInheritable Class FormSet
@@ -24,11 +24,6 @@ Friend Module MyAccessors
             End Get
         End Property
 
-        Friend ReadOnly Property dqu() As TooltipForm
-            Get
-                Return DragHintForm
-            End Get
-        End Property
     End Class
 
 End Module

@@ -216,15 +216,9 @@ Partial Public NotInheritable Class EmailOptionsControl
 
 #Region "Other Names"
 
-  ' The accounts panel opens this one through bgo (new account) and bgn (selected account);
+  ' The accounts panel opens this one through ClearFields (new account) and LoadSettings (selected account);
   ' the main form sets the heading as HintText.
 
-  Friend Sub bgo()
-    ClearFields()
-  End Sub
-  Friend Sub bgn()
-    LoadSettings()
-  End Sub
   Friend Property HintText() As String
     Get
       Return _headerText

@@ -85,9 +85,6 @@ Friend NotInheritable Class PaintHelper
     Friend Shared Function GetOffset(ByVal ctl As Control) As Point
         Return PointOnScreen(ctl)
     End Function
-    Friend Shared Function cvi(ByVal ctl As Control) As Point
-        Return PointOnScreen(ctl)
-    End Function
 
     ''' <summary>
     ''' The centre of ctl within its parent, as the offset from the parent's origin.

@@ -22,13 +22,6 @@ Public NotInheritable Class ProgramEditPanel
         Me.mainForm = l_Form_Reference
     End Sub
 
-    ' The options file saves and restores the panel's check box, and bzu applies the restored value.
-    Friend ReadOnly Property __n3a1bf8d39d4a2c824749e3d0() As CheckBox
-        Get
-            Return chk_Active
-        End Get
-    End Property
-
     Friend Sub bzu(ByVal value As Boolean)
         chk_Active.Checked = value
     End Sub

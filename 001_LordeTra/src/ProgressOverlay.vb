@@ -154,9 +154,5 @@ Friend NotInheritable Class ProgressOverlay
         RefreshOverlay()
     End Sub
 
-    Friend Sub bpi(ByVal p_Parent As LordeTra.frmMain)
-        SetParentForm(p_Parent)
-    End Sub
-
 #End Region
 End Class

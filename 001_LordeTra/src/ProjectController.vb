@@ -496,86 +496,6 @@ Friend NotInheritable Class ProjectController
             SubtopicList = value
         End Set
     End Property
-    Friend Property bbr() As FeedEntry
-        Get
-            Return ItemList
-        End Get
-        Set(ByVal value As FeedEntry)
-            ItemList = value
-        End Set
-    End Property
-    Friend Property bbt() As FeedEntry
-        Get
-            Return EntryList
-        End Get
-        Set(ByVal value As FeedEntry)
-            EntryList = value
-        End Set
-    End Property
-    Friend Property bbu() As FeedEntry
-        Get
-            Return EntrySnapshot
-        End Get
-        Set(ByVal value As FeedEntry)
-            EntrySnapshot = value
-        End Set
-    End Property
-    Friend Property bbw() As KeyIndex
-        Get
-            Return EntryView
-        End Get
-        Set(ByVal value As KeyIndex)
-            EntryView = value
-        End Set
-    End Property
-    Friend Property bca() As ScoopTable
-        Get
-            Return ReportList
-        End Get
-        Set(ByVal value As ScoopTable)
-            ReportList = value
-        End Set
-    End Property
-    Friend Property bcb() As ScoopTable
-        Get
-            Return ReportCache
-        End Get
-        Set(ByVal value As ScoopTable)
-            ReportCache = value
-        End Set
-    End Property
-    Friend Property bcg() As ArticleTable
-        Get
-            Return BackupList
-        End Get
-        Set(ByVal value As ArticleTable)
-            BackupList = value
-        End Set
-    End Property
-    Friend Property bba() As MailAccountSettings
-        Get
-            Return ProjectList
-        End Get
-        Set(ByVal value As MailAccountSettings)
-            ProjectList = value
-        End Set
-    End Property
-    Friend Property bbx() As MailAccountSettings
-        Get
-            Return ExtensionList
-        End Get
-        Set(ByVal value As MailAccountSettings)
-            ExtensionList = value
-        End Set
-    End Property
-    Friend Property baz() As FileAssociation
-        Get
-            Return FilterList
-        End Get
-        Set(ByVal value As FileAssociation)
-            FilterList = value
-        End Set
-    End Property
     Friend Property ItemDetails() As FileUndoSchema
         Get
             Return FileList
@@ -616,70 +536,6 @@ Friend NotInheritable Class ProjectController
             LogEntries = value
         End Set
     End Property
-    Friend Property bau() As DirectoryMapping
-        Get
-            Return DateGroupList
-        End Get
-        Set(ByVal value As DirectoryMapping)
-            DateGroupList = value
-        End Set
-    End Property
-    Friend Property baw() As FileUndoSchema
-        Get
-            Return FileList
-        End Get
-        Set(ByVal value As FileUndoSchema)
-            FileList = value
-        End Set
-    End Property
-    Friend Property bax() As UndoActionSchema
-        Get
-            Return RecentList
-        End Get
-        Set(ByVal value As UndoActionSchema)
-            RecentList = value
-        End Set
-    End Property
-    Friend Property bat() As DirectoryUpdate
-        Get
-            Return FolderList
-        End Get
-        Set(ByVal value As DirectoryUpdate)
-            FolderList = value
-        End Set
-    End Property
-    Friend Property bco() As DirectoryColumnRegistry
-        Get
-            Return LinkHistory
-        End Get
-        Set(ByVal value As DirectoryColumnRegistry)
-            LinkHistory = value
-        End Set
-    End Property
-    Friend Property bcp() As PathColumnRegistry
-        Get
-            Return LinkIndex
-        End Get
-        Set(ByVal value As PathColumnRegistry)
-            LinkIndex = value
-        End Set
-    End Property
-    Friend Property bcq() As DirectoryColumnRegistry
-        Get
-            Return LinkHistoryAlt
-        End Get
-        Set(ByVal value As DirectoryColumnRegistry)
-            LinkHistoryAlt = value
-        End Set
-    End Property
-    Friend Property bcr() As PathColumnRegistry
-        Get
-            Return LinkIndexAlt
-        End Get
-        Set(ByVal value As PathColumnRegistry)
-            LinkIndexAlt = value
-        End Set
-    End Property
     Friend Property LeftPaths() As PathColumnRegistry
         Get
             Return LinkIndex
@@ -694,22 +550,6 @@ Friend NotInheritable Class ProjectController
         End Get
         Set(ByVal value As PathColumnRegistry)
             LinkIndexAlt = value
-        End Set
-    End Property
-    Friend Property bdb() As String
-        Get
-            Return LastWriteDate
-        End Get
-        Set(ByVal value As String)
-            LastWriteDate = value
-        End Set
-    End Property
-    Friend Property bcz() As String
-        Get
-            Return CurrentFolder
-        End Get
-        Set(ByVal value As String)
-            CurrentFolder = value
         End Set
     End Property
 
@@ -881,18 +721,6 @@ Friend NotInheritable Class ProjectController
         SaveProjectFile(keepFindState, fileName)
     End Sub
 
-    Friend Function bdf(ByVal table As FeedEntry) As String
-        Return NextItemId(table)
-    End Function
-
-    Friend Sub bdf(ByVal topicId As String)
-        FilterEntriesByTopic(topicId)
-    End Sub
-
-    Friend Sub bdf(ByVal keepFindState As Boolean, ByVal fileName As String)
-        SaveProjectFile(keepFindState, fileName)
-    End Sub
-
     Friend Function NewEntryId(ByVal table As FeedEntry) As String
         Return NextItemId(table)
     End Function
@@ -902,10 +730,6 @@ Friend NotInheritable Class ProjectController
     End Sub
 
     Friend Sub ShowHistoryTopic(ByVal subtopicId As String)
-        FilterEntriesByName(subtopicId)
-    End Sub
-
-    Friend Sub bdh(ByVal subtopicId As String)
         FilterEntriesByName(subtopicId)
     End Sub
 
@@ -949,23 +773,11 @@ Friend NotInheritable Class ProjectController
         SaveItemAndTopicLists()
     End Sub
 
-    Friend Sub bdz()
-        SaveItemAndTopicLists()
-    End Sub
-
-    Friend Sub bdy()
-        SaveEntryLists()
-    End Sub
-
     Friend Function GetAddress(ByVal fileIndex As String) As String
         Return LookupFolderName(fileIndex)
     End Function
 
     Friend Function GetMirrorPath(ByVal fileIndex As String) As String
-        Return LookupFolderName(fileIndex)
-    End Function
-
-    Friend Function bdi(ByVal fileIndex As String) As String
         Return LookupFolderName(fileIndex)
     End Function
 
@@ -1248,7 +1060,7 @@ Friend NotInheritable Class ProjectController
                 mainForm.Session2.LogList.SetValue(1, mainForm.Session2.PendingCount.ToString)
                 mainForm.Session2.PendingCount += 1
 
-                mainForm.ScanQueue.acx()
+                mainForm.ScanQueue.CopyPendingRows()
                 Application.DoEvents()
             End If
 
@@ -1297,7 +1109,7 @@ Friend NotInheritable Class ProjectController
                 Dim isTrackedType As Boolean
                 For Each fileEntry In files
                     isTrackedType = False
-                    If mainForm.AlertState.aau(fileEntry.Extension.ToUpper) = True Then
+                    If mainForm.AlertState.IsExtensionListed(fileEntry.Extension.ToUpper) = True Then
                         isTrackedType = True
                     End If
 
@@ -1347,14 +1159,14 @@ Friend NotInheritable Class ProjectController
             ' A newly registered folder also triggers a full synchronization. A known folder only
             ' gets the layout and date groups refreshed.
             If folderFound = False Then
-                mainForm.Queue().aes = 0
+                mainForm.Queue().SavedSelection = 0
                 RunSynchronization()
             End If
 
             mainForm.InitializeFirstSession()
             mainForm.ListKind = AppSettings.ListMode.MoveAllFiles
             mainForm.RefreshLayout()
-            mainForm.PreviewProgress().aes = 0
+            mainForm.PreviewProgress().SavedSelection = 0
             RebuildDateGroups()
 
 
@@ -1426,18 +1238,18 @@ Friend NotInheritable Class ProjectController
     ''' </summary>
     Friend Function PromptSaveFile() As Boolean
         Try
-            mainForm.__n8343e3debff7efc4ad703f75().FileName = StringTable.GetString(-1894261682) & Now.ToString(StringTable.GetString(-1894261327)) & ".xml"
+            mainForm.BookMark_Save().FileName = StringTable.GetString(-1894261682) & Now.ToString(StringTable.GetString(-1894261327)) & ".xml"
             ' The filter is built from hidden strings (no "|" pair), so setting it throws; the dialog then
             ' opens without it.
             Try
-                mainForm.__n8343e3debff7efc4ad703f75().Filter = AppSettings.ConfigFileName & StringTable.GetString(-1894261363)
+                mainForm.BookMark_Save().Filter = AppSettings.ConfigFileName & StringTable.GetString(-1894261363)
             Catch ex As Exception
 
             End Try
-            If mainForm.__n8343e3debff7efc4ad703f75().ShowDialog = DialogResult.OK Then
+            If mainForm.BookMark_Save().ShowDialog = DialogResult.OK Then
                 Dim exportFile As New ProjectFile()
                 exportFile.Schema.SetEnabled(True)
-                exportFile.FileInfo.AssignPath(mainForm.__n8343e3debff7efc4ad703f75().FileName)
+                exportFile.FileInfo.AssignPath(mainForm.BookMark_Save().FileName)
                 exportFile.AttachAndRefresh(mainForm.Session2.TopicList)
                 exportFile.AttachAndRefresh(mainForm.Session2.SubtopicList)
                 exportFile.AttachAndRefresh(mainForm.Session2.ItemList)
@@ -1458,9 +1270,9 @@ Friend NotInheritable Class ProjectController
     Friend Function ExportSelectedProject() As Boolean
         Try
             Dim projectName As String = mainForm.GetLoadHost().__n78fcb87ab9d7395acefb2042().SelectedItems(0).Text
-            mainForm.__n8343e3debff7efc4ad703f75().FileName = mainForm.GetLoadHost().__n78fcb87ab9d7395acefb2042().SelectedItems(0).Text & ".xml"
-            mainForm.__n8343e3debff7efc4ad703f75().Filter = AppSettings.ConfigFileName & StringTable.GetString(-1894261282)
-            If mainForm.__n8343e3debff7efc4ad703f75().ShowDialog = DialogResult.OK Then
+            mainForm.BookMark_Save().FileName = mainForm.GetLoadHost().__n78fcb87ab9d7395acefb2042().SelectedItems(0).Text & ".xml"
+            mainForm.BookMark_Save().Filter = AppSettings.ConfigFileName & StringTable.GetString(-1894261282)
+            If mainForm.BookMark_Save().ShowDialog = DialogResult.OK Then
                 Dim groups As New GroupSchema()
                 Dim pages As New ArticleSchema()
                 For sessionIndex As Integer = 0 To SessionList.GetCursor - 1
@@ -1481,7 +1293,7 @@ Friend NotInheritable Class ProjectController
                 Dim exportFile As New ProjectFile()
                 exportFile.Schema.SetEnabled(True)
 
-                exportFile.FileInfo.AssignPath(mainForm.__n8343e3debff7efc4ad703f75().FileName)
+                exportFile.FileInfo.AssignPath(mainForm.BookMark_Save().FileName)
                 exportFile.AttachAndRefresh(groups)
                 exportFile.AttachAndRefresh(pages)
                 exportFile.DetachParent()
@@ -1538,8 +1350,8 @@ Friend NotInheritable Class ProjectController
                 mainForm.Session2.BookmarkList.SetValue(0, bookmarkName)
                 mainForm.Session2.PageListSource.Counters.AppendRowFromCurrent()
                 mainForm.Session2.PageListSource.SetValue(0, bookmarkName)
-                mainForm.GetLoadHost().aqc.Add(AppSettings.ItemState.Initial)
-                mainForm.GetLoadHost().aqb.Add(AppSettings.ItemState.Initial)
+                mainForm.GetLoadHost().ItemStates.Add(AppSettings.ItemState.Initial)
+                mainForm.GetLoadHost().ViewStates.Add(AppSettings.ItemState.Initial)
 
                 Dim pageIndex As Integer
                 For pageIndex = 0 To pages.GetCursor - 1
@@ -1561,11 +1373,11 @@ Friend NotInheritable Class ProjectController
                 mainForm.Archive().Visible = True
                 mainForm.Archive().BringToFront()
                 mainForm.Archive().Refresh()
-                mainForm.GetLoadHost().aqm()
+                mainForm.GetLoadHost().LoadData()
                 mainForm.IsLoaded = False
                 mainForm.Archive().SendToBack()
 
-                mainForm.GetLoadHost().aqd(Nothing, Nothing)
+                mainForm.GetLoadHost().OnRefresh(Nothing, Nothing)
             End If
         Catch ex As Exception
             mainForm.Archive().SendToBack()
@@ -1597,8 +1409,8 @@ Friend NotInheritable Class ProjectController
                 importFile.AttachParent(importedEntries)
                 importFile.CloseFile()
                 importFile = Nothing
-                mainForm.ResumeBox().__nfacaa212f6a4af3276f5f0f8().Items.Clear()
-                mainForm.RedirectBox().__nfacaa212f6a4af3276f5f0f8().Items.Clear()
+                mainForm.ResumeBox().lvw_bookmarks().Items.Clear()
+                mainForm.RedirectBox().lvw_bookmarks().Items.Clear()
                 ' The background worker is asked to stop before the live tables change. It is
                 ' started again after the save and reload below.
                 If mainForm.BookmarkStore.WorkerThread.IsAlive Then
@@ -1615,9 +1427,9 @@ Friend NotInheritable Class ProjectController
                     End Try
                 End If
                 Dim merged As Boolean = False
-                mainForm.ImageRecordStore().ckw = StringTable.GetString(-1894261224)
-                mainForm.ImageRecordStore().cky = mainForm.ResultTabs().SelectedTab
-                mainForm.ImageRecordStore().ckz(mainForm.ResultTabs().SelectedTab)
+                mainForm.ImageRecordStore().Caption = StringTable.GetString(-1894261224)
+                mainForm.ImageRecordStore().HostTab = mainForm.ResultTabs().SelectedTab
+                mainForm.ImageRecordStore().AttachToControl(mainForm.ResultTabs().SelectedTab)
                 mainForm.ImageRecordStore().Refresh()
                 mainForm.Browser.DisableMainUi()
                 Dim topicIndex As Integer
@@ -1907,14 +1719,14 @@ Friend NotInheritable Class ProjectController
             IsLoading = True
 
             Try
-                mainForm.FindState.beq = New OptionEntry()
-                mainForm.FindState.beq.ErrorHandler.SetReportErrors(False)
-                mainForm.FindState.beq.FileInfo.Active(True)
-                mainForm.FindState.beq.FileInfo.Dirty(True)
-                mainForm.FindState.beq.FileInfo.Folder(AppSettings.AppDataFolder)
-                mainForm.FindState.beq.FileInfo.AssignPath(StringTable.GetString(-1894261145))
-                If mainForm.FindState.beq.FileInfo.TableExists = True Then
-                    mainForm.FindState.beq.CompactFile()
+                mainForm.FindState.ResultTable = New OptionEntry()
+                mainForm.FindState.ResultTable.ErrorHandler.SetReportErrors(False)
+                mainForm.FindState.ResultTable.FileInfo.Active(True)
+                mainForm.FindState.ResultTable.FileInfo.Dirty(True)
+                mainForm.FindState.ResultTable.FileInfo.Folder(AppSettings.AppDataFolder)
+                mainForm.FindState.ResultTable.FileInfo.AssignPath(StringTable.GetString(-1894261145))
+                If mainForm.FindState.ResultTable.FileInfo.TableExists = True Then
+                    mainForm.FindState.ResultTable.CompactFile()
                 End If
             Catch ex As Exception
 
@@ -1965,11 +1777,11 @@ Friend NotInheritable Class ProjectController
             FolderList.ErrorHandler.SetReportErrors(False)
             DriveList.ErrorHandler.SetReportErrors(False)
 
-            mainForm.FindState.ber = New OptionEntry()
-            mainForm.FindState.ber.ErrorHandler.SetReportErrors(False)
+            mainForm.FindState.BackupValues = New OptionEntry()
+            mainForm.FindState.BackupValues.ErrorHandler.SetReportErrors(False)
 
             ' The state file holds eight tables. They must be attached in exactly the order
-            ' SaveProjectFile writes them: DriveList, FindState.ber, RecentList, FileList,
+            ' SaveProjectFile writes them: DriveList, FindState.BackupValues, RecentList, FileList,
             ' FolderList, CategoryList, FilterList, ExtensionList. A change on one side needs the
             ' same change on the other.
             If stateFile.FileInfo.TableExists = True Then
@@ -1996,7 +1808,7 @@ Friend NotInheritable Class ProjectController
                     If stateFile.AttachParent(mainForm.Session2.DriveList) = -1 Then
                         readFailed = True
                     End If
-                    If stateFile.AttachParent(mainForm.FindState.ber) = -1 Then
+                    If stateFile.AttachParent(mainForm.FindState.BackupValues) = -1 Then
                         readFailed = True
                     End If
                     If stateFile.AttachParent(mainForm.Session2.RecentList) = -1 Then
@@ -2041,13 +1853,13 @@ Friend NotInheritable Class ProjectController
 
             ' A fixed first entry is added before the project names, so index 0 of this list means
             ' no project. RefreshItemView relies on this when it tests SelectedIndex > 0.
-            mainForm.DepthLimit().__nf22a58806c9ce71b51ea4464().Items.Clear()
-            mainForm.DepthLimit().__nf22a58806c9ce71b51ea4464().Items.Add(StringTable.GetString(-1894260964))
+            mainForm.DepthLimit().ts_Dir_Project().Items.Clear()
+            mainForm.DepthLimit().ts_Dir_Project().Items.Add(StringTable.GetString(-1894260964))
             For projectIndex As Integer = 0 To mainForm.Session2.ProjectList.GetCursor - 1
                 mainForm.Session2.ProjectList.SelectRecord(projectIndex)
-                mainForm.DepthLimit().__nf22a58806c9ce71b51ea4464().Items.Add(mainForm.Session2.ProjectList.GetValue(0))
+                mainForm.DepthLimit().ts_Dir_Project().Items.Add(mainForm.Session2.ProjectList.GetValue(0))
             Next
-            mainForm.FindState.bev()
+            mainForm.FindState.RestoreSavedState()
             PendingTasks = New UrlSchema()
             DoneTasks = New UrlSchema()
             TaskQueue = New UrlSchema()
@@ -2058,13 +1870,13 @@ Friend NotInheritable Class ProjectController
             ScheduleEntries.FileInfo.Active(True)
 
             ItemView = New KeyIndex()
-            ItemView.Buffers.dzu(mainForm.ResumeBox().__nfacaa212f6a4af3276f5f0f8())
+            ItemView.Buffers.dzu(mainForm.ResumeBox().lvw_bookmarks())
             ItemView.Buffers.ReloadRows()
-            mainForm.ResumeBox().czg(Nothing, Nothing)
+            mainForm.ResumeBox().ResizeListColumns(Nothing, Nothing)
             EntryView = New KeyIndex()
-            EntryView.Buffers.dzu(mainForm.RedirectBox().__nfacaa212f6a4af3276f5f0f8())
+            EntryView.Buffers.dzu(mainForm.RedirectBox().lvw_bookmarks())
             EntryView.Buffers.ReloadRows()
-            mainForm.RedirectBox().czg(Nothing, Nothing)
+            mainForm.RedirectBox().ResizeListColumns(Nothing, Nothing)
 
             ArchiveList = New ArticleTable()
             ArchiveList.ErrorHandler.SetReportErrors(False)
@@ -2136,7 +1948,7 @@ Friend NotInheritable Class ProjectController
             End If
 
             CollectionView = New KeyRecord()
-            CollectionView.Buffers.dzu(mainForm.GetSettingsModel().__n7f6aa0c8f2a373c3b62672f7())
+            CollectionView.Buffers.dzu(mainForm.GetSettingsModel().ScoopDetailList)
 
             EntryList = New FeedEntry()
             EntryList.ErrorHandler.SetReportErrors(False)
@@ -2433,12 +2245,12 @@ Friend NotInheritable Class ProjectController
             End If
 
             If mainForm.Session2.ProjectList.GetCursor = 0 Then
-                mainForm.ThreadPool().ckw = StringTable.GetString(-1894262351)
+                mainForm.ThreadPool().Caption = StringTable.GetString(-1894262351)
                 mainForm.ThreadPool().BringToFront()
                 mainForm.ThreadPool().Visible = True
             Else
                 mainForm.ThreadPool().Visible = False
-                mainForm.Session2.ProjectList.Buffers.dzu(mainForm.DomainFilter().__n83b6ad73a0c2b2f8c31266f3())
+                mainForm.Session2.ProjectList.Buffers.dzu(mainForm.DomainFilter().AccountsList)
                 mainForm.Session2.ProjectList.Buffers.ReloadRows()
                 mainForm.Session2.ProjectList.Buffers.GetListView.Items(0).Selected = True
             End If
@@ -2454,7 +2266,7 @@ Friend NotInheritable Class ProjectController
                 mainForm.Session2.FilterList.SetValue(4, "None")
                 Dim extraValue, resultValue As String
                 extraValue = String.Empty
-                resultValue = mainForm.ViewState.bkv(StringTable.GetString(-1894262374), extraValue)
+                resultValue = mainForm.ViewState.ReadDefaultProgram(StringTable.GetString(-1894262374), extraValue)
                 mainForm.Session2.FilterList.SetValue(3, resultValue)
                 mainForm.Session2.FilterList.SetValue(2, extraValue)
 
@@ -2463,8 +2275,8 @@ Friend NotInheritable Class ProjectController
                 mainForm.Session2.FilterList.SetValue(5, "None")
                 mainForm.Session2.FilterList.SetValue(4, "None")
                 extraValue = String.Empty
-                resultValue = mainForm.ViewState.bkv(StringTable.GetString(-1894262388), extraValue)
-                If resultValue = String.Empty Then resultValue = mainForm.ViewState.bkv(StringTable.GetString(-1894305215), extraValue)
+                resultValue = mainForm.ViewState.ReadDefaultProgram(StringTable.GetString(-1894262388), extraValue)
+                If resultValue = String.Empty Then resultValue = mainForm.ViewState.ReadDefaultProgram(StringTable.GetString(-1894305215), extraValue)
 
                 mainForm.Session2.FilterList.SetValue(3, resultValue)
                 mainForm.Session2.FilterList.SetValue(2, extraValue)
@@ -2474,8 +2286,8 @@ Friend NotInheritable Class ProjectController
                 mainForm.Session2.FilterList.SetValue(5, "None")
                 mainForm.Session2.FilterList.SetValue(4, "None")
                 extraValue = String.Empty
-                resultValue = mainForm.ViewState.bkv(StringTable.GetString(-1894262394), extraValue)
-                If resultValue = String.Empty Then resultValue = mainForm.ViewState.bkv(StringTable.GetString(-1894305215), extraValue)
+                resultValue = mainForm.ViewState.ReadDefaultProgram(StringTable.GetString(-1894262394), extraValue)
+                If resultValue = String.Empty Then resultValue = mainForm.ViewState.ReadDefaultProgram(StringTable.GetString(-1894305215), extraValue)
 
                 mainForm.Session2.FilterList.SetValue(3, resultValue)
                 mainForm.Session2.FilterList.SetValue(2, extraValue)
@@ -2485,7 +2297,7 @@ Friend NotInheritable Class ProjectController
                 mainForm.Session2.FilterList.SetValue(5, "None")
                 mainForm.Session2.FilterList.SetValue(4, "None")
                 extraValue = String.Empty
-                resultValue = mainForm.ViewState.bkv(StringTable.GetString(-1894305215), extraValue)
+                resultValue = mainForm.ViewState.ReadDefaultProgram(StringTable.GetString(-1894305215), extraValue)
                 mainForm.Session2.FilterList.SetValue(3, resultValue)
                 mainForm.Session2.FilterList.SetValue(2, extraValue)
 
@@ -2533,7 +2345,7 @@ Friend NotInheritable Class ProjectController
 
 
             MatchList = New ItemColumnSchema()
-            MatchList.Buffers.dzu(mainForm.ThreadCounter().__nd30172620d80dba94960f31c())
+            MatchList.Buffers.dzu(mainForm.ThreadCounter().EmailListView())
 
             MatchList.Schema.SetColumnFlags(1, Table.FieldType.DateTime)
             RefreshItemView(True)
@@ -2645,7 +2457,7 @@ Friend NotInheritable Class ProjectController
             Dim archiveScan As Integer
             Dim keepArchiveRow As Boolean
             mainForm.Archive().ShowMessageNonBlocking(StringTable.GetString(-1894262277), StringTable.GetString(-1894262312) & AppSettings.ConfigFileName & StringTable.GetString(-1894262333), MessageBar.MessageButtons.OK, -1, -1)
-            mainForm.__nefa94f63486d4ed30b03bb43().Enabled = False
+            mainForm.web_WebBrowser_Alert().Enabled = False
             mainForm.CertificateList().Enabled = False
             mainForm.RedirectBox().Enabled = False
             If mainForm.Session2.BackupList IsNot Nothing Then
@@ -2801,8 +2613,8 @@ Friend NotInheritable Class ProjectController
                 mainForm.Session2.ArchiveList.Sorter.AddColumn(5, 10)
                 mainForm.Session2.ArchiveList.Sorter.ExportColumns()
                 mainForm.Session2.ArchiveList.Sorter.BuildFromWidths()
-                If mainForm.RedirectBox().__nfacaa212f6a4af3276f5f0f8().SelectedItems.Count > 0 Then
-                    mainForm.Session2.EntryList.Cursors.Find(mainForm.RedirectBox().__nfacaa212f6a4af3276f5f0f8().SelectedItems(0).Text)
+                If mainForm.RedirectBox().lvw_bookmarks().SelectedItems.Count > 0 Then
+                    mainForm.Session2.EntryList.Cursors.Find(mainForm.RedirectBox().lvw_bookmarks().SelectedItems(0).Text)
                     mainForm.BookmarkStore.RebuildItemList(mainForm.Session2.EntryList.GetValue(0), False)
                 End If
 
@@ -2817,7 +2629,7 @@ Friend NotInheritable Class ProjectController
 
         Catch ex As Exception
         Finally
-            mainForm.__nefa94f63486d4ed30b03bb43().Enabled = True
+            mainForm.web_WebBrowser_Alert().Enabled = True
             mainForm.CertificateList().Enabled = True
             mainForm.RedirectBox().Enabled = True
             mainForm.Archive().SendToBack()
@@ -2874,7 +2686,7 @@ Friend NotInheritable Class ProjectController
 
     ''' <summary>
     ''' Appends to MatchList the ScheduleEntries rows that pass the project and column filters and
-    ''' whose column 9 key is not already in MatchList. WebCache.ayo and ThreadCounter.awm are True
+    ''' whose column 9 key is not already in MatchList. WebCache.ayo and ThreadCounter.SuppressEvents are True
     ''' during the rebuild and reset in Finally, even when it fails.
     ''' </summary>
     Public Sub RefreshItemView(ByVal restoreSelection As Boolean)
@@ -2882,7 +2694,7 @@ Friend NotInheritable Class ProjectController
 
         Try
             mainForm.WebCache.ayo = True
-            mainForm.ThreadCounter().awm = True
+            mainForm.ThreadCounter().SuppressEvents = True
             ScheduleEntries.Sorter.Reset()
             ScheduleEntries.Sorter.AddColumn(4, 40)
             ScheduleEntries.Sorter.ExportColumns()
@@ -2892,13 +2704,13 @@ Friend NotInheritable Class ProjectController
             MatchList.Sorter.ExportColumns()
             MatchList.Sorter.BuildFromWidths()
             Dim wasEmpty As Boolean = False
-            ' The parallel state lists awk, awl and awu are replaced only when MatchList is empty.
+            ' The parallel state lists ItemStates, awl and SelectedIndexTexts are replaced only when MatchList is empty.
             ' Otherwise they are extended, one entry per appended row.
             If MatchList.GetCursor = 0 Then
                 wasEmpty = True
-                mainForm.ThreadCounter().awk = New ArrayList
+                mainForm.ThreadCounter().ItemStates = New ArrayList
                 mainForm.ThreadCounter().awl = New ArrayList
-                mainForm.ThreadCounter().awu = New Hashtable
+                mainForm.ThreadCounter().SelectedIndexTexts = New Hashtable
             End If
 
             ' knownKeys holds the column-4 key of every MatchList row, so calling this again does
@@ -2918,8 +2730,8 @@ Friend NotInheritable Class ProjectController
             ' Index 0 is the fixed first entry added by LoadProjectState, so only a higher index
             ' selects a project. projectIndex holds that project's ProjectList row position as
             ' text and is compared below with ScheduleEntries column 0.
-            If mainForm.DepthLimit().__nf22a58806c9ce71b51ea4464().SelectedIndex > 0 Then
-                Dim projectName As String = mainForm.DepthLimit().__nf22a58806c9ce71b51ea4464().Text
+            If mainForm.DepthLimit().ts_Dir_Project().SelectedIndex > 0 Then
+                Dim projectName As String = mainForm.DepthLimit().ts_Dir_Project().Text
                 For index = 0 To ProjectList.GetCursor - 1
                     ProjectList.SelectRecord(index)
                     If ProjectList.GetValue(0).ToUpper = projectName.ToUpper Then
@@ -2934,7 +2746,7 @@ Friend NotInheritable Class ProjectController
                 ' column 0 equals projectIndex. Rows with column 7 set are always left out, and
                 ' rows with column 8 set are skipped while the checkbox is checked.
                 Dim include As Boolean = CBool(IIf(projectIndex = String.Empty, True, False))
-                If mainForm.ThreadCounter().__ned1b42f05967aebb7b3b9ca4().Checked = True Then
+                If mainForm.ThreadCounter().UnreadMenuItem().Checked = True Then
 
                     If ScheduleEntries.GetValue(8) <> String.Empty Then Continue For
                 End If
@@ -2949,7 +2761,7 @@ Friend NotInheritable Class ProjectController
                         MatchList.SetValue(2, title)
                         MatchList.SetValue(4, ScheduleEntries.GetValue(9))
                         MatchList.Buffers.QueueCurrentRow()
-                        mainForm.ThreadCounter().awk.Add(AppSettings.ItemState.Initial)
+                        mainForm.ThreadCounter().ItemStates.Add(AppSettings.ItemState.Initial)
                         mainForm.ThreadCounter().awl.Add(AppSettings.ItemState.Initial)
                     End If
                 End If
@@ -2961,14 +2773,14 @@ Friend NotInheritable Class ProjectController
             ScheduleEntries.Sorter.AddColumn(9, 20)
             ScheduleEntries.Sorter.ExportColumns()
             ScheduleEntries.Sorter.BuildFromWidths()
-            ' The saved selection aww is restored only when it lies inside the rebuilt list.
+            ' The saved selection PendingIndex is restored only when it lies inside the rebuilt list.
             ' Otherwise the first row is selected, if there is one.
-            If restoreSelection = True And (mainForm.ThreadCounter().aww > -1 And mainForm.ThreadCounter().aww < MatchList.GetCursor) Then
-                MatchList.Buffers.GetListView.TopItem = MatchList.Buffers.GetListView.Items(mainForm.ThreadCounter().awx)
-                MatchList.Buffers.GetListView.Items(mainForm.ThreadCounter().aww).Selected = True
-                MatchList.Buffers.GetListView.Items(mainForm.ThreadCounter().aww).EnsureVisible()
+            If restoreSelection = True And (mainForm.ThreadCounter().PendingIndex > -1 And mainForm.ThreadCounter().PendingIndex < MatchList.GetCursor) Then
+                MatchList.Buffers.GetListView.TopItem = MatchList.Buffers.GetListView.Items(mainForm.ThreadCounter().LastIndex)
+                MatchList.Buffers.GetListView.Items(mainForm.ThreadCounter().PendingIndex).Selected = True
+                MatchList.Buffers.GetListView.Items(mainForm.ThreadCounter().PendingIndex).EnsureVisible()
             Else
-                If mainForm.ThreadCounter().__nd30172620d80dba94960f31c().Items.Count > 0 Then mainForm.ThreadCounter().__nd30172620d80dba94960f31c().Items(0).Selected = True
+                If mainForm.ThreadCounter().EmailListView().Items.Count > 0 Then mainForm.ThreadCounter().EmailListView().Items(0).Selected = True
             End If
 
             MatchList.Buffers.GetListView.Invalidate()
@@ -2978,7 +2790,7 @@ Friend NotInheritable Class ProjectController
 
         Finally
             mainForm.WebCache.ayo = False
-            mainForm.ThreadCounter().awm = False
+            mainForm.ThreadCounter().SuppressEvents = False
         End Try
     End Sub
 
@@ -2989,18 +2801,18 @@ Friend NotInheritable Class ProjectController
     Friend Sub LoadAllViews()
         Try
             TopicView = New KeyRecord()
-            TopicView.Buffers.dzu(mainForm.ResumeBox().__n322363e4503025712db1c6d8())
+            TopicView.Buffers.dzu(mainForm.ResumeBox().lvwTopic())
             SubtopicView = New KeyRecord()
-            SubtopicView.Buffers.dzu(mainForm.RedirectBox().__n322363e4503025712db1c6d8())
+            SubtopicView.Buffers.dzu(mainForm.RedirectBox().lvwTopic())
             mainForm.GetLoadHost().aps = New System.Collections.ArrayList
             mainForm.GetLoadHost().apr = New System.Collections.ArrayList
             mainForm.GetLoadHost().apq = New Hashtable
-            mainForm.ResumeBox().czd = New System.Collections.ArrayList
-            mainForm.ResumeBox().czc = New System.Collections.ArrayList
-            mainForm.ResumeBox().czb = New Hashtable
-            mainForm.RedirectBox().czd = New System.Collections.ArrayList
-            mainForm.RedirectBox().czc = New System.Collections.ArrayList
-            mainForm.RedirectBox().czb = New Hashtable
+            mainForm.ResumeBox().TopicItemStates = New System.Collections.ArrayList
+            mainForm.ResumeBox().TopicSelectionStates = New System.Collections.ArrayList
+            mainForm.ResumeBox().TopicSelectionMap = New Hashtable
+            mainForm.RedirectBox().TopicItemStates = New System.Collections.ArrayList
+            mainForm.RedirectBox().TopicSelectionStates = New System.Collections.ArrayList
+            mainForm.RedirectBox().TopicSelectionMap = New Hashtable
             ' While the views are filled, the tables are sorted on column 1, so the views list
             ' rows in column-1 order. Afterwards the tables go back to column-0 order.
             mainForm.Session2.TopicList.Sorter.Reset()
@@ -3019,9 +2831,9 @@ Friend NotInheritable Class ProjectController
                 If TopicList.GetValue(2) = String.Empty Then
                     TopicView.Counters.AppendRowFromCurrent()
                     TopicView.SetValue(0, TopicList.GetValue(0))
-                    ' One state entry is added to czd and one to czc for each listed row.
-                    mainForm.ResumeBox().czd.Add(AppSettings.ItemState.Initial)
-                    mainForm.ResumeBox().czc.Add(AppSettings.ItemState.Initial)
+                    ' One state entry is added to TopicItemStates and one to TopicSelectionStates for each listed row.
+                    mainForm.ResumeBox().TopicItemStates.Add(AppSettings.ItemState.Initial)
+                    mainForm.ResumeBox().TopicSelectionStates.Add(AppSettings.ItemState.Initial)
                 End If
             Next
 
@@ -3032,8 +2844,8 @@ Friend NotInheritable Class ProjectController
                 If SubtopicList.GetValue(2) = String.Empty Then
                     SubtopicView.Counters.AppendRowFromCurrent()
                     SubtopicView.SetValue(0, SubtopicList.GetValue(0))
-                    mainForm.RedirectBox().czd.Add(AppSettings.ItemState.Initial)
-                    mainForm.RedirectBox().czc.Add(AppSettings.ItemState.Initial)
+                    mainForm.RedirectBox().TopicItemStates.Add(AppSettings.ItemState.Initial)
+                    mainForm.RedirectBox().TopicSelectionStates.Add(AppSettings.ItemState.Initial)
                 End If
             Next
             mainForm.Session2.TopicList.Sorter.Reset()
@@ -3049,8 +2861,8 @@ Friend NotInheritable Class ProjectController
             SubtopicView.Buffers.ReloadRows()
 
 
-            If mainForm.ResumeBox().__n322363e4503025712db1c6d8().Items.Count > 0 Then FilterEntriesByTopic(mainForm.ResumeBox().__n322363e4503025712db1c6d8().Items(0).Text)
-            If mainForm.RedirectBox().__n322363e4503025712db1c6d8().Items.Count > 0 Then FilterEntriesByName(mainForm.RedirectBox().__n322363e4503025712db1c6d8().Items(0).Text)
+            If mainForm.ResumeBox().lvwTopic().Items.Count > 0 Then FilterEntriesByTopic(mainForm.ResumeBox().lvwTopic().Items(0).Text)
+            If mainForm.RedirectBox().lvwTopic().Items.Count > 0 Then FilterEntriesByName(mainForm.RedirectBox().lvwTopic().Items(0).Text)
 
 
         Catch ex As Exception
@@ -3065,17 +2877,17 @@ Friend NotInheritable Class ProjectController
     ''' </summary>
     Friend Sub FilterEntriesByTopic(ByVal topicId As String)
         Try
-            mainForm.ResumeBox().cxw = New System.Collections.ArrayList
-            mainForm.ResumeBox().cze = New System.Collections.ArrayList
-            mainForm.ResumeBox().cyi = New Hashtable
+            mainForm.ResumeBox().ItemStates = New System.Collections.ArrayList
+            mainForm.ResumeBox().ItemHistoryStates = New System.Collections.ArrayList
+            mainForm.ResumeBox().SelectedIndexTexts = New Hashtable
             mainForm.Session2.ItemList.Sorter.Reset()
             mainForm.Session2.ItemList.Sorter.AddColumn(2, 50)
             mainForm.Session2.ItemList.Sorter.ExportColumns()
             mainForm.Session2.ItemList.Sorter.ApplyOrKeepOrder()
             mainForm.Session2.ItemSnapshot.Counters.ResetRows(True)
             mainForm.Session2.ItemView.Counters.ResetRows(False)
-            mainForm.ResumeBox().cxw = New System.Collections.ArrayList
-            mainForm.ResumeBox().cze = New System.Collections.ArrayList
+            mainForm.ResumeBox().ItemStates = New System.Collections.ArrayList
+            mainForm.ResumeBox().ItemHistoryStates = New System.Collections.ArrayList
             mainForm.Session2.TopicList.Cursors.Find(topicId)
             For itemIndex As Integer = 0 To ItemList.GetCursor - 1
                 ItemList.SelectRecord(itemIndex)
@@ -3091,8 +2903,8 @@ Friend NotInheritable Class ProjectController
                     If include = True Then
                         ItemView.Counters.AppendRowFromCurrent()
                         ItemView.SetValue(0, ItemList.GetValue(0))
-                        mainForm.ResumeBox().cxw.Add(AppSettings.ItemState.Initial)
-                        mainForm.ResumeBox().cze.Add(AppSettings.ItemState.Initial)
+                        mainForm.ResumeBox().ItemStates.Add(AppSettings.ItemState.Initial)
+                        mainForm.ResumeBox().ItemHistoryStates.Add(AppSettings.ItemState.Initial)
                     End If
                 End If
             Next
@@ -3114,9 +2926,9 @@ Friend NotInheritable Class ProjectController
 
 
         Try
-            mainForm.RedirectBox().cxw = New System.Collections.ArrayList
-            mainForm.RedirectBox().cze = New System.Collections.ArrayList
-            mainForm.RedirectBox().cyi = New Hashtable
+            mainForm.RedirectBox().ItemStates = New System.Collections.ArrayList
+            mainForm.RedirectBox().ItemHistoryStates = New System.Collections.ArrayList
+            mainForm.RedirectBox().SelectedIndexTexts = New Hashtable
             mainForm.Session2.EntryList.Sorter.Reset()
             mainForm.Session2.EntryList.Sorter.AddColumn(2, 50)
             mainForm.Session2.EntryList.Sorter.ExportColumns()
@@ -3136,8 +2948,8 @@ Friend NotInheritable Class ProjectController
 
             mainForm.Session2.EntrySnapshot.Counters.ResetRows(True)
             mainForm.Session2.EntryView.Counters.ResetRows(False)
-            mainForm.RedirectBox().cxw = New System.Collections.ArrayList
-            mainForm.RedirectBox().cze = New System.Collections.ArrayList
+            mainForm.RedirectBox().ItemStates = New System.Collections.ArrayList
+            mainForm.RedirectBox().ItemHistoryStates = New System.Collections.ArrayList
             mainForm.Session2.SubtopicList.Cursors.Find(subtopicId)
             For entryIndex As Integer = 0 To EntryList.GetCursor - 1
                 EntryList.SelectRecord(entryIndex)
@@ -3157,8 +2969,8 @@ Friend NotInheritable Class ProjectController
                         mainForm.Session2.EntrySnapshot.Counters.CopyMatchingColumns(mainForm.Session2.EntryList)
                         EntryView.Counters.AppendRowFromCurrent()
                         EntryView.SetValue(0, EntryList.GetValue(0))
-                        mainForm.RedirectBox().cxw.Add(AppSettings.ItemState.Initial)
-                        mainForm.RedirectBox().cze.Add(AppSettings.ItemState.Initial)
+                        mainForm.RedirectBox().ItemStates.Add(AppSettings.ItemState.Initial)
+                        mainForm.RedirectBox().ItemHistoryStates.Add(AppSettings.ItemState.Initial)
                     End If
                 End If
             Next
@@ -3171,7 +2983,7 @@ Friend NotInheritable Class ProjectController
             mainForm.Session2.EntrySnapshot.Sorter.AddColumn(0, 20)
             mainForm.Session2.EntrySnapshot.Sorter.ExportColumns()
             mainForm.Session2.EntrySnapshot.Sorter.ApplyOrKeepOrder()
-            If mainForm.LinkState IsNot Nothing Then mainForm.LinkState.__n2aa48998eb945ccff9e06b8e().Items.Clear()
+            If mainForm.LinkState IsNot Nothing Then mainForm.LinkState.lvw.Items.Clear()
             EntryView.Buffers.ReloadRows()
 
         Catch ex As Exception
@@ -3183,12 +2995,12 @@ Friend NotInheritable Class ProjectController
 
     Friend Sub SaveUpdaterConfig()
         Try
-            mainForm.FindState.beq.ErrorHandler.SetReportErrors(False)
-            mainForm.FindState.beq.FileInfo.Active(True)
-            mainForm.FindState.beq.FileInfo.Folder(AppSettings.AppDataFolder)
-            mainForm.FindState.beq.FileInfo.AssignPath(StringTable.GetString(-1894261145))
-            mainForm.FindState.beq.FileInfo.Dirty(True)
-            mainForm.FindState.beq.Repair()
+            mainForm.FindState.ResultTable.ErrorHandler.SetReportErrors(False)
+            mainForm.FindState.ResultTable.FileInfo.Active(True)
+            mainForm.FindState.ResultTable.FileInfo.Folder(AppSettings.AppDataFolder)
+            mainForm.FindState.ResultTable.FileInfo.AssignPath(StringTable.GetString(-1894261145))
+            mainForm.FindState.ResultTable.FileInfo.Dirty(True)
+            mainForm.FindState.ResultTable.Repair()
         Catch ex As Exception
 
         End Try
@@ -3221,10 +3033,10 @@ Friend NotInheritable Class ProjectController
 
             End Try
             Try
-                ' Passing keepFindState as False calls FindState.bex before the updater config is
+                ' Passing keepFindState as False calls FindState.CaptureControlValues before the updater config is
                 ' written.
                 If keepFindState = False Then
-                    mainForm.FindState.bex()
+                    mainForm.FindState.CaptureControlValues()
                 End If
                 SaveUpdaterConfig()
 
@@ -3246,8 +3058,8 @@ Friend NotInheritable Class ProjectController
             stateFile.FileInfo.AssignPath(fileName)
             ' This order must match the reads in LoadProjectState.
             stateFile.AttachAndRefresh(mainForm.Session2.DriveList)
-            mainForm.FindState.ber.Counters.ResetRows(False)
-            stateFile.AttachAndRefresh(mainForm.FindState.ber)
+            mainForm.FindState.BackupValues.Counters.ResetRows(False)
+            stateFile.AttachAndRefresh(mainForm.FindState.BackupValues)
             stateFile.AttachAndRefresh(mainForm.Session2.RecentList)
             stateFile.AttachAndRefresh(mainForm.Session2.FileList)
             stateFile.AttachAndRefresh(mainForm.Session2.FolderList)
@@ -3255,21 +3067,21 @@ Friend NotInheritable Class ProjectController
             stateFile.AttachAndRefresh(mainForm.Session2.FilterList)
             stateFile.AttachAndRefresh(mainForm.Session2.ExtensionList)
             stateFile.DetachParent()
-            mainForm.FindState.beu(mainForm)
-            ' When beo is False, the current bem is written. When it is True, bem is replaced with
+            mainForm.FindState.SaveWindowLayout(mainForm)
+            ' When IsLayoutLocked is False, the current CurrentSettings is written. When it is True, CurrentSettings is replaced with
             ' a fresh LayoutSchema, and Favorites.xml is written only if that file already exists.
-            If mainForm.FindState.beo = False Then
-                mainForm.FindState.bem.FileInfo.Active(True)
-                mainForm.FindState.bem.Repair()
+            If mainForm.FindState.IsLayoutLocked = False Then
+                mainForm.FindState.CurrentSettings.FileInfo.Active(True)
+                mainForm.FindState.CurrentSettings.Repair()
             Else
-                mainForm.FindState.bem = New LayoutSchema
-                mainForm.FindState.bem.FileInfo.Active(True)
-                mainForm.FindState.bem.ErrorHandler.SetReportErrors(False)
+                mainForm.FindState.CurrentSettings = New LayoutSchema
+                mainForm.FindState.CurrentSettings.FileInfo.Active(True)
+                mainForm.FindState.CurrentSettings.ErrorHandler.SetReportErrors(False)
                 Dim favoritesFile As String = AppSettings.AppDataFolder & "\Favorites.xml"
-                mainForm.FindState.bem.FileInfo.AssignPath(favoritesFile)
+                mainForm.FindState.CurrentSettings.FileInfo.AssignPath(favoritesFile)
                 If MyAccessors.GetComputer().FileSystem.FileExists(favoritesFile) = True Then
                     Try
-                        mainForm.FindState.bem.Repair()
+                        mainForm.FindState.CurrentSettings.Repair()
                     Catch ex As Exception
 
                     End Try
@@ -3603,12 +3415,12 @@ Friend NotInheritable Class ProjectController
             mainForm.GetProgressReporter().Refresh()
             mainForm.Refresh()
 
-            If mainForm.ScanWorker.abt IsNot Nothing Then
+            If mainForm.ScanWorker.WorkerThread IsNot Nothing Then
                 Try
-                    If mainForm.ScanWorker.abt.IsAlive = True Then
-                        mainForm.ScanWorker.abv(False)
+                    If mainForm.ScanWorker.WorkerThread.IsAlive = True Then
+                        mainForm.ScanWorker.StopScan(False)
                     End If
-                    mainForm.ScanWorker.abt = Nothing
+                    mainForm.ScanWorker.WorkerThread = Nothing
                 Catch ex As Exception
 
                 End Try
@@ -3866,7 +3678,7 @@ Friend NotInheritable Class ProjectController
     ''' </summary>
     Friend Sub ReloadAccountLists()
         Try
-            Dim projectChoice As Object = mainForm.DepthLimit().__nf22a58806c9ce71b51ea4464()
+            Dim projectChoice As Object = mainForm.DepthLimit().ts_Dir_Project()
             projectChoice.Items.Clear()
             projectChoice.Items.Add(StringTable.GetString(-1894260964))
             For projectIndex As Integer = 0 To ProjectList.GetCursor - 1
@@ -3874,22 +3686,18 @@ Friend NotInheritable Class ProjectController
                 projectChoice.Items.Add(ProjectList.GetValue(0))
             Next
             If ProjectList.GetCursor = 0 Then
-                mainForm.ThreadPool().ckw = StringTable.GetString(-1894262351)
+                mainForm.ThreadPool().Caption = StringTable.GetString(-1894262351)
                 mainForm.ThreadPool().BringToFront()
                 mainForm.ThreadPool().Visible = True
             Else
                 mainForm.ThreadPool().Visible = False
-                ProjectList.Buffers.dzu(mainForm.DomainFilter().__n83b6ad73a0c2b2f8c31266f3())
+                ProjectList.Buffers.dzu(mainForm.DomainFilter().AccountsList)
                 ProjectList.Buffers.ReloadRows()
                 ProjectList.Buffers.GetListView.Items(0).Selected = True
             End If
         Catch ex As Exception
 
         End Try
-    End Sub
-
-    Friend Sub bdq()
-        ReloadAccountLists()
     End Sub
 
     Friend Sub RefreshSettings()

@@ -813,10 +813,6 @@ Friend NotInheritable Class QueueUpdater
 
     ' Both names log the pending rows: LogList rows are copied into RecentList.
 
-    Friend Sub acx()
-        CopyPendingRows()
-    End Sub
-
     Friend Sub Flush()
         CopyPendingRows()
     End Sub

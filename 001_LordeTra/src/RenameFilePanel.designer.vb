@@ -50,7 +50,7 @@ Partial Class RenameFilePanel
         'CancelButton
         '
         Me.CancelButton.BackColor = System.Drawing.Color.FromArgb(CType(CType(113, Byte), Integer), CType(CType(125, Byte), Integer), CType(CType(143, Byte), Integer))
-        Me.CancelButton.vd(ImageResources.GetBitmapResource45())
+        Me.CancelButton.BackGroundControl(ImageResources.GetBitmapResource45())
         Me.CancelButton.Location = New System.Drawing.Point(148, 198)
         Me.CancelButton.Name = "cmd_File_CancelIt"
         Me.CancelButton.Size = New System.Drawing.Size(70, 28)
@@ -59,7 +59,7 @@ Partial Class RenameFilePanel
         'RenameButton
         '
         Me.RenameButton.BackColor = System.Drawing.Color.FromArgb(CType(CType(113, Byte), Integer), CType(CType(125, Byte), Integer), CType(CType(143, Byte), Integer))
-        Me.RenameButton.vd(ImageResources.GetBitmapResource44())
+        Me.RenameButton.BackGroundControl(ImageResources.GetBitmapResource44())
         Me.RenameButton.Location = New System.Drawing.Point(36, 198)
         Me.RenameButton.Name = "cmd_File_RenameIt"
         Me.RenameButton.Size = New System.Drawing.Size(70, 28)

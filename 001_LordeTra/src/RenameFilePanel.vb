@@ -46,7 +46,7 @@ Friend NotInheritable Class RenameFilePanel
             Dim FStyle As Font = New Font(FontNames.Tahoma, 8, FontStyle.Regular)
             Try
                 'Paint Caption Drop Shadow..
-                ColorPanel.lf(e, AppSettings.ResourceText37, Me.Width, 14)
+                ColorPanel.DrawCaption(e, AppSettings.ResourceText37, Me.Width, 14)
 
                 'Draw the Text
                 Try
@@ -106,13 +106,13 @@ Friend NotInheritable Class RenameFilePanel
             ' Return is marked handled so the multiline box does not insert a line break. The
             ' Enter logic runs in KeyDown.
             If e.KeyChar = ChrW(Keys.Return) Then e.Handled = True
-            MainForm.Browser.xn(e, RenameTextBox)
+            MainForm.Browser.ShowListKeyPressHint(e, RenameTextBox)
         Catch Ex As Exception
         End Try
     End Sub
 
     Private Sub __TextChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles RenameTextBox.TextChanged
-        Try : MainForm.Browser.xm(RenameTextBox) : Catch Ex As Exception : End Try
+        Try : MainForm.Browser.RestoreTypedText(RenameTextBox) : Catch Ex As Exception : End Try
     End Sub
 
     ''' <summary>
@@ -131,7 +131,7 @@ Friend NotInheritable Class RenameFilePanel
                         Dim ToolTipPoint As New Point(MainForm.Session.BottomSeparator.Location.X, MainForm.Session.BottomSeparator.Location.Y + 24)
                         MainForm.ToolTipHelper.Show(String.Empty, MainForm.FilePanelState, ToolTipPoint)
                         MainForm.ToolTipHelper.Show(AppSettings.ResourceText83, MainForm.FilePanelState, ToolTipPoint)
-                        MainForm.Browser.xw()
+                        MainForm.Browser.EnableHighlightMode()
                         MainForm.Session.RenameTextBox.Text = String.Empty
                     Else
                         _resultsView.DispatchRename(MainForm.Session.RenameTextBox.Text, AppSettings.hb.Default) '--> Continue With The Rename Operation <--
@@ -204,10 +204,6 @@ Friend NotInheritable Class RenameFilePanel
             Return CancelButton
         End Get
     End Property
-
-    Friend Sub pp(ByVal Owner As LordeTra.frmMain)
-        SetParentForm(Owner)
-    End Sub
 
 #End Region
 End Class

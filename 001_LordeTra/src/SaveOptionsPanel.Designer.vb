@@ -179,7 +179,7 @@ Partial Class SaveOptionsPanel
         'SaveButton
         '
         Me.SaveButton.BackColor = System.Drawing.Color.FromArgb(113, 125, 143)
-        Me.SaveButton.vd(ImageResources.GetBitmapResource48())
+        Me.SaveButton.BackGroundControl(ImageResources.GetBitmapResource48())
         Me.SaveButton.Location = New System.Drawing.Point(115, 190)
         Me.SaveButton.Name = StringTable.GetString(-1894317701)
         Me.SaveButton.Size = New System.Drawing.Size(80, 31)
@@ -188,7 +188,7 @@ Partial Class SaveOptionsPanel
         'CancelButton
         '
         Me.CancelButton.BackColor = System.Drawing.Color.FromArgb(113, 125, 143)
-        Me.CancelButton.vd(ImageResources.GetBitmapResource46())
+        Me.CancelButton.BackGroundControl(ImageResources.GetBitmapResource46())
         Me.CancelButton.Location = New System.Drawing.Point(278, 190)
         Me.CancelButton.Name = StringTable.GetString(-1894317810)
         Me.CancelButton.Size = New System.Drawing.Size(80, 31)

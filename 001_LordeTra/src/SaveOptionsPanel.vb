@@ -19,7 +19,7 @@ Friend NotInheritable Class SaveOptionsPanel
     Private Sub Ctl_DropShadow1_Paint(ByVal sender As Object, ByVal e As PaintEventArgs) Handles DropShadow.Paint
         'showshadow
         Try
-            Call ColorPanel.lf(e, AppSettings.ResourceText38, Me.Width, 14)
+            Call ColorPanel.DrawCaption(e, AppSettings.ResourceText38, Me.Width, 14)
         Catch ex As Exception
 
         End Try
@@ -34,7 +34,7 @@ Friend NotInheritable Class SaveOptionsPanel
             If bASAS = True Then
 
                 'It's original selecteditems
-                Pnt = PaintHelper.cvi(_mainForm.FilePanelState)
+                Pnt = PaintHelper.PointOnScreen(_mainForm.FilePanelState)
 
                 ' Places the panel 54 px right of the item and one row below it, e.g. item
                 ' (10,40), offset (5,100), height 17 gives (69,157). At least one item must be
@@ -45,9 +45,9 @@ Friend NotInheritable Class SaveOptionsPanel
                 _mainForm.SaveOptionsPanel1.SetBounds(SmallX, SmallY, _mainForm.SaveOptionsPanel1.Size.Width, _mainForm.SaveOptionsPanel1.Size.Height)
             Else
 
-                Pnt = PaintHelper.cvi(_mainForm._listState)
-                Dim SmallX As Integer = _mainForm.RightListView.Items(_mainForm._listState.aep).Position.X + Pnt.X + 54
-                Dim SmallY As Integer = _mainForm.RightListView.Items(_mainForm._listState.aep).Position.Y + Pnt.Y + _mainForm.RightListView.Items(_mainForm._listState.aep).SubItems(0).Bounds.Height
+                Pnt = PaintHelper.PointOnScreen(_mainForm._listState)
+                Dim SmallX As Integer = _mainForm.RightListView.Items(_mainForm._listState.PreviousIndex).Position.X + Pnt.X + 54
+                Dim SmallY As Integer = _mainForm.RightListView.Items(_mainForm._listState.PreviousIndex).Position.Y + Pnt.Y + _mainForm.RightListView.Items(_mainForm._listState.PreviousIndex).SubItems(0).Bounds.Height
                 _mainForm.SaveOptionsPanel1.SetBounds(SmallX, SmallY, _mainForm.SaveOptionsPanel1.Size.Width, _mainForm.SaveOptionsPanel1.Size.Height)
             End If
 
@@ -58,15 +58,15 @@ Friend NotInheritable Class SaveOptionsPanel
 
             Select Case _mainForm.PreviousView
                 Case AppSettings.ViewMode.Stack
-                    Dim strLinkName As String = _mainForm.RightListView.Items(_mainForm._listState.aep).SubItems(1).Text
+                    Dim strLinkName As String = _mainForm.RightListView.Items(_mainForm._listState.PreviousIndex).SubItems(1).Text
                     ' The suggestion changes only when this lookup succeeds; otherwise the
                     ' previous value stays.
-                    If _mainForm.Session2.bat.Cursors.Find(strLinkName) Then
-                        _suggestedFolder = _mainForm.Session2.bat.GetValue(1)
+                    If _mainForm.Session2.FolderList.Cursors.Find(strLinkName) Then
+                        _suggestedFolder = _mainForm.Session2.FolderList.GetValue(1)
                     End If
 
                 Case AppSettings.ViewMode.Grab, AppSettings.ViewMode.Gallery
-                    _suggestedFolder = _mainForm.Session2.bdi(_mainForm.LeftListView.SelectedItems(0).SubItems(6).Text)
+                    _suggestedFolder = _mainForm.Session2.LookupFolderName(_mainForm.LeftListView.SelectedItems(0).SubItems(6).Text)
             End Select
 
             Me.PathLabel.Text = _suggestedFolder
@@ -79,7 +79,7 @@ Friend NotInheritable Class SaveOptionsPanel
 
             _mainForm.SaveOptionsPanel1.Focus()
             _mainForm.SaveOptionsPanel1.Invalidate()
-            _mainForm.Browser.xz()
+            _mainForm.Browser.DisableMainUi()
 
         Catch ex As Exception
         End Try
@@ -221,32 +221,6 @@ Friend NotInheritable Class SaveOptionsPanel
         Return UseSuffixCheck
     End Function
 
-    ' The settings store's names for the four option boxes, in the order the designer
-    ' creates them; the all box (UseSuffix) is the one left clear on a first run.
-    Friend ReadOnly Property __n810cb6949fa0fc17332c6121() As CheckBox
-        Get
-            Return UseSuffixCheck
-        End Get
-    End Property
-    Friend ReadOnly Property __n6b0279d042460cb4e4108ad0() As CheckBox
-        Get
-            Return AlwaysAskCheck
-        End Get
-    End Property
-    Friend ReadOnly Property __nc7ea9fa1cfd4a1a2f776b33f() As CheckBox
-        Get
-            Return PreviousFolderCheck
-        End Get
-    End Property
-    Friend ReadOnly Property __nbd0e3d3e0314214b7f433a6f() As CheckBox
-        Get
-            Return SkipDuplicatesCheck
-        End Get
-    End Property
-
-    Friend Sub re(ByVal m_Form As LordeTra.frmMain)
-        AttachToForm(m_Form)
-    End Sub
 
     ' The save overlay prints the chosen folder and the caption of each checked option box.
     Friend ReadOnly Property DisplayText() As String
@@ -258,16 +232,6 @@ Friend NotInheritable Class SaveOptionsPanel
             Next
             Return String.Join(", ", chosen.ToArray())
         End Get
-    End Property
-
-    ' The settings store keeps the previous folder across runs.
-    Friend Property ra() As String
-        Get
-            Return SaveFolder
-        End Get
-        Set(ByVal value As String)
-            SaveFolder = value
-        End Set
     End Property
 
     Friend Property SaveFolder() As String

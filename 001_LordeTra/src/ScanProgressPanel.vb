@@ -178,9 +178,5 @@ Friend NotInheritable Class ScanProgressPanel
         ShowSRCH()
     End Sub
 
-    Friend Sub bos(ByVal toWhatParentForm As LordeTra.frmMain)
-        Initialize(toWhatParentForm)
-    End Sub
-
 #End Region
 End Class

@@ -159,7 +159,7 @@ Partial Class ScanWelcomeView
         '
         Me.cmd_StartScan.BackColor = System.Drawing.Color.FromArgb(CType(CType(117, Byte), Integer), CType(CType(128, Byte), Integer), CType(CType(147, Byte), Integer))
         Me.cmd_StartScan.CausesValidation = False
-        Me.cmd_StartScan.vd(ImageResources.GetBitmapResource172())
+        Me.cmd_StartScan.BackGroundControl(ImageResources.GetBitmapResource172())
         Me.cmd_StartScan.Location = New System.Drawing.Point(284, 378)
         Me.cmd_StartScan.Name = "cmd_StartScan"
         Me.cmd_StartScan.Size = New System.Drawing.Size(98, 34)
@@ -169,7 +169,7 @@ Partial Class ScanWelcomeView
         '
         Me.cmd_ScanLater.BackColor = System.Drawing.Color.FromArgb(CType(CType(117, Byte), Integer), CType(CType(128, Byte), Integer), CType(CType(147, Byte), Integer))
         Me.cmd_ScanLater.CausesValidation = False
-        Me.cmd_ScanLater.vd(ImageResources.GetBitmapResource171())
+        Me.cmd_ScanLater.BackGroundControl(ImageResources.GetBitmapResource171())
         Me.cmd_ScanLater.Location = New System.Drawing.Point(563, 378)
         Me.cmd_ScanLater.Name = "cmd_ScanLater"
         Me.cmd_ScanLater.Size = New System.Drawing.Size(98, 34)

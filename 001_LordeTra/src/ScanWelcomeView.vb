@@ -27,7 +27,7 @@ Public NotInheritable Class ScanWelcomeView
     Private Sub ctl__Welcome_Paint(ByVal sender As System.Object, ByVal e As System.Windows.Forms.PaintEventArgs) Handles Me.Paint
         Try
             'While header text its not that great having it on the same control
-            ColorPanel.lf(e, _title, Me.Width, 14)
+            ColorPanel.DrawCaption(e, _title, Me.Width, 14)
 
         Catch ex As Exception
             Return
@@ -97,7 +97,7 @@ Public NotInheritable Class ScanWelcomeView
 
     Private Sub cmd_End_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cmd_StartScan.Click
         Try
-            _frmMain.Browser.ya()
+            _frmMain.Browser.EnableMainUi()
             ' Hiding the control raises VisibleChanged again, and the Me.Visible check there skips
             ' the engine check while hidden.
             Me.Visible = False
@@ -117,7 +117,7 @@ Public NotInheritable Class ScanWelcomeView
 
     Private Sub cmd_ScanLater_Click(sender As System.Object, e As System.EventArgs) Handles cmd_ScanLater.Click
         Try
-            _frmMain.Browser.ya()
+            _frmMain.Browser.EnableMainUi()
             Me.Visible = False
             If _frmMain.Browser.xj = True Then
                 _frmMain.Browser.xj = False

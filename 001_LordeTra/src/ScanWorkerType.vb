@@ -25,16 +25,6 @@ Public NotInheritable Class ScanWorkerType
         _main = main
     End Sub
 
-    ''' <summary>ProjectController's name for the scan thread.</summary>
-    Friend Property abt() As Thread
-        Get
-            Return WorkerThread
-        End Get
-        Set(ByVal value As Thread)
-            WorkerThread = value
-        End Set
-    End Property
-
     ''' <summary>"row:host" of the result row selected; shown in the status line while a row is shown.</summary>
     Friend Property CurrentItemText() As String
         Get
@@ -135,11 +125,6 @@ Public NotInheritable Class ScanWorkerType
             abu.Abort()
             abu.Join(5000)
         End If
-    End Sub
-
-    ''' <summary>ProjectController's and ViewRefresher's name for StopScan.</summary>
-    Friend Sub abv(Optional ByVal wait As Boolean = True)
-        StopScan(wait)
     End Sub
 
     ''' <summary>

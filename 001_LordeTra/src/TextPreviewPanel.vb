@@ -271,24 +271,6 @@ Public NotInheritable Class TextPreviewPanel
         End Get
     End Property
 
-    Friend ReadOnly Property __n234eb930aba31c7f485f2fbf() As Label
-        Get
-            Return PathLabel
-        End Get
-    End Property
-
-    Friend ReadOnly Property __n20db1eb009686e951bc9a312() As Label
-        Get
-            Return FileLabel
-        End Get
-    End Property
-
-    Friend ReadOnly Property __nb0870a6ebfe84a952b5276ea() As SplitContainer
-        Get
-            Return TextSplitter
-        End Get
-    End Property
-
     Friend ReadOnly Property ResultData() As RichTextBox
         Get
             Return OutputBox

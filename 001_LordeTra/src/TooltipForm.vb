@@ -6,13 +6,6 @@ Public Class TooltipForm
     Dim IsErr As Boolean = False
     Dim IsMove As Boolean = False
 
-    ''' <summary>The hint label (lblTT) under the name DirectoryListControl uses.</summary>
-    Friend ReadOnly Property __n9c510b36331c1b632b235bd1() As Label
-        Get
-            Return lblTT
-        End Get
-    End Property
-
     Sub New()
 
         Try

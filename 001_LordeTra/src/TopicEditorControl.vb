@@ -309,9 +309,6 @@ Public NotInheritable Class TopicEditorControl
             _topicKey = value
         End Set
     End Property
-    Friend Sub cwq(ByVal CurrentForm As LordeTra.frmMain)
-        SetMainForm(CurrentForm)
-    End Sub
 
     ''' <summary>False when the topic editor opens for a new topic.</summary>
     Friend Property savebook() As Boolean

@@ -105,7 +105,7 @@ Partial Class UpdateCheckPanel
         'cmd_Close
         '
         Me.cmd_Close.BackColor = System.Drawing.Color.Transparent
-        Me.cmd_Close.vd(ImageResources.GetBitmapResource28())
+        Me.cmd_Close.BackGroundControl(ImageResources.GetBitmapResource28())
         Me.cmd_Close.Location = New System.Drawing.Point(250, 1)
         Me.cmd_Close.Name = "cmd_Close"
         Me.cmd_Close.Size = New System.Drawing.Size(86, 34)

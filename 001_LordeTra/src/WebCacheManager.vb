@@ -2418,10 +2418,6 @@ Public NotInheritable Class WebCacheManager
         Return CheckPageForUpdate(URl)
     End Function
 
-    Friend Function ayg(ByVal URl As String) As Boolean
-        Return CheckPageForUpdate(URl)
-    End Function
-
     Friend Function ParseHtml(ByVal html As String, ByVal fromBrowser As Boolean) As Boolean
         Return LoadPageList(html, fromBrowser)
     End Function
@@ -2459,10 +2455,6 @@ Public NotInheritable Class WebCacheManager
         frmMain.Session2.LoadBookmarks()
     End Sub
 
-    Friend Sub ayi()
-        StopBrowserNavigation()
-    End Sub
-
     Friend Sub Gwf_StartTimer()
         StopBrowserNavigation()
     End Sub
@@ -2477,15 +2469,6 @@ Public NotInheritable Class WebCacheManager
         End Get
         Set(ByVal value As Integer)
             PendingRowIndex = value
-        End Set
-    End Property
-
-    Friend Property axk() As String
-        Get
-            Return LastRefreshText
-        End Get
-        Set(ByVal value As String)
-            LastRefreshText = value
         End Set
     End Property
 

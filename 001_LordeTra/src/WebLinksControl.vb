@@ -71,15 +71,15 @@ Public NotInheritable Class WebLinksControl
     Friend Sub DrawColumnHeader(ByVal sender As Object, ByVal e As System.Windows.Forms.DrawListViewColumnHeaderEventArgs) Handles lvw.DrawColumnHeader
         Try
             If e.ColumnIndex = 0 Then
-                Dim objCurWeb As FeedEntry = myMainForm.Session2.bbr
+                Dim objCurWeb As FeedEntry = myMainForm.Session2.ItemList
                 Dim objCurWebGrp As BookmarkBrowser = myMainForm.ResumeBox
                 ' Any tab other than 0 or 1 keeps the defaults set on the lines above.
                 Select Case myMainForm.ResultTabs.SelectedIndex
                     Case 0
-                        objCurWeb = myMainForm.Session2.bbr
+                        objCurWeb = myMainForm.Session2.ItemList
                         objCurWebGrp = myMainForm.ResumeBox
                     Case 1
-                        objCurWeb = myMainForm.Session2.bbt
+                        objCurWeb = myMainForm.Session2.EntryList
                         objCurWebGrp = myMainForm.RedirectBox
                         If objCurWebGrp.lvw.SelectedItems.Count > 0 Then
                             objCurWeb.Cursors.Find(objCurWebGrp.lvw.SelectedItems(0).Text)
@@ -116,10 +116,10 @@ Public NotInheritable Class WebLinksControl
                         Select Case myMainForm.ResultTabs.SelectedIndex
                             Case 0
                                 If Not UseFixedUrl Then
-                                    ' axk must parse as a date. The date 1-1-1970 is treated as no
+                                    ' LastRefreshText must parse as a date. The date 1-1-1970 is treated as no
                                     ' check yet, so nothing is appended.
-                                    If myMainForm.BookmarkStore.axk <> String.Empty AndAlso (CDate(myMainForm.BookmarkStore.axk) <> CDate("1-1-1970")) Then
-                                        strValue = strValue & " - Last Check : " & CDate(myMainForm.BookmarkStore.axk).ToString()
+                                    If myMainForm.BookmarkStore.LastRefreshText <> String.Empty AndAlso (CDate(myMainForm.BookmarkStore.LastRefreshText) <> CDate("1-1-1970")) Then
+                                        strValue = strValue & " - Last Check : " & CDate(myMainForm.BookmarkStore.LastRefreshText).ToString()
                                     End If
                                 End If
                             Case 1
@@ -178,18 +178,18 @@ Public NotInheritable Class WebLinksControl
 
             Dim strText As String = e.Item.Text
             Dim blnExcelCheck As Boolean = False
-            Dim objCurLink As ScoopTable = myMainForm.Session2.bca
+            Dim objCurLink As ScoopTable = myMainForm.Session2.ReportList
 
 
             Select Case myMainForm.ResultTabs.SelectedIndex
                 Case 0  ' All Link
-                    objCurLink = myMainForm.Session2.bca
+                    objCurLink = myMainForm.Session2.ReportList
                     If Not objCurLink Is Nothing Then
                         If objCurLink.Cursors.Find(strText) Then blnExcelCheck = True
                     End If
 
                 Case 1  ' Specific Group Link
-                    objCurLink = myMainForm.Session2.bcb
+                    objCurLink = myMainForm.Session2.ReportCache
                     If objCurLink Is Nothing Then
                         Exit Sub
                     End If
@@ -300,14 +300,14 @@ Public NotInheritable Class WebLinksControl
                             End If
                         ElseIf myMainForm.ResultTabs.SelectedIndex = 1 Then
                             If myMainForm.SecureBox.__n144e27f6c2c20a2c8de39d63.Value = 0 Then
-                                myMainForm.Session2.bcg.SelectRecord(CInt(objCurLink.GetValue(0)))
+                                myMainForm.Session2.BackupList.SelectRecord(CInt(objCurLink.GetValue(0)))
 
-                                ' When no matching bcg record is found, the text is not drawn.
-                                If myMainForm.Session2.bcg.GetRecordIndex() = -1 Then
+                                ' When no matching BackupList record is found, the text is not drawn.
+                                If myMainForm.Session2.BackupList.GetRecordIndex() = -1 Then
                                     Exit Sub
                                 End If
 
-                                If myMainForm.Session2.bcg.GetValue(8) = String.Empty Then
+                                If myMainForm.Session2.BackupList.GetValue(8) = String.Empty Then
                                     Dim drawFont As New Font(e.Item.Font.FontFamily, 8, FontStyle.Bold)
                                     Try
 
@@ -381,13 +381,13 @@ Public NotInheritable Class WebLinksControl
 
     Private Sub Lvw_MouseEnter(ByVal sender As Object, ByVal e As System.EventArgs) Handles lvw.MouseEnter
         Try
-            myMainForm.Browser.xs()
+            myMainForm.Browser.DisableHighlightMode()
             If myMainForm.IsConnected Then
                 Exit Sub
             End If
-            myMainForm.Browser.yf()
+            myMainForm.Browser.RemoveMessageFilter()
             Dim tLV As ListView = CType(sender, ListView)
-            myMainForm.Browser.xm(tLV.Handle)
+            myMainForm.Browser.InstallMessageFilter(tLV.Handle)
 
         Catch ex As Exception
         End Try
@@ -400,9 +400,9 @@ Public NotInheritable Class WebLinksControl
                 Exit Sub
             End If
 
-            myMainForm.ScanState.ade()
+            myMainForm.ScanState.ClearHoverState()
 
-            myMainForm.Browser.yf()
+            myMainForm.Browser.RemoveMessageFilter()
 
         Catch ex As Exception
         End Try
@@ -473,33 +473,33 @@ Public NotInheritable Class WebLinksControl
                             Else
                                 ' Leaving a row that was not selected marks the previously hovered
                                 ' entry as read. In the all-links tab, field 4 gets "Y". In the
-                                ' group tab, field 8 of bcg gets "Y" and the count in field 12 of
-                                ' bbu drops by one. That count is never taken below zero.
+                                ' group tab, field 8 of BackupList gets "Y" and the count in field 12 of
+                                ' EntrySnapshot drops by one. That count is never taken below zero.
                                 If Not cLinkItem.Selected Then
                                     alLink(cLinkItem.Index) = AppSettings.ItemState.wasSelected
                                     lvw.Invalidate(HoveredItem.GetBounds(ItemBoundsPortion.ItemOnly), False)
 
                                     If myMainForm.ResultTabs.SelectedIndex = 0 Then
-                                        If myMainForm.Session2.bca.Cursors.Find(HoveredItem.Text) Then
-                                            myMainForm.Session2.bca.SetValue(4, "Y")
+                                        If myMainForm.Session2.ReportList.Cursors.Find(HoveredItem.Text) Then
+                                            myMainForm.Session2.ReportList.SetValue(4, "Y")
                                         End If
                                     ElseIf myMainForm.ResultTabs.SelectedIndex = 1 AndAlso Not IsCompact AndAlso myMainForm.SecureBox.__n144e27f6c2c20a2c8de39d63.Value = 0 Then
-                                        myMainForm.Session2.bcb.SelectRecord(CInt(HoveredItem.Text))
-                                        myMainForm.Session2.bcg.SelectRecord(CInt(myMainForm.Session2.bcb.GetValue(0)))
-                                        If myMainForm.Session2.bcg.GetValue(8) = String.Empty Then
+                                        myMainForm.Session2.ReportCache.SelectRecord(CInt(HoveredItem.Text))
+                                        myMainForm.Session2.BackupList.SelectRecord(CInt(myMainForm.Session2.ReportCache.GetValue(0)))
+                                        If myMainForm.Session2.BackupList.GetValue(8) = String.Empty Then
 
-                                            If myMainForm.Session2.bbu.Cursors.Find(myMainForm.Session2.bcg.GetValue(0)) AndAlso myMainForm.Session2.bbu.GetValue(12) <> String.Empty Then
-                                                Dim intHit As Integer = CInt(myMainForm.Session2.bbu.GetValue(12))
+                                            If myMainForm.Session2.EntrySnapshot.Cursors.Find(myMainForm.Session2.BackupList.GetValue(0)) AndAlso myMainForm.Session2.EntrySnapshot.GetValue(12) <> String.Empty Then
+                                                Dim intHit As Integer = CInt(myMainForm.Session2.EntrySnapshot.GetValue(12))
                                                 If intHit > 0 Then
 
-                                                    myMainForm.Session2.bbu.SetValue(12, (intHit - 1).ToString())
+                                                    myMainForm.Session2.EntrySnapshot.SetValue(12, (intHit - 1).ToString())
                                                     If myMainForm.RedirectBox.lvw.SelectedItems.Count > 0 Then
                                                         myMainForm.RedirectBox.lvw.Invalidate(myMainForm.RedirectBox.lvw.SelectedItems(0).GetBounds(ItemBoundsPortion.Entire), False)
                                                     End If
                                                 End If
                                             End If
-                                            If (myMainForm.Session2.bcg.GetRecordIndex() > -1) Then
-                                                myMainForm.Session2.bcg.SetValue(8, "Y")
+                                            If (myMainForm.Session2.BackupList.GetRecordIndex() > -1) Then
+                                                myMainForm.Session2.BackupList.SetValue(8, "Y")
 
                                             End If
                                         End If
@@ -523,26 +523,26 @@ Public NotInheritable Class WebLinksControl
                                 Select Case myMainForm.ResultTabs.SelectedIndex
                                     Case 0 'All lINK
 
-                                        If myMainForm.Session2.bca.Cursors.Find(cLinkItem.Text) Then
+                                        If myMainForm.Session2.ReportList.Cursors.Find(cLinkItem.Text) Then
 
-                                            _strURL = myMainForm.Session2.bca.GetValue(1)
-                                            _strPoint = myMainForm.Session2.bca.GetValue(3)
-                                            _strStatus = myMainForm.Session2.bca.GetValue(5)
+                                            _strURL = myMainForm.Session2.ReportList.GetValue(1)
+                                            _strPoint = myMainForm.Session2.ReportList.GetValue(3)
+                                            _strStatus = myMainForm.Session2.ReportList.GetValue(5)
 
                                             strLink = "Disabled"
                                         End If
 
                                     Case 1 ' Group Cycle
 
-                                        myMainForm.Session2.bcb.SelectRecord(CInt(cLinkItem.Text))
+                                        myMainForm.Session2.ReportCache.SelectRecord(CInt(cLinkItem.Text))
 
 
-                                        _strURL = myMainForm.Session2.bcb.GetValue(1)
-                                        _strPoint = myMainForm.Session2.bcb.GetValue(3)
-                                        _strStatus = myMainForm.Session2.bcb.GetValue(6)
+                                        _strURL = myMainForm.Session2.ReportCache.GetValue(1)
+                                        _strPoint = myMainForm.Session2.ReportCache.GetValue(3)
+                                        _strStatus = myMainForm.Session2.ReportCache.GetValue(6)
 
-                                        myMainForm.Session2.bbt.Cursors.Find(_strStatus)
-                                        _strStatus = myMainForm.Session2.bbt.GetValue(2)
+                                        myMainForm.Session2.EntryList.Cursors.Find(_strStatus)
+                                        _strStatus = myMainForm.Session2.EntryList.GetValue(2)
                                         strLink = "Cycle"
                                 End Select
 
@@ -619,21 +619,21 @@ Public NotInheritable Class WebLinksControl
             End If
             If lvw.SelectedItems.Count > 0 Then
                 Dim intCode As Integer
-                Dim objCurWeb As FeedEntry = myMainForm.Session2.bbr
+                Dim objCurWeb As FeedEntry = myMainForm.Session2.ItemList
                 Dim objCurWebGrp As BookmarkBrowser = myMainForm.ResumeBox
                 Dim objBrowser As TabbedBrowser = myMainForm.RetryHost
-                Dim objCurLink As ScoopTable = myMainForm.Session2.bca
+                Dim objCurLink As ScoopTable = myMainForm.Session2.ReportList
                 Select Case myMainForm.ResultTabs.SelectedIndex
                     Case 0
-                        objCurWeb = myMainForm.Session2.bbr
+                        objCurWeb = myMainForm.Session2.ItemList
                         objCurWebGrp = myMainForm.ResumeBox
                         objBrowser = myMainForm.RetryHost
-                        objCurLink = myMainForm.Session2.bca
+                        objCurLink = myMainForm.Session2.ReportList
                     Case 1
-                        objCurWeb = myMainForm.Session2.bbt
+                        objCurWeb = myMainForm.Session2.EntryList
                         objCurWebGrp = myMainForm.RedirectBox
-                        objBrowser = myMainForm.__nefa94f63486d4ed30b03bb43
-                        objCurLink = myMainForm.Session2.bcb
+                        objBrowser = myMainForm.web_WebBrowser_Alert
+                        objCurLink = myMainForm.Session2.ReportCache
                 End Select
                 intCode = CInt(lvw.SelectedItems(0).Text)
 
@@ -680,7 +680,7 @@ Public NotInheritable Class WebLinksControl
                                     myMainForm.ActiveView.AddTab(Nothing, Nothing)
                                 End If
                                 objCurWeb.Cursors.Find(strPreviousTitle)
-                                myMainForm.BookmarkStore.ayi()
+                                myMainForm.BookmarkStore.StopBrowserNavigation()
                                 myMainForm.ActiveView.SetCurrentUrl(objCurWeb.GetValue(1))
 
 
@@ -699,7 +699,7 @@ Public NotInheritable Class WebLinksControl
                                 While blnLinkBusy
                                     System.Windows.Forms.Application.DoEvents()
                                 End While
-                                myMainForm.BookmarkStore.ayi()
+                                myMainForm.BookmarkStore.StopBrowserNavigation()
                                 myMainForm.ActiveView.SetCurrentUrl(FixedUrl)
 
 
@@ -821,20 +821,20 @@ Public NotInheritable Class WebLinksControl
 
                     End If
 
-                    objCurLink = myMainForm.Session2.bca
+                    objCurLink = myMainForm.Session2.ReportList
 
                     Dim blnSearchFound As Boolean = False
                     Select Case myMainForm.ResultTabs.SelectedIndex
                         Case 0
 
-                            objCurLink = myMainForm.Session2.bca
+                            objCurLink = myMainForm.Session2.ReportList
                             If objCurLink.Cursors.Find(e.Item.Text) Then
                                 blnSearchFound = True
                             End If
 
                         Case 1
 
-                            objCurLink = myMainForm.Session2.bcb
+                            objCurLink = myMainForm.Session2.ReportCache
 
                             blnSearchFound = True
                             objCurLink.SelectRecord(CInt(e.Item.Text))
@@ -853,7 +853,7 @@ Public NotInheritable Class WebLinksControl
                                 myMainForm.CtrlPressed = False
                                 myMainForm.ActiveView.AddTab(Nothing, Nothing)
                             End If
-                            myMainForm.BookmarkStore.ayi()
+                            myMainForm.BookmarkStore.StopBrowserNavigation()
 
                             myMainForm.ActiveView.AddressLabel.Text = "Switching Previous Page : " & objCurLink.GetValue(3)
                             myMainForm.ActiveView.SetCurrentUrl(objCurLink.GetValue(3))
@@ -874,8 +874,8 @@ Public NotInheritable Class WebLinksControl
                                     ' Writes field 2 of the opened entry into field 16 of the
                                     ' group selected in BookmarkState. This happens only in the
                                     ' group tab and only when UseFixedUrl is off.
-                                    myMainForm.Session2.bbt.Cursors.Find(myMainForm.BookmarkState.lvw.SelectedItems(0).Text)
-                                    myMainForm.Session2.bbt.SetValue(16, objCurLink.GetValue(2))
+                                    myMainForm.Session2.EntryList.Cursors.Find(myMainForm.BookmarkState.lvw.SelectedItems(0).Text)
+                                    myMainForm.Session2.EntryList.SetValue(16, objCurLink.GetValue(2))
 
                                 End If
                             End If
@@ -907,7 +907,7 @@ Public NotInheritable Class WebLinksControl
 
             End If
 
-            myMainForm.Browser.xy()
+            myMainForm.Browser.UpdateItemCountLabel()
 
             blnLinkBusy = False
             ' Restores the selection if it was lost during navigation while IsModified is set.
@@ -1098,10 +1098,6 @@ Public NotInheritable Class WebLinksControl
         Return lvw
     End Function
 
-    Friend Function __n2aa48998eb945ccff9e06b8e() As HitTestFilteredListView
-        Return lvw
-    End Function
-
 
     ' The main form reaches this control as AgentBox and CertificateList; the loaders name its
     ' row states, lookup and list their own way.
@@ -1157,10 +1153,6 @@ Public NotInheritable Class WebLinksControl
             Return lvw
         End Get
     End Property
-
-    Friend Sub dbx(ByVal sender As Object, ByVal e As System.EventArgs)
-        OnResized(sender, e)
-    End Sub
 
 
     ' The busy state disables the list as InnerTextBox; the alert loader writes the newest

@@ -1150,11 +1150,6 @@ Partial Class frmMain
             Return Me.sp_Book_Splitter_Manual
         End Get
     End Property
-    Friend ReadOnly Property __nabf616f2156cfda50f09a827() As System.Windows.Forms.SplitContainer
-        Get
-            Return Me.sp_web_web_Manual
-        End Get
-    End Property
     Friend ReadOnly Property CookieSplitter() As System.Windows.Forms.SplitContainer
         Get
             Return Me.sp_Book_Vertical_Manual
@@ -1495,11 +1490,6 @@ Partial Class frmMain
             Return Me.grp_Options_Scan
         End Get
     End Property
-    Friend ReadOnly Property __nb704a3faaba79f6cf489912d() As DateSizeFilterPanel
-        Get
-            Return Me.grp_Options_Scan
-        End Get
-    End Property
     Friend ReadOnly Property ScanOptionsTab() As System.Windows.Forms.TabPage
         Get
             Return Me.Tab_Main_ORG
@@ -1508,11 +1498,6 @@ Partial Class frmMain
     Friend ReadOnly Property ImagesTab2() As System.Windows.Forms.TabPage
         Get
             Return Me.Tab_Main_ORG
-        End Get
-    End Property
-    Friend ReadOnly Property __n7a264772dfee0543fbeaa07a() As DirectoryToolbar
-        Get
-            Return Me.ts_Dir_HDV
         End Get
     End Property
     Friend ReadOnly Property ResultsPanel() As DirectoryToolbar
@@ -1612,12 +1597,6 @@ Partial Class frmMain
             Return Me.grp_File_Save
         End Get
     End Property
-    ''' <summary>The settings store's name: the same 226-high panel with its four option boxes.</summary>
-    Friend ReadOnly Property __n504ef29ec9b9a32dcdadd856() As SaveOptionsPanel
-        Get
-            Return Me.grp_File_Save
-        End Get
-    End Property
     ''' <summary>The save-status overlay (same ResourceText38 heading) prints the text of the chosen save options.</summary>
     Friend ReadOnly Property SACL_PopulateTextBasedOnUSerOptions() As SaveOptionsPanel
         Get
@@ -1707,11 +1686,6 @@ Partial Class frmMain
     Friend ReadOnly Property GetOpenDialog() As System.Windows.Forms.OpenFileDialog
         Get
             Return Me.BookMark_Restore
-        End Get
-    End Property
-    Friend ReadOnly Property __n8343e3debff7efc4ad703f75() As System.Windows.Forms.SaveFileDialog
-        Get
-            Return Me.BookMark_Save
         End Get
     End Property
     Friend ReadOnly Property OpenDialog() As System.Windows.Forms.OpenFileDialog

@@ -48,9 +48,9 @@ Public Class WebToolbarTests
             Dim paused As String = StringTable.GetString(-1894253980)
             Assert.True(form.BookmarkStore.WorkerThread.IsAlive)
             ' An alert as the alert editor writes it (AddAlertControl.cmd_SaveIt_Click).
-            Dim alerts As FeedEntry = form.Session2.bbt
+            Dim alerts As FeedEntry = form.Session2.EntryList
             alerts.Counters.AddRow()
-            alerts.SetValue(0, form.Session2.bdf(alerts))
+            alerts.SetValue(0, form.Session2.NextItemId(alerts))
             alerts.SetValue(1, server.Url & "alert.html")
             alerts.SetValue(2, "Local alert")
             alerts.SetValue(3, AppSettings.CheckMode.Alert.ToString)
@@ -72,7 +72,7 @@ Public Class WebToolbarTests
             Dim form As frmMain = program.Form
             ' A bookmark listed and selected on the Web tab, as LoadAllViews lists it.
             ShowTab(form, 0)
-            form.ResumeBox.cxw = New ArrayList From {AppSettings.ItemState.Initial}
+            form.ResumeBox.ItemStates = New ArrayList From {AppSettings.ItemState.Initial}
             form.ResumeBox.lvw_bookmarks.Items.Add("1").Selected = True
             Application.DoEvents()
             ' The Web strip's 3d lists the Web tab again through its bookmark selection (the

@@ -280,7 +280,7 @@ Public NotInheritable Class TextPreviewPanel
     ''' <summary>
     ''' The preview toolbar that goes with this panel: the main form pairs DetailForm with
     ''' LinkCollectionValue, MainForm with SearchButtons and StartupForm with ExportTab
-    ''' (frmMain.4.vb, the three Initialize...Session methods).
+    ''' (frmMain.Startup.vb, the three Initialize...Session methods).
     ''' </summary>
     Private Function Toolbar() As ContextMenuHost
         If MainForm.DetailForm Is Me Then Return MainForm.LinkCollectionValue

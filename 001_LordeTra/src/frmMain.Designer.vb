@@ -77,7 +77,7 @@ Partial Class frmMain
     ''' <summary>
     ''' Creates each control of the main window once, under its designer name (frmMain.vb), and hands
     ''' the same instance to the other field names the code uses for it (the lists in this file,
-    ''' frmMain.2.Designer.vb, frmMain.3.vb and frmMain.4.vb). Tab order follows the indexes
+    ''' frmMain.Panels.Designer.vb, frmMain.Controls.vb and frmMain.Startup.vb). Tab order follows the indexes
     ''' RefreshLayout switches on: 0 Web, 1 Alerts, 2 Email, 3 Aggregate, 4 Options, 5 Find,
     ''' 6 Folders, 7 Organize, then the pages ResetMainLayout removes.
     ''' </summary>

@@ -40,7 +40,7 @@ Public NotInheritable Class AppSettings
     Public Shared ErrorText As String = String.Empty, Caption As String = String.Empty, Heading As String = String.Empty
     Public Shared Tooltip As String = String.Empty, ServerHost As String = String.Empty, ReportFilePath As String = String.Empty
     Public Shared FormTitle As String = String.Empty, ImageFolder As String = String.Empty, ReleaseUrl As String = String.Empty
-    Public Shared cpu As String = String.Empty
+    Public Shared DragHintText As String = String.Empty
     ''' <summary>Shown as the product name in titles and used as a registry key part.</summary>
     Public Shared ConfigFileName As String = "LordeTra"
 
@@ -65,7 +65,7 @@ Public NotInheritable Class AppSettings
     Public Shared ItemSelections As Boolean() = New Boolean(13) {}
 
     Public Shared UpdateAvailable As Boolean
-    Public Shared cur As Date = New Date(2006, 1, 1)
+    Public Shared SortDate As Date = New Date(2006, 1, 1)
     Public Shared FavoriteList As New ArrayList, JunkList As New ArrayList, TopicList As New ArrayList
 
     ' Colours of the list rows, panels and messages.
@@ -156,11 +156,6 @@ Public NotInheritable Class AppSettings
         OnlySelected
         AllItems
         OnlyLink
-    End Enum
-
-    ''' <summary>The rename panel's scope: the selected cells.</summary>
-    Public Enum hb
-        [Default] = RenameScope.OnlySelected
     End Enum
 
     Public Enum SelectionOutcome

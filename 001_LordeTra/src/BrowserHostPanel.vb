@@ -12,8 +12,6 @@ Public Class BrowserHostPanel
     Friend WithEvents Strip As ToolStrip
     Friend HeadingLabel As ToolStripLabel
     Friend WithEvents BackButton, ForwardButton, StopButton, ReloadButton, HomepageButton, RemoveButton, LoginButton As ToolStripButton
-    ''' <summary>BrowserOptionsPanel's name for the home button.</summary>
-    Friend WithEvents __nfc76081cc91920c0c334cfee As ToolStripButton
     Friend WithEvents ctl_Find1 As SearchBoxControl
 
     Public Sub New()
@@ -33,7 +31,6 @@ Public Class BrowserHostPanel
         Splitter.Panel1.Controls.Add(Strip)
         Splitter.Panel2.Controls.Add(ctl_Find1)
         Controls.Add(Splitter)
-        __nfc76081cc91920c0c334cfee = HomepageButton
     End Sub
 
     Friend Sub InitList(ByVal frm As frmMain)

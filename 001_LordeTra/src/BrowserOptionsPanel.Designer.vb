@@ -106,8 +106,8 @@ Partial Class BrowserOptionsPanel
         '
         'ctl_Sep_Top_Top
         '
-        Me.ctl_Sep_Top_Top.lk(System.Drawing.Color.Black)
-        Me.ctl_Sep_Top_Top.ll(System.Drawing.Color.Black)
+        Me.ctl_Sep_Top_Top.SetColorA(System.Drawing.Color.Black)
+        Me.ctl_Sep_Top_Top.SetColorB(System.Drawing.Color.Black)
         Me.ctl_Sep_Top_Top.Location = New System.Drawing.Point(3, 22)
         Me.ctl_Sep_Top_Top.Name = "ctl_Sep_Top_Top"
         Me.ctl_Sep_Top_Top.Size = New System.Drawing.Size(431, 2)

@@ -64,8 +64,8 @@ Public NotInheritable Class BrowserOptionsPanel
     ''' </summary>
     Private Sub EnableSaveButtons(ByVal sender As Object, ByVal e As System.EventArgs) Handles txt_Homepage.TextChanged
         Try
-            frmMain.CookieStore().__nfc76081cc91920c0c334cfee().Enabled = True
-            frmMain.ProxyList().__nfc76081cc91920c0c334cfee().Enabled = True
+            frmMain.CookieStore().HomepageButton().Enabled = True
+            frmMain.ProxyList().HomepageButton().Enabled = True
         Catch : End Try
     End Sub
 

@@ -34,7 +34,7 @@ Public Class CalendarGroupPanel
     End Property
 
     ''' <summary>First day of the calendar's selection, kept with the form's settings.</summary>
-    Friend ReadOnly Property bsp() As Date
+    Friend ReadOnly Property SelectedDate() As Date
         Get
             Return Calendar.SelectionStart
         End Get
@@ -93,7 +93,7 @@ Public Class CalendarGroupPanel
     End Sub
 
     ''' <summary>Shows in bold every day that has entries (column 1 of the session's date groups).</summary>
-    Friend Sub buw()
+    Friend Sub BoldDaysWithEntries()
         Dim days As New List(Of Date)
         Dim groups = _mainForm.Session2.DateGroupList
         For i As Integer = 0 To groups.GetCursor() - 1

@@ -14,8 +14,6 @@ Public Class ContextMenuHost
     Friend WithEvents Strip As ToolStrip
     Friend WithEvents SearchBox As ToolStripTextBox
     Friend WithEvents SearchButton, FindNextButton, FindPreviousButton, MatchCaseButton, WholeWordButton, ClearSearchButton, UpButton, DownButton, btnExport, btnPrint, OpenItem, DeleteItem As ToolStripButton
-    ' FindFilesPanel's names for the export and print buttons.
-    Friend WithEvents __n2b5dfd921fbd01e41de102be, __n87dbe632586660dcf82e31bf As ToolStripButton
     ''' <summary>Position in the preview text where the last match starts; 0 starts from the top.</summary>
     Friend ActiveIndex As Integer
 
@@ -35,8 +33,6 @@ Public Class ContextMenuHost
         Strip.Items.AddRange(New ToolStripItem() {SearchBox, SearchButton, FindPreviousButton, FindNextButton, MatchCaseButton, WholeWordButton, ClearSearchButton, New ToolStripSeparator(), UpButton, DownButton, New ToolStripSeparator(), OpenItem, DeleteItem, btnExport, btnPrint})
         Controls.Add(Strip)
         Height = Strip.Height
-        __n2b5dfd921fbd01e41de102be = btnExport
-        __n87dbe632586660dcf82e31bf = btnPrint
     End Sub
 
     Friend Sub InitCollection(ByVal frm As frmMain)

@@ -14,11 +14,11 @@ Public Class ControlHost
     Friend WithEvents ItemMenu As ContextMenuStrip
     Friend WithEvents ActionMenuItem, OpenMenuItem, EditMenuItem, CopyMenuItem, CutItem, PasteItem, MoveMenuItem, MoveUpItem, MoveDownItem, RenameMenuItem, DeleteMenuItem, SelectAllItem, ExportMenuItem, ImportMenuItem, PrintItem, PropertiesMenuItem, RefreshItem, PreviousMenuItem, NextMenuItem As ToolStripMenuItem
     ' Check items of the same menu.
-    Friend WithEvents mnuShowPreview, HoverOption, ToolStripTrackSwitch1, __n1e2934ce644b43804cc59fb3, mnu_ReadMarkEnable, NoHeadingMenuItem As ToolStripMenuItem
+    Friend WithEvents mnuShowPreview, HoverOption, ToolStripTrackSwitch1, ResultDetailsOption, mnu_ReadMarkEnable, NoHeadingMenuItem As ToolStripMenuItem
     Friend WithEvents OpenSeparator, CopySeparator, DeleteSeparator, PropertiesSeparator As ToolStripSeparator
 
     ' Other names the code uses for the list and the menu items above.
-    Friend WithEvents LeftList, ItemList, FileListView, ResultsListView, lstResults, __nb4e367da33c3968be04c7043 As ListView
+    Friend WithEvents LeftList, ItemList, FileListView, ResultsListView, lstResults As ListView
     Friend WithEvents OpenItem, EditItem, CopyItem, RenameItem, DeleteItem, ExportItem, ImportItem, PropertiesItem As ToolStripMenuItem
 
     ' Per-row state of the list (one AppSettings.ItemState per row) and the hover bookkeeping
@@ -34,12 +34,12 @@ Public Class ControlHost
     Friend CurrentlySelectedItemIndex As Integer = -1
     Friend SortColumn As Integer = -1
     Friend SortDirection As SortOrder = SortOrder.None
-    Friend Waiter, IsShowing, IsListing, IsPreviewing, IsSearching, IsDirty, HighlightActive, ExpandOnDrop, bEditMode_Bookmarks, mx As Boolean
+    Friend Waiter, IsShowing, IsListing, IsPreviewing, IsSearching, IsDirty, HighlightActive, ExpandOnDrop, bEditMode_Bookmarks, RecordSelectionOnly As Boolean
     Friend ErrorFilterCount, WordCount As Integer
     Friend RootText As String = String.Empty
     Friend TitleEditor As ItemRenamer
-    ''' <summary>Column widths: nm for the four-column lists, nn for the six-column Find list.</summary>
-    Friend nm(3), nn(5) As String
+    ''' <summary>Column widths: ListColumnWidths for the four-column lists, FindColumnWidths for the six-column Find list.</summary>
+    Friend ListColumnWidths(3), FindColumnWidths(5) As String
 
     Public Sub New()
         ResultListView = New ListView()
@@ -60,19 +60,19 @@ Public Class ControlHost
         RefreshItem = New ToolStripMenuItem("Refresh") : PreviousMenuItem = New ToolStripMenuItem("Previous")
         NextMenuItem = New ToolStripMenuItem("Next")
         mnuShowPreview = New ToolStripMenuItem("Preview on hover") : HoverOption = New ToolStripMenuItem("Select on hover")
-        ToolStripTrackSwitch1 = New ToolStripMenuItem("Track") : __n1e2934ce644b43804cc59fb3 = New ToolStripMenuItem("Details")
+        ToolStripTrackSwitch1 = New ToolStripMenuItem("Track") : ResultDetailsOption = New ToolStripMenuItem("Details")
         mnu_ReadMarkEnable = New ToolStripMenuItem("Mark read") : NoHeadingMenuItem = New ToolStripMenuItem("No heading")
-        __n1e2934ce644b43804cc59fb3.Name = "ResultDetailsOption"
-        For Each check As ToolStripMenuItem In New ToolStripMenuItem() {mnuShowPreview, HoverOption, ToolStripTrackSwitch1, __n1e2934ce644b43804cc59fb3, mnu_ReadMarkEnable, NoHeadingMenuItem}
+        ResultDetailsOption.Name = "ResultDetailsOption"
+        For Each check As ToolStripMenuItem In New ToolStripMenuItem() {mnuShowPreview, HoverOption, ToolStripTrackSwitch1, ResultDetailsOption, mnu_ReadMarkEnable, NoHeadingMenuItem}
             check.CheckOnClick = True
         Next
         OpenSeparator = New ToolStripSeparator() : CopySeparator = New ToolStripSeparator()
         DeleteSeparator = New ToolStripSeparator() : PropertiesSeparator = New ToolStripSeparator()
-        ItemMenu.Items.AddRange(New ToolStripItem() {ActionMenuItem, OpenMenuItem, EditMenuItem, OpenSeparator, CopyMenuItem, CutItem, PasteItem, CopySeparator, MoveMenuItem, MoveUpItem, MoveDownItem, RenameMenuItem, DeleteMenuItem, DeleteSeparator, SelectAllItem, ExportMenuItem, ImportMenuItem, PrintItem, RefreshItem, PreviousMenuItem, NextMenuItem, PropertiesSeparator, PropertiesMenuItem, mnuShowPreview, HoverOption, ToolStripTrackSwitch1, __n1e2934ce644b43804cc59fb3, mnu_ReadMarkEnable, NoHeadingMenuItem})
+        ItemMenu.Items.AddRange(New ToolStripItem() {ActionMenuItem, OpenMenuItem, EditMenuItem, OpenSeparator, CopyMenuItem, CutItem, PasteItem, CopySeparator, MoveMenuItem, MoveUpItem, MoveDownItem, RenameMenuItem, DeleteMenuItem, DeleteSeparator, SelectAllItem, ExportMenuItem, ImportMenuItem, PrintItem, RefreshItem, PreviousMenuItem, NextMenuItem, PropertiesSeparator, PropertiesMenuItem, mnuShowPreview, HoverOption, ToolStripTrackSwitch1, ResultDetailsOption, mnu_ReadMarkEnable, NoHeadingMenuItem})
         ResultListView.ContextMenuStrip = ItemMenu
         Controls.Add(ResultListView)
         LeftList = ResultListView : ItemList = ResultListView : FileListView = ResultListView
-        ResultsListView = ResultListView : lstResults = ResultListView : __nb4e367da33c3968be04c7043 = ResultListView
+        ResultsListView = ResultListView : lstResults = ResultListView
         OpenItem = OpenMenuItem : EditItem = EditMenuItem : CopyItem = CopyMenuItem : RenameItem = RenameMenuItem
         DeleteItem = DeleteMenuItem : ExportItem = ExportMenuItem : ImportItem = ImportMenuItem : PropertiesItem = PropertiesMenuItem
     End Sub
@@ -81,8 +81,8 @@ Public Class ControlHost
     Friend Sub AttachMain(ByVal frm As frmMain)
         _mainForm = frm
         TitleEditor = New ItemRenamer(frm)
-        For i As Integer = 0 To nm.Length - 1 : nm(i) = "120" : Next
-        For i As Integer = 0 To nn.Length - 1 : nn(i) = "120" : Next
+        For i As Integer = 0 To ListColumnWidths.Length - 1 : ListColumnWidths(i) = "120" : Next
+        For i As Integer = 0 To FindColumnWidths.Length - 1 : FindColumnWidths(i) = "120" : Next
     End Sub
 
     ''' <summary>ResultsListController's name for the row states; the same list as ItemStates.</summary>

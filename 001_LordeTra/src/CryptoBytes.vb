@@ -2,7 +2,7 @@ Imports System.Text
 
 ''' <summary>
 ''' A byte buffer for SymmetricCipher: a key, an IV or the data. The cipher sets the sizes its
-''' algorithm takes, and bvw() gives the bytes cut or padded with zeros to fit them.
+''' algorithm takes, and GetBytes() gives the bytes cut or padded with zeros to fit them.
 ''' </summary>
 Public NotInheritable Class CryptoBytes
 
@@ -21,7 +21,7 @@ Public NotInheritable Class CryptoBytes
     End Sub
 
     ''' <summary>The bytes, fitted to the sizes set.</summary>
-    Public Function bvw() As Byte()
+    Public Function GetBytes() As Byte()
         Dim length As Integer = _bytes.Length
         If _maxBytes > 0 AndAlso length > _maxBytes Then length = _maxBytes
         If _minBytes > 0 AndAlso length < _minBytes Then length = _minBytes
@@ -38,27 +38,27 @@ Public NotInheritable Class CryptoBytes
     End Function
 
     ''' <summary>True when the buffer holds no bytes.</summary>
-    Public Function bvp() As Boolean
+    Public Function IsEmpty() As Boolean
         Return _bytes.Length = 0
     End Function
 
     ''' <summary>Sets the step, in bytes, between the legal sizes.</summary>
-    Public Sub bvp(ByVal stepBytes As Integer)
+    Public Sub SetStepBytes(ByVal stepBytes As Integer)
         _stepBytes = stepBytes
     End Sub
 
     ''' <summary>Sets the largest size in bytes.</summary>
-    Public Sub bvt(ByVal maxBytes As Integer)
+    Public Sub SetMaxBytes(ByVal maxBytes As Integer)
         _maxBytes = maxBytes
     End Sub
 
     ''' <summary>Sets the largest size in bits.</summary>
-    Public Sub bvu(ByVal maxBits As Integer)
+    Public Sub SetMaxBits(ByVal maxBits As Integer)
         _maxBytes = maxBits \ 8
     End Sub
 
     ''' <summary>Sets the smallest size in bytes.</summary>
-    Public Sub bvr(ByVal minBytes As Integer)
+    Public Sub SetMinBytes(ByVal minBytes As Integer)
         _minBytes = minBytes
     End Sub
 

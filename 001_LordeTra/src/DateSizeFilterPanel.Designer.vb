@@ -38,7 +38,7 @@ Partial Class DateSizeFilterPanel
         '
         Me.ctl_Sep_Top_Top.Location = New System.Drawing.Point(5, 21)
         Me.ctl_Sep_Top_Top.Name = "ctl_Sep_Top_Top"
-        Me.ctl_Sep_Top_Top.lk(DividerLine.SeparatorStyle.Horizontal)
+        Me.ctl_Sep_Top_Top.SetSeparatorStyle(DividerLine.SeparatorStyle.Horizontal)
         Me.ctl_Sep_Top_Top.Size = New System.Drawing.Size(293, 2)
         Me.ctl_Sep_Top_Top.TabIndex = 98
         '

@@ -5,17 +5,17 @@
 Public Class DialogForm
     Inherits Form
 
-    Friend WithEvents __n8af4cce47f5262d89f282855 As Button
+    Friend WithEvents OkButton As Button
 
     Public Sub New()
-        __n8af4cce47f5262d89f282855 = New Button()
-        __n8af4cce47f5262d89f282855.Dock = DockStyle.Fill
-        __n8af4cce47f5262d89f282855.DialogResult = DialogResult.OK
-        Controls.Add(__n8af4cce47f5262d89f282855)
+        OkButton = New Button()
+        OkButton.Dock = DockStyle.Fill
+        OkButton.DialogResult = DialogResult.OK
+        Controls.Add(OkButton)
         FormBorderStyle = FormBorderStyle.FixedToolWindow
         StartPosition = FormStartPosition.CenterParent
         ClientSize = New Size(160, 40)
-        AcceptButton = __n8af4cce47f5262d89f282855
+        AcceptButton = OkButton
     End Sub
 
 End Class

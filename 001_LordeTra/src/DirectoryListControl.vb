@@ -106,7 +106,7 @@ Partial Friend NotInheritable Class DirectoryListControl
 
             _directoryColumns = New DirectoryColumnRegistry
             _directoryColumns.Counters.ResetRows(True)
-            _directoryColumns.Buffers.dzu(MoveListView)
+            _directoryColumns.Buffers.Bind(MoveListView)
             _directoryColumns.Buffers.ReloadRows()
 
             ' GetCursor is used as the record count. The source registry's current record is moved
@@ -534,7 +534,7 @@ Partial Friend NotInheritable Class DirectoryListControl
                     tooltipLocation.Y = tooltipLocation.Y + 30
 
                     If MoveListView.SelectedItems.Item(0).Index = _focusedIndex Then
-                        MyAccessors.GetForms.DragHintForm.lblTT.Text = AppSettings.cpu
+                        MyAccessors.GetForms.DragHintForm.lblTT.Text = AppSettings.DragHintText
                     Else
                         MyAccessors.GetForms.DragHintForm.lblTT.Text = AppSettings.ResourceText27
 
@@ -568,7 +568,7 @@ Partial Friend NotInheritable Class DirectoryListControl
             _keyboardNavigation = False
             MyAccessors.GetForms.DragHintForm.Hide()
 
-            _dialogForm.__n8af4cce47f5262d89f282855.Text = "GoDown"
+            _dialogForm.OkButton.Text = "GoDown"
 
             _lastKeyArgs = e
 

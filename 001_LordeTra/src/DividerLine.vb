@@ -215,15 +215,6 @@ Partial Friend NotInheritable Class DividerLine
             Orientation = value
         End Set
     End Property
-    Public Sub lk(ByVal value As Color)
-        BackgroundColor = value
-    End Sub
-    Public Sub lk(ByVal value As SeparatorStyle)
-        Orientation = value
-    End Sub
-    Public Sub ll(ByVal value As Color)
-        LineColor = value
-    End Sub
     Public Sub SetColorA(ByVal value As Color)
         BackgroundColor = value
     End Sub

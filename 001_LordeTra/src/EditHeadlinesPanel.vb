@@ -14,16 +14,16 @@ Public Class EditHeadlinesPanel
     Friend WithEvents QueueList As ListView
     Friend WithEvents FirstList, ThirdList As ListView
     ' Other names of the lists above.
-    Friend WithEvents SecondList, SourceList, __n69b8b7887a698443c6e29880, __n78fcb87ab9d7395acefb2042, __nae0e8a3b156a08f3f1f45e8e As ListView
+    Friend WithEvents SecondList, SourceList As ListView
     ''' <summary>Per-row states of GroupListView (AppSettings.ItemState).</summary>
     Friend ItemStates As New ArrayList
     Friend ViewStates As New ArrayList
-    Friend aps, apr As ArrayList
-    Friend apq As Hashtable
+    Friend RowStates, SelectionStates As ArrayList
+    Friend SelectionMap As Hashtable
     ''' <summary>Selected rows of the three search lists, kept when the tab is left.</summary>
     Friend FirstIndex, SecondIndex, ThirdIndex, SettingsIndex As Integer
     ''' <summary>The stored activity number of the search console.</summary>
-    Friend apn As Integer
+    Friend ActivityNumber As Integer
     Friend IsPanned, HighlightActive As Boolean
 
     Public Sub New()
@@ -43,9 +43,6 @@ Public Class EditHeadlinesPanel
         Controls.Add(search)
         SourceList = GroupListView
         SecondList = GroupListView
-        __n69b8b7887a698443c6e29880 = FirstList
-        __n78fcb87ab9d7395acefb2042 = GroupListView
-        __nae0e8a3b156a08f3f1f45e8e = ThirdList
     End Sub
 
     Private Shared Function NewList(ByVal caption As String) As ListView

@@ -51,8 +51,8 @@ Partial Class EmailAccountsControl
         '
         'TopSeparator
         '
-        Me.TopSeparator.lk(System.Drawing.Color.Black)
-        Me.TopSeparator.ll(System.Drawing.Color.Black)
+        Me.TopSeparator.SetColorA(System.Drawing.Color.Black)
+        Me.TopSeparator.SetColorB(System.Drawing.Color.Black)
         Me.TopSeparator.Location = New System.Drawing.Point(3, 22)
         Me.TopSeparator.Name = StringTable.GetString(-1894316985)
         Me.TopSeparator.Size = New System.Drawing.Size(183, 2)

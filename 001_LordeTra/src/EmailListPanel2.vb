@@ -488,7 +488,7 @@ Public NotInheritable Class EmailListPanel2
 #Region "Other Names"
 
     ' The mail table, the options file and the list loader reach this panel's list, menu items
-    ' and state under these names. awl is a second per-row state list the loader fills
+    ' and state under these names. ItemHistoryStates is a second per-row state list the loader fills
     ' beside ItemStates.
 
     Friend Function SelectedListView() As ListView
@@ -510,7 +510,7 @@ Public NotInheritable Class EmailListPanel2
             _itemStates = value
         End Set
     End Property
-    Friend awl As System.Collections.ArrayList
+    Friend ItemHistoryStates As System.Collections.ArrayList
     Friend Property SelectedIndexTexts() As System.Collections.Hashtable
         Get
             Return _selectedIndexTexts

@@ -25,7 +25,7 @@ Public NotInheritable Class FieldTemplate
    ''' each mark serves one write.
    ''' </summary>
    Friend SavedIndex As Integer
-   Friend Kind As Table.ge
+   Friend Kind As Table.OutputLanguage
    Friend HeaderValue = StringTable.GetString(-1894279548)
    Friend KindZeroValue = StringTable.GetString(-1894275306)
    Friend KindOneValue = StringTable.GetString(-1894276934)
@@ -47,18 +47,18 @@ Public NotInheritable Class FieldTemplate
          ownerTable = owner
          Texts = New ObjectList
          ' Lines are labelled as html4 until Kind2 sets another kind.
-         Kind = Table.ge.html4
+         Kind = Table.OutputLanguage.html4
          SavedIndex = -1
       Catch ex As Exception
          ErrorLogger.LogError(ex, "")
       End Try
    End Sub
 
-   Public Function Kind2() As Table.ge
+   Public Function Kind2() As Table.OutputLanguage
       Return Kind
    End Function
 
-   Public Sub Kind2(ByVal value As Table.ge)
+   Public Sub Kind2(ByVal value As Table.OutputLanguage)
       Try
          Kind = value
 
@@ -295,32 +295,32 @@ Public NotInheritable Class FieldTemplate
       End Try
    End Function
 
-   Friend Function LabelFor(ByVal value As Table.ge) As String
+   Friend Function LabelFor(ByVal value As Table.OutputLanguage) As String
       Try
          Select Case value
-            Case Table.ge.php
+            Case Table.OutputLanguage.php
                Return KindFourValue
-            Case Table.ge.asp
+            Case Table.OutputLanguage.asp
                Return KindFiveValue
-            Case Table.ge.html4
+            Case Table.OutputLanguage.html4
                Return KindThreeValue
-            Case Table.ge.vb
+            Case Table.OutputLanguage.vb
                Return KindSevenValue
-            Case Table.ge.aspvb
+            Case Table.OutputLanguage.aspvb
                Return KindEightValue
-            Case Table.ge.cs
+            Case Table.OutputLanguage.cs
                Return KindSixValue
-            Case Table.ge.sql
+            Case Table.OutputLanguage.sql
                Return KindTenValue
-            Case Table.ge.vbscript
+            Case Table.OutputLanguage.vbscript
                Return KindElevenValue
-            Case Table.ge.javascript
+            Case Table.OutputLanguage.javascript
                Return KindNineValue
-            Case Table.ge.xhtml
+            Case Table.OutputLanguage.xhtml
                Return KindOneValue
-            Case Table.ge.wikimedia
+            Case Table.OutputLanguage.wikimedia
                Return KindTwoValue
-            Case Table.ge.yml
+            Case Table.OutputLanguage.yml
                Return KindZeroValue
             ' An unknown kind is logged and yields "", so the entry is written with no label.
             Case Else

@@ -53,10 +53,10 @@ Public NotInheritable Class FindFilesPanel
                 ' is running.
                 If frmParent.PreviewForm.searching = False Then
                     frmParent.PreviewForm.searching = True
-                    frmParent.ContextButtons.__n2b5dfd921fbd01e41de102be().Enabled = False
-                    frmParent.ContextButtons.__n87dbe632586660dcf82e31bf().Enabled = False
-                    frmParent.MainForm.__n5db3f68ba74381d0f776f4c8().Enabled = False
-                    frmParent.MainForm.__n8d9ca3d877ef72684707ac8c().Enabled = False
+                    frmParent.ContextButtons.btnExport().Enabled = False
+                    frmParent.ContextButtons.btnPrint().Enabled = False
+                    frmParent.MainForm.ExportButton().Enabled = False
+                    frmParent.MainForm.PrintButton().Enabled = False
                     ' These controls are disabled before the filter runs, and this handler
                     ' re-enables them only when the filter throws.
                     frmParent.Browser.SetAllControls(False)
@@ -67,10 +67,10 @@ Public NotInheritable Class FindFilesPanel
             End If
         Catch exc As Exception
             frmParent.Cursor = Cursors.Default
-            frmParent.ContextButtons.__n2b5dfd921fbd01e41de102be().Enabled = True
-            frmParent.ContextButtons.__n87dbe632586660dcf82e31bf().Enabled = True
-            frmParent.MainForm.__n5db3f68ba74381d0f776f4c8().Enabled = True
-            frmParent.MainForm.__n8d9ca3d877ef72684707ac8c().Enabled = True
+            frmParent.ContextButtons.btnExport().Enabled = True
+            frmParent.ContextButtons.btnPrint().Enabled = True
+            frmParent.MainForm.ExportButton().Enabled = True
+            frmParent.MainForm.PrintButton().Enabled = True
             frmParent.Browser.SetAllControls(True)
             MessageBox.Show(exc.Message)
         Finally

@@ -184,8 +184,8 @@ Friend NotInheritable Class FormStatePersistence
             ' Assign tooltips which will not be serialized in order to avoid potential customization errors
             '
             _mainForm.AboutForm.ToolTipcmd.SetToolTip(_mainForm.AboutForm.cmd_UserControl, StringTable.GetString(-1894263881))
-            _mainForm.PageRecordStore.__n16b3cc724361008e987ed183.ToolTipcmd.SetToolTip(_mainForm.PageRecordStore.__n16b3cc724361008e987ed183.cmd_UserControl, StringTable.GetString(-1894263881))
-            _mainForm.PageRecordStore.__ne67f1c94bd84101f0ca876db.ToolTipcmd.SetToolTip(_mainForm.PageRecordStore.__ne67f1c94bd84101f0ca876db.cmd_UserControl, "Monitoring Track Files only")
+            _mainForm.PageRecordStore.SyncButton.ToolTipcmd.SetToolTip(_mainForm.PageRecordStore.SyncButton.cmd_UserControl, StringTable.GetString(-1894263881))
+            _mainForm.PageRecordStore.TrackFilesSyncButton.ToolTipcmd.SetToolTip(_mainForm.PageRecordStore.TrackFilesSyncButton.cmd_UserControl, "Monitoring Track Files only")
 
             '
             'Detect Enterprise mode
@@ -232,7 +232,7 @@ Friend NotInheritable Class FormStatePersistence
             ' _____________________________________
             '
             fileRegistry.Buffers.KeepSelection(True)
-            fileRegistry.Buffers.dzu(_mainForm.Tracker.__nb4e367da33c3968be04c7043)
+            fileRegistry.Buffers.Bind(_mainForm.Tracker.ResultListView)
             fileRegistry.Buffers.ViewOptions.SetCaption(0, "Images URL")
             fileRegistry.Buffers.ViewOptions.SetCaption(1, "Links Url, Track Url")
             fileRegistry.Buffers.ViewOptions.SetCaption(2, "Image tag")
@@ -242,23 +242,23 @@ Friend NotInheritable Class FormStatePersistence
             ' Search IMAGE  
             ' **************            
             columnSchema.Buffers.KeepSelection(True)
-            columnSchema.Buffers.dzu(_mainForm.ThreadCounter.EmailListView)
+            columnSchema.Buffers.Bind(_mainForm.ThreadCounter.EmailListView)
             columnSchema.Buffers.ViewOptions.SetCaption(0, "File Size")
             ' Track LOCAL FILES
             ' ********************
-            sortSchema.Buffers.dzu(_mainForm.HeaderList.lvw)
+            sortSchema.Buffers.Bind(_mainForm.HeaderList.lvw)
             sortSchema.Buffers.KeepSelection(True)
             sortSchema.Buffers.ViewOptions.SetCaption(0, "Last Modified date")
             sortSchema.Buffers.ReloadRows()
             keyEntry = New KeyRecord
-            keyEntry.Buffers.dzu(_mainForm.AgentBox.lvw)
+            keyEntry.Buffers.Bind(_mainForm.AgentBox.lvw)
             keyEntry.Buffers.ViewOptions.SetCaption(0, "Last Modified date")
             keyEntry.Buffers.ReloadRows()
             _mainForm.AgentBox.OnResized(Nothing, Nothing)
             keyEntry.CloseFile()
             keyEntry = Nothing
             keyEntry = New KeyRecord
-            keyEntry.Buffers.dzu(_mainForm.CertificateList.lvw)
+            keyEntry.Buffers.Bind(_mainForm.CertificateList.lvw)
             keyEntry.Buffers.KeepSelection(True)
             keyEntry.Buffers.ViewOptions.SetCaption(0, "Last Modified date")
             keyEntry.Buffers.ReloadRows()
@@ -266,12 +266,12 @@ Friend NotInheritable Class FormStatePersistence
             keyEntry.CloseFile()
             keyEntry = Nothing
             indexRecord = New KeyIndex
-            indexRecord.Buffers.dzu(_mainForm.ResumeBox.lvw_bookmarks)
+            indexRecord.Buffers.Bind(_mainForm.ResumeBox.lvw_bookmarks)
             indexRecord.Buffers.KeepSelection(True)
             indexRecord.Buffers.ViewOptions.SetCaption(0, "Tcp Info")
             indexRecord.Buffers.ReloadRows()
             indexRecord = New KeyIndex
-            indexRecord.Buffers.dzu(_mainForm.RedirectBox.lvw_bookmarks)
+            indexRecord.Buffers.Bind(_mainForm.RedirectBox.lvw_bookmarks)
             indexRecord.Buffers.KeepSelection(True)
             indexRecord.Buffers.ViewOptions.SetCaption(0, "Tcp Info")
             indexRecord.Buffers.ReloadRows()
@@ -303,13 +303,13 @@ Friend NotInheritable Class FormStatePersistence
             '
             consoleIcons = New ImageList
             consoleIcons.ImageSize = New Size(48, 48)
-            _mainForm.GetLoadHost.__n69b8b7887a698443c6e29880.SmallImageList = consoleIcons
+            _mainForm.GetLoadHost.FirstList.SmallImageList = consoleIcons
             '
             ' Icons List Extension
             '
             extensionIcons = New ImageList
             extensionIcons.ImageSize = New Size(32, 32)
-            _mainForm.Tracker.__nb4e367da33c3968be04c7043.SmallImageList = extensionIcons
+            _mainForm.Tracker.ResultListView.SmallImageList = extensionIcons
 
             columnSchema.Buffers.ReloadRows()
             columnSchema.CloseFile()
@@ -326,26 +326,26 @@ Friend NotInheritable Class FormStatePersistence
 
             fileRegistry = New FileColumnRegistry
             fileRegistry.Buffers.KeepSelection(True)
-            fileRegistry.Buffers.dzu(_mainForm.Grabber.__nb4e367da33c3968be04c7043)
+            fileRegistry.Buffers.Bind(_mainForm.Grabber.ResultListView)
             fileRegistry.Buffers.ReloadRows()
             fileRegistry.CloseFile()
             fileRegistry = Nothing
 
             fileRegistry = New FileColumnRegistry
             fileRegistry.Buffers.KeepSelection(True)
-            fileRegistry.Buffers.dzu(_mainForm.Navigator.__nb4e367da33c3968be04c7043)
+            fileRegistry.Buffers.Bind(_mainForm.Navigator.ResultListView)
             fileRegistry.Buffers.ReloadRows()
             fileRegistry.CloseFile()
             fileRegistry = Nothing
 
             pathRegistry = New PathColumnRegistry
-            pathRegistry.Buffers.dzu(_mainForm.Queue.DirListView)
+            pathRegistry.Buffers.Bind(_mainForm.Queue.DirListView)
             pathRegistry.Buffers.ReloadRows()
             pathRegistry.CloseFile()
             pathRegistry = Nothing
 
             pathRegistry = New PathColumnRegistry
-            pathRegistry.Buffers.dzu(_mainForm.PreviewProgress.DirListView)
+            pathRegistry.Buffers.Bind(_mainForm.PreviewProgress.DirListView)
             pathRegistry.Buffers.ReloadRows()
             pathRegistry.CloseFile()
             pathRegistry = Nothing
@@ -853,26 +853,26 @@ Friend NotInheritable Class FormStatePersistence
             '
             ' Init Forms Columns
             '
-            _mainForm.Grabber.__nb4e367da33c3968be04c7043.Columns(0).Width = 250
-            _mainForm.Grabber.__nb4e367da33c3968be04c7043.Columns(1).Width = 130
-            _mainForm.Grabber.__nb4e367da33c3968be04c7043.Columns(2).Width = 60
+            _mainForm.Grabber.ResultListView.Columns(0).Width = 250
+            _mainForm.Grabber.ResultListView.Columns(1).Width = 130
+            _mainForm.Grabber.ResultListView.Columns(2).Width = 60
             ' A width of 0 keeps the column in the list but shows none of it.
-            _mainForm.Grabber.__nb4e367da33c3968be04c7043.Columns(3).Width = 0
-            _mainForm.Grabber.__nb4e367da33c3968be04c7043.Columns(4).Width = 0
+            _mainForm.Grabber.ResultListView.Columns(3).Width = 0
+            _mainForm.Grabber.ResultListView.Columns(4).Width = 0
 
             'SearchMultipleResources
-            _mainForm.Navigator.__nb4e367da33c3968be04c7043.Columns(0).Width = 250
-            _mainForm.Navigator.__nb4e367da33c3968be04c7043.Columns(1).Width = 130
-            _mainForm.Navigator.__nb4e367da33c3968be04c7043.Columns(2).Width = 60
-            _mainForm.Navigator.__nb4e367da33c3968be04c7043.Columns(3).Width = 0
-            _mainForm.Navigator.__nb4e367da33c3968be04c7043.Columns(4).Width = 0
+            _mainForm.Navigator.ResultListView.Columns(0).Width = 250
+            _mainForm.Navigator.ResultListView.Columns(1).Width = 130
+            _mainForm.Navigator.ResultListView.Columns(2).Width = 60
+            _mainForm.Navigator.ResultListView.Columns(3).Width = 0
+            _mainForm.Navigator.ResultListView.Columns(4).Width = 0
 
             ' file extension
-            _mainForm.Tracker.__nb4e367da33c3968be04c7043.Columns(0).Width = 380
-            _mainForm.Tracker.__nb4e367da33c3968be04c7043.Columns(1).Width = 130
-            _mainForm.Tracker.__nb4e367da33c3968be04c7043.Columns(2).Width = 60
-            _mainForm.Tracker.__nb4e367da33c3968be04c7043.Columns(3).Width = 60
-            _mainForm.Tracker.__nb4e367da33c3968be04c7043.Columns(4).Width = 50
+            _mainForm.Tracker.ResultListView.Columns(0).Width = 380
+            _mainForm.Tracker.ResultListView.Columns(1).Width = 130
+            _mainForm.Tracker.ResultListView.Columns(2).Width = 60
+            _mainForm.Tracker.ResultListView.Columns(3).Width = 60
+            _mainForm.Tracker.ResultListView.Columns(4).Width = 50
 
 
         Catch ex As Exception
@@ -934,12 +934,12 @@ Friend NotInheritable Class FormStatePersistence
                 '
                 ' LOCAL TRACK A EXTENSION
                 '
-                _mainForm.Grabber.__n1e2934ce644b43804cc59fb3.Checked = True
-                MainWindowHelper.ApplyButtonImage(_mainForm.ImageScannerValue.__n4bc7cb280dfae4e6ebe0ef5d, ImageResources.GetBitmapResource102(), AppSettings.ResourceText03)
-                _mainForm.Navigator.__n1e2934ce644b43804cc59fb3.Checked = True
-                MainWindowHelper.ApplyButtonImage(_mainForm.PageScannerValue.__n4bc7cb280dfae4e6ebe0ef5d, ImageResources.GetBitmapResource102(), AppSettings.ResourceText03)
-                _mainForm.Tracker.__n1e2934ce644b43804cc59fb3.Checked = True
-                MainWindowHelper.ApplyButtonImage(_mainForm.LinkScannerValue.__n4bc7cb280dfae4e6ebe0ef5d, ImageResources.GetBitmapResource102(), AppSettings.ResourceText03)
+                _mainForm.Grabber.ResultDetailsOption.Checked = True
+                MainWindowHelper.ApplyButtonImage(_mainForm.ImageScannerValue.HoverButton, ImageResources.GetBitmapResource102(), AppSettings.ResourceText03)
+                _mainForm.Navigator.ResultDetailsOption.Checked = True
+                MainWindowHelper.ApplyButtonImage(_mainForm.PageScannerValue.HoverButton, ImageResources.GetBitmapResource102(), AppSettings.ResourceText03)
+                _mainForm.Tracker.ResultDetailsOption.Checked = True
+                MainWindowHelper.ApplyButtonImage(_mainForm.LinkScannerValue.HoverButton, ImageResources.GetBitmapResource102(), AppSettings.ResourceText03)
 
                 '
                 ' Search Images
@@ -949,7 +949,7 @@ Friend NotInheritable Class FormStatePersistence
 
                 ' Max wait before aborting request
                 '
-                _mainForm.DownloadQueueValue.__n947166f8c9e72430993bb319.Value = 178
+                _mainForm.DownloadQueueValue.tb_Mouse_Speed.Value = 178
                 '
                 ' ImageType to search: Gif/jpeg/all
                 '
@@ -969,14 +969,14 @@ Friend NotInheritable Class FormStatePersistence
                 _mainForm.LastRun = "06/01/2007"
                 _mainForm.ColumnCount = 10
                 _mainForm.ExtensionFilter.chk_Active.Checked = False
-                _mainForm.ExtensionFilter.bzu(_mainForm.ExtensionFilter.chk_Active.Checked)
-                _mainForm.SecureBox.__nf4b5fa0cf321dfef30881c92.Checked = False
+                _mainForm.ExtensionFilter.SetActive(_mainForm.ExtensionFilter.chk_Active.Checked)
+                _mainForm.SecureBox.MultilineButton.Checked = False
                 ' Set local Grid to lookup for in case global variable is not used
                 _mainForm.LinkState = _mainForm.CertificateList
-                _mainForm.SecureBox.ckf(_mainForm.SecureBox.__nf4b5fa0cf321dfef30881c92.Checked)
+                _mainForm.SecureBox.SetMultiline(_mainForm.SecureBox.MultilineButton.Checked)
                 _mainForm.LinkState = _mainForm.AgentBox
-                _mainForm.CookieJar.__nf4b5fa0cf321dfef30881c92.Checked = False
-                _mainForm.CookieJar.ckf(_mainForm.CookieJar.__nf4b5fa0cf321dfef30881c92.Checked)
+                _mainForm.CookieJar.MultilineButton.Checked = False
+                _mainForm.CookieJar.SetMultiline(_mainForm.CookieJar.MultilineButton.Checked)
 
                 '
                 ' Initialize search font size
@@ -984,9 +984,9 @@ Friend NotInheritable Class FormStatePersistence
                 _mainForm.BaseFont = New Font("Verdana", 12, FontStyle.Bold Or FontStyle.Underline)
                 _mainForm.BoldFont = New Font("Verdana", 11)
                 _mainForm.ItalicFont = New Font("Verdana", 11, FontStyle.Underline)
-                _mainForm.GetExportService.__na0778fda5ab7aaa87879979c.Value = 1500
-                _mainForm.GetExportService.__n59431977e9a79fd966ca12d6.Checked = True
-                _mainForm.GetExportService.__n23a3c109af45faac5a166a49.Checked = False
+                _mainForm.GetExportService.ThresholdBox.Value = 1500
+                _mainForm.GetExportService.SearchIndexedCheck.Checked = True
+                _mainForm.GetExportService.AppendNewCheck.Checked = False
                 ' Need to reinitialise the grid
                 AppSettings.UpdateAvailable = False
                 _mainForm.GetOptionsModel.chk_StickTabs.Checked = True
@@ -1015,9 +1015,9 @@ Friend NotInheritable Class FormStatePersistence
                 ' The date is written with "MM/dd/yyyy" in SaveOptions, and CDate reads it back
                 ' with the current culture. If CDate throws, the outer Catch ends the rest of this
                 ' method.
-                AppSettings.cur = CDate(sortDate)
+                AppSettings.SortDate = CDate(sortDate)
             Else
-                AppSettings.cur = "01/01/2006"
+                AppSettings.SortDate = "01/01/2006"
             End If
             ' Each key read here must equal, suffix included, the key SaveOptions writes. A key
             ' that differs reads as unchecked, and the state is lost on every restart.
@@ -1052,25 +1052,25 @@ Friend NotInheritable Class FormStatePersistence
             '
             ' LOCAL TRACK A EXTENSION
             '
-            _mainForm.Grabber.__n1e2934ce644b43804cc59fb3.Checked = ReadBoolean(_mainForm.Grabber.__n1e2934ce644b43804cc59fb3.Name & StringTable.GetString(-1894257230))
-            If _mainForm.Grabber.__n1e2934ce644b43804cc59fb3.Checked Then
-                MainWindowHelper.ApplyButtonImage(_mainForm.ImageScannerValue.__n4bc7cb280dfae4e6ebe0ef5d, ImageResources.GetBitmapResource102(), AppSettings.ResourceText03)
+            _mainForm.Grabber.ResultDetailsOption.Checked = ReadBoolean(_mainForm.Grabber.ResultDetailsOption.Name & StringTable.GetString(-1894257230))
+            If _mainForm.Grabber.ResultDetailsOption.Checked Then
+                MainWindowHelper.ApplyButtonImage(_mainForm.ImageScannerValue.HoverButton, ImageResources.GetBitmapResource102(), AppSettings.ResourceText03)
             Else
-                MainWindowHelper.ApplyButtonImage(_mainForm.ImageScannerValue.__n4bc7cb280dfae4e6ebe0ef5d, ImageResources.GetBitmapResource104(), AppSettings.ResourceText04)
+                MainWindowHelper.ApplyButtonImage(_mainForm.ImageScannerValue.HoverButton, ImageResources.GetBitmapResource104(), AppSettings.ResourceText04)
             End If
 
-            _mainForm.Tracker.__n1e2934ce644b43804cc59fb3.Checked = ReadBoolean(_mainForm.Grabber.__n1e2934ce644b43804cc59fb3.Name & StringTable.GetString(-1894257262))
-            If _mainForm.Tracker.__n1e2934ce644b43804cc59fb3.Checked Then
-                MainWindowHelper.ApplyButtonImage(_mainForm.LinkScannerValue.__n4bc7cb280dfae4e6ebe0ef5d, ImageResources.GetBitmapResource102(), AppSettings.ResourceText03)
+            _mainForm.Tracker.ResultDetailsOption.Checked = ReadBoolean(_mainForm.Grabber.ResultDetailsOption.Name & StringTable.GetString(-1894257262))
+            If _mainForm.Tracker.ResultDetailsOption.Checked Then
+                MainWindowHelper.ApplyButtonImage(_mainForm.LinkScannerValue.HoverButton, ImageResources.GetBitmapResource102(), AppSettings.ResourceText03)
             Else
-                MainWindowHelper.ApplyButtonImage(_mainForm.LinkScannerValue.__n4bc7cb280dfae4e6ebe0ef5d, ImageResources.GetBitmapResource104(), AppSettings.ResourceText04)
+                MainWindowHelper.ApplyButtonImage(_mainForm.LinkScannerValue.HoverButton, ImageResources.GetBitmapResource104(), AppSettings.ResourceText04)
             End If
 
-            _mainForm.Navigator.__n1e2934ce644b43804cc59fb3.Checked = ReadBoolean(_mainForm.Navigator.__n1e2934ce644b43804cc59fb3.Name & StringTable.GetString(-1894257256))
-            If _mainForm.Navigator.__n1e2934ce644b43804cc59fb3.Checked Then
-                MainWindowHelper.ApplyButtonImage(_mainForm.PageScannerValue.__n4bc7cb280dfae4e6ebe0ef5d, ImageResources.GetBitmapResource102(), AppSettings.ResourceText03)
+            _mainForm.Navigator.ResultDetailsOption.Checked = ReadBoolean(_mainForm.Navigator.ResultDetailsOption.Name & StringTable.GetString(-1894257256))
+            If _mainForm.Navigator.ResultDetailsOption.Checked Then
+                MainWindowHelper.ApplyButtonImage(_mainForm.PageScannerValue.HoverButton, ImageResources.GetBitmapResource102(), AppSettings.ResourceText03)
             Else
-                MainWindowHelper.ApplyButtonImage(_mainForm.PageScannerValue.__n4bc7cb280dfae4e6ebe0ef5d, ImageResources.GetBitmapResource104(), AppSettings.ResourceText04)
+                MainWindowHelper.ApplyButtonImage(_mainForm.PageScannerValue.HoverButton, ImageResources.GetBitmapResource104(), AppSettings.ResourceText04)
             End If
 
             '
@@ -1099,14 +1099,14 @@ Friend NotInheritable Class FormStatePersistence
             '
             ' Load Options Tab selected
             '
-            Dim queueValue As Integer = ReadInteger(_mainForm.DownloadQueueValue.__n947166f8c9e72430993bb319.Name)
+            Dim queueValue As Integer = ReadInteger(_mainForm.DownloadQueueValue.tb_Mouse_Speed.Name)
             ' This covers both a missing key (-1) and a stored 0, and either gives 100. The
             ' first-run path uses 178 instead.
             If queueValue < 1 Then
 
-                _mainForm.DownloadQueueValue.__n947166f8c9e72430993bb319.Value = 100
+                _mainForm.DownloadQueueValue.tb_Mouse_Speed.Value = 100
             Else
-                _mainForm.DownloadQueueValue.__n947166f8c9e72430993bb319.Value = queueValue
+                _mainForm.DownloadQueueValue.tb_Mouse_Speed.Value = queueValue
             End If
 
             _mainForm.ColumnCount = ReadInteger("Option.Setting.Nb_Level")
@@ -1193,14 +1193,14 @@ Friend NotInheritable Class FormStatePersistence
                 Dim lastColumn As Integer = 3
                 If i = 6 Then
                     _mainForm.FilePanelState = _mainForm.Grabber
-                    widths = _mainForm.FilePanelState.nm
+                    widths = _mainForm.FilePanelState.ListColumnWidths
                 ElseIf i = 5 Then
                     _mainForm.FilePanelState = _mainForm.Tracker
-                    widths = _mainForm.FilePanelState.nn
+                    widths = _mainForm.FilePanelState.FindColumnWidths
                     lastColumn = 5
                 ElseIf i = 7 Then
                     _mainForm.FilePanelState = _mainForm.Navigator
-                    widths = _mainForm.FilePanelState.nm
+                    widths = _mainForm.FilePanelState.ListColumnWidths
                 ElseIf i = 2 Then
                     skip = True
                 ElseIf i = 0 Then
@@ -1227,7 +1227,7 @@ Friend NotInheritable Class FormStatePersistence
             _mainForm.GetLoadHost.FirstIndex = ReadInteger("Resources_Search.Resources_Search_Engine_Type")
             _mainForm.GetLoadHost.SecondIndex = ReadInteger("Resources_Search.Resources_Search_Order")
             _mainForm.GetLoadHost.ThirdIndex = ReadInteger("Resources_Search.IndexDescription")
-            _mainForm.GetLoadHost.apn = ReadInteger("Resources_Search.TradeMarketActivNum")
+            _mainForm.GetLoadHost.ActivityNumber = ReadInteger("Resources_Search.TradeMarketActivNum")
 
             '
             ' Manager notrmal images
@@ -1262,15 +1262,15 @@ Friend NotInheritable Class FormStatePersistence
             '
             _mainForm.ExtensionFilter.chk_Active.Checked = ReadBoolean(_mainForm.ExtensionFilter.chk_Active.Name & StringTable.GetString(-1894257244))
 
-            _mainForm.ExtensionFilter.bzu(_mainForm.ExtensionFilter.chk_Active.Checked)
+            _mainForm.ExtensionFilter.SetActive(_mainForm.ExtensionFilter.chk_Active.Checked)
 
             _mainForm.LinkState = _mainForm.CertificateList
-            _mainForm.SecureBox.__nf4b5fa0cf321dfef30881c92.Checked = ReadBoolean(_mainForm.SecureBox.__nf4b5fa0cf321dfef30881c92.Name & StringTable.GetString(-1894256695))
-            _mainForm.SecureBox.ckf(_mainForm.SecureBox.__nf4b5fa0cf321dfef30881c92.Checked)
+            _mainForm.SecureBox.MultilineButton.Checked = ReadBoolean(_mainForm.SecureBox.MultilineButton.Name & StringTable.GetString(-1894256695))
+            _mainForm.SecureBox.SetMultiline(_mainForm.SecureBox.MultilineButton.Checked)
 
             _mainForm.LinkState = _mainForm.AgentBox
-            _mainForm.CookieJar.__nf4b5fa0cf321dfef30881c92.Checked = ReadBoolean(_mainForm.CookieJar.__nf4b5fa0cf321dfef30881c92.Name & StringTable.GetString(-1894256835))
-            _mainForm.CookieJar.ckf(_mainForm.CookieJar.__nf4b5fa0cf321dfef30881c92.Checked)
+            _mainForm.CookieJar.MultilineButton.Checked = ReadBoolean(_mainForm.CookieJar.MultilineButton.Name & StringTable.GetString(-1894256835))
+            _mainForm.CookieJar.SetMultiline(_mainForm.CookieJar.MultilineButton.Checked)
             '
             ' Load Internet Critarea
             '
@@ -1280,18 +1280,18 @@ Friend NotInheritable Class FormStatePersistence
             '
             ' Load numeric values
             '
-            Dim storedValue As String = ReadString(_mainForm.SecureBox.__n144e27f6c2c20a2c8de39d63.Name & StringTable.GetString(-1894256695))
+            Dim storedValue As String = ReadString(_mainForm.SecureBox.HoursBox.Name & StringTable.GetString(-1894256695))
             ' The value is reset to 0 first, so a missing key does not keep whatever value was
             ' there before.
-            _mainForm.SecureBox.__n144e27f6c2c20a2c8de39d63.Value = 0
+            _mainForm.SecureBox.HoursBox.Value = 0
             If Not storedValue = String.Empty Then
-                _mainForm.SecureBox.__n144e27f6c2c20a2c8de39d63.Value = CInt(storedValue)
+                _mainForm.SecureBox.HoursBox.Value = CInt(storedValue)
             End If
 
-            storedValue = ReadString(_mainForm.CookieJar.__n144e27f6c2c20a2c8de39d63.Name & StringTable.GetString(-1894256835))
-            _mainForm.CookieJar.__n144e27f6c2c20a2c8de39d63.Value = 0
+            storedValue = ReadString(_mainForm.CookieJar.HoursBox.Name & StringTable.GetString(-1894256835))
+            _mainForm.CookieJar.HoursBox.Value = 0
             If Not storedValue = String.Empty Then
-                _mainForm.CookieJar.__n144e27f6c2c20a2c8de39d63.Value = CInt(storedValue)
+                _mainForm.CookieJar.HoursBox.Value = CInt(storedValue)
             End If
 
             '
@@ -1338,31 +1338,31 @@ Friend NotInheritable Class FormStatePersistence
             '
             ' Entringing search term search
             '
-            If _pendingValues.Cursors.Find(_mainForm.GetExportService.__n59431977e9a79fd966ca12d6.Name) Then
+            If _pendingValues.Cursors.Find(_mainForm.GetExportService.SearchIndexedCheck.Name) Then
                 If _pendingValues.GetValue(1) = "Yes" Then
-                    _mainForm.GetExportService.__n59431977e9a79fd966ca12d6.Checked = True
+                    _mainForm.GetExportService.SearchIndexedCheck.Checked = True
                 Else
-                    _mainForm.GetExportService.__n59431977e9a79fd966ca12d6.Checked = False
+                    _mainForm.GetExportService.SearchIndexedCheck.Checked = False
                 End If
             Else
-                _mainForm.GetExportService.__n59431977e9a79fd966ca12d6.Checked = True
+                _mainForm.GetExportService.SearchIndexedCheck.Checked = True
             End If
-            _mainForm.GetExportService.__n23a3c109af45faac5a166a49.Checked = ReadBoolean(_mainForm.GetExportService.__n23a3c109af45faac5a166a49.Name)
+            _mainForm.GetExportService.AppendNewCheck.Checked = ReadBoolean(_mainForm.GetExportService.AppendNewCheck.Name)
             Dim threshold As String = ReadString("SearchIndexed.save.Threeshold")
             If threshold <> String.Empty Then
                 ' A missing threshold gives 1500, the same as the first-run value. Text that CInt
                 ' cannot read ends the method.
-                _mainForm.GetExportService.__na0778fda5ab7aaa87879979c.Value = CInt(threshold)
+                _mainForm.GetExportService.ThresholdBox.Value = CInt(threshold)
             Else
-                _mainForm.GetExportService.__na0778fda5ab7aaa87879979c.Value = 1500
+                _mainForm.GetExportService.ThresholdBox.Value = 1500
             End If
 
 
             ' This is set to 30 on every load, and no stored value is read for it.
             _mainForm.GetPageHost.num_Scan.Value = 30
-            _mainForm.GetExportService.__n167169c994a1214c08c3ef3e.Text = ReadString("OptionTab.Searchindexed.MaxResultSearchIndexed")
-            _mainForm.GetExportService.__n70b0e69f6950ec0f2787314e.Text = ReadString("Maxappendthreeshold.save.Value")
-            _mainForm.GetExportService.__nf23c34fa194b8ba466d908a5.Text = ReadString("newbaseThreeshold.save.Value")
+            _mainForm.GetExportService.MaxResultSearchIndexedBox.Text = ReadString("OptionTab.Searchindexed.MaxResultSearchIndexed")
+            _mainForm.GetExportService.MaxAppendThresholdBox.Text = ReadString("Maxappendthreeshold.save.Value")
+            _mainForm.GetExportService.NewBaseThresholdBox.Text = ReadString("newbaseThreeshold.save.Value")
             _mainForm.GetOptionsModel.txt_Homepage.Text = ReadString(StringTable.GetString(-1894258673))
             '
             ' Check Search from File
@@ -1634,7 +1634,7 @@ Friend NotInheritable Class FormStatePersistence
             WriteValue(AppSettings.ErrorText & "Main.TabSetting.rbSortAlphabetical", AppSettings.ResourceText126)
 
             ' The "/" in a custom date format is replaced by the current culture's date separator.
-            WriteValue(AppSettings.ErrorText & "Main.TabSetting.rbSortDate", AppSettings.cur.ToString("MM/dd/yyyy"))
+            WriteValue(AppSettings.ErrorText & "Main.TabSetting.rbSortDate", AppSettings.SortDate.ToString("MM/dd/yyyy"))
 
             WriteValue(AppSettings.ErrorText & "Main.TabSetting.rbRandomSort", AppSettings.ResourceText101)
             '
@@ -1649,9 +1649,9 @@ Friend NotInheritable Class FormStatePersistence
             '
             ' LOCAL TRACK A EXTENSION
             '
-            WriteValue(_mainForm.Grabber.__n1e2934ce644b43804cc59fb3.Name & StringTable.GetString(-1894257230), CStr(IIf(_mainForm.Grabber.__n1e2934ce644b43804cc59fb3.Checked, "Yes", String.Empty)))
-            WriteValue(_mainForm.Navigator.__n1e2934ce644b43804cc59fb3.Name & StringTable.GetString(-1894257256), CStr(IIf(_mainForm.Navigator.__n1e2934ce644b43804cc59fb3.Checked, "Yes", String.Empty)))
-            WriteValue(_mainForm.Tracker.__n1e2934ce644b43804cc59fb3.Name & StringTable.GetString(-1894257262), CStr(IIf(_mainForm.Tracker.__n1e2934ce644b43804cc59fb3.Checked, "Yes", String.Empty)))
+            WriteValue(_mainForm.Grabber.ResultDetailsOption.Name & StringTable.GetString(-1894257230), CStr(IIf(_mainForm.Grabber.ResultDetailsOption.Checked, "Yes", String.Empty)))
+            WriteValue(_mainForm.Navigator.ResultDetailsOption.Name & StringTable.GetString(-1894257256), CStr(IIf(_mainForm.Navigator.ResultDetailsOption.Checked, "Yes", String.Empty)))
+            WriteValue(_mainForm.Tracker.ResultDetailsOption.Name & StringTable.GetString(-1894257262), CStr(IIf(_mainForm.Tracker.ResultDetailsOption.Checked, "Yes", String.Empty)))
 
             '
             ' search Option for Images
@@ -1660,12 +1660,12 @@ Friend NotInheritable Class FormStatePersistence
             '
             ' Numeric values
             '
-            WriteValue(_mainForm.SecureBox.__n144e27f6c2c20a2c8de39d63.Name & StringTable.GetString(-1894256695), _mainForm.SecureBox.__n144e27f6c2c20a2c8de39d63.Value.ToString())
-            WriteValue(_mainForm.CookieJar.__n144e27f6c2c20a2c8de39d63.Name & StringTable.GetString(-1894256835), _mainForm.CookieJar.__n144e27f6c2c20a2c8de39d63.Value.ToString())
+            WriteValue(_mainForm.SecureBox.HoursBox.Name & StringTable.GetString(-1894256695), _mainForm.SecureBox.HoursBox.Value.ToString())
+            WriteValue(_mainForm.CookieJar.HoursBox.Name & StringTable.GetString(-1894256835), _mainForm.CookieJar.HoursBox.Value.ToString())
 
             WriteValue(_mainForm.ExtensionFilter.chk_Active.Name & StringTable.GetString(-1894257244), CStr(IIf(_mainForm.ExtensionFilter.chk_Active.Checked, "Yes", String.Empty)))
-            WriteValue(_mainForm.SecureBox.__nf4b5fa0cf321dfef30881c92.Name & StringTable.GetString(-1894256695), CStr(IIf(_mainForm.SecureBox.__nf4b5fa0cf321dfef30881c92.Checked, "Yes", String.Empty)))
-            WriteValue(_mainForm.CookieJar.__nf4b5fa0cf321dfef30881c92.Name & StringTable.GetString(-1894256835), CStr(IIf(_mainForm.CookieJar.__nf4b5fa0cf321dfef30881c92.Checked, "Yes", String.Empty)))
+            WriteValue(_mainForm.SecureBox.MultilineButton.Name & StringTable.GetString(-1894256695), CStr(IIf(_mainForm.SecureBox.MultilineButton.Checked, "Yes", String.Empty)))
+            WriteValue(_mainForm.CookieJar.MultilineButton.Name & StringTable.GetString(-1894256835), CStr(IIf(_mainForm.CookieJar.MultilineButton.Checked, "Yes", String.Empty)))
             WriteValue(_mainForm.grp_File_Save.UseSuffixCheck.Name, CStr(IIf(_mainForm.grp_File_Save.UseSuffixCheck.Checked, "Yes", String.Empty)))
 
             '
@@ -1799,7 +1799,7 @@ Friend NotInheritable Class FormStatePersistence
             '
             ' Specifies Numeric Edit
             '
-            WriteValue(_mainForm.DownloadQueueValue.__n947166f8c9e72430993bb319.Name, _mainForm.DownloadQueueValue.__n947166f8c9e72430993bb319.Value)
+            WriteValue(_mainForm.DownloadQueueValue.tb_Mouse_Speed.Name, _mainForm.DownloadQueueValue.tb_Mouse_Speed.Value)
             WriteValue("Option.Setting.Nb_Level", _mainForm.ColumnCount)
             WriteValue(StringTable.GetString(-1894256655), _mainForm.DepthLimit.ts_Dir_Project.SelectedIndex)
             '
@@ -1833,7 +1833,7 @@ Friend NotInheritable Class FormStatePersistence
             WriteValue("Option.Setting.Monthselected", AppSettings.ItemSelections(8).ToString)
             WriteValue("Option.Setting.SearchResultsItemPerPage", _mainForm.grp_File_Save.SaveFolder)
 
-            WriteValue(StringTable.GetString(-1894257125), _mainForm.ExportOptionsValue.bsp.ToString)
+            WriteValue(StringTable.GetString(-1894257125), _mainForm.ExportOptionsValue.SelectedDate.ToString)
             '
             ' save Calendar date selected  
             '
@@ -1859,16 +1859,16 @@ Friend NotInheritable Class FormStatePersistence
             '
             ' Entringing Search Term
             '
-            WriteValue(_mainForm.GetExportService.__n59431977e9a79fd966ca12d6.Name, CStr(IIf(_mainForm.GetExportService.__n59431977e9a79fd966ca12d6.Checked, "Yes", String.Empty)))
-            WriteValue(_mainForm.GetExportService.__n23a3c109af45faac5a166a49.Name, CStr(IIf(_mainForm.GetExportService.__n23a3c109af45faac5a166a49.Checked, "Yes", String.Empty)))
+            WriteValue(_mainForm.GetExportService.SearchIndexedCheck.Name, CStr(IIf(_mainForm.GetExportService.SearchIndexedCheck.Checked, "Yes", String.Empty)))
+            WriteValue(_mainForm.GetExportService.AppendNewCheck.Name, CStr(IIf(_mainForm.GetExportService.AppendNewCheck.Checked, "Yes", String.Empty)))
 
-            WriteValue("SearchIndexed.save.Threeshold", _mainForm.GetExportService.__na0778fda5ab7aaa87879979c.Value.ToString)
+            WriteValue("SearchIndexed.save.Threeshold", _mainForm.GetExportService.ThresholdBox.Value.ToString)
             '
             ' save combo content for resource search
             '
-            If _mainForm.GetLoadHost.__n69b8b7887a698443c6e29880.SelectedItems.Count > 0 Then WriteValue("Resources_Search.Resources_Search_Engine_Type", _mainForm.GetLoadHost.__n69b8b7887a698443c6e29880.SelectedItems(0).Index)
-            If _mainForm.GetLoadHost.__n78fcb87ab9d7395acefb2042.SelectedItems.Count > 0 Then WriteValue("Resources_Search.Resources_Search_Order", _mainForm.GetLoadHost.__n78fcb87ab9d7395acefb2042.SelectedItems(0).Index)
-            If _mainForm.GetLoadHost.__nae0e8a3b156a08f3f1f45e8e.SelectedItems.Count > 0 Then WriteValue("Resources_Search.IndexDescription", _mainForm.GetLoadHost.__nae0e8a3b156a08f3f1f45e8e.SelectedItems(0).Index)
+            If _mainForm.GetLoadHost.FirstList.SelectedItems.Count > 0 Then WriteValue("Resources_Search.Resources_Search_Engine_Type", _mainForm.GetLoadHost.FirstList.SelectedItems(0).Index)
+            If _mainForm.GetLoadHost.GroupListView.SelectedItems.Count > 0 Then WriteValue("Resources_Search.Resources_Search_Order", _mainForm.GetLoadHost.GroupListView.SelectedItems(0).Index)
+            If _mainForm.GetLoadHost.ThirdList.SelectedItems.Count > 0 Then WriteValue("Resources_Search.IndexDescription", _mainForm.GetLoadHost.ThirdList.SelectedItems(0).Index)
             If _mainForm.GetSettingsModel.ScoopDetailList.SelectedItems.Count > 0 Then WriteValue("Resources_Search.TradeMarketActivNum", _mainForm.GetSettingsModel.ScoopDetailList.SelectedItems(0).Index)
             '
             ' Illustration General information
@@ -1878,9 +1878,9 @@ Friend NotInheritable Class FormStatePersistence
             '
             ' Save SearchIndexed info
             '
-            WriteValue("OptionTab.Searchindexed.MaxResultSearchIndexed", _mainForm.GetExportService.__n167169c994a1214c08c3ef3e.Text)
-            WriteValue("Maxappendthreeshold.save.Value", _mainForm.GetExportService.__n70b0e69f6950ec0f2787314e.Text)
-            WriteValue("newbaseThreeshold.save.Value", _mainForm.GetExportService.__nf23c34fa194b8ba466d908a5.Text)
+            WriteValue("OptionTab.Searchindexed.MaxResultSearchIndexed", _mainForm.GetExportService.MaxResultSearchIndexedBox.Text)
+            WriteValue("Maxappendthreeshold.save.Value", _mainForm.GetExportService.MaxAppendThresholdBox.Text)
+            WriteValue("newbaseThreeshold.save.Value", _mainForm.GetExportService.NewBaseThresholdBox.Text)
             WriteValue(StringTable.GetString(-1894258564), _mainForm.GetOptionsModel.txt_Homepage.Text)
             '
             ' save check all result

@@ -27,13 +27,9 @@ Public NotInheritable Class GridSettings
     ''' Sets a column's width in the schema layout (0 hides it). From then on the user cannot
     ''' resize the columns (ListViewBinder.OnColumnWidthChanging).
     ''' </summary>
-    Public Sub SetResizing(ByVal column As Integer, ByVal width As Integer)
+    Public Sub SetResizing(ByVal column As Integer, Optional ByVal width As Integer = 0)
         _owner.Schema.ColumnData.Widths(column) = width
         _dirty = True
-    End Sub
-
-    Public Sub ebh(ByVal column As Integer, Optional ByVal width As Integer = 0)
-        SetResizing(column, width)
     End Sub
 
     Public Sub SetWidth(ByVal column As Integer, ByVal width As Integer)

@@ -14,9 +14,9 @@ Public Class LinkStrip
     Friend WithEvents ImportButton, ExportButton As ToolStripButton
     Friend WithEvents AllButton, Days3Button, Hours22Button, Hours8Button, Hours3Button, Hour1Button, Minutes15Button, ClearButton, MarkReadButton As ToolStripButton
     ''' <summary>The multiline switch.</summary>
-    Friend WithEvents __nf4b5fa0cf321dfef30881c92 As ToolStripButton
+    Friend WithEvents MultilineButton As ToolStripButton
     ''' <summary>The hours box.</summary>
-    Friend __n144e27f6c2c20a2c8de39d63 As NumericUpDown
+    Friend HoursBox As NumericUpDown
     ''' <summary>Set to let the next bookmark selection skip its navigation once.</summary>
     Friend SkipNavigate As Boolean
 
@@ -31,15 +31,15 @@ Public Class LinkStrip
         Hours3Button = New ToolStripButton("3h") : Hour1Button = New ToolStripButton("1h")
         Minutes15Button = New ToolStripButton("15m") : ClearButton = New ToolStripButton("Clear")
         MarkReadButton = New ToolStripButton("Read")
-        __nf4b5fa0cf321dfef30881c92 = New ToolStripButton("Multiline")
-        __nf4b5fa0cf321dfef30881c92.Name = "LinksMultiline"
-        __nf4b5fa0cf321dfef30881c92.CheckOnClick = True
-        __n144e27f6c2c20a2c8de39d63 = New NumericUpDown()
-        __n144e27f6c2c20a2c8de39d63.Name = "LinksHours"
-        __n144e27f6c2c20a2c8de39d63.DecimalPlaces = 2
-        __n144e27f6c2c20a2c8de39d63.Maximum = 8760
-        __n144e27f6c2c20a2c8de39d63.Width = 60
-        Strip.Items.AddRange(New ToolStripItem() {HeaderLabel, AllButton, Days3Button, Hours22Button, Hours8Button, Hours3Button, Hour1Button, Minutes15Button, New ToolStripControlHost(__n144e27f6c2c20a2c8de39d63), New ToolStripSeparator(), __nf4b5fa0cf321dfef30881c92, MarkReadButton, ClearButton, ImportButton, ExportButton})
+        MultilineButton = New ToolStripButton("Multiline")
+        MultilineButton.Name = "LinksMultiline"
+        MultilineButton.CheckOnClick = True
+        HoursBox = New NumericUpDown()
+        HoursBox.Name = "LinksHours"
+        HoursBox.DecimalPlaces = 2
+        HoursBox.Maximum = 8760
+        HoursBox.Width = 60
+        Strip.Items.AddRange(New ToolStripItem() {HeaderLabel, AllButton, Days3Button, Hours22Button, Hours8Button, Hours3Button, Hour1Button, Minutes15Button, New ToolStripControlHost(HoursBox), New ToolStripSeparator(), MultilineButton, MarkReadButton, ClearButton, ImportButton, ExportButton})
         Controls.Add(Strip)
         Height = Strip.PreferredSize.Height
     End Sub
@@ -49,7 +49,7 @@ Public Class LinkStrip
     End Sub
 
     Friend Function GetNumberBox() As NumericUpDown
-        Return __n144e27f6c2c20a2c8de39d63
+        Return HoursBox
     End Function
 
     ''' <summary>
@@ -58,7 +58,7 @@ Public Class LinkStrip
     ''' links.
     ''' </summary>
     Private Sub ShowNewerThan(ByVal hours As Decimal)
-        __n144e27f6c2c20a2c8de39d63.Value = hours
+        HoursBox.Value = hours
         If Me Is _mainForm.CookieJar Then
             _mainForm.ResumeBox.RefreshBookmarkClick(Nothing, Nothing)
         Else
@@ -67,13 +67,13 @@ Public Class LinkStrip
     End Sub
 
     ''' <summary>All links, whatever their age.</summary>
-    Friend Sub ckf(ByVal sender As Object, ByVal e As EventArgs) Handles AllButton.Click
+    Friend Sub AllButton_Click(ByVal sender As Object, ByVal e As EventArgs) Handles AllButton.Click
         ShowNewerThan(0)
     End Sub
 
     ''' <summary>Applies the multiline switch to the links list.</summary>
-    Friend Sub ckf(ByVal multiline As Boolean)
-        __nf4b5fa0cf321dfef30881c92.Checked = multiline
+    Friend Sub SetMultiline(ByVal multiline As Boolean)
+        MultilineButton.Checked = multiline
         If _mainForm.LinkState Is Nothing Then Return
         For Each list As Control In _mainForm.LinkState.Controls
             If TypeOf list Is ListView Then DirectCast(list, ListView).LabelWrap = multiline
@@ -81,36 +81,36 @@ Public Class LinkStrip
         _mainForm.LinkState.Invalidate(True)
     End Sub
 
-    Friend Sub ckn(ByVal sender As Object, ByVal e As EventArgs) Handles __nf4b5fa0cf321dfef30881c92.Click
-        ckf(__nf4b5fa0cf321dfef30881c92.Checked)
+    Friend Sub MultilineButton_Click(ByVal sender As Object, ByVal e As EventArgs) Handles MultilineButton.Click
+        SetMultiline(MultilineButton.Checked)
     End Sub
 
-    Friend Sub ckk(ByVal sender As Object, ByVal e As EventArgs) Handles Days3Button.Click
+    Friend Sub Days3Button_Click(ByVal sender As Object, ByVal e As EventArgs) Handles Days3Button.Click
         ShowNewerThan(72)
     End Sub
 
-    Friend Sub ckj(ByVal sender As Object, ByVal e As EventArgs) Handles Hours22Button.Click
+    Friend Sub Hours22Button_Click(ByVal sender As Object, ByVal e As EventArgs) Handles Hours22Button.Click
         ShowNewerThan(22)
     End Sub
 
-    Friend Sub cki(ByVal sender As Object, ByVal e As EventArgs) Handles Hours8Button.Click
+    Friend Sub Hours8Button_Click(ByVal sender As Object, ByVal e As EventArgs) Handles Hours8Button.Click
         ShowNewerThan(8)
     End Sub
 
-    Friend Sub ckh(ByVal sender As Object, ByVal e As EventArgs) Handles Hours3Button.Click
+    Friend Sub Hours3Button_Click(ByVal sender As Object, ByVal e As EventArgs) Handles Hours3Button.Click
         ShowNewerThan(3)
     End Sub
 
-    Friend Sub ckg(ByVal sender As Object, ByVal e As EventArgs) Handles Hour1Button.Click
+    Friend Sub Hour1Button_Click(ByVal sender As Object, ByVal e As EventArgs) Handles Hour1Button.Click
         ShowNewerThan(1)
     End Sub
 
-    Friend Sub ckm(ByVal sender As Object, ByVal e As EventArgs) Handles Minutes15Button.Click
+    Friend Sub Minutes15Button_Click(ByVal sender As Object, ByVal e As EventArgs) Handles Minutes15Button.Click
         ShowNewerThan(0.25D)
     End Sub
 
     ''' <summary>Clears the links list's selection (WebLinksControl.ClearSelection).</summary>
-    Friend Sub cko(ByVal sender As Object, ByVal e As EventArgs) Handles ClearButton.Click
+    Friend Sub ClearButton_Click(ByVal sender As Object, ByVal e As EventArgs) Handles ClearButton.Click
         GetLinkControl().ClearSelection()
         GetLinkControl().ResultList.Invalidate()
     End Sub
@@ -121,7 +121,7 @@ Public Class LinkStrip
     ''' Alerts tab, with the hours box at 0, column 8 of its stored article gets "Y" and the
     ''' alert's count of new links (column 12) drops by one, never below zero.
     ''' </summary>
-    Friend Sub ckp(ByVal sender As Object, ByVal e As EventArgs) Handles MarkReadButton.Click
+    Friend Sub MarkReadButton_Click(ByVal sender As Object, ByVal e As EventArgs) Handles MarkReadButton.Click
         Dim s2 As ProjectController = _mainForm.Session2
         Try
             If Me Is _mainForm.CookieJar Then
@@ -129,7 +129,7 @@ Public Class LinkStrip
                     s2.ReportList.SelectRecord(idx)
                     s2.ReportList.SetValue(4, "Y")
                 Next
-            ElseIf Not GetLinkControl().IsCompact AndAlso __n144e27f6c2c20a2c8de39d63.Value = 0 Then
+            ElseIf Not GetLinkControl().IsCompact AndAlso HoursBox.Value = 0 Then
                 For idx As Integer = 0 To s2.ReportCache.GetCursor() - 1
                     s2.ReportCache.SelectRecord(idx)
                     s2.BackupList.SelectRecord(CInt(s2.ReportCache.GetValue(0)))

@@ -99,13 +99,13 @@ Public NotInheritable Class ListViewBinder
     ' that does the work.
 
     ''' <summary>Set by SortKeyBuilder when records were sorted while a list is bound.</summary>
-    Friend dzm As Boolean = False
+    Friend RecordsSorted As Boolean = False
 
     ''' <summary>
     ''' Binds the table to a list: the list shows the records, a click on a column header sorts
     ''' it (OnColumnClick) and a resize keeps fixed column widths (OnColumnWidthChanging).
     ''' </summary>
-    Public Sub dzu(ByVal targetList As ListView)
+    Public Sub Bind(ByVal targetList As ListView)
         If Me.ListViewControl IsNot Nothing Then
             RemoveHandler Me.ListViewControl.ColumnClick, AddressOf ListColumnClicked
             RemoveHandler Me.ListViewControl.ColumnWidthChanging, AddressOf OnColumnWidthChanging
@@ -119,10 +119,6 @@ Public NotInheritable Class ListViewBinder
 
     Private Sub ListColumnClicked(ByVal sender As Object, ByVal e As ColumnClickEventArgs)
         OnColumnClick(DirectCast(sender, ListView), e)
-    End Sub
-
-    Public Sub Bind(ByVal targetList As ListView)
-        dzu(targetList)
     End Sub
 
     Public Function Fill() As Integer

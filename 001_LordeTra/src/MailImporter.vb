@@ -8,7 +8,7 @@ Public NotInheritable Class MailImporter
     Private ReadOnly _main As frmMain
 
     ''' <summary>True while ProjectController rebuilds the header list; selection handlers wait for it.</summary>
-    Friend ayo As Boolean
+    Friend IsLoading As Boolean
     ''' <summary>True while the message browser loads the images of the message.</summary>
     Friend IsNavigating As Boolean
     ''' <summary>Addresses of the images in the message shown.</summary>
@@ -20,7 +20,7 @@ Public NotInheritable Class MailImporter
 
     Friend ReadOnly Property IsLoadingNow() As Boolean
         Get
-            Return ayo
+            Return IsLoading
         End Get
     End Property
 

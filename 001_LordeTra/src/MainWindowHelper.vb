@@ -1783,14 +1783,14 @@ Friend NotInheritable Class MainWindowHelper
     ''' Set while the welcome view must offer only its start button; either welcome button
     ''' clears it.
     ''' </summary>
-    Friend xj As Boolean
+    Friend OfferStartOnly As Boolean
 
     ''' <summary>
     ''' The welcome view's engine check: loads the welcome page and waits, pumping messages, until
     ''' the browser reports the page complete. False when there is no page, the engine is missing
     ''' or the page does not complete within WelcomeTimeoutSeconds.
     ''' </summary>
-    Friend Function xp() As Boolean
+    Friend Function WelcomePageLoads() As Boolean
         Const WelcomeTimeoutSeconds As Integer = 10
         Try
             Dim wb As WebBrowser = mf.QueueView.web_Welcome

@@ -84,8 +84,8 @@ Partial Class MessageBar
         '
         'ctl_Sep_Top_Top
         '
-        Me.ctl_Sep_Top_Top.lk(System.Drawing.Color.Transparent)
-        Me.ctl_Sep_Top_Top.ll(System.Drawing.Color.Black)
+        Me.ctl_Sep_Top_Top.SetColorA(System.Drawing.Color.Transparent)
+        Me.ctl_Sep_Top_Top.SetColorB(System.Drawing.Color.Black)
         Me.ctl_Sep_Top_Top.Location = New System.Drawing.Point(8, 30)
         Me.ctl_Sep_Top_Top.Name = StringTable.GetString(-1894316985)
         Me.ctl_Sep_Top_Top.Size = New System.Drawing.Size(399, 2)
@@ -93,18 +93,18 @@ Partial Class MessageBar
         '
         'Ctl__Sep_Left
         '
-        Me.Ctl__Sep_Left.lk(System.Drawing.Color.Transparent)
-        Me.Ctl__Sep_Left.ll(System.Drawing.Color.Transparent)
+        Me.Ctl__Sep_Left.SetColorA(System.Drawing.Color.Transparent)
+        Me.Ctl__Sep_Left.SetColorB(System.Drawing.Color.Transparent)
         Me.Ctl__Sep_Left.Location = New System.Drawing.Point(405, 43)
         Me.Ctl__Sep_Left.Name = StringTable.GetString(-1894309683)
-        Me.Ctl__Sep_Left.lk(DividerLine.SeparatorStyle.Vertical)
+        Me.Ctl__Sep_Left.SetSeparatorStyle(DividerLine.SeparatorStyle.Vertical)
         Me.Ctl__Sep_Left.Size = New System.Drawing.Size(2, 70)
         Me.Ctl__Sep_Left.TabIndex = 95
         '
         'ctl_sep_Bottom
         '
-        Me.ctl_sep_Bottom.lk(System.Drawing.Color.Transparent)
-        Me.ctl_sep_Bottom.ll(System.Drawing.Color.Black)
+        Me.ctl_sep_Bottom.SetColorA(System.Drawing.Color.Transparent)
+        Me.ctl_sep_Bottom.SetColorB(System.Drawing.Color.Black)
         Me.ctl_sep_Bottom.Location = New System.Drawing.Point(8, 111)
         Me.ctl_sep_Bottom.Name = StringTable.GetString(-1894301877)
         Me.ctl_sep_Bottom.Size = New System.Drawing.Size(399, 2)
@@ -112,18 +112,18 @@ Partial Class MessageBar
         '
         'ctl_Sep_right
         '
-        Me.ctl_Sep_right.lk(System.Drawing.Color.Transparent)
-        Me.ctl_Sep_right.ll(System.Drawing.Color.Transparent)
+        Me.ctl_Sep_right.SetColorA(System.Drawing.Color.Transparent)
+        Me.ctl_Sep_right.SetColorB(System.Drawing.Color.Transparent)
         Me.ctl_Sep_right.Location = New System.Drawing.Point(7, 43)
         Me.ctl_Sep_right.Name = StringTable.GetString(-1894303562)
-        Me.ctl_Sep_right.lk(DividerLine.SeparatorStyle.Vertical)
+        Me.ctl_Sep_right.SetSeparatorStyle(DividerLine.SeparatorStyle.Vertical)
         Me.ctl_Sep_right.Size = New System.Drawing.Size(2, 70)
         Me.ctl_Sep_right.TabIndex = 92
         '
         'ctl__Sep_Middle
         '
-        Me.ctl__Sep_Middle.lk(System.Drawing.Color.Transparent)
-        Me.ctl__Sep_Middle.ll(System.Drawing.Color.Transparent)
+        Me.ctl__Sep_Middle.SetColorA(System.Drawing.Color.Transparent)
+        Me.ctl__Sep_Middle.SetColorB(System.Drawing.Color.Transparent)
         Me.ctl__Sep_Middle.Location = New System.Drawing.Point(8, 43)
         Me.ctl__Sep_Middle.Name = StringTable.GetString(-1894309831)
         Me.ctl__Sep_Middle.Size = New System.Drawing.Size(399, 2)

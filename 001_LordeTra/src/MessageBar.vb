@@ -114,7 +114,7 @@ Friend NotInheritable Class MessageBar
             ' isShowing stays True for the whole modal wait. If an exception is thrown, it is
             ' never reset.
             isShowing = True
-            ats()
+            SaveLayout()
             answer = ShowMessageCore(Message, Caption, Message_Type, Left, Top, True)
             RestoreLayout()
             isShowing = False
@@ -315,7 +315,7 @@ Friend NotInheritable Class MessageBar
     ''' Records the box's size and the bounds of its parts, so RestoreLayout can put them back after
     ''' a message has moved or resized them.
     ''' </summary>
-    Private Sub ats()
+    Private Sub SaveLayout()
         Try
             savedSize = New System.Drawing.Point(Me.Width, Me.Height)
             labelSize = lbl_msg.Size

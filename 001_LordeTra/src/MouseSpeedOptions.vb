@@ -6,7 +6,7 @@ Friend NotInheritable Class MouseSpeedOptions
 
         InitializeComponent()
         DelayUpDown = tb_Mouse_Speed : RedirectWaitTime = tb_Mouse_Speed
-        HoverDelay = tb_Mouse_Speed : trkPreviewWait = tb_Mouse_Speed : __n947166f8c9e72430993bb319 = tb_Mouse_Speed
+        HoverDelay = tb_Mouse_Speed : trkPreviewWait = tb_Mouse_Speed
 
     End Sub
 
@@ -20,7 +20,7 @@ Friend NotInheritable Class MouseSpeedOptions
     Dim Ribbon1Title As String = ""
 
     ' The hover-delay slider under the names the list controllers and the settings store use.
-    Friend DelayUpDown, RedirectWaitTime, HoverDelay, trkPreviewWait, __n947166f8c9e72430993bb319 As System.Windows.Forms.TrackBar
+    Friend DelayUpDown, RedirectWaitTime, HoverDelay, trkPreviewWait As System.Windows.Forms.TrackBar
     Friend ReadOnly Property trkHoverDelay() As System.Windows.Forms.TrackBar
         Get
             Return tb_Mouse_Speed

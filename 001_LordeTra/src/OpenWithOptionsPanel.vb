@@ -11,8 +11,6 @@ Public Class OpenWithOptionsPanel
     Private _mainForm As frmMain
 
     Friend WithEvents ProgramList As ListView
-    ''' <summary>ProjectController's name for the program list.</summary>
-    Friend WithEvents __nef77440b840383e8c2ce96d3 As ListView
     Friend WithEvents NewButton As Button
 
     Public Sub New()
@@ -28,7 +26,6 @@ Public Class OpenWithOptionsPanel
         NewButton.Dock = DockStyle.Bottom
         Controls.Add(NewButton)
         Height = 160
-        __nef77440b840383e8c2ce96d3 = ProgramList
     End Sub
 
     Friend Sub InitLog(ByVal frm As frmMain)

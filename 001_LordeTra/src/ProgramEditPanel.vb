@@ -22,7 +22,7 @@ Public NotInheritable Class ProgramEditPanel
         Me.mainForm = l_Form_Reference
     End Sub
 
-    Friend Sub bzu(ByVal value As Boolean)
+    Friend Sub SetActive(ByVal value As Boolean)
         chk_Active.Checked = value
     End Sub
     Private Sub Ctl_DropShadow1_Paint(ByVal sender As Object, ByVal e As System.Windows.Forms.PaintEventArgs) Handles Ctl_DropShadow1.Paint

@@ -983,8 +983,8 @@ Friend NotInheritable Class ProjectController
 
             Updater = New FileColumnRegistry()
             Updater.Buffers.KeepSelection(True)
-            Updater.Buffers.dzu(mainForm.Grabber().__nb4e367da33c3968be04c7043())
-            Updater.Buffers.ViewOptions.ebh(5)
+            Updater.Buffers.Bind(mainForm.Grabber().ResultListView())
+            Updater.Buffers.ViewOptions.SetResizing(5)
             Updater.ErrorHandler.SetReportErrors(False)
             Updater.Buffers.ReloadRows()
             LoadProjectState()
@@ -1269,8 +1269,8 @@ Friend NotInheritable Class ProjectController
     ''' </summary>
     Friend Function ExportSelectedProject() As Boolean
         Try
-            Dim projectName As String = mainForm.GetLoadHost().__n78fcb87ab9d7395acefb2042().SelectedItems(0).Text
-            mainForm.BookMark_Save().FileName = mainForm.GetLoadHost().__n78fcb87ab9d7395acefb2042().SelectedItems(0).Text & ".xml"
+            Dim projectName As String = mainForm.GetLoadHost().GroupListView().SelectedItems(0).Text
+            mainForm.BookMark_Save().FileName = mainForm.GetLoadHost().GroupListView().SelectedItems(0).Text & ".xml"
             mainForm.BookMark_Save().Filter = AppSettings.ConfigFileName & StringTable.GetString(-1894261282)
             If mainForm.BookMark_Save().ShowDialog = DialogResult.OK Then
                 Dim groups As New GroupSchema()
@@ -1710,9 +1710,9 @@ Friend NotInheritable Class ProjectController
 
         Try
             mainForm.Session2.FavoriteView = New KeyRecord()
-            mainForm.Session2.FavoriteView.Buffers.dzu(mainForm.GetLoadHost().__n69b8b7887a698443c6e29880())
+            mainForm.Session2.FavoriteView.Buffers.Bind(mainForm.GetLoadHost().FirstList())
             mainForm.Session2.PageListSource = New KeyRecord()
-            mainForm.Session2.PageListSource.Buffers.dzu(mainForm.GetLoadHost().__n78fcb87ab9d7395acefb2042())
+            mainForm.Session2.PageListSource.Buffers.Bind(mainForm.GetLoadHost().GroupListView())
 
 
             Dim projectsMissing As Boolean = False
@@ -1870,11 +1870,11 @@ Friend NotInheritable Class ProjectController
             ScheduleEntries.FileInfo.Active(True)
 
             ItemView = New KeyIndex()
-            ItemView.Buffers.dzu(mainForm.ResumeBox().lvw_bookmarks())
+            ItemView.Buffers.Bind(mainForm.ResumeBox().lvw_bookmarks())
             ItemView.Buffers.ReloadRows()
             mainForm.ResumeBox().ResizeListColumns(Nothing, Nothing)
             EntryView = New KeyIndex()
-            EntryView.Buffers.dzu(mainForm.RedirectBox().lvw_bookmarks())
+            EntryView.Buffers.Bind(mainForm.RedirectBox().lvw_bookmarks())
             EntryView.Buffers.ReloadRows()
             mainForm.RedirectBox().ResizeListColumns(Nothing, Nothing)
 
@@ -1932,7 +1932,7 @@ Friend NotInheritable Class ProjectController
             BookmarkList = New GroupDateSchema()
             BookmarkList.ErrorHandler.SetReportErrors(False)
             BookmarkList.FileInfo.Active(True)
-            BookmarkList.Buffers.dzu(mainForm.GetLoadHost().__n78fcb87ab9d7395acefb2042())
+            BookmarkList.Buffers.Bind(mainForm.GetLoadHost().GroupListView())
             BookmarkList.FileInfo.Folder(AppSettings.AppDataFolder)
             BookmarkList.FileInfo.AssignPath(StringTable.GetString(-1894260888))
             If BookmarkList.FileInfo.TableExists = True Then
@@ -1948,7 +1948,7 @@ Friend NotInheritable Class ProjectController
             End If
 
             CollectionView = New KeyRecord()
-            CollectionView.Buffers.dzu(mainForm.GetSettingsModel().ScoopDetailList)
+            CollectionView.Buffers.Bind(mainForm.GetSettingsModel().ScoopDetailList)
 
             EntryList = New FeedEntry()
             EntryList.ErrorHandler.SetReportErrors(False)
@@ -1960,7 +1960,7 @@ Friend NotInheritable Class ProjectController
             End If
 
             RecentView = New KeyRecord()
-            RecentView.Buffers.dzu(mainForm.GetLoadHost().__nae0e8a3b156a08f3f1f45e8e())
+            RecentView.Buffers.Bind(mainForm.GetLoadHost().ThirdList())
 
             ArchivePages = New ArticleSchema()
 
@@ -2250,7 +2250,7 @@ Friend NotInheritable Class ProjectController
                 mainForm.ThreadPool().Visible = True
             Else
                 mainForm.ThreadPool().Visible = False
-                mainForm.Session2.ProjectList.Buffers.dzu(mainForm.DomainFilter().AccountsList)
+                mainForm.Session2.ProjectList.Buffers.Bind(mainForm.DomainFilter().AccountsList)
                 mainForm.Session2.ProjectList.Buffers.ReloadRows()
                 mainForm.Session2.ProjectList.Buffers.GetListView.Items(0).Selected = True
             End If
@@ -2310,23 +2310,23 @@ Friend NotInheritable Class ProjectController
             mainForm.Session2.FilterList.Sorter.ApplyOrKeepOrder()
 
 
-            mainForm.Session2.FilterList.Buffers.ViewOptions.ebh(0, 20)
-            mainForm.Session2.FilterList.Buffers.ViewOptions.ebh(1, 70)
-            mainForm.Session2.FilterList.Buffers.ViewOptions.ebh(2, 180)
-            mainForm.Session2.FilterList.Buffers.ViewOptions.ebh(3, 800)
+            mainForm.Session2.FilterList.Buffers.ViewOptions.SetResizing(0, 20)
+            mainForm.Session2.FilterList.Buffers.ViewOptions.SetResizing(1, 70)
+            mainForm.Session2.FilterList.Buffers.ViewOptions.SetResizing(2, 180)
+            mainForm.Session2.FilterList.Buffers.ViewOptions.SetResizing(3, 800)
 
-            mainForm.Session2.FilterList.Buffers.dzu(mainForm.LogWriter().__nef77440b840383e8c2ce96d3())
+            mainForm.Session2.FilterList.Buffers.Bind(mainForm.LogWriter().ProgramList())
             mainForm.Session2.FilterList.Buffers.ReloadRows()
 
-            mainForm.LogWriter().__nef77440b840383e8c2ce96d3().Items(0).Selected = True
+            mainForm.LogWriter().ProgramList().Items(0).Selected = True
 
 
             ' A row's checkbox follows whether its sixth column, SubItems(5), holds text.
-            For index = 0 To mainForm.LogWriter().__nef77440b840383e8c2ce96d3().Items.Count - 1
-                If mainForm.LogWriter().__nef77440b840383e8c2ce96d3().Items(index).SubItems(5).Text <> String.Empty Then
-                    mainForm.LogWriter().__nef77440b840383e8c2ce96d3().Items(index).Checked = True
+            For index = 0 To mainForm.LogWriter().ProgramList().Items.Count - 1
+                If mainForm.LogWriter().ProgramList().Items(index).SubItems(5).Text <> String.Empty Then
+                    mainForm.LogWriter().ProgramList().Items(index).Checked = True
                 Else
-                    mainForm.LogWriter().__nef77440b840383e8c2ce96d3().Items(index).Checked = False
+                    mainForm.LogWriter().ProgramList().Items(index).Checked = False
                 End If
             Next
 
@@ -2345,12 +2345,12 @@ Friend NotInheritable Class ProjectController
 
 
             MatchList = New ItemColumnSchema()
-            MatchList.Buffers.dzu(mainForm.ThreadCounter().EmailListView())
+            MatchList.Buffers.Bind(mainForm.ThreadCounter().EmailListView())
 
             MatchList.Schema.SetColumnFlags(1, Table.FieldType.DateTime)
             RefreshItemView(True)
-            mainForm.Grabber().__nb4e367da33c3968be04c7043().Columns.Item(0).Text = StringTable.GetString(-1894268440)
-            mainForm.Navigator().__nb4e367da33c3968be04c7043().Columns.Item(0).Text = StringTable.GetString(-1894268440)
+            mainForm.Grabber().ResultListView().Columns.Item(0).Text = StringTable.GetString(-1894268440)
+            mainForm.Navigator().ResultListView().Columns.Item(0).Text = StringTable.GetString(-1894268440)
 
             If RecentList.GetCursor > 0 Then
 
@@ -2686,14 +2686,14 @@ Friend NotInheritable Class ProjectController
 
     ''' <summary>
     ''' Appends to MatchList the ScheduleEntries rows that pass the project and column filters and
-    ''' whose column 9 key is not already in MatchList. WebCache.ayo and ThreadCounter.SuppressEvents are True
+    ''' whose column 9 key is not already in MatchList. WebCache.IsLoading and ThreadCounter.SuppressEvents are True
     ''' during the rebuild and reset in Finally, even when it fails.
     ''' </summary>
     Public Sub RefreshItemView(ByVal restoreSelection As Boolean)
 
 
         Try
-            mainForm.WebCache.ayo = True
+            mainForm.WebCache.IsLoading = True
             mainForm.ThreadCounter().SuppressEvents = True
             ScheduleEntries.Sorter.Reset()
             ScheduleEntries.Sorter.AddColumn(4, 40)
@@ -2704,12 +2704,12 @@ Friend NotInheritable Class ProjectController
             MatchList.Sorter.ExportColumns()
             MatchList.Sorter.BuildFromWidths()
             Dim wasEmpty As Boolean = False
-            ' The parallel state lists ItemStates, awl and SelectedIndexTexts are replaced only when MatchList is empty.
+            ' The parallel state lists ItemStates, ItemHistoryStates and SelectedIndexTexts are replaced only when MatchList is empty.
             ' Otherwise they are extended, one entry per appended row.
             If MatchList.GetCursor = 0 Then
                 wasEmpty = True
                 mainForm.ThreadCounter().ItemStates = New ArrayList
-                mainForm.ThreadCounter().awl = New ArrayList
+                mainForm.ThreadCounter().ItemHistoryStates = New ArrayList
                 mainForm.ThreadCounter().SelectedIndexTexts = New Hashtable
             End If
 
@@ -2762,7 +2762,7 @@ Friend NotInheritable Class ProjectController
                         MatchList.SetValue(4, ScheduleEntries.GetValue(9))
                         MatchList.Buffers.QueueCurrentRow()
                         mainForm.ThreadCounter().ItemStates.Add(AppSettings.ItemState.Initial)
-                        mainForm.ThreadCounter().awl.Add(AppSettings.ItemState.Initial)
+                        mainForm.ThreadCounter().ItemHistoryStates.Add(AppSettings.ItemState.Initial)
                     End If
                 End If
             Next
@@ -2789,7 +2789,7 @@ Friend NotInheritable Class ProjectController
         Catch ex As Exception
 
         Finally
-            mainForm.WebCache.ayo = False
+            mainForm.WebCache.IsLoading = False
             mainForm.ThreadCounter().SuppressEvents = False
         End Try
     End Sub
@@ -2801,12 +2801,12 @@ Friend NotInheritable Class ProjectController
     Friend Sub LoadAllViews()
         Try
             TopicView = New KeyRecord()
-            TopicView.Buffers.dzu(mainForm.ResumeBox().lvwTopic())
+            TopicView.Buffers.Bind(mainForm.ResumeBox().lvwTopic())
             SubtopicView = New KeyRecord()
-            SubtopicView.Buffers.dzu(mainForm.RedirectBox().lvwTopic())
-            mainForm.GetLoadHost().aps = New System.Collections.ArrayList
-            mainForm.GetLoadHost().apr = New System.Collections.ArrayList
-            mainForm.GetLoadHost().apq = New Hashtable
+            SubtopicView.Buffers.Bind(mainForm.RedirectBox().lvwTopic())
+            mainForm.GetLoadHost().RowStates = New System.Collections.ArrayList
+            mainForm.GetLoadHost().SelectionStates = New System.Collections.ArrayList
+            mainForm.GetLoadHost().SelectionMap = New Hashtable
             mainForm.ResumeBox().TopicItemStates = New System.Collections.ArrayList
             mainForm.ResumeBox().TopicSelectionStates = New System.Collections.ArrayList
             mainForm.ResumeBox().TopicSelectionMap = New Hashtable
@@ -3279,7 +3279,7 @@ Friend NotInheritable Class ProjectController
                 Next
             End If
 
-            mainForm.ExportOptionsValue().buw()
+            mainForm.ExportOptionsValue().BoldDaysWithEntries()
 
             mainForm.Session2.DateGroupList.Sorter.Reset()
             mainForm.Session2.DateGroupList.Sorter.AddColumn(1, AppSettings.ResourceLimit03)
@@ -3425,12 +3425,12 @@ Friend NotInheritable Class ProjectController
 
                 End Try
             End If
-            ' abu is asked to stop through the PaddingRight handshake. The wait ends when the
+            ' IndexThread is asked to stop through the PaddingRight handshake. The wait ends when the
             ' worker writes 0 or one minute after waitStart, and the reference is dropped in both
             ' cases.
-            If mainForm.ScanWorker.abu IsNot Nothing Then
+            If mainForm.ScanWorker.IndexThread IsNot Nothing Then
                 Try
-                    If mainForm.ScanWorker.abu.IsAlive = True Then
+                    If mainForm.ScanWorker.IndexThread.IsAlive = True Then
                         System.Threading.Thread.VolatileWrite(mainForm.PaddingRight, 1)
                         Dim waitStart As DateTime = Now
                         Dim waitDeadline As DateTime
@@ -3444,7 +3444,7 @@ Friend NotInheritable Class ProjectController
                             Application.DoEvents()
                         Loop
                     End If
-                    mainForm.ScanWorker.abu = Nothing
+                    mainForm.ScanWorker.IndexThread = Nothing
                 Catch ex As Exception
 
                 End Try
@@ -3691,7 +3691,7 @@ Friend NotInheritable Class ProjectController
                 mainForm.ThreadPool().Visible = True
             Else
                 mainForm.ThreadPool().Visible = False
-                ProjectList.Buffers.dzu(mainForm.DomainFilter().AccountsList)
+                ProjectList.Buffers.Bind(mainForm.DomainFilter().AccountsList)
                 ProjectList.Buffers.ReloadRows()
                 ProjectList.Buffers.GetListView.Items(0).Selected = True
             End If

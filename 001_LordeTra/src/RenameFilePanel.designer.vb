@@ -67,81 +67,81 @@ Partial Class RenameFilePanel
         '
         'Separator8
         '
-        Me.Separator8.lk(System.Drawing.SystemColors.ControlLight)
-        Me.Separator8.ll(System.Drawing.SystemColors.ControlDark)
+        Me.Separator8.SetColorA(System.Drawing.SystemColors.ControlLight)
+        Me.Separator8.SetColorB(System.Drawing.SystemColors.ControlDark)
         Me.Separator8.Location = New System.Drawing.Point(235, 109)
         Me.Separator8.Name = "Ctl__Separator2"
-        Me.Separator8.lk(DividerLine.SeparatorStyle.Vertical)
+        Me.Separator8.SetSeparatorStyle(DividerLine.SeparatorStyle.Vertical)
         Me.Separator8.Size = New System.Drawing.Size(2, 79)
         Me.Separator8.TabIndex = 51
         '
         'TopButtonsSeparator
         '
-        Me.TopButtonsSeparator.lk(System.Drawing.SystemColors.ControlLight)
-        Me.TopButtonsSeparator.ll(System.Drawing.SystemColors.ControlDark)
+        Me.TopButtonsSeparator.SetColorA(System.Drawing.SystemColors.ControlLight)
+        Me.TopButtonsSeparator.SetColorB(System.Drawing.SystemColors.ControlDark)
         Me.TopButtonsSeparator.Location = New System.Drawing.Point(10, 189)
         Me.TopButtonsSeparator.Name = "ctl_Sep_TopButtons"
-        Me.TopButtonsSeparator.lk(DividerLine.SeparatorStyle.Horizontal)
+        Me.TopButtonsSeparator.SetSeparatorStyle(DividerLine.SeparatorStyle.Horizontal)
         Me.TopButtonsSeparator.Size = New System.Drawing.Size(227, 2)
         Me.TopButtonsSeparator.TabIndex = 50
         '
         'Separator6
         '
-        Me.Separator6.lk(System.Drawing.SystemColors.ControlDarkDark)
-        Me.Separator6.ll(System.Drawing.SystemColors.ControlDark)
+        Me.Separator6.SetColorA(System.Drawing.SystemColors.ControlDarkDark)
+        Me.Separator6.SetColorB(System.Drawing.SystemColors.ControlDark)
         Me.Separator6.Location = New System.Drawing.Point(10, 109)
         Me.Separator6.Name = "Ctl__Separator4"
-        Me.Separator6.lk(DividerLine.SeparatorStyle.Vertical)
+        Me.Separator6.SetSeparatorStyle(DividerLine.SeparatorStyle.Vertical)
         Me.Separator6.Size = New System.Drawing.Size(2, 79)
         Me.Separator6.TabIndex = 49
         '
         'BottomSeparator
         '
-        Me.BottomSeparator.lk(System.Drawing.SystemColors.ControlDarkDark)
-        Me.BottomSeparator.ll(System.Drawing.SystemColors.ControlDark)
+        Me.BottomSeparator.SetColorA(System.Drawing.SystemColors.ControlDarkDark)
+        Me.BottomSeparator.SetColorB(System.Drawing.SystemColors.ControlDark)
         Me.BottomSeparator.Location = New System.Drawing.Point(10, 109)
         Me.BottomSeparator.Name = "sep_bottom"
-        Me.BottomSeparator.lk(DividerLine.SeparatorStyle.Horizontal)
+        Me.BottomSeparator.SetSeparatorStyle(DividerLine.SeparatorStyle.Horizontal)
         Me.BottomSeparator.Size = New System.Drawing.Size(227, 2)
         Me.BottomSeparator.TabIndex = 48
         '
         'TopSeparator
         '
-        Me.TopSeparator.lk(System.Drawing.SystemColors.ControlLight)
-        Me.TopSeparator.ll(System.Drawing.SystemColors.ControlDark)
+        Me.TopSeparator.SetColorA(System.Drawing.SystemColors.ControlLight)
+        Me.TopSeparator.SetColorB(System.Drawing.SystemColors.ControlDark)
         Me.TopSeparator.Location = New System.Drawing.Point(10, 92)
         Me.TopSeparator.Name = "Ctl__Separator5"
-        Me.TopSeparator.lk(DividerLine.SeparatorStyle.Horizontal)
+        Me.TopSeparator.SetSeparatorStyle(DividerLine.SeparatorStyle.Horizontal)
         Me.TopSeparator.Size = New System.Drawing.Size(227, 2)
         Me.TopSeparator.TabIndex = 47
         '
         'Separator4
         '
-        Me.Separator4.lk(System.Drawing.SystemColors.ControlDarkDark)
-        Me.Separator4.ll(System.Drawing.SystemColors.ControlDark)
+        Me.Separator4.SetColorA(System.Drawing.SystemColors.ControlDarkDark)
+        Me.Separator4.SetColorB(System.Drawing.SystemColors.ControlDark)
         Me.Separator4.Location = New System.Drawing.Point(10, 36)
         Me.Separator4.Name = "Ctl__Separator1"
-        Me.Separator4.lk(DividerLine.SeparatorStyle.Vertical)
+        Me.Separator4.SetSeparatorStyle(DividerLine.SeparatorStyle.Vertical)
         Me.Separator4.Size = New System.Drawing.Size(2, 54)
         Me.Separator4.TabIndex = 46
         '
         'Separator3
         '
-        Me.Separator3.lk(System.Drawing.SystemColors.ControlLight)
-        Me.Separator3.ll(System.Drawing.SystemColors.ControlDark)
+        Me.Separator3.SetColorA(System.Drawing.SystemColors.ControlLight)
+        Me.Separator3.SetColorB(System.Drawing.SystemColors.ControlDark)
         Me.Separator3.Location = New System.Drawing.Point(235, 36)
         Me.Separator3.Name = "sep_Top"
-        Me.Separator3.lk(DividerLine.SeparatorStyle.Vertical)
+        Me.Separator3.SetSeparatorStyle(DividerLine.SeparatorStyle.Vertical)
         Me.Separator3.Size = New System.Drawing.Size(2, 58)
         Me.Separator3.TabIndex = 45
         '
         'Separator1
         '
-        Me.Separator1.lk(System.Drawing.SystemColors.ControlDarkDark)
-        Me.Separator1.ll(System.Drawing.SystemColors.ControlDark)
+        Me.Separator1.SetColorA(System.Drawing.SystemColors.ControlDarkDark)
+        Me.Separator1.SetColorB(System.Drawing.SystemColors.ControlDark)
         Me.Separator1.Location = New System.Drawing.Point(10, 36)
         Me.Separator1.Name = "Ctl__Separator7"
-        Me.Separator1.lk(DividerLine.SeparatorStyle.Horizontal)
+        Me.Separator1.SetSeparatorStyle(DividerLine.SeparatorStyle.Horizontal)
         Me.Separator1.Size = New System.Drawing.Size(227, 2)
         Me.Separator1.TabIndex = 44
         '

@@ -134,7 +134,7 @@ Friend NotInheritable Class RenameFilePanel
                         MainForm.Browser.EnableHighlightMode()
                         MainForm.Session.RenameTextBox.Text = String.Empty
                     Else
-                        _resultsView.DispatchRename(MainForm.Session.RenameTextBox.Text, AppSettings.hb.Default) '--> Continue With The Rename Operation <--
+                        _resultsView.DispatchRename(MainForm.Session.RenameTextBox.Text, AppSettings.RenameScope.OnlySelected) '--> Continue With The Rename Operation <--
                     End If
                 Case Else
                     MainForm.ToolTipHelper.Active = False

@@ -122,8 +122,8 @@ Partial Class SaveOptionsPanel
         '
         'BottomSeparator
         '
-        Me.BottomSeparator.lk(System.Drawing.SystemColors.ControlLight)
-        Me.BottomSeparator.ll(System.Drawing.SystemColors.ControlDark)
+        Me.BottomSeparator.SetColorA(System.Drawing.SystemColors.ControlLight)
+        Me.BottomSeparator.SetColorB(System.Drawing.SystemColors.ControlDark)
         Me.BottomSeparator.Location = New System.Drawing.Point(13, 183)
         Me.BottomSeparator.Name = StringTable.GetString(-1894308344)
         Me.BottomSeparator.Size = New System.Drawing.Size(476, 2)
@@ -131,18 +131,18 @@ Partial Class SaveOptionsPanel
         '
         'RightSeparator
         '
-        Me.RightSeparator.lk(System.Drawing.SystemColors.ControlLight)
-        Me.RightSeparator.ll(System.Drawing.SystemColors.ControlDark)
+        Me.RightSeparator.SetColorA(System.Drawing.SystemColors.ControlLight)
+        Me.RightSeparator.SetColorB(System.Drawing.SystemColors.ControlDark)
         Me.RightSeparator.Location = New System.Drawing.Point(487, 29)
         Me.RightSeparator.Name = StringTable.GetString(-1894308240)
-        Me.RightSeparator.lk(DividerLine.SeparatorStyle.Vertical)
+        Me.RightSeparator.SetSeparatorStyle(DividerLine.SeparatorStyle.Vertical)
         Me.RightSeparator.Size = New System.Drawing.Size(2, 156)
         Me.RightSeparator.TabIndex = 76
         '
         'MiddleSeparator
         '
-        Me.MiddleSeparator.lk(System.Drawing.SystemColors.ControlLight)
-        Me.MiddleSeparator.ll(System.Drawing.SystemColors.ControlDark)
+        Me.MiddleSeparator.SetColorA(System.Drawing.SystemColors.ControlLight)
+        Me.MiddleSeparator.SetColorB(System.Drawing.SystemColors.ControlDark)
         Me.MiddleSeparator.Location = New System.Drawing.Point(13, 118)
         Me.MiddleSeparator.Name = StringTable.GetString(-1894308780)
         Me.MiddleSeparator.Size = New System.Drawing.Size(476, 2)
@@ -150,18 +150,18 @@ Partial Class SaveOptionsPanel
         '
         'LeftSeparator
         '
-        Me.LeftSeparator.lk(System.Drawing.SystemColors.ControlDarkDark)
-        Me.LeftSeparator.ll(System.Drawing.SystemColors.ControlDark)
+        Me.LeftSeparator.SetColorA(System.Drawing.SystemColors.ControlDarkDark)
+        Me.LeftSeparator.SetColorB(System.Drawing.SystemColors.ControlDark)
         Me.LeftSeparator.Location = New System.Drawing.Point(13, 29)
         Me.LeftSeparator.Name = StringTable.GetString(-1894308263)
-        Me.LeftSeparator.lk(DividerLine.SeparatorStyle.Vertical)
+        Me.LeftSeparator.SetSeparatorStyle(DividerLine.SeparatorStyle.Vertical)
         Me.LeftSeparator.Size = New System.Drawing.Size(2, 156)
         Me.LeftSeparator.TabIndex = 74
         '
         'TopSeparator
         '
-        Me.TopSeparator.lk(System.Drawing.SystemColors.ControlDarkDark)
-        Me.TopSeparator.ll(System.Drawing.SystemColors.ControlDark)
+        Me.TopSeparator.SetColorA(System.Drawing.SystemColors.ControlDarkDark)
+        Me.TopSeparator.SetColorB(System.Drawing.SystemColors.ControlDark)
         Me.TopSeparator.Location = New System.Drawing.Point(13, 29)
         Me.TopSeparator.Name = StringTable.GetString(-1894308763)
         Me.TopSeparator.Size = New System.Drawing.Size(476, 2)

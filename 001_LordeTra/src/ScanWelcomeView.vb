@@ -51,7 +51,7 @@ Public NotInheritable Class ScanWelcomeView
             'this needs to come last, it can block for a long time or even hang
             If _frmMain Is Nothing = False And Me.Visible = True Then
 
-                If _frmMain.Browser.xp() = False Then
+                If _frmMain.Browser.WelcomePageLoads() = False Then
 
                     'not initialized, it either has no internet or takes too long to initialize for whatever reason
                     pan_Offline.Visible = True
@@ -66,8 +66,8 @@ Public NotInheritable Class ScanWelcomeView
 
                 End If
 
-                ' While xj is True only the start button is offered.
-                If _frmMain.Browser.xj = True Then
+                ' While OfferStartOnly is True only the start button is offered.
+                If _frmMain.Browser.OfferStartOnly = True Then
                     Me.cmd_ScanLater.Visible = False
                 Else
                     Me.cmd_ScanLater.Visible = True
@@ -101,9 +101,9 @@ Public NotInheritable Class ScanWelcomeView
             ' Hiding the control raises VisibleChanged again, and the Me.Visible check there skips
             ' the engine check while hidden.
             Me.Visible = False
-            ' When xj is set, the click only clears it and skips the results refresh.
-            If _frmMain.Browser.xj = True Then
-                _frmMain.Browser.xj = False
+            ' When OfferStartOnly is set, the click only clears it and skips the results refresh.
+            If _frmMain.Browser.OfferStartOnly = True Then
+                _frmMain.Browser.OfferStartOnly = False
                 Return
             End If
             _frmMain.RefreshScanResults(Nothing, Nothing)
@@ -119,8 +119,8 @@ Public NotInheritable Class ScanWelcomeView
         Try
             _frmMain.Browser.EnableMainUi()
             Me.Visible = False
-            If _frmMain.Browser.xj = True Then
-                _frmMain.Browser.xj = False
+            If _frmMain.Browser.OfferStartOnly = True Then
+                _frmMain.Browser.OfferStartOnly = False
                 Return
             End If
 

@@ -19,7 +19,7 @@ Public NotInheritable Class ScanWorkerType
     ''' <summary>The scan thread.</summary>
     Friend WorkerThread As Thread
     ''' <summary>The indexing thread.</summary>
-    Friend abu As Thread
+    Friend IndexThread As Thread
 
     Public Sub New(ByVal main As frmMain)
         _main = main
@@ -71,10 +71,10 @@ Public NotInheritable Class ScanWorkerType
     Private Sub RunWork()
         Try
             _main.AlertState.StartScan()
-            If _active AndAlso Thread.VolatileRead(_main.ExportFilterValue._scanState) <> 1 AndAlso Not IsRunning(abu) Then
-                abu = New Thread(AddressOf IndexWork)
-                abu.IsBackground = True
-                abu.Start()
+            If _active AndAlso Thread.VolatileRead(_main.ExportFilterValue._scanState) <> 1 AndAlso Not IsRunning(IndexThread) Then
+                IndexThread = New Thread(AddressOf IndexWork)
+                IndexThread.IsBackground = True
+                IndexThread.Start()
             End If
         Catch ex As ThreadAbortException
         Catch ex As Exception
@@ -121,9 +121,9 @@ Public NotInheritable Class ScanWorkerType
     ''' <summary>Ends the scan and the indexing.</summary>
     Friend Sub CancelScan()
         StopScan()
-        If IsRunning(abu) AndAlso Thread.CurrentThread IsNot abu Then
-            abu.Abort()
-            abu.Join(5000)
+        If IsRunning(IndexThread) AndAlso Thread.CurrentThread IsNot IndexThread Then
+            IndexThread.Abort()
+            IndexThread.Join(5000)
         End If
     End Sub
 

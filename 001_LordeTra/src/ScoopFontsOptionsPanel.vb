@@ -16,9 +16,9 @@ Public Class ScoopFontsOptionsPanel
     Friend MaxLengthBox As NumericUpDown
     Friend NormalSample, BoldSample, ItalicSample As Label
     ''' <summary>Switches and limits kept with the form's settings under their control names.</summary>
-    Friend __n59431977e9a79fd966ca12d6, __n23a3c109af45faac5a166a49 As CheckBox
-    Friend __na0778fda5ab7aaa87879979c As NumericUpDown
-    Friend __n167169c994a1214c08c3ef3e, __n70b0e69f6950ec0f2787314e, __nf23c34fa194b8ba466d908a5 As TextBox
+    Friend SearchIndexedCheck, AppendNewCheck As CheckBox
+    Friend ThresholdBox As NumericUpDown
+    Friend MaxResultSearchIndexedBox, MaxAppendThresholdBox, NewBaseThresholdBox As TextBox
     Private _publishing As GroupBox
 
     Public Sub New()
@@ -37,16 +37,16 @@ Public Class ScoopFontsOptionsPanel
         AgentModeBox = New ComboBox()
         AgentModeBox.Name = "AgentMode"
         SingleSpaceCheck = Check("SingleSpace", "Single spaces") : HighlightCheck = Check("Highlight", "Highlight selection")
-        __n59431977e9a79fd966ca12d6 = Check("SearchIndexed", "Search indexed")
-        __n23a3c109af45faac5a166a49 = Check("AppendNew", "Append new")
+        SearchIndexedCheck = Check("SearchIndexed", "Search indexed")
+        AppendNewCheck = Check("AppendNew", "Append new")
         MaxLengthBox = Number("MaxLength", 100000, 5000)
-        __na0778fda5ab7aaa87879979c = Number("Threshold", 100000, 1500)
-        __n167169c994a1214c08c3ef3e = Box("MaxResultSearchIndexed", 60)
-        __n70b0e69f6950ec0f2787314e = Box("MaxAppendThreshold", 60)
-        __nf23c34fa194b8ba466d908a5 = Box("NewBaseThreshold", 60)
+        ThresholdBox = Number("Threshold", 100000, 1500)
+        MaxResultSearchIndexedBox = Box("MaxResultSearchIndexed", 60)
+        MaxAppendThresholdBox = Box("MaxAppendThreshold", 60)
+        NewBaseThresholdBox = Box("NewBaseThreshold", 60)
         FirstPathBox = Box("FirstPath", 300) : SecondPathBox = Box("SecondPath", 300)
         NormalSample = Sample("Normal") : BoldSample = Sample("Bold") : ItalicSample = Sample("Italic")
-        layout.Controls.AddRange(New Control() {_publishing, AgentModeBox, SingleSpaceCheck, HighlightCheck, __n59431977e9a79fd966ca12d6, __n23a3c109af45faac5a166a49, MaxLengthBox, __na0778fda5ab7aaa87879979c, __n167169c994a1214c08c3ef3e, __n70b0e69f6950ec0f2787314e, __nf23c34fa194b8ba466d908a5, FirstPathBox, SecondPathBox, NormalSample, BoldSample, ItalicSample})
+        layout.Controls.AddRange(New Control() {_publishing, AgentModeBox, SingleSpaceCheck, HighlightCheck, SearchIndexedCheck, AppendNewCheck, MaxLengthBox, ThresholdBox, MaxResultSearchIndexedBox, MaxAppendThresholdBox, NewBaseThresholdBox, FirstPathBox, SecondPathBox, NormalSample, BoldSample, ItalicSample})
         Controls.Add(layout)
         Height = 320
     End Sub

@@ -9,9 +9,9 @@ Public NotInheritable Class SearchController
     Private _owner As Table
 
     ''' <summary>The field index of each key column, in key order.</summary>
-    Friend ear As ObjectList
+    Friend KeyColumnList As ObjectList
     ''' <summary>The FieldType of each key column, in key order.</summary>
-    Friend eas As ObjectList
+    Friend KeyTypeList As ObjectList
     ''' <summary>Set when the records changed after the keys were built; a seek then fails.</summary>
     Friend IndexDirty As Boolean = False
     ''' <summary>Set by RowEditor after each change to the number of records.</summary>
@@ -23,13 +23,13 @@ Public NotInheritable Class SearchController
 
     Friend ReadOnly Property KeyColumns() As ObjectList
         Get
-            Return ear
+            Return KeyColumnList
         End Get
     End Property
 
     Friend ReadOnly Property KeyTypes() As ObjectList
         Get
-            Return eas
+            Return KeyTypeList
         End Get
     End Property
 
@@ -95,7 +95,7 @@ Public NotInheritable Class SearchController
     ''' <summary>The key columns; Nothing until the sorter has built keys for this table.</summary>
     Friend ReadOnly Property Current() As ObjectList
         Get
-            Return ear
+            Return KeyColumnList
         End Get
     End Property
 

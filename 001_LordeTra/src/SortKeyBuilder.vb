@@ -49,11 +49,11 @@ Public NotInheritable Class SortKeyBuilder
             Me.ColumnTypes = New ObjectList
             ' The cursor column list is dropped, so ExportColumns must rebuild it before group
             ' keys use it.
-            If Owner.Cursors.ear IsNot Nothing Then
-                Owner.Cursors.ear.Clear()
-                Owner.Cursors.ear = Nothing
+            If Owner.Cursors.KeyColumnList IsNot Nothing Then
+                Owner.Cursors.KeyColumnList.Clear()
+                Owner.Cursors.KeyColumnList = Nothing
             End If
-            Owner.Cursors.ear = Nothing
+            Owner.Cursors.KeyColumnList = Nothing
             SetSortDirection(Windows.Forms.SortOrder.None)
 
             If GroupKeys IsNot Nothing Then GroupKeys.Clear() : GroupKeys = Nothing
@@ -474,7 +474,7 @@ EndProcessingNow:
             GroupKeys = Nothing
             If Owner.Buffers Is Nothing = False Then
                 If Owner.Buffers.GetListView() Is Nothing = False Then
-                    Owner.Buffers.dzm = True
+                    Owner.Buffers.RecordsSorted = True
                 End If
             End If
 
@@ -628,11 +628,11 @@ EndProcessingNow:
                     Me.SortKeys = Nothing
                     Me.GroupKeys = Nothing
                 Else
-                    If Owner.Cursors.ear IsNot Nothing Then
+                    If Owner.Cursors.KeyColumnList IsNot Nothing Then
                         ' When the cursor columns differ in number from the sort columns, the keys
                         ' are rebuilt from the cursor columns over the already sorted records.
                         ' Widths are taken by position from ColumnWidths.
-                        If Me.ColumnIndexes.Count <> Owner.Cursors.ear.Count Then
+                        If Me.ColumnIndexes.Count <> Owner.Cursors.KeyColumnList.Count Then
                             Me.SortKeys = New ObjectList
                             Me.GroupKeys = New ObjectList
                             For rowPosition As Integer = 0 To Owner.Records.Count - 1
@@ -641,9 +641,9 @@ EndProcessingNow:
                                     Owner.Records.Item(Owner.RecordIndex)
                                 groupKey = String.Empty
                                 For columnPosition As Integer =  _
-                                    0 To Owner.Cursors.ear.Count - 1
+                                    0 To Owner.Cursors.KeyColumnList.Count - 1
                                     keyText =  _
-                                        Owner.GetValue(CInt(Owner.Cursors.ear.Item(columnPosition)))
+                                        Owner.GetValue(CInt(Owner.Cursors.KeyColumnList.Item(columnPosition)))
                                     keyWidth = CInt(ColumnWidths.Item(columnPosition))
                                     Select Case keyWidth
                                         Case Is = 20
@@ -750,17 +750,17 @@ EndProcessingNow:
             ' IsBuilt is cleared only by Reset, so export must come before the build.
             If IsBuilt = True Then Throw New InvalidOperationException(StringTable.GetString(-1894266026))
             AppendRowNumbers = True
-            If Owner.Cursors.ear Is Nothing And Owner.Sorter.ColumnIndexes Is Nothing Then
+            If Owner.Cursors.KeyColumnList Is Nothing And Owner.Sorter.ColumnIndexes Is Nothing Then
                 Throw New InvalidOperationException(StringTable.GetString(-1894267754))
             End If
             ' Earlier cursor lists are replaced with copies of the sorter's column indexes and
             ' types, in the same order.
-            Owner.Cursors.ear = New ObjectList
-            Owner.Cursors.eas = New ObjectList
+            Owner.Cursors.KeyColumnList = New ObjectList
+            Owner.Cursors.KeyTypeList = New ObjectList
             For columnPosition As Integer = 0 To Owner.Sorter.ColumnIndexes.Count - 1
-                Owner.Cursors.ear.Add(Owner.Sorter.ColumnIndexes.Item(columnPosition))
+                Owner.Cursors.KeyColumnList.Add(Owner.Sorter.ColumnIndexes.Item(columnPosition))
                 columnType = Owner.Sorter.ColumnTypes.Item(columnPosition)
-                Owner.Cursors.eas.Add(columnType)
+                Owner.Cursors.KeyTypeList.Add(columnType)
             Next columnPosition
         Catch ex As Exception
             ErrorLogger.LogError(ex, String.Empty)

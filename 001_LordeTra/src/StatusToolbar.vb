@@ -13,7 +13,7 @@ Public Class StatusToolbar
     Friend ScanOptionsButton, ViewButton As ToolStripDropDownButton
     Friend WithEvents SingleFolderOption, FolderOption, TreeOption As ToolStripMenuItem
     Friend WithEvents SessionStatisticsToolStripMenuItem, SessionGraphToolStripMenuItem, HistoryGraphToolStripMenuItem As ToolStripMenuItem
-    Friend WithEvents __n16b3cc724361008e987ed183, __ne67f1c94bd84101f0ca876db As HoverButtonControl
+    Friend WithEvents SyncButton, TrackFilesSyncButton As HoverButtonControl
 
     Public Sub New()
         Strip = New ToolStrip()
@@ -32,13 +32,13 @@ Public Class StatusToolbar
         ViewButton = New ToolStripDropDownButton("Statistics")
         ViewButton.DropDownItems.AddRange(New ToolStripItem() {SessionStatisticsToolStripMenuItem, SessionGraphToolStripMenuItem, HistoryGraphToolStripMenuItem})
         Strip.Items.AddRange(New ToolStripItem() {ScanOptionsButton, ViewButton})
-        __n16b3cc724361008e987ed183 = New HoverButtonControl()
-        __ne67f1c94bd84101f0ca876db = New HoverButtonControl()
-        __n16b3cc724361008e987ed183.Dock = DockStyle.Right
-        __ne67f1c94bd84101f0ca876db.Dock = DockStyle.Right
+        SyncButton = New HoverButtonControl()
+        TrackFilesSyncButton = New HoverButtonControl()
+        SyncButton.Dock = DockStyle.Right
+        TrackFilesSyncButton.Dock = DockStyle.Right
         Controls.Add(Strip)
-        Controls.Add(__n16b3cc724361008e987ed183)
-        Controls.Add(__ne67f1c94bd84101f0ca876db)
+        Controls.Add(SyncButton)
+        Controls.Add(TrackFilesSyncButton)
         Height = Strip.Height
     End Sub
 

@@ -51,7 +51,7 @@ Public NotInheritable Class SymmetricCipher
     ''' <summary>Sets the key length in bytes.</summary>
     Public Sub SetKeySizeBytes(ByVal Value As Integer)
         _algorithm.KeySize = Value * 8
-        _key.bvt(Value)
+        _key.SetMaxBytes(Value)
     End Sub
 
     ''' <summary>Gets the key length in bits.</summary>
@@ -62,7 +62,7 @@ Public NotInheritable Class SymmetricCipher
     ''' <summary>Sets the key length in bits.</summary>
     Public Sub SetKeySizeBits(ByVal Value As Integer)
         _algorithm.KeySize = Value
-        _key.bvu(Value)
+        _key.SetMaxBits(Value)
     End Sub
 
     ''' <summary>Gets the key value to be used during encryption.</summary>
@@ -73,9 +73,9 @@ Public NotInheritable Class SymmetricCipher
     ''' <summary>Sets the key value to be used during encryption.</summary>
     Public Sub SetKey(ByVal Value As CryptoBytes)
         _key = Value
-        _key.bvt(_algorithm.LegalKeySizes(0).MaxSize \ 8)
-        _key.bvr(_algorithm.LegalKeySizes(0).MinSize \ 8)
-        _key.bvp(_algorithm.LegalKeySizes(0).SkipSize \ 8)
+        _key.SetMaxBytes(_algorithm.LegalKeySizes(0).MaxSize \ 8)
+        _key.SetMinBytes(_algorithm.LegalKeySizes(0).MinSize \ 8)
+        _key.SetStepBytes(_algorithm.LegalKeySizes(0).SkipSize \ 8)
     End Sub
 
     ''' <summary>Gets the initialization vector to be used during encryption.</summary>
@@ -86,8 +86,8 @@ Public NotInheritable Class SymmetricCipher
     ''' <summary>Sets the initialization vector to be used during encryption.</summary>
     Public Sub SetIv(ByVal Value As CryptoBytes)
         _iv = Value
-        _iv.bvt(_algorithm.BlockSize \ 8)
-        _iv.bvr(_algorithm.BlockSize \ 8)
+        _iv.SetMaxBytes(_algorithm.BlockSize \ 8)
+        _iv.SetMinBytes(_algorithm.BlockSize \ 8)
     End Sub
 #End Region
 
@@ -113,22 +113,22 @@ Public NotInheritable Class SymmetricCipher
     ''' are generated when pUseRandomKey is true.</para>
     ''' </summary>
     Private Sub ApplyKeyAndIv(ByVal pUseRandomKey As Boolean)
-        If _key.bvp() Then
+        If _key.IsEmpty() Then
             If pUseRandomKey Then
                 _key = CreateRandomKey()
             Else
                 Throw New CryptographicException(StringTable.GetString(-1894358898))
             End If
         End If
-        If _iv.bvp() Then
+        If _iv.IsEmpty() Then
             If pUseRandomKey Then
                 _iv = CreateRandomIv()
             Else
                 Throw New CryptographicException(StringTable.GetString(-1894358826))
             End If
         End If
-        _algorithm.Key = _key.bvw()
-        _algorithm.IV = _iv.bvw()
+        _algorithm.Key = _key.GetBytes()
+        _algorithm.IV = _iv.GetBytes()
     End Sub
 
     ''' <summary>
@@ -168,7 +168,7 @@ Public NotInheritable Class SymmetricCipher
         Dim lCryptStream As CryptoStream = New CryptoStream(lMemStream, _
              _algorithm.CreateEncryptor(), CryptoStreamMode.Write)
         Try
-            lCryptStream.Write(pPlainText.bvw(), 0, pPlainText.bvw().Length)
+            lCryptStream.Write(pPlainText.GetBytes(), 0, pPlainText.GetBytes().Length)
         Catch loEx As Exception
             Throw
         Finally
@@ -335,8 +335,8 @@ Public NotInheritable Class SymmetricCipher
     '''     used to encrypt the data.
     ''' </remarks>
     Public Function DecryptBytes(ByVal pEncryptedText As CryptoBytes) As CryptoBytes
-        Dim lMemStream As MemoryStream = New MemoryStream(pEncryptedText.bvw(), 0, pEncryptedText.bvw().Length)
-        Dim lDataOut() As Byte = New Byte(pEncryptedText.bvw().Length - 1) {}
+        Dim lMemStream As MemoryStream = New MemoryStream(pEncryptedText.GetBytes(), 0, pEncryptedText.GetBytes().Length)
+        Dim lDataOut() As Byte = New Byte(pEncryptedText.GetBytes().Length - 1) {}
 
         ApplyKeyAndIv(False) ' Use the existing key and iv values.
         Dim lCryptStream As CryptoStream = New CryptoStream(lMemStream, _

@@ -43,7 +43,7 @@ Partial Public Class Table
     End Enum
 
     ''' <summary>The languages FieldTemplate labels its output for.</summary>
-    Public Enum ge As Integer
+    Public Enum OutputLanguage As Integer
         html4
         xhtml
         php

@@ -19,11 +19,11 @@ Public NotInheritable Class TextCodec
     End Function
 
     Public Shared Function Encode(ByVal text As String) As String
-        Return Convert.ToBase64String(CreateCipher().EncryptBytes(New CryptoBytes(text)).bvw())
+        Return Convert.ToBase64String(CreateCipher().EncryptBytes(New CryptoBytes(text)).GetBytes())
     End Function
 
     Public Shared Function Decode(ByVal text As String) As String
-        Dim plain As Byte() = CreateCipher().DecryptBytes(New CryptoBytes(Convert.FromBase64String(text))).bvw()
+        Dim plain As Byte() = CreateCipher().DecryptBytes(New CryptoBytes(Convert.FromBase64String(text))).GetBytes()
         Return System.Text.Encoding.UTF8.GetString(plain).TrimEnd(ChrW(0))
     End Function
 

@@ -348,13 +348,13 @@ Public NotInheritable Class TextPreviewPanel
         End Get
     End Property
 
-    Friend ReadOnly Property __n5db3f68ba74381d0f776f4c8() As ToolStripButton
+    Friend ReadOnly Property ExportButton() As ToolStripButton
         Get
             Return Toolbar().btnExport
         End Get
     End Property
 
-    Friend ReadOnly Property __n8d9ca3d877ef72684707ac8c() As ToolStripButton
+    Friend ReadOnly Property PrintButton() As ToolStripButton
         Get
             Return Toolbar().btnPrint
         End Get

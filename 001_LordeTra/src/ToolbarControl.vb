@@ -11,7 +11,7 @@ Public Class ToolbarControl
     Friend WithEvents Strip As ToolStrip
     Friend WithEvents StartButton, ScanButton, LockButton, HoverButton, SortButton, FilterButton, CopyButton, ExportButton, ClearListButton, SettingsButton As ToolStripButton
     ' Other names the code uses for the hover (quick navigation) switch.
-    Friend WithEvents __n4bc7cb280dfae4e6ebe0ef5d, mnu_eMail_QuickNavi_Enabled As ToolStripButton
+    Friend WithEvents mnu_eMail_QuickNavi_Enabled As ToolStripButton
     ''' <summary>Space at the strip's right end for the scan options; hidden in the Pages view.</summary>
     Friend WithEvents OptionsPanel As Panel
 
@@ -31,7 +31,6 @@ Public Class ToolbarControl
         Controls.Add(Strip)
         Controls.Add(OptionsPanel)
         Height = Strip.Height
-        __n4bc7cb280dfae4e6ebe0ef5d = HoverButton
         mnu_eMail_QuickNavi_Enabled = HoverButton
     End Sub
 

@@ -307,7 +307,7 @@ Friend NotInheritable Class ViewRefresher
             rd.RightListView.Visible = True
 
             If SaveMatches = False Then
-                rd.Session2.LinkHistory.Buffers.dzu(rd.RightListView)
+                rd.Session2.LinkHistory.Buffers.Bind(rd.RightListView)
                 rd.RightListView.SmallImageList = Nothing
                 rd.Session2.LinkHistory.Counters.ResetRows(False)
 

@@ -1434,7 +1434,6 @@ Public NotInheritable Class WebCacheManager
             For B As Integer = start + offset To text.Length - 1
 
                 If (text.Substring(B, 1)) = (StringTable.GetString(-1894308724)) Or (text.Substring(B, 1)) = (StringTable.GetString(-1894271468)) Then
-                    a = a
                     Return a
                 End If
 
@@ -1442,7 +1441,6 @@ Public NotInheritable Class WebCacheManager
 
             Next
 
-            a = a
         Catch ex As Exception
 
         End Try
@@ -1493,7 +1491,6 @@ Public NotInheritable Class WebCacheManager
             For B As Integer = start + offset To text.Length - 1
 
                 If (text.Substring(B, 1)) = (StringTable.GetString(-1894271468)) Then
-                    a = a
                     Return a
                 End If
 
@@ -1501,7 +1498,6 @@ Public NotInheritable Class WebCacheManager
 
             Next
 
-            a = a
         Catch ex As Exception
 
         End Try
@@ -2502,7 +2498,7 @@ Public NotInheritable Class WebCacheManager
     End Sub
 
     ' While the alert worker fetches a topic page, a repeat click on a link does not open it.
-    Friend ReadOnly Property axu() As Boolean
+    Friend ReadOnly Property RefreshRunning() As Boolean
         Get
             Return Thread.VolatileRead(IsRefreshing) = 1
         End Get

@@ -217,7 +217,7 @@ Public NotInheritable Class WebLinksControl
                 End Try
             ElseIf alLink(e.ItemIndex) = AppSettings.ItemState.selNoHover Then
 
-                If myMainForm.FilePanelState.__n1e2934ce644b43804cc59fb3.Checked Then
+                If myMainForm.FilePanelState.ResultDetailsOption.Checked Then
                     lvBrush = New System.Drawing.Drawing2D.LinearGradientBrush(e.Item.GetBounds(ItemBoundsPortion.Entire), AppSettings.ColorControlFace, AppSettings.ColorControlBorder, System.Drawing.Drawing2D.LinearGradientMode.Vertical)
                 Else
                     lvBrush = New System.Drawing.Drawing2D.LinearGradientBrush(e.Item.GetBounds(ItemBoundsPortion.Entire), AppSettings.ColorControlFace, AppSettings.ColorControlBorder, System.Drawing.Drawing2D.LinearGradientMode.Vertical)
@@ -299,7 +299,7 @@ Public NotInheritable Class WebLinksControl
                                 e.Graphics.DrawString(strText, e.Item.Font, textBrush, leftX)
                             End If
                         ElseIf myMainForm.ResultTabs.SelectedIndex = 1 Then
-                            If myMainForm.SecureBox.__n144e27f6c2c20a2c8de39d63.Value = 0 Then
+                            If myMainForm.SecureBox.HoursBox.Value = 0 Then
                                 myMainForm.Session2.BackupList.SelectRecord(CInt(objCurLink.GetValue(0)))
 
                                 ' When no matching BackupList record is found, the text is not drawn.
@@ -483,7 +483,7 @@ Public NotInheritable Class WebLinksControl
                                         If myMainForm.Session2.ReportList.Cursors.Find(HoveredItem.Text) Then
                                             myMainForm.Session2.ReportList.SetValue(4, "Y")
                                         End If
-                                    ElseIf myMainForm.ResultTabs.SelectedIndex = 1 AndAlso Not IsCompact AndAlso myMainForm.SecureBox.__n144e27f6c2c20a2c8de39d63.Value = 0 Then
+                                    ElseIf myMainForm.ResultTabs.SelectedIndex = 1 AndAlso Not IsCompact AndAlso myMainForm.SecureBox.HoursBox.Value = 0 Then
                                         myMainForm.Session2.ReportCache.SelectRecord(CInt(HoveredItem.Text))
                                         myMainForm.Session2.BackupList.SelectRecord(CInt(myMainForm.Session2.ReportCache.GetValue(0)))
                                         If myMainForm.Session2.BackupList.GetValue(8) = String.Empty Then
@@ -656,7 +656,7 @@ Public NotInheritable Class WebLinksControl
                 ' index. A repeat click on the same item alternates. The first repeat opens the
                 ' entry's page (or FixedUrl). The next repeat only toggles the selection so the
                 ' item's own page is loaded again.
-                If intCode = LastSelectedIndex AndAlso Not myMainForm.BookmarkStore.axu Then
+                If intCode = LastSelectedIndex AndAlso Not myMainForm.BookmarkStore.RefreshRunning Then
 
                     If Not IsSecondClick Then
                         IsSecondClick = True
@@ -758,7 +758,7 @@ Public NotInheritable Class WebLinksControl
 
             ' In this mode a selection is only recorded in SelectedIndexMap. No row state changes
             ' and nothing is opened.
-            If myMainForm.FilePanelState.mx Then
+            If myMainForm.FilePanelState.RecordSelectionOnly Then
                 If e.Item.Selected AndAlso Not SelectedIndexMap.ContainsValue(e.Item.Text) Then
                     SelectedIndexMap.Add(e.ItemIndex, e.Item.Text)
                 End If
@@ -941,72 +941,72 @@ Public NotInheritable Class WebLinksControl
 
     Private Sub mnu_weblinks_AllHead_Click(ByVal sender As Object, ByVal e As EventArgs) Handles mnu_weblinks_AllHead.Click
         Try
-            myMainForm.LinkStripState.ckf(Nothing, Nothing)
+            myMainForm.LinkStripState.AllButton_Click(Nothing, Nothing)
         Catch ex As Exception
         End Try
     End Sub
 
     Private Sub mnu_weblinks_3d_Click(ByVal sender As Object, ByVal e As EventArgs) Handles mnu_weblinks_3d.Click
         Try
-            myMainForm.LinkStripState.ckk(Nothing, Nothing)
+            myMainForm.LinkStripState.Days3Button_Click(Nothing, Nothing)
         Catch ex As Exception
         End Try
     End Sub
 
     Private Sub mnu_weblinks_22h_Click(ByVal sender As Object, ByVal e As EventArgs) Handles mnu_weblinks_22h.Click
         Try
-            myMainForm.LinkStripState.ckj(Nothing, Nothing)
+            myMainForm.LinkStripState.Hours22Button_Click(Nothing, Nothing)
         Catch ex As Exception
         End Try
     End Sub
 
     Private Sub mnu_weblinks_8h_Click(ByVal sender As Object, ByVal e As EventArgs) Handles mnu_weblinks_8h.Click
         Try
-            myMainForm.LinkStripState.cki(Nothing, Nothing)
+            myMainForm.LinkStripState.Hours8Button_Click(Nothing, Nothing)
         Catch ex As Exception
         End Try
     End Sub
 
     Private Sub mnu_weblinks_3h_Click(ByVal sender As Object, ByVal e As EventArgs) Handles mnu_weblinks_3h.Click
         Try
-            myMainForm.LinkStripState.ckh(Nothing, Nothing)
+            myMainForm.LinkStripState.Hours3Button_Click(Nothing, Nothing)
         Catch ex As Exception
         End Try
     End Sub
 
     Private Sub mnu_weblinks_1h_Click(ByVal sender As Object, ByVal e As EventArgs) Handles mnu_weblinks_1h.Click
         Try
-            myMainForm.LinkStripState.ckg(Nothing, Nothing)
+            myMainForm.LinkStripState.Hour1Button_Click(Nothing, Nothing)
         Catch ex As Exception
         End Try
     End Sub
 
     Private Sub mnu_weblinks_15m_Click(ByVal sender As Object, ByVal e As EventArgs) Handles mnu_weblinks_15m.Click
         Try
-            myMainForm.LinkStripState.ckm(Nothing, Nothing)
+            myMainForm.LinkStripState.Minutes15Button_Click(Nothing, Nothing)
         Catch ex As Exception
         End Try
     End Sub
 
     Private Sub mnu_weblinks_Clear_Click(ByVal sender As Object, ByVal e As EventArgs) Handles mnu_weblinks_Clear.Click
         Try
-            myMainForm.LinkStripState.cko(Nothing, Nothing)
+            myMainForm.LinkStripState.ClearButton_Click(Nothing, Nothing)
         Catch ex As Exception
         End Try
     End Sub
 
     Private Sub mnu_weblinks_MarkRead_Click(ByVal sender As Object, ByVal e As EventArgs) Handles mnu_weblinks_MarkRead.Click
         Try
-            myMainForm.LinkStripState.ckp(Nothing, Nothing)
+            myMainForm.LinkStripState.MarkReadButton_Click(Nothing, Nothing)
         Catch ex As Exception
         End Try
     End Sub
 
     Private Sub mnu_weblinks_Multiline_Click(ByVal sender As Object, ByVal e As EventArgs) Handles mnu_weblinks_Multiline.Click
         Try
-            ' The check state is flipped first so that ckn sees the new value.
-            myMainForm.LinkStripState.__nf4b5fa0cf321dfef30881c92.Checked = Not myMainForm.LinkStripState.__nf4b5fa0cf321dfef30881c92.Checked
-            myMainForm.LinkStripState.ckn(Nothing, Nothing)
+            ' The check state is flipped first so that MultilineButton_Click sees the new value.
+            myMainForm.LinkStripState.MultilineButton.Checked = Not myMainForm.LinkStripState.MultilineButton.Checked
+            myMainForm.LinkStripState.MultilineButton_Click(Nothing, Nothing)
         Catch ex As Exception
         End Try
     End Sub

@@ -45,13 +45,13 @@ Friend NotInheritable Class MailAccountSettings
 
             ' The first argument follows eField ordinals: 0 is eMailAddress, which gets 200, and 1
             ' to 5 are POPServer through idx, which get 0.
-            Buffers.ViewOptions.ebh(0, 200)
+            Buffers.ViewOptions.SetResizing(0, 200)
 
-            Buffers.ViewOptions.ebh(1, 0)
-            Buffers.ViewOptions.ebh(2, 0)
-            Buffers.ViewOptions.ebh(3, 0)
-            Buffers.ViewOptions.ebh(4, 0)
-            Buffers.ViewOptions.ebh(5, 0)
+            Buffers.ViewOptions.SetResizing(1, 0)
+            Buffers.ViewOptions.SetResizing(2, 0)
+            Buffers.ViewOptions.SetResizing(3, 0)
+            Buffers.ViewOptions.SetResizing(4, 0)
+            Buffers.ViewOptions.SetResizing(5, 0)
         Catch ex As Exception
         End Try
     End Sub

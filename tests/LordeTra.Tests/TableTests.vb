@@ -181,7 +181,7 @@ Public Class TableTests
         AddRecord(topics, "3", "News")
         Using list As New ClickableList()
             list.CreateControl()
-            topics.Buffers.dzu(list)
+            topics.Buffers.Bind(list)
             topics.Buffers.ReloadRows()
             Dim shown = Function() list.Items.Cast(Of ListViewItem)().Select(Function(item) item.SubItems(1).Text).ToArray()
             Assert.Equal({"Sport", "Weather", "News"}, shown())

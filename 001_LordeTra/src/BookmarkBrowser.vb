@@ -1668,24 +1668,8 @@ Public NotInheritable Class BookmarkBrowser
     Friend ItemHistoryStates As ArrayList
 
     ' The main form reaches this panel as ResumeBox and RedirectBox; the loaders and the layout
-    ' code name its lists, state lists and saved positions their own way.
+    ' code name some of its state their own way.
 
-    Friend Property i00_CollectionKey() As ArrayList
-        Get
-            Return ItemStates
-        End Get
-        Set(ByVal value As ArrayList)
-            ItemStates = value
-        End Set
-    End Property
-    Friend Property i00_HistoryKey() As ArrayList
-        Get
-            Return ItemHistoryStates
-        End Get
-        Set(ByVal value As ArrayList)
-            ItemHistoryStates = value
-        End Set
-    End Property
     Friend Property IsUpdating() As Boolean
         Get
             Return IsBulkUpdating

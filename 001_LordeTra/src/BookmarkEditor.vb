@@ -127,12 +127,12 @@ Public NotInheritable Class BookmarkEditor
             If Not MyParent.ResumeBox.bln_WithOut_SubTopic Then
                 'FIRST COLUMN
                 MyParent.Session2.ItemList.Counters.AppendRowFromCurrent()
-                Dim i00_ReplacerX As Integer = 0
+                Dim highestId As Integer = 0
                 For iX As Integer = 0 To MyParent.Session2.ItemList.GetCursor() - 1
                     MyParent.Session2.ItemList.SelectRecord(iX)
                     If MyParent.Session2.ItemList.GetValue(0) <> String.Empty Then
-                        If CInt(MyParent.Session2.ItemList.GetValue(0)) > i00_ReplacerX Then
-                            i00_ReplacerX = CInt(MyParent.Session2.ItemList.GetValue(0))
+                        If CInt(MyParent.Session2.ItemList.GetValue(0)) > highestId Then
+                            highestId = CInt(MyParent.Session2.ItemList.GetValue(0))
 
                         End If
                     End If
@@ -164,10 +164,10 @@ Public NotInheritable Class BookmarkEditor
                 MyParent.Session2.ItemView.Counters.AppendRowFromCurrent()
                 ' Column 0 is read after it was set above, so the ItemView row shares the
                 ' item key. Each appended row adds one Initial entry to both
-                ' i00_CollectionKey and i00_HistoryKey.
+                ' ItemStates and ItemHistoryStates.
                 MyParent.Session2.ItemView.SetValue(0, MyParent.Session2.ItemList.GetValue(0))
-                MyParent.ResumeBox.i00_CollectionKey.Add(AppSettings.ItemState.Initial)
-                MyParent.ResumeBox.i00_HistoryKey.Add(AppSettings.ItemState.Initial)
+                MyParent.ResumeBox.ItemStates.Add(AppSettings.ItemState.Initial)
+                MyParent.ResumeBox.ItemHistoryStates.Add(AppSettings.ItemState.Initial)
             End If
             ' The item list on ResumeBox is bound to ItemView and is redrawn from it.
             MyParent.Session2.ItemView.Buffers.ReloadRows()

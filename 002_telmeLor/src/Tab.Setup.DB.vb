@@ -359,10 +359,9 @@ Public Class a_cyviTia_DB
             ' Path and file are joined with a single backslash. For example, "C:\data" and
             ' "x.dbf" give "C:\data\x.dbf".
             lFile = a_PathName & "\" & a_FileName
-            ' For formats other than JET and MYSQL, an existing file counts as the table
-            ' existing. An MDB whose file exists therefore returns True here, and the schema
-            ' lookup below only runs for JET or a missing MDB file.
-            If a_cyviTia.DB.a_DbFormat <> CyviTia.dbFormat.JET And a_cyviTia.DB.a_DbFormat <> CyviTia.dbFormat.MYSQL Then
+            ' For formats other than JET, MDB and MYSQL, an existing file counts as the table
+            ' existing. JET and MDB look the table up in the schema below.
+            If a_cyviTia.DB.a_DbFormat <> CyviTia.dbFormat.JET And a_cyviTia.DB.a_DbFormat <> CyviTia.dbFormat.MDB And a_cyviTia.DB.a_DbFormat <> CyviTia.dbFormat.MYSQL Then
                 If My.Computer.FileSystem.FileExists(lFile) Then
                     Return True
                 End If

@@ -1040,10 +1040,10 @@ Public Class a_cyviTiaListView
                         Startpoint = lvwX.Index + 1
                         If Startpoint >= lvw.Items.Count Then Exit Do
                     Loop Until SwFound = True
-                    ' With IgnoreCase False and no exact match, a full scan compares
-                    ' upper-cased text, so "abc" finds "ABC". With IgnoreCase True only the
+                    ' With IgnoreCase True and no exact match, a full scan compares
+                    ' upper-cased text, so "abc" finds "ABC". With IgnoreCase False only the
                     ' exact loop above counts.
-                    If SwFound = False And IgnoreCase = False Then
+                    If SwFound = False And IgnoreCase = True Then
                         For i = 0 To lvw.Items.Count - 1
                             If lvw.Items(i).SubItems(FieldENum).Text.ToUpper = SearchString.ToUpper Then
                                 lvwX = lvw.Items(i)
@@ -1306,11 +1306,10 @@ Public Class a_cyviTiaListView
             Dim LoadedRows As Integer = 0
             Dim EndCount As Integer = RowPos
             If MaxCount > 0 Then
-                ' Example: StartIndex 200 with MaxCount 50 loads records 200 to 249. Every i
-                ' in that range is read from DataHolder, so StartIndex + MaxCount must not
-                ' exceed DataHolder.Count. Without MaxCount the loop runs from StartIndex to
-                ' RowPos.
-                EndCount = StartIndex + MaxCount
+                ' Example: StartIndex 200 with MaxCount 50 loads records 200 to 249. The last
+                ' page stops at DataHolder.Count. Without MaxCount the loop runs from
+                ' StartIndex to RowPos.
+                EndCount = Math.Min(StartIndex + MaxCount, cyviTia.DataHolder.Count)
             End If
             ' Rows are collected here and added in one AddRange after the loop. Rows left
             ' pending from AddFromidxMem are dropped.
@@ -1501,7 +1500,7 @@ Public Class a_cyviTiaListView
                         Case cyviTia.DataType.UsesBoolean
                             Dim NewReal As Boolean
                             If Boolean.TryParse(displayData, NewReal) Then
-                                displayData = NewReal.ToString(cyviTia.Setup.FieldMaps.FieldStringFormat.Item(ResultCount))
+                                displayData = NewReal.ToString()
                             End If
                         Case cyviTia.DataType.UsesByte
                             Dim NewReal As Byte
@@ -1519,7 +1518,7 @@ Public Class a_cyviTiaListView
                                 displayData = NewReal.ToString(cyviTia.Setup.FieldMaps.FieldStringFormat.Item(ResultCount))
                             End If
                         Case cyviTia.DataType.UsesLong
-                            Dim NewReal As Integer
+                            Dim NewReal As Long
                             If Long.TryParse(displayData, NewReal) Then
                                 displayData = NewReal.ToString(cyviTia.Setup.FieldMaps.FieldStringFormat.Item(ResultCount))
                             End If

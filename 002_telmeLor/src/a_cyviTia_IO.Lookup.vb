@@ -283,9 +283,8 @@ Partial Friend Class a_cyviTia_IO
             End Select
 
             CmpStr &= _LookupIndex.ToString("0000000")
-            ' The search string is always uppercased here, so only uppercase key entries can
-            ' match.
-            CmpStr = CmpStr.ToUpper()
+            ' Uppercasing keeps case-insensitive searches in line with uppercased keys.
+            If cyviTia.Sort.CaseSensitive = False Then CmpStr = CmpStr.ToUpper()
             BaseIndex = cyviTia.Sort.KeyLookup.BinarySearch(CmpStr)
             ' The raw BinarySearch result, negative when there is no match, is kept on
             ' Sort.KeyLookupIndex for callers.
@@ -401,7 +400,7 @@ Partial Friend Class a_cyviTia_IO
             End Select
 
             CmpStr &= _AsyncLookupIndex.ToString("0000000")
-            CmpStr = CmpStr.ToUpper()
+            If cyviTia.Sort.CaseSensitive = False Then CmpStr = CmpStr.ToUpper()
             BaseIndex = cyviTia.Sort.KeyLookup.BinarySearch(CmpStr)
 
             If BaseIndex >= 0 Then

@@ -146,7 +146,7 @@ Partial Friend Class a_cyviTia_IO
                                 If StrInChar = eintLine Then
                                     Exit While
                                 Else
-                                    StrInTemp.Append(Chr(StrInChar))
+                                    StrInTemp.Append(ChrW(StrInChar))
                                 End If
 
                             End While
@@ -161,7 +161,7 @@ Partial Friend Class a_cyviTia_IO
                             If StrInChar = eintLine Then
                                 Exit While
                             Else
-                                StrInTemp.Append(Chr(StrInChar))
+                                StrInTemp.Append(ChrW(StrInChar))
                             End If
 
                         End While
@@ -549,7 +549,7 @@ Partial Friend Class a_cyviTia_IO
                         StrInChar = _Reader.Read
                         If StrInChar = eintLine Then Exit Do
 
-                        strInTemp.Append(Chr(StrInChar))
+                        strInTemp.Append(ChrW(StrInChar))
                     Loop
 
                     StrIn = strInTemp.ToString()
@@ -617,7 +617,7 @@ giveup:
                                             Exit While
                                         End If
                                     End If
-                                    StrInTemp.Append(Chr(StrInChar))
+                                    StrInTemp.Append(ChrW(StrInChar))
                                 End While
 
                                 StrIn = StrIn & StrInTemp.ToString
@@ -629,7 +629,7 @@ giveup:
                                     StrInChar = _Reader.Read
                                     If StrInChar = eintLine Then Exit Do
 
-                                    StrInTemp.Append(Chr(StrInChar))
+                                    StrInTemp.Append(ChrW(StrInChar))
                                 Loop
                                 StrIn = StrIn & StrInTemp.ToString
 
@@ -696,7 +696,7 @@ EndOfThisRowRead:
                                                         Exit Do
                                                     End If
                                                 End If
-                                                InTemp.Append(Chr(StrInChar))
+                                                InTemp.Append(ChrW(StrInChar))
                                             Loop
 
                                             StrIn = StrIn & InTemp.ToString
@@ -707,7 +707,7 @@ EndOfThisRowRead:
                                                 StrInChar = _Reader.Read
                                                 If StrInChar = eintLine Then Exit Do
 
-                                                InTemp.Append(Chr(StrInChar))
+                                                InTemp.Append(ChrW(StrInChar))
 
                                             Loop
 

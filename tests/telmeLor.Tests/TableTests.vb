@@ -82,11 +82,11 @@ Public Class TableTests
     <Fact>
     Public Sub ReadTab_PlainFileInAnyColumnOrder()
         File.WriteAllText(Path.Combine(Dir, "in.tab"), "SALARY" & FS & "NAME" & FS & "ID" & FS & "DEPT" & FS & RS &
-                          "10" & FS & "Ann" & FS & "1" & FS & "IT" & FS & RS & "20" & FS & "Bob" & FS & "2" & FS & FS & RS)
+                          "10" & FS & "Ann" & FS & "1" & FS & "IT" & FS & RS & "20" & FS & ChrW(321) & "ukasz" & FS & "2" & FS & FS & RS)
         Dim t As CyviTia = NewTable("in.tab", CyviTia.dbFormat.TAB)
         Assert.Equal(2, t.Read())
         Assert.Equal(2, t.Count)
-        Assert.Equal("Ann,Bob", Rows(t, F.Name))
+        Assert.Equal("Ann," & ChrW(321) & "ukasz", Rows(t, F.Name))
         Assert.Equal("IT,", Rows(t, F.Dept))
         Assert.Equal("10,20", Rows(t, F.Salary))
         ' A read limit of one record reads one
@@ -262,6 +262,17 @@ Public Class TableTests
         Assert.Equal("Bob", t.AsyncField(F.Name))
         Assert.Equal(0, t.Index)
 
+        ' A case-sensitive lookup finds a lower-case key
+        t.Sort.Initialize()
+        t.Sort.Add(F.Name, 0)
+        t.Sort.CaseSensitive = True
+        t.Sort.SetLookup()
+        t.Sort.Sort()
+        Assert.True(t.Lookup.Lookup("ann"))
+        Assert.Equal("1", t(F.ID))
+        Assert.True(t.Lookup.AsyncLookup("ann"))
+        t.Sort.CaseSensitive = False
+
         ' Lookup from another table's current row, on a SmallInt key (10 digits wide)
         t.Sort.Initialize()
         t.Sort.Add(F.ID, 0)
@@ -333,7 +344,7 @@ Public Class TableTests
     Public Sub ListView_LoadFindSelectAndColumnSort()
         Dim t As CyviTia = Staff()
         t.Setup.SetFieldType(F.Salary) = CyviTia.DataType.Double_
-        Using frm As New Form(), lv As New ClickableListView(), menu As New ContextMenuStrip()
+        Using frm As New Form(), lv As New ClickableListView(), menu As New ContextMenuStrip(), flagView As New ListView()
             frm.Controls.Add(lv)
             frm.Show()
             t.ListView.MyListview = lv
@@ -349,7 +360,8 @@ Public Class TableTests
             Assert.True(menu.Enabled)
 
             Assert.Equal(2, t.ListView.FindIndex(F.Name, "Bob", False))
-            Assert.Equal(1, t.ListView.FindListViewIndex(F.Name, "ANN", False))
+            Assert.Equal(1, t.ListView.FindListViewIndex(F.Name, "ANN", True))
+            Assert.Equal(-1, t.ListView.FindListViewIndex(F.Name, "ANN", False))
             Assert.Equal(2, t.ListView.SetSelectionAtListViewIndex(2))
             Assert.Equal("Bob", t.ListView.GetSelectedField(F.Name))
             Assert.Equal(2, t.ListView.GetSelectedIndexes(CyviTia.Selection_Type.Single_Selection))
@@ -366,6 +378,20 @@ Public Class TableTests
             t.ListView.LoadUsingKey(F.Dept, "none")
             Assert.Equal(0, lv.Items.Count)
             Assert.False(menu.Enabled)
+
+            ' Pages of three: the last page holds the one record left
+            Assert.Equal(0, t.ListView.Load(0, 3))
+            Assert.Equal(0, t.ListView.Load(3, 3))
+            Assert.Equal(4, lv.Items.Count)
+
+            ' A formatted Boolean field shows its value
+            Dim flags As CyviTia = NewTable("flags.tab", CyviTia.dbFormat.TAB, {"Flag"})
+            AddRow(flags, "true")
+            flags.Setup.SetFieldType(0) = CyviTia.DataType.Boolean_
+            flags.ListView.MyListview = flagView
+            flags.ListView.Setup(0) = "x"
+            Assert.Equal(0, flags.ListView.Load())
+            Assert.Equal("True", flagView.Items(0).Text)
         End Using
     End Sub
 

@@ -211,7 +211,7 @@ Public NotInheritable Class AddAlertControl
             ordernumber = 0
             If Me.mfrm_Parent.RedirectBox.lvwTopic.SelectedItems.Count > 0 Then
                 ' The selected text must parse as an integer. Otherwise CInt throws, and the save
-                ' ends with the lists rebuilt but nothing reselected.
+                ' ends with the error shown, the lists rebuilt but nothing reselected.
                 ordernumber = CInt(Me.mfrm_Parent.RedirectBox.lvwTopic.SelectedItems(0).Text)
             End If
 
@@ -245,6 +245,7 @@ Public NotInheritable Class AddAlertControl
             ' The Finally block still runs after this exit.
             Exit Sub
         Catch ex As Exception
+            Me.mfrm_Parent.Archive.ShowMessageCore(Application.ProductName, ex.Message, MessageBar.MessageButtons.OK, -1, -1, True)
         Finally
             Me.mfrm_Parent.Browser.EnableMainUi()
             Me.mfrm_Parent.ResumeBox.lvw_bookmarks.Enabled = True

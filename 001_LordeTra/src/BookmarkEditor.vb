@@ -68,7 +68,7 @@ Public NotInheritable Class BookmarkEditor
             Dim b_HasHTTP As Boolean = False
             Dim m_Address As String = txt_WebAddress.Text
 
-            If m_Address.ToUpper().StartsWith("HTTP://") Then
+            If m_Address.ToUpper().StartsWith("HTTP://") OrElse m_Address.ToUpper().StartsWith("HTTPS://") Then
                 b_HasHTTP = True
             End If
 
@@ -119,7 +119,7 @@ Public NotInheritable Class BookmarkEditor
 
             ' cbx_Topic's selected index is used to read ResumeBox.lv_MainTopic, so both must list
             ' topics in the same order. With nothing selected the index is -1, the lookup throws,
-            ' and the outer Catch ends the save with no message, before a row is added.
+            ' and the outer Catch ends the save with an error message, before a row is added.
             Dim topicId As String = MyParent.ResumeBox.lv_MainTopic.Items(cbx_Topic.SelectedIndex).Text
 
             ' The flag picks between a new row and an edit. A new main-topic row gets column 0
@@ -220,6 +220,7 @@ Public NotInheritable Class BookmarkEditor
 
 
         Catch exp As Exception
+            MyParent.Archive.ShowMessageCore(Application.ProductName, exp.Message, MessageBar.MessageButtons.None, -1, -1, True)
         Finally
             Call MyParent.Browser.SetToolBarButtonImages()
             MyParent.ResumeBox.m_lv_SubBooked.Enabled = True
@@ -259,7 +260,7 @@ Public NotInheritable Class BookmarkEditor
 
                 ' This uses the same address rule as the save, but here the browser navigates only
                 ' when Manage_URL_E passes.
-                If m_Address.ToUpper().StartsWith("HTTP://") Then
+                If m_Address.ToUpper().StartsWith("HTTP://") OrElse m_Address.ToUpper().StartsWith("HTTPS://") Then
                     b_HasHTTP = True
                 End If
 

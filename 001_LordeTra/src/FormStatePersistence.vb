@@ -612,7 +612,7 @@ Friend NotInheritable Class FormStatePersistence
                     '
                     If _knownControls.ContainsKey(current.Name) Then
                         _matchedControls.Add(current)
-                        Return
+                        Continue For
                     End If
                     Dim key As String = current.Parent.Name & current.Name
                     '
@@ -1012,10 +1012,9 @@ Friend NotInheritable Class FormStatePersistence
             '
             Dim sortDate As String = ReadString(AppSettings.ErrorText & "Main.TabSetting.rbSortDate")
             If sortDate <> String.Empty Then
-                ' The date is written with "MM/dd/yyyy" in SaveOptions, and CDate reads it back
-                ' with the current culture. If CDate throws, the outer Catch ends the rest of this
-                ' method.
-                AppSettings.SortDate = CDate(sortDate)
+                ' The date is written with "MM/dd/yyyy" in SaveOptions and read back with the
+                ' same format.
+                AppSettings.SortDate = Date.ParseExact(sortDate, "MM/dd/yyyy", Nothing)
             Else
                 AppSettings.SortDate = "01/01/2006"
             End If
@@ -1116,25 +1115,25 @@ Friend NotInheritable Class FormStatePersistence
                 _mainForm.SelectedIndex = ReadString("Option.Setting.TrackQualitySelected")
             End If
             ' Hour option
-            If ReadString("Option.Setting.TimeFilter") = "No" Then
+            If ReadString("Option.Setting.TimeFilter") = "False" Then
                 AppSettings.ItemSelections(7) = False
             Else
                 AppSettings.ItemSelections(7) = True
             End If
             ' Day
-            If ReadString("Option.Setting.DayFilter") = "No" Then
+            If ReadString("Option.Setting.DayFilter") = "False" Then
                 AppSettings.ItemSelections(6) = False
             Else
                 AppSettings.ItemSelections(6) = True
             End If
             ' Week
-            If ReadString("Option.Setting.Weekselected") = "No" Then
+            If ReadString("Option.Setting.Weekselected") = "False" Then
                 AppSettings.ItemSelections(5) = False
             Else
                 AppSettings.ItemSelections(5) = True
             End If
             ' Month
-            If ReadString("Option.Setting.Monthselected") = "No" Then
+            If ReadString("Option.Setting.Monthselected") = "False" Then
                 AppSettings.ItemSelections(8) = False
             Else
                 AppSettings.ItemSelections(8) = True

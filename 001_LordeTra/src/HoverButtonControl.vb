@@ -11,6 +11,8 @@ Friend NotInheritable Class HoverButtonControl
     End Sub
 
     Private _BackGroundControl As Drawing.Bitmap = ImageResources.GetBitmapResource105()
+    ' The bitmap as it was before the pointer entered; leaving draws it back.
+    Private _normalImage As Drawing.Bitmap
 
 #Region "Constants"
 
@@ -144,8 +146,9 @@ Friend NotInheritable Class HoverButtonControl
 
         Try
 
-            ' The shift is drawn into the stored bitmap itself, so every enter and leave changes
-            ' the image the button shows.
+            ' The shift is drawn into the stored bitmap itself, after a copy of it is kept for the
+            ' leave.
+            _normalImage = New Bitmap(Me.BackGroundControl)
             Using g As Graphics = Graphics.FromImage(Me.BackGroundControl)
             Dim bm As Bitmap = Me.BackGroundControl
 
@@ -155,7 +158,7 @@ Friend NotInheritable Class HoverButtonControl
             Dim delta As Single = 0.1
             ' The last row adds delta to red, green and blue, so 0.1 lifts each channel by about
             ' 25 of 255 (100 becomes about 125). Results clamp at 255, so a channel at 250 ends at
-            ' 255, and the later -0.1 pass on leave brings it to about 230.
+            ' 255.
             Dim cm As ColorMatrix = New ColorMatrix(New Single()() {New Single() {1, 0, 0, 0, 0}, _
                                                                     New Single() {0, 1, 0, 0, 0}, _
                                                                     New Single() {0, 0, 1, 0, 0}, _
@@ -203,18 +206,9 @@ Friend NotInheritable Class HoverButtonControl
 
             Dim rect As Rectangle = New Rectangle(0, 0, bm.Width, bm.Height)
 
-            ' build color matrix
-            Dim delta As Single = -0.1
-            Dim cm As ColorMatrix = New ColorMatrix(New Single()() {New Single() {1, 0, 0, 0, 0}, _
-                                                                    New Single() {0, 1, 0, 0, 0}, _
-                                                                    New Single() {0, 0, 1, 0, 0}, _
-                                                                    New Single() {0, 0, 0, 1, 0}, _
-                                                                    New Single() {delta, delta, delta, 0, 1}})
-            ' build attributes' colorMapping list
-            ia.SetColorMatrix(cm, ColorMatrixFlag.Default, ColorAdjustType.Bitmap)
-
-            ' now draw image
-            g.DrawImage(bm, rect, 0, 0, bm.Width, bm.Height, GraphicsUnit.Pixel, ia)
+            ' The copy kept on enter replaces the brightened pixels, so the image is as it was.
+            g.CompositingMode = Drawing2D.CompositingMode.SourceCopy
+            g.DrawImage(_normalImage, rect, 0, 0, bm.Width, bm.Height, GraphicsUnit.Pixel, ia)
 
             cmd_UserControl.BackColor = Color.Transparent
 

@@ -290,10 +290,10 @@ Friend NotInheritable Class ItemRenamer
                     For i As Integer = 0 To Me.MainForm.FilePanelState.ItemList.Items.Count - 1
 
                         ' Checks for a clash, ignoring case, against every name in
-                        ' FilePanelState.ItemList. A hit at list index x is not counted.
+                        ' FilePanelState.ItemList. A hit at the item's own list index is not counted.
                         If Me.MainForm.FilePanelState.ItemList.Items(i).Text.ToUpper = s_antwort.ToUpper + existing_ending.ToUpper Then
 
-                            If Not Me.MainForm.LeftListView.Items(x).Index = i Then
+                            If Not items_to_replace.Item(x).Index = i Then
                                 done_ = True
                                 Exit For
                             End If
@@ -343,7 +343,7 @@ Friend NotInheritable Class ItemRenamer
 
                     ' Column 6 must hold an integer FileList position. Otherwise CInt throws and
                     ' the outer Catch ends the run, skipping the remaining items, the PendingCount
-                    ' increase, hiding the editor and restoring the cursor.
+                    ' increase and hiding the editor, and shows the error.
                     Me.MainForm.Session2.FileList.SetPosition(CInt(items_to_replace.Item(x).SubItems(6).Text))
 
                     Me.MainForm.Session2.RecentList.Field(8, Me.MainForm.Session2.FileList.Field(8))
@@ -418,7 +418,8 @@ Friend NotInheritable Class ItemRenamer
             Me.MainForm.Cursor = Cursors.Arrow
 
         Catch ex As Exception
-
+            Me.MainForm.Cursor = Cursors.Arrow
+            Me.MainForm.Archive.ShowMessageCore(Application.ProductName, ex.Message, MessageBar.MessageButtons.OK, -1, -1, True)
         End Try
 
 
@@ -515,7 +516,7 @@ Friend NotInheritable Class ItemRenamer
 
                         If Me.MainForm.FilePanelState.ItemList.Items(i).Text.ToUpper = s_antwort.ToUpper + existing_ending.ToUpper Then
 
-                            If Not Me.MainForm.LeftListView.Items(x).Index = i Then
+                            If Not items_to_replace.Item(x).Index = i Then
                                 done_ = True
                                 Exit For
                             End If
@@ -633,7 +634,8 @@ Friend NotInheritable Class ItemRenamer
             Me.MainForm.Cursor = Cursors.Arrow
 
         Catch ex As Exception
-
+            Me.MainForm.Cursor = Cursors.Arrow
+            Me.MainForm.Archive.ShowMessageCore(Application.ProductName, ex.Message, MessageBar.MessageButtons.OK, -1, -1, True)
         End Try
 
     End Sub

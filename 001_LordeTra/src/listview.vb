@@ -162,10 +162,14 @@ Friend NotInheritable Class ColumnTextSorter
             System.Windows.Forms.Application.DoEvents()
             comparison = xText.CompareTo(yText)
 
-            If xText <> String.Empty AndAlso Asc(xText.Substring(0, 1)) >= 128 Then
+            ' Text that starts with a character code of 128 or more comes before the rest, and
+            ' such texts are in reverse order among themselves.
+            Dim xHigh As Boolean = xText <> String.Empty AndAlso Asc(xText.Substring(0, 1)) >= 128
+            Dim yHigh As Boolean = yText <> String.Empty AndAlso Asc(yText.Substring(0, 1)) >= 128
+            If xHigh And yHigh Then
                 comparison = -comparison
-            ElseIf yText <> String.Empty AndAlso Asc(yText.Substring(0, 1)) >= 128 Then
-                comparison = -comparison
+            ElseIf xHigh Or yHigh Then
+                comparison = If(xHigh, -1, 1)
             End If
 
             If sortDirection = SortOrder.Descending Then

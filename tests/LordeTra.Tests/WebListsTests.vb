@@ -199,9 +199,13 @@ Public Class WebListsTests
             SaveBookmark(form, "Page one", "ftp://127.0.0.1/one.html", 1)
             SaveBookmark(form, "Page one", server.Url & "one.html", -1)
             Assert.True(form.AboutBox.Visible)
-            Assert.Equal(2, messages.Seen.Count)
+            ' The missing topic ends the save with its error shown.
+            Assert.Equal(3, messages.Seen.Count)
             Assert.Equal(bookmarks, form.Session2.ItemList.GetCursor())
             Assert.Equal(0, form.ResumeBox.lvw.Items.Count)
+            ' A secure address is taken.
+            SaveBookmark(form, "Secure page", "https://localhost:1/one.html", 1)
+            Assert.Equal(bookmarks + 1, form.Session2.ItemList.GetCursor())
 
             form.ResultTabs.SelectedIndex = 1
             SaveTopic(form, form.TimeoutValue, "Watch")
@@ -210,8 +214,31 @@ Public Class WebListsTests
             SaveAlert(form, "Alert one", "ftp://127.0.0.1/alert1.html", 1)
             SaveAlert(form, "Alert one", server.Url & "alert1.html", -1)
             Assert.True(form.GetPageHost.Visible)
-            Assert.Equal({"Please enter a 'Description' for this alert.", "Please enter a valid 'Web Address'."}, messages.Seen.Skip(2))
+            Dim alertMessages As List(Of String) = messages.Seen.Skip(messages.Seen.Count - 3).ToList()
+            Assert.Equal({"Please enter a 'Description' for this alert.", "Please enter a valid 'Web Address'."}, alertMessages.Take(2))
+            ' The missing topic ends the save with its error shown.
+            Assert.NotEmpty(alertMessages(2))
             Assert.Equal(entries, form.Session2.EntryList.GetCursor())
+        End Using
+    End Sub
+
+    ''' <summary>The bookmark editor's OK button lights up under the pointer and looks as before once it leaves.</summary>
+    <Fact>
+    Public Sub AnEditorButtonLooksAsBeforeEachTimeThePointerLeaves()
+        Using program As New TestProgram()
+            Dim button As HoverButtonControl = program.Form.AboutBox.cmd_SaveIt
+            Dim image As New Drawing.Bitmap(4, 4)
+            Using g As Drawing.Graphics = Drawing.Graphics.FromImage(image)
+                g.Clear(Drawing.Color.FromArgb(250, 100, 0))
+            End Using
+            button.BackGroundControl(image)
+            Dim flags As Reflection.BindingFlags = Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance
+            For i As Integer = 1 To 3
+                GetType(Control).GetMethod("OnMouseEnter", flags).Invoke(button.InnerButton, {EventArgs.Empty})
+                Assert.NotEqual(Drawing.Color.FromArgb(250, 100, 0).ToArgb(), image.GetPixel(1, 1).ToArgb())
+                GetType(Control).GetMethod("OnMouseLeave", flags).Invoke(button.InnerButton, {EventArgs.Empty})
+                Assert.Equal(Drawing.Color.FromArgb(250, 100, 0).ToArgb(), image.GetPixel(1, 1).ToArgb())
+            Next
         End Using
     End Sub
 
